@@ -1,0 +1,6 @@
+''' <summary>
+''' Declares no members, so an instance carries no data.
+''' </summary>
+Public Class Class1
+
+End Class

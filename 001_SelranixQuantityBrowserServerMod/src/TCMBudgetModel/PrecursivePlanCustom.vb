@@ -1,0 +1,7 @@
+Imports System.ComponentModel.DataAnnotations
+Namespace TCMBudgetModel
+    Partial Public Class PrecursivePlan
+
+    End Class
+
+End Namespace

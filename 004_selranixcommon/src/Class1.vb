@@ -1,0 +1,6 @@
+''' <summary>
+''' Has no members of its own, only those inherited from Object.
+''' </summary>
+Public Class Class1
+
+End Class

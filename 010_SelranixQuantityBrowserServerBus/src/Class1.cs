@@ -1,0 +1,9 @@
+namespace Selranix.QuantityBrowser.Server.Bus.Common
+{
+    public class Class1
+    {
+		public Class1()
+		{
+		}
+    }
+}

@@ -1,0 +1,26 @@
+Namespace Interfaces
+	''' <summary>
+	''' Handles of a reader component.
+	''' </summary>
+	Public Interface IReader
+        Inherits IAddonModule
+
+#Region " Properties "
+
+#End Region
+
+#Region " Methods "
+
+        ''' <summary>Tests the connection.</summary>
+		Function TestConnection(ByRef TheConnection As Models.Connection.ConnectionBase) As Models.Connection.TestConnectionResult
+
+		''' <summary>Connects to an entity.</summary>
+		Function Connect(ByRef TheConnection As Models.Connection.ConnectionBase) As Models.Connection.ConnectionResult
+
+        ''' <summary>Disconnects from the entity.</summary>
+		Function Disconnect() As Models.Result
+
+#End Region
+
+	End Interface
+End Namespace

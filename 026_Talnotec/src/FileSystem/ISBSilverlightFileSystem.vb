@@ -1,0 +1,18 @@
+Imports Talnotec.Common.Bus
+
+Namespace FileSystem
+    ''' <summary>
+    ''' Each instance covers one file and should be disposed after use.
+    ''' </summary>
+    Public Interface ISBSilverlightFileSystem
+        Inherits IDisposable
+
+        Function CanWrite() As Boolean
+        Function CanRead() As Boolean
+        Function FileExists() As Boolean
+        Function Write() As SBFunctionErrorResult
+        Function Read() As SBFunctionResult(Of IO.Stream)
+        Function DeleteFile() As SBFunctionErrorResult
+
+    End Interface
+End Namespace

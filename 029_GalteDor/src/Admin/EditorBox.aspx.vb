@@ -1,0 +1,5 @@
+Namespace Admin
+Partial Class EditorBox
+
+End Class
+End Namespace

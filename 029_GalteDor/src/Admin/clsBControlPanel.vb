@@ -1,0 +1,7 @@
+Namespace Admin
+	''' <summary>
+	''' Declares no members.
+	''' </summary>
+	Public Class clsBControlPanel
+	End Class
+End Namespace

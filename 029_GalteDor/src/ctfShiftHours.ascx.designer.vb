@@ -1,0 +1,68 @@
+Option Strict On
+Option Explicit On
+
+Partial Public Class ctfShiftHours
+    
+    '''<summary>
+    '''CtlFormHeader1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents CtlFormHeader1 As Global.GalteDor.Admin.ctlFormHeader
+    
+    '''<summary>
+    '''tblHeader control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents tblHeader As Global.System.Web.UI.HtmlControls.HtmlTable
+    
+    '''<summary>
+    '''lblHeading2 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblHeading2 As Global.System.Web.UI.WebControls.Label
+    
+    '''<summary>
+    '''lblLength control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lblLength As Global.System.Web.UI.WebControls.Label
+    
+    '''<summary>
+    '''txtLength control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtLength As Global.System.Web.UI.WebControls.TextBox
+    
+    '''<summary>
+    '''cmdSave control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents cmdSave As Global.System.Web.UI.WebControls.Button
+    
+    '''<summary>
+    '''cmdCancel control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents cmdCancel As Global.System.Web.UI.WebControls.Button
+End Class

@@ -1,0 +1,10 @@
+''' <summary>
+''' Pairs a Name with an Integer Value.
+''' </summary>
+Public Class GroupType
+
+    Public Property Name As String
+
+    Public Property Value As Integer
+
+End Class

@@ -1,0 +1,47 @@
+Imports System.Windows
+Imports System.Windows.Controls
+Imports System.Windows.Input
+
+Public Class QBVerticalGridSplitter
+  Inherits QBGridSplitterBase
+
+  Private Sub QBGridSplitter_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
+    LoadSplitter()
+  End Sub
+
+  ''' <summary>
+  ''' Losing mouse capture marks the end of a drag, so the sizes are saved once per drag, not on
+  ''' every move.
+  ''' </summary>
+  Private Sub QBGridSplitter_LostMouseCapture(ByVal sender As Object, ByVal e As System.Windows.Input.MouseEventArgs) Handles Me.LostMouseCapture
+    SaveSplitter()
+  End Sub
+
+  Private Sub LoadSplitter()
+    'Vertical
+    If UseLayoutSettings(False) Then
+      Dim vGrid As Grid = CType(Me.Parent, Grid)
+      'Splitter 1
+      Dim value As Double = QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, 1.0)
+      Dim vGridLength As GridLength = New GridLength(value, GridUnitType.Star)
+      vGrid.ColumnDefinitions(0).Width = vGridLength
+      'Splitter 2
+      value = QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, 1.0)
+      Dim vGridLength2 As GridLength = New GridLength(value, GridUnitType.Star)
+      vGrid.ColumnDefinitions(2).Width = vGridLength2
+    End If
+  End Sub
+
+  Private Sub SaveSplitter()
+    If UseLayoutSettings(False) Then
+      Dim vGrid As Grid = CType(Me.Parent, Grid)
+      Dim vGridLength As GridLength = vGrid.ColumnDefinitions(0).Width
+      Dim vGridLength2 As GridLength = vGrid.ColumnDefinitions(2).Width
+      ' Only the number is kept, not the unit; LoadSplitter always restores it as star, so
+      ' stored 300 and 150 come back as 300* and 150*, the same 2:1 ratio.
+      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, vGridLength.Value)
+      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, vGridLength2.Value)
+      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SaveSettings()
+    End If
+  End Sub
+End Class

@@ -1,0 +1,200 @@
+Partial Public Class pgApplyLetterConnectRules
+
+    '''<summary>
+    '''root control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents root As Global.Selranix.QuantityBrowser.AppMain.QBPage
+
+    '''<summary>
+    '''biIsLoading control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents biIsLoading As Global.System.Windows.Controls.BusyIndicator
+
+    '''<summary>
+    '''borderPageBorder control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents borderPageBorder As Global.System.Windows.Controls.Border
+
+    '''<summary>
+    '''LayoutRoot control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents LayoutRoot As Global.System.Windows.Controls.Grid
+
+    '''<summary>
+    '''ctlHeader1 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents ctlHeader1 As Global.Selranix.QuantityBrowser.AppMain.ctlHeader
+
+    '''<summary>
+    '''grdPageBG control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents grdPageBG As Global.System.Windows.Controls.Grid
+
+    '''<summary>
+    '''grdTop control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents grdTop As Global.System.Windows.Controls.Grid
+
+    '''<summary>
+    '''comboProjects control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents comboProjects As Global.System.Windows.Controls.ComboBox
+
+    '''<summary>
+    '''cmdMoreActions control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents cmdMoreActions As Global.System.Windows.Controls.Primitives.ToggleButton
+
+    '''<summary>
+    '''popupMoreActions control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents popupMoreActions As Global.System.Windows.Controls.Primitives.Popup
+
+    '''<summary>
+    '''panMoreActions control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents panMoreActions As Global.System.Windows.Controls.StackPanel
+
+    '''<summary>
+    '''cmdMoveUp control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents cmdMoveUp As Global.System.Windows.Controls.Button
+
+    '''<summary>
+    '''cmdMoveDown control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents cmdMoveDown As Global.System.Windows.Controls.Button
+
+    '''<summary>
+    '''cmdAddRule control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents cmdAddRule As Global.System.Windows.Controls.Button
+
+    '''<summary>
+    '''cmdInsertRule control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents cmdInsertRule As Global.System.Windows.Controls.Button
+
+    '''<summary>
+    '''cmdRemoveRule control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents cmdRemoveRule As Global.System.Windows.Controls.Button
+
+    '''<summary>
+    '''ctlSeparator2 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents ctlSeparator2 As Global.Selranix.QuantityBrowser.AppMain.ctlSeparator
+
+    '''<summary>
+    '''gridRules control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents gridRules As Global.Selranix.QuantityBrowser.AppMain.QBXamGrid
+
+    '''<summary>
+    '''ctlSeparator3 control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents ctlSeparator3 As Global.Selranix.QuantityBrowser.AppMain.ctlSeparator
+
+    '''<summary>
+    '''panButtons control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents panButtons As Global.System.Windows.Controls.StackPanel
+
+    '''<summary>
+    '''cmdAppluToUnassigned control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents cmdAppluToUnassigned As Global.Selranix.QuantityBrowser.AppMain.ImageButton1
+
+    '''<summary>
+    '''cmdApplyToAll control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Friend WithEvents cmdApplyToAll As Global.Selranix.QuantityBrowser.AppMain.ImageButton1
+End Class

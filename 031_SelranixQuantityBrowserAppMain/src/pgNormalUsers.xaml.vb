@@ -1,0 +1,27 @@
+Partial Public Class pgNormalUsers
+    Inherits QBPage
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+#Region "Page security"
+    Protected Overrides Function CheckUserAccess() As Talnotec.Common.Bus.SBFunctionErrorResult
+        Return MyBase.CheckUserAccess()
+    End Function
+
+    ''' <summary>
+    ''' Returning True marks this page as part of user management for QBPage navigation handling.
+    ''' </summary>
+    Protected Overrides Function IsNavigatingToUserManagement() As Boolean
+        Return True ' This page is part of the User management...
+    End Function
+
+
+#End Region
+
+    Public Overrides Sub InitViewModel()
+        _viewmodel = New vmNormalUsers(clsApp.QBApp.QBAppBus)
+    End Sub
+
+End Class

@@ -1,0 +1,5 @@
+Public Enum AuthModeEnum
+    Normal
+    Windows
+    Temporary
+End Enum

@@ -1,0 +1,5 @@
+Imports Talnotec.db
+
+Public Class QBWebAppConst
+
+End Class
