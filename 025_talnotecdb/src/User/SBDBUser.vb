@@ -1048,7 +1048,7 @@ Public Class SBDBUser
 
     Public Shared Function MigrateUsersToContainedDatabase(connection As SqlClient.SqlConnection, users As IEnumerable(Of String)) As Integer
         Dim containedUsers As New List(Of ContainedDatabaseUserMigration)
-        For Each user In users
+        For Each user As String In users
             ' Each name is wrapped with the migration object's own defaults for rename and login
             ' disabling.
             containedUsers.Add(New ContainedDatabaseUserMigration(user))
@@ -1063,7 +1063,7 @@ Public Class SBDBUser
     ''' </summary>
     Public Shared Function MigrateUsersToContainedDatabase(connection As SqlClient.SqlConnection, users() As ContainedDatabaseUserMigration) As Integer
         Dim errors As Integer = 0
-        For Each user In users
+        For Each user As ContainedDatabaseUserMigration In users
             Using command = New SqlClient.SqlCommand
                 command.Connection = connection
                 command.CommandType = Data.CommandType.StoredProcedure

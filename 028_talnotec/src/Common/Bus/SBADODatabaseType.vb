@@ -24,6 +24,12 @@ Public Class SBConst
         enuSBADODatabaseTypeExcel97 = 7
         enuSBADODatabaseTypeExcel2000 = 8
 
+        ' The short names the DB helpers use; SBDBSQL maps 0 to ACCESS and 1 to SQLSERVER.
+        Access = enuSBADODatabaseTypeAccess
+        SBAccessDB = enuSBADODatabaseTypeAccess
+        SQLServer = enuSBADODatabaseTypeMicrosoftSQLServer
+        SqlServer2000 = enuSBADODatabaseTypeMicrosoftSQLServer
+
     End Enum
 
     Public Enum SBApplicationType

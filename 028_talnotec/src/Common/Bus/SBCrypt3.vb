@@ -176,7 +176,18 @@ Public Class SBCrypt3
         DecryptBase2x53 = 5
         EncryptBase3x53 = 6
         DecryptBase3x53 = 7
+        ' The names the callers of SBCrypt use for the plain modes.
+        enuEncrypt = Encrypt
+        enuDecrypt = Decrypt
+        mDeCrypt = Decrypt
     End Enum
+
+    ''' <summary>
+    ''' Sum of each character code times its position (from 1): the CompatibilityModeAscii checksum.
+    ''' </summary>
+    Public Shared Function CountAsciiCodeTotalFromCode(ByVal vCode As String) As Long
+        Return CLng(GetCheckSum(vCode.ToCharArray, SBCheckSumType.CompatibilityModeAscii))
+    End Function
 
     Public Shared Function IB1300StringCrypt(ByVal OrigTxt As String, _
                                              ByVal CryptKey As String, _
