@@ -400,7 +400,7 @@ Public Class JydacomFileBuilder
             Next
         Next
 
-        tResult.ResultType = ResultType.Succeed
+        tResult.ResultType = ResultType.OK
 
         Return tResult
     End Function
@@ -435,7 +435,7 @@ Public Class JydacomFileBuilder
 
         ' The True argument appends, so an existing file keeps its old content and the new rows
         ' follow it.
-        Dim fileWriter As New StreamWriter(fileName, True, System.Text.Encoding.Default)
+        Dim fileWriter As New StreamWriter(fileName, True, System.Text.Encoding.GetEncoding(1252))
 
         Dim companyRow As String = WriteCompanyRow(licenseHolder)
         WriteLine(fileWriter, companyRow)
@@ -471,7 +471,7 @@ Public Class JydacomFileBuilder
     End Sub
 
     ''' <summary>
-    ''' The writer in WriteJydacomFile uses Encoding.Default. Chr maps these codes through an ANSI
+    ''' The writer in WriteJydacomFile uses code page 1252. Chr maps these codes through an ANSI
     ''' code page, and only encoding back through the same page writes them as the byte values given
     ''' here.
     ''' </summary>
@@ -511,8 +511,8 @@ Public Class JydacomFileBuilder
         End If
 
         etsintaAlkaa = 1
-        Do While InStr(etsintaAlkaa, etsinnanTeksti, etsinnanEtsittava) <> 0
-            etsintaAlkaa = InStr(etsintaAlkaa, etsinnanTeksti, etsinnanEtsittava)
+        Do While InStr(CInt(etsintaAlkaa), etsinnanTeksti, etsinnanEtsittava) <> 0
+            etsintaAlkaa = InStr(CInt(etsintaAlkaa), etsinnanTeksti, etsinnanEtsittava)
             valiPaluuTeksti = Left(etsinnanTekstiOrig, etsintaAlkaa - 1) & valiKorvattava
             ' Takes the part after the match. For "aXb" with "X" at position 2, this gives 3 - 2 -
             ' 1 + 1 = 1 character, "b".

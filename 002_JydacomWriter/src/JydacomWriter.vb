@@ -145,7 +145,7 @@ Public Class JydacomWriter
 
             'Cannot connect, given connection is not a FileConnection
 
-            oResult.ResultType = ResultType.Error
+            oResult.ResultType = ResultType.Failed
             oResult.ErrorSource = SOURCE
             oResult.ErrorDescription = "Incorrect connection type"
 
@@ -161,7 +161,7 @@ Public Class JydacomWriter
 
                 'Cannot connect, file name missing
 
-                oResult.ResultType = ResultType.Error
+                oResult.ResultType = ResultType.Failed
                 oResult.ErrorSource = SOURCE
                 oResult.ErrorDescription = "Missing file name"
 
@@ -169,7 +169,7 @@ Public Class JydacomWriter
 
                 'Connection success
 
-                oResult.ResultType = ResultType.Success
+                oResult.ResultType = ResultType.OK
 
             End If
 
@@ -187,7 +187,7 @@ Public Class JydacomWriter
 
     Private Property licenseHolder As String
 
-    Public Function Write() As Result Implements ICleanableWriter.Write
+    Public Function Write() As Result Implements IFileWriter.Write
 
         Dim oResult As Result = New Result
         Dim oWriter As JydacomFileBuilder = New JydacomFileBuilder
@@ -202,7 +202,7 @@ Public Class JydacomWriter
 
             ' If the builder throws, oResult is still the empty Result made above, so the error is
             ' reported in it and the exception does not reach the host.
-            oResult.ResultType = ResultType.Error
+            oResult.ResultType = ResultType.Failed
             oResult.ErrorSource = SOURCE
             oResult.SetException(ex)
 
@@ -219,7 +219,7 @@ Public Class JydacomWriter
     Public Function Disconnect() As Result Implements IFileWriter.Disconnect
 
         ' No handle is held between calls, so disconnecting has nothing to release.
-        Return New ConnectionResult With {.ResultType = ResultType.Success}
+        Return New ConnectionResult With {.ResultType = ResultType.OK}
 
     End Function
 
@@ -227,7 +227,7 @@ Public Class JydacomWriter
 
 #Region "IFileExtension"
 
-    Public ReadOnly Property FileAskOverwrite() As Boolean Implements IFileExtension.FileAskOverwrite
+    Public ReadOnly Property FileAskOverwrite() As Boolean Implements IFileWriter.FileAskOverwrite
 
         Get
             Return True
@@ -235,7 +235,7 @@ Public Class JydacomWriter
 
     End Property
 
-    Public ReadOnly Property FileDefaultExtension() As String Implements IFileExtension.FileDefaultExtension
+    Public ReadOnly Property FileDefaultExtension() As String Implements IFileWriter.FileDefaultExtension
 
         Get
             Return "txt"
@@ -243,7 +243,7 @@ Public Class JydacomWriter
 
     End Property
 
-    Public ReadOnly Property FileTypeFilter(ByVal Locale As String) As String Implements IFileExtension.FileTypeFilter
+    Public ReadOnly Property FileTypeFilter(ByVal Locale As String) As String Implements IFileWriter.FileTypeFilter
 
         Get
             ' Uses the "description|pattern" form of Windows file dialog filters. Locale is not
@@ -253,12 +253,12 @@ Public Class JydacomWriter
 
     End Property
 
-    Public ReadOnly Property FileEncondig() As Encoding Implements IFileExtension.FileEncondig
+    Public ReadOnly Property FileEncondig() As Encoding Implements IAdvancedFileWriter.FileEncondig
 
         Get
-            ' On .NET Framework this is the machine's ANSI code page, so the bytes written depend
-            ' on the system's regional settings.
-            Return Encoding.Default
+            ' The Windows code page 1252 the file is written in, so rows keep their lengths and
+            ' the DOS letter codes their byte values.
+            Return Encoding.GetEncoding(1252)
         End Get
 
     End Property

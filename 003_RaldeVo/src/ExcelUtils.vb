@@ -194,6 +194,54 @@ Public Class ExcelUtils
     End Sub
 
     ''' <summary>
+    ''' Writes string cell, keeping the cell's style
+    ''' </summary>
+    Public Shared Sub WriteStringCell(ByRef Worksheet As Worksheet, ColIndex As Integer, RowIndex As Integer, Value As String)
+        If ColIndex <= 265 Then
+            Worksheet.Cells.Item(GetCharacterForColumnInteger(ColIndex) & RowIndex).PutValue(Value)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes Date cell in the format d.m.yyyy
+    ''' </summary>
+    Public Shared Sub WriteDateCell(ByRef Worksheet As Worksheet, ColIndex As Integer, RowIndex As Integer, Value As Date)
+        If ColIndex <= 265 Then
+            Dim Cell As Cell = Worksheet.Cells.Item(GetCharacterForColumnInteger(ColIndex) & RowIndex)
+            Cell.PutValue(Value)
+            Dim vStyle As Style = Cell.GetStyle
+            vStyle.Custom = "d.m.yyyy"
+            Cell.SetStyle(vStyle)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes Integer cell in the format "0"
+    ''' </summary>
+    Public Shared Sub WriteIntegerCell(ByRef Worksheet As Worksheet, ColIndex As Integer, RowIndex As Integer, Value As Integer)
+        If ColIndex <= 265 Then
+            Dim Cell As Cell = Worksheet.Cells.Item(GetCharacterForColumnInteger(ColIndex) & RowIndex)
+            Cell.PutValue(Value)
+            Dim vStyle As Style = Cell.GetStyle
+            vStyle.Number = 1
+            Cell.SetStyle(vStyle)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes Double cell with 2 decimals
+    ''' </summary>
+    Public Shared Sub WriteDoubleCell(ByRef Worksheet As Worksheet, ColIndex As Integer, RowIndex As Integer, Value As Double)
+        If ColIndex <= 265 Then
+            Dim Cell As Cell = Worksheet.Cells.Item(GetCharacterForColumnInteger(ColIndex) & RowIndex)
+            Cell.PutValue(Value)
+            Dim vStyle As Style = Cell.GetStyle
+            vStyle.Number = 2
+            Cell.SetStyle(vStyle)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Writes string cell
     ''' </summary>
     Public Shared Sub WriteStringCell(ByRef Worksheet As Worksheet, ColIndex As Integer, RowIndex As Integer, Value As String,

@@ -58,8 +58,8 @@ namespace ProcurementPackageWriter
                 procurementTasks.ProcurementTask[i].ProcurementTaskDescription = procurementTask.Description;
                 procurementTasks.ProcurementTask[i].ProcurementTaskQuantity = procurementTask.Quantity;
                 procurementTasks.ProcurementTask[i].ProcurementTaskUnit = procurementTask.UnitDefinition.UnitCode;
-                procurementTasks.ProcurementTask[i].ProcurementTaskEstimatedPrice = procurementTask.EstimatedPrice.TotalCost;
-                procurementTasks.ProcurementTask[i].ProcurementTaskPlannedPrice = procurementTask.PlannedPrice.TotalCost;
+                procurementTasks.ProcurementTask[i].ProcurementTaskEstimatedPrice = procurementTask.EstimatedPrice.Total_Cost;
+                procurementTasks.ProcurementTask[i].ProcurementTaskPlannedPrice = procurementTask.PlannedPrice.Total_Cost;
                 procurementTasks.ProcurementTask[i].ProcurementTaskCurrency = vCurrency;
                 procurementTasks.ProcurementTask[i].ProcurementTaskSchedule = new ProcurementTaskSchedule();
                 procurementTasks.ProcurementTask[i].ProcurementTaskSchedule.ConstructionStartDate = procurementTask.ConstructionStartDate;

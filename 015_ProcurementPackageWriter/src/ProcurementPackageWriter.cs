@@ -128,7 +128,7 @@ namespace ProcurementPackageWriter
             if (!(TheConnection is FileConnection))
             {
                 //Estaria mal, la conexion suministrada no es correcta.
-                vReturn.ResultType = Altalin.Enumerations.ResultType.Exception;
+                vReturn.ResultType = Altalin.Enumerations.ResultType.Failed;
                 vReturn.ErrorSource = SOURCE;
                 vReturn.ErrorDescription = "Incorrect connection type";
             }
@@ -138,7 +138,7 @@ namespace ProcurementPackageWriter
                 sFileName = ((FileConnection)TheConnection).FileName;
                 if (string.IsNullOrEmpty(sFileName))
                 {
-                    vReturn.ResultType = Altalin.Enumerations.ResultType.Exception;
+                    vReturn.ResultType = Altalin.Enumerations.ResultType.Failed;
                     vReturn.ErrorSource = SOURCE;
                     vReturn.ErrorDescription = "Missing file name";
                 }
@@ -169,7 +169,7 @@ namespace ProcurementPackageWriter
             }
             catch (Exception ex)
             {
-                vReturn.ResultType = Altalin.Enumerations.ResultType.Exception;
+                vReturn.ResultType = Altalin.Enumerations.ResultType.Failed;
                 vReturn.ErrorSource = SOURCE;
                 vReturn.SetException(ref ex);
             }

@@ -29,51 +29,51 @@ Public Class ProcurementV10Writer
         oProjectModel = TheModel
         Return New Result
     End Function
-    Public ReadOnly Property TypeObject As Type Implements IAdvancedObject.TypeObject
+    Public ReadOnly Property TypeObject As Type Implements IAdvancedFileWriter.TypeObject
         Get
             Return Me.[GetType]
         End Get
     End Property
 
-    Public Function Name(Locale As String) As String Implements IAdvancedObject.Name
+    Public Function Name(Locale As String) As String Implements IAddonModule.Name
         Return "Excel"
     End Function
 
-    Public Function Description(Locale As String) As String Implements IAdvancedObject.Description
+    Public Function Description(Locale As String) As String Implements IAddonModule.Description
         Return "Writes procurement packages into V10 file format."
     End Function
 
-    Public ReadOnly Property GUID As String Implements IAdvancedObject.GUID
+    Public ReadOnly Property GUID As String Implements IAddonModule.GUID
         Get
             Return "E255A05D-10C6-4CA6-B3A4-D136DA4F3275"
         End Get
     End Property
 
-    Public ReadOnly Property ProductName As String Implements IAdvancedObject.ProductName
+    Public ReadOnly Property ProductName As String Implements IAddonModule.ProductName
         Get
             Return SOURCE
         End Get
     End Property
 
-    Public ReadOnly Property DeveloperKey As String Implements IAdvancedObject.DeveloperKey
+    Public ReadOnly Property DeveloperKey As String Implements IAddonModule.DeveloperKey
         Get
             Return "YOUR_DEVELOPER_KEY"
         End Get
     End Property
 
-    Public ReadOnly Property Icon As Drawing.Icon Implements IAdvancedObject.Icon
+    Public ReadOnly Property Icon As Drawing.Icon Implements IAddonModule.Icon
         Get
             Return Nothing
         End Get
     End Property
 
-    Public ReadOnly Property Enabled As Boolean Implements IAdvancedObject.Enabled
+    Public ReadOnly Property Enabled As Boolean Implements IAddonModule.Enabled
         Get
             Return True
         End Get
     End Property
 
-    Public Function Activate(ByRef MainLicense As License) As Boolean Implements IAdvancedObject.Activate
+    Public Function Activate(ByRef MainLicense As License) As Boolean Implements IAddonModule.Activate
         ' The plug-in activates only if the license grants right 1024. That Boolean is passed
         ' to the host unchanged.
         Return MainLicense.GetLicenseOptionByRightNumber(1024)
@@ -92,12 +92,12 @@ Public Class ProcurementV10Writer
         Return oResult
     End Function
 
-    Public Function Connect(ByRef TheConnection As ConnectionBase) As ConnectionResult Implements IDataWriter.Connect
+    Public Function Connect(ByRef TheConnection As ConnectionBase) As ConnectionResult Implements IWriter.Connect
         Dim oResult = New ConnectionResult
         ' A Nothing connection also fails this TypeOf test and gets this error instead of an
         ' exception.
         If Not TypeOf TheConnection Is FileConnection Then
-            oResult.ResultType = ResultType.CaughtException
+            oResult.ResultType = ResultType.Failed
             oResult.ErrorSource = SOURCE
             oResult.ErrorDescription = "Incorrect connection type"
             Return oResult
@@ -109,24 +109,24 @@ Public Class ProcurementV10Writer
         ' In Visual Basic, = treats Nothing as equal to "", so a null file name is also
         ' rejected here.
         If sFileName = "" Then
-            oResult.ResultType = ResultType.CaughtException
+            oResult.ResultType = ResultType.Failed
             oResult.ErrorSource = SOURCE
             oResult.ErrorDescription = "Missing file name"
             Return oResult
         End If
 
-        oResult.ResultType = ResultType.SuccessNoWarnings
+        oResult.ResultType = ResultType.OK
         Return oResult
     End Function
 
-    Public Function Write() As Result Implements IDataWriter.Write
+    Public Function Write() As Result Implements IWriter.Write
         Dim oResult As New Result
         Dim ovWriter As New ProcurementV10FileBuilder
         ' On success the builder's Result is returned unchanged.
         Try
             oResult = ovWriter.WriteProcurementV10File(oProjectModel, sFileName)
         Catch e As Exception
-            oResult.ResultType = ResultType.CaughtException
+            oResult.ResultType = ResultType.Failed
             oResult.ErrorSource = SOURCE
             oResult.SetException(e)
         End Try
@@ -136,9 +136,9 @@ Public Class ProcurementV10Writer
     ''' <summary>
     ''' Nothing stays open between calls, so disconnecting always reports success.
     ''' </summary>
-    Public Function Disconnect() As Result Implements IDataWriter.Disconnect
+    Public Function Disconnect() As Result Implements IWriter.Disconnect
         Dim oResult As New ConnectionResult
-        oResult.ResultType = ResultType.SuccessNoWarnings
+        oResult.ResultType = ResultType.OK
         Return oResult
     End Function
 

@@ -102,7 +102,7 @@ Public Class Addons
         sAddonsPath = Reflection.Assembly.GetExecutingAssembly.Location
         ' Keeps everything up to and including the last backslash, e.g. "C:\App\Altalin.dll"
         ' becomes "C:\App\Addons".
-        sAddonsPath = sAddonsPath.Substring(0, sAddonsPath.LastIndexOf("\") + 1)
+        sAddonsPath = sAddonsPath.Substring(0, sAddonsPath.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1)
         sAddonsPath &= "Addons"
 
         ' The Finally below closes this block even if loading throws.

@@ -37,6 +37,20 @@ Public Class License
         Option15 = 524288
         Option16 = 1048576
     End Enum
+
+    ''' <summary>
+    ''' Option indexes (1 to 16, as GetOption takes them) with a meaning of their own.
+    ''' </summary>
+    Public Enum LicenseOption
+        AllHostLevels = 16
+    End Enum
+
+    ''' <summary>
+    ''' Option rights bits (as GetLicenseOptionByRightNumber takes them) asked for by add-ons.
+    ''' </summary>
+    Public Enum OptionRights
+        AdvancedFileWriter = 256
+    End Enum
     Private Const ACTIVATION_MAXSKIP_DEFAULT As Integer = 30
 
     Private Const APPLICATION_SCRAMBLE As String = "APPLICATION_SCRAMBLE_PLACEHOLDER"

@@ -607,6 +607,24 @@ Namespace Enumerations
         ''' <summary>The system block.</summary>
         SystemBlock
 
+        ''' <summary>The local machine block.</summary>
+        LocalMachineBlock
+
+        ''' <summary>The user settings as the application's block.</summary>
+        AppBlock = UserBlock
+
+        ''' <summary>The common settings as the host's block.</summary>
+        HostBlock = CommonBlock
+
+        ''' <summary>First block a settings file provider reads.</summary>
+        Developer = UserBlock
+
+        ''' <summary>Last block a settings file provider reads.</summary>
+        Services = LocalMachineBlock
+
+        ''' <summary>Last block.</summary>
+        MaxBlock = LocalMachineBlock
+
         ''' <summary>Minimum value for comparison cases.</summary>
         Min = 1
 

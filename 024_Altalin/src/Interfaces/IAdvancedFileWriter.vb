@@ -12,6 +12,9 @@ Namespace Interfaces
         ''' <summary>Gets the file encoding.</summary>
         ReadOnly Property FileEncondig() As System.Text.Encoding
 
+        ''' <summary>Gets the type of the component.</summary>
+        ReadOnly Property TypeObject() As Type
+
 #End Region
 
 #Region " Methods "

@@ -11,7 +11,7 @@ Namespace Interfaces
 #Region " Properties "
 
         ''' <summary>Gets the file type filter.</summary>
-        Default ReadOnly Property FileTypeFilter(ByVal Locale As String) As String
+        ReadOnly Property FileTypeFilter(ByVal Locale As String) As String
 
         ''' <summary>Gets the file's default extension.</summary>
         ReadOnly Property FileDefaultExtension() As String

@@ -228,9 +228,9 @@ Namespace Models
             ' A library reference looks only in its own library and never falls back to the other
             ' libraries on a miss.
             If TemplateReference.IsLibraryReference Then  'This check is done only to accelerate code. It is not really needed
-                If oLibraryModels(TemplateReference.LibraryKey) Then
+                If oLibraryModels.ContainsKey(TemplateReference.LibraryKey) Then
                     Dim [lib] As LibraryModel = oLibraryModels(TemplateReference.LibraryKey)
-                    If [lib].ItemTemplateDictionary(TemplateReference.TemplateCode) Then
+                    If [lib].ItemTemplateDictionary.ContainsKey(TemplateReference.TemplateCode) Then
                         Return [lib].ItemTemplateDictionary(TemplateReference.TemplateCode)
                     Else : Return Nothing
                     End If
@@ -243,7 +243,7 @@ Namespace Models
             For Each [lib] As LibraryModel In oLibraryModels.Values
                 ' The first library in enumeration order that holds the code wins, so a code
                 ' duplicated across libraries resolves to that one.
-                If [lib].ItemTemplateDictionary(TemplateReference.TemplateCode) Then
+                If [lib].ItemTemplateDictionary.ContainsKey(TemplateReference.TemplateCode) Then
                     Return [lib].ItemTemplateDictionary(TemplateReference.TemplateCode)
                 End If
             Next

@@ -136,7 +136,7 @@ Public MustInherit Class ItemCollection
 	''' Replacing an existing group this way leaves an empty group, and its former children are
 	''' dropped.
 	''' </summary>
-	Public Function SetItemGroup(ByVal Key As String, ByVal Value As String) As ItemGroup
+	Public Function SetItemGroup(ByVal Key As String, Optional ByVal Value As String = "") As ItemGroup
 		If Key = "" Then Return Nothing
 		Dim oItem As New ItemGroup(Key, Path, ParentType, Value)
 		' This is set after construction, so the new group's Path was already built from this

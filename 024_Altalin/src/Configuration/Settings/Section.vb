@@ -70,7 +70,7 @@ Public Class Section
         Return oItemGroup.SetIntegerItem(Key, Value)
     End Function
 
-    Public Function SetItemGroup(Key As String, Value As String) As ItemGroup
+    Public Function SetItemGroup(Key As String, Optional Value As String = "") As ItemGroup
         Return oItemGroup.SetItemGroup(Key, Value)
     End Function
 

@@ -9,5 +9,7 @@ Public MustInherit Class SingleItem
     Friend Sub New(ByVal Key As String, ByVal ParentPath As String, ByVal ParentType As String)
         MyBase.New(Key, ParentPath, ParentType)
     End Sub
+
+    Friend MustOverride Function Clone() As Object Implements ICloneable.Clone
 End Class
 End Namespace

@@ -104,7 +104,7 @@ Namespace Models.Library
 
       ' Removal goes by code. If nothing was removed, no instances are touched and no event is
       ' raised.
-      If Not Me.Remove(Item.Code) Then Return False
+      If Not MyBase.Remove(Item.Code) Then Return False
 
       ' When removing a template from a model, remove also the corresponding instances
       Select Case Me.LibraryModel.Context

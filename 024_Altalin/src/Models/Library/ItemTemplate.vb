@@ -141,7 +141,7 @@ Namespace Models.Library
       Get
         ' Looks in the library only in Model or Managed context. Otherwise it returns a new
         ' CostGroup holding just the code, unlinked, and changes to it are not kept.
-        If CostGroupCode <> "" AndAlso (Me.Context = ModelContext.Model Or Me.Context = ModelContext.Managed) AndAlso ParentLibraryModel.CostGroupDictionary(CostGroupCode) Then
+        If CostGroupCode <> "" AndAlso (Me.Context = ModelContext.Model Or Me.Context = ModelContext.Managed) AndAlso ParentLibraryModel.CostGroupDictionary.ContainsKey(CostGroupCode) Then
           Return ParentLibraryModel.CostGroupDictionary(CostGroupCode)
         Else
           Return New CostGroup With {.Code = CostGroupCode}
@@ -154,7 +154,7 @@ Namespace Models.Library
       Get
         If CostGroupCode = "" Then Return False
         ' Outside Model or Managed context this is always False, even when a code is set.
-        If Me.Context = ModelContext.Model Or Me.Context = ModelContext.Managed Then Return ParentLibraryModel.CostGroupDictionary(CostGroupCode)
+        If Me.Context = ModelContext.Model Or Me.Context = ModelContext.Managed Then Return ParentLibraryModel.CostGroupDictionary.ContainsKey(CostGroupCode)
         Return False
       End Get
     End Property
@@ -198,7 +198,7 @@ Namespace Models.Library
       Get
         ' Same rule as CostGroup: outside Model or Managed context, or when there is no match, you
         ' get a new Supplier carrying only the name.
-        If SupplierName <> "" AndAlso (Me.Context = ModelContext.Model Or Me.Context = ModelContext.Managed) AndAlso ParentLibraryModel.Suppliers(SupplierName) Then
+        If SupplierName <> "" AndAlso (Me.Context = ModelContext.Model Or Me.Context = ModelContext.Managed) AndAlso ParentLibraryModel.Suppliers.ContainsKey(SupplierName) Then
           Return ParentLibraryModel.Suppliers(SupplierName)
         Else
           Return New Supplier With {.Name = SupplierName}
@@ -209,7 +209,7 @@ Namespace Models.Library
     Public ReadOnly Property HasSupplier() As Boolean
       Get
         If SupplierName = "" Then Return False
-        If Me.Context = ModelContext.Model Or Me.Context = ModelContext.Managed Then Return ParentLibraryModel.Suppliers(SupplierName)
+        If Me.Context = ModelContext.Model Or Me.Context = ModelContext.Managed Then Return ParentLibraryModel.Suppliers.ContainsKey(SupplierName)
         Return False
       End Get
     End Property

@@ -367,7 +367,7 @@ Public Class LibraryModel
             Return Nothing
         End If
 
-        If Me.BuildingElementTemplateDictionary(BuildingElementTemplateCode) Then
+        If Me.BuildingElementTemplateDictionary.ContainsKey(BuildingElementTemplateCode) Then
             Return Me.BuildingElementTemplateDictionary(BuildingElementTemplateCode)
         Else
             Return Nothing
@@ -408,7 +408,7 @@ Public Class LibraryModel
             Return Nothing
         End If
 
-        If Me.ComponentTemplateDictionary(ComponentTemplateCode) Then
+        If Me.ComponentTemplateDictionary.ContainsKey(ComponentTemplateCode) Then
             Return Me.ComponentTemplateDictionary(ComponentTemplateCode)
         Else
             Return Nothing
@@ -452,7 +452,7 @@ Public Class LibraryModel
         End If
 
         ' Looked up by ID, unlike the other collections, which are looked up by code or name.
-        If Me.ComponentTemplateNonUniqueDictionary(ComponentTemplateID) Then
+        If Me.ComponentTemplateNonUniqueDictionary.ContainsKey(ComponentTemplateID) Then
             Return Me.ComponentTemplateNonUniqueDictionary(ComponentTemplateID)
         Else
             Return Nothing
@@ -494,7 +494,7 @@ Public Class LibraryModel
             Return Nothing
         End If
 
-        If Me.ItemTemplateDictionary(ItemTemplateCode) Then
+        If Me.ItemTemplateDictionary.ContainsKey(ItemTemplateCode) Then
             Return Me.ItemTemplateDictionary(ItemTemplateCode)
         Else
             Return Nothing
@@ -537,7 +537,7 @@ Public Class LibraryModel
             Return Nothing
         End If
 
-        If Me.UnitDefinitionDictionary(UnitCode) Then
+        If Me.UnitDefinitionDictionary.ContainsKey(UnitCode) Then
             Return Me.UnitDefinitionDictionary(UnitCode)
         Else
             Return Nothing
@@ -578,7 +578,7 @@ Public Class LibraryModel
             Return Nothing
         End If
 
-        If Me.CostGroupDictionary(Code) Then
+        If Me.CostGroupDictionary.ContainsKey(Code) Then
             Return Me.CostGroupDictionary(Code)
         Else
             Return Nothing
@@ -619,7 +619,7 @@ Public Class LibraryModel
             Return Nothing
         End If
 
-        If Me.GroupCategoryDictionary(Code) Then
+        If Me.GroupCategoryDictionary.ContainsKey(Code) Then
             Return Me.GroupCategoryDictionary(Code)
         Else
             Return Nothing
@@ -660,7 +660,7 @@ Public Class LibraryModel
             Return Nothing
         End If
 
-        If Me.Suppliers(Name) Then
+        If Me.Suppliers.ContainsKey(Name) Then
             Return Me.Suppliers(Name)
         Else
             Return Nothing
@@ -670,7 +670,7 @@ Public Class LibraryModel
 #End Region
 #End Region
 
-    Public Sub CopyTagsFromProject(ByVal item As Project)
+    Public Sub CopyTagsFromProject(ByVal item As Connection.Project)
         ' The project's tag lists must hold at least ten entries, and a Nothing project throws.
         For i As Integer = 0 To 9
             Me.SetBuildingElementTagName(i, item.BuildingElementTagNames(i))

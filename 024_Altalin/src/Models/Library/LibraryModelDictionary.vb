@@ -294,7 +294,7 @@ Namespace Models.Library
 
           ' library found, check if it contains the template
           Dim oLibrary As LibraryModel = CType(Dictionary(sLibKey), LibraryModel)
-          If oLibrary.BuildingElementTemplateDictionary(sCode) = False Then Return Nothing
+          If oLibrary.BuildingElementTemplateDictionary.ContainsKey(sCode) = False Then Return Nothing
 
           ' found!
           Return oLibrary.BuildingElementTemplateDictionary(sCode)
@@ -306,7 +306,7 @@ Namespace Models.Library
           ' When several libraries hold the same code, the library enumerated first wins.
           For Each oLibraryEntry As DictionaryEntry In Dictionary
             oLibrary = CType(oLibraryEntry.Value, LibraryModel)
-            If oLibrary.BuildingElementTemplateDictionary(sCode) = True Then Return oLibrary.BuildingElementTemplateDictionary(sCode)
+            If oLibrary.BuildingElementTemplateDictionary.ContainsKey(sCode) = True Then Return oLibrary.BuildingElementTemplateDictionary(sCode)
 
           Next
 
@@ -426,7 +426,7 @@ Namespace Models.Library
 
           ' library found, check if it contains the template
           Dim oLibrary As LibraryModel = CType(Dictionary(sLibKey), LibraryModel)
-          If oLibrary.ComponentTemplateDictionary(sCode) = False Then Return Nothing
+          If oLibrary.ComponentTemplateDictionary.ContainsKey(sCode) = False Then Return Nothing
 
           ' found!
           Return oLibrary.ComponentTemplateDictionary(sCode)
@@ -437,7 +437,7 @@ Namespace Models.Library
           Dim oLibrary As LibraryModel
           For Each oLibraryEntry As DictionaryEntry In Dictionary
             oLibrary = CType(oLibraryEntry.Value, LibraryModel)
-            If oLibrary.ComponentTemplateDictionary(sCode) = True Then Return oLibrary.ComponentTemplateDictionary(sCode)
+            If oLibrary.ComponentTemplateDictionary.ContainsKey(sCode) = True Then Return oLibrary.ComponentTemplateDictionary(sCode)
 
           Next
 

@@ -6,11 +6,11 @@ Namespace Models.Library
     Public Class TemplateChangeEventArgs
         Inherits TemplateEventArgs
 
-        Private eChangeType As Enumerations.TemplateChangeType
+        Private eChangeType As TemplateChangeType
 
 #Region "Constructors"
 
-        Public Sub New(ByVal TemplateReference As TemplateReference, ByVal ChangeType As Enumerations.TemplateChangeType)
+        Public Sub New(ByVal TemplateReference As TemplateReference, ByVal ChangeType As TemplateChangeType)
 
             MyBase.New(TemplateReference)
             Me.eChangeType = ChangeType
@@ -19,7 +19,7 @@ Namespace Models.Library
 
 #End Region
 
-        Public ReadOnly Property ChangeType() As Enumerations.TemplateChangeType
+        Public ReadOnly Property ChangeType() As TemplateChangeType
             Get
                 Return Me.eChangeType
             End Get

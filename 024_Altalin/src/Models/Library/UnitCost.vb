@@ -271,7 +271,7 @@ Namespace Models.Library
             'validators
             If Item Is Nothing Then Return False
             If Item.CostGroup.Code = "" Then Return False
-            Return Remove(Item.CostGroup.Code)
+            Return MyBase.Remove(Item.CostGroup.Code)
         End Function
 
         ''' <summary>
@@ -728,7 +728,7 @@ Namespace Models.Library
         Public Function Remove(ByRef Item As UnitDefinition) As Boolean
             'validators
             If Item Is Nothing Then Return False
-            Return Remove(Item.UnitCode)
+            Return MyBase.Remove(Item.UnitCode)
         End Function
 
         ''' <summary>

@@ -130,7 +130,7 @@ Public Class ComponentInstanceDictionary
     Public ReadOnly Property Contains(ByVal Instance As ComponentInstance) As Boolean
         Get
             If Instance Is Nothing Then Return False
-            Return MyBase.Item(Instance.TemplateReference.TemplateCode)
+            Return MyBase.ContainsKey(Instance.TemplateReference.TemplateCode)
         End Get
 
     End Property

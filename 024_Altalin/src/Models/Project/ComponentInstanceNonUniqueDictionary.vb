@@ -146,7 +146,7 @@ Public Class ComponentInstanceNonUniqueDictionary
     Public ReadOnly Property Contains(ByVal Instance As ComponentInstance) As Boolean
         Get
             If Instance Is Nothing Then Return False
-            Return MyBase.Item(Instance.Template.ID)
+            Return MyBase.ContainsKey(Instance.Template.ID)
         End Get
 
     End Property

@@ -332,9 +332,9 @@ Public Class ProjectModel
             ' A library reference is looked up in that library only, with no fallback to the other
             ' libraries.
             If TemplateReference.IsLibraryReference Then
-                If LibraryDictionary.ContainsLibraryKey(TemplateReference.LibraryKey) = False Then Return Nothing
+                If LibraryDictionary.ContainsKey(TemplateReference.LibraryKey) = False Then Return Nothing
                 Dim oLibrary As LibraryModel = LibraryDictionary.Item(TemplateReference.LibraryKey)
-                If oLibrary.ItemTemplateDictionary.ContainsTemplateCode(TemplateReference.TemplateCode) Then
+                If oLibrary.ItemTemplateDictionary.ContainsKey(TemplateReference.TemplateCode) Then
                     Return oLibrary.ItemTemplateDictionary.Item(TemplateReference.TemplateCode)
                 Else
                     Return Nothing
@@ -344,7 +344,7 @@ Public Class ProjectModel
             ' Otherwise the first library holding the code wins, in the dictionary's enumeration
             ' order.
             For Each oLibrary As LibraryModel In LibraryDictionary.Values
-                If oLibrary.ItemTemplateDictionary.ContainsTemplateCode(TemplateReference.TemplateCode) Then
+                If oLibrary.ItemTemplateDictionary.ContainsKey(TemplateReference.TemplateCode) Then
                     Return oLibrary.ItemTemplateDictionary.Item(TemplateReference.TemplateCode)
                 End If
             Next
