@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports System.ComponentModel.DataAnnotations
 Imports System.ServiceModel.DomainServices.Server
-Imports Selranix.QuantityBrowser.Server.Model.DRAROVOBudgetModel
+Imports Selranix.QuantityBrowser.Server.Model.TCMBudgetModel
 
 Public Class LetterConnectComponentLocation
     ''' <summary>

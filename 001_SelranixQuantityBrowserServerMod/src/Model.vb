@@ -10,7 +10,7 @@ Imports System.Xml.Serialization
 ''' attributes.
 ''' </summary>
 <Serializable()> _
-<EdmEntityType(NamespaceName:="DRAROVOModel", Name:="Component")> _
+<EdmEntityType(NamespaceName:="TCMModel", Name:="Component")> _
 <DataContract(IsReference:=True)> _
 <MetadataTypeAttribute(GetType(Component.ComponentMetadata))> _
 Public Class Component
@@ -376,16 +376,16 @@ Public Class Component
     <XmlIgnore()> _
     <SoapIgnore()> _
     <DataMember()> _
-    <EdmRelationshipNavigationProperty("DRAROVOModel", "CalculationComponent", "Calculation")> _
+    <EdmRelationshipNavigationProperty("TCMModel", "CalculationComponent", "Calculation")> _
     Public Property Calculation As Calculation
         Get
             ' Returns Nothing until the related Calculation is loaded, attached or assigned.
-            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("DRAROVOModel.CalculationComponent", "Calculation").Value
+            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("TCMModel.CalculationComponent", "Calculation").Value
         End Get
         Set(value As Calculation)
             ' Assigning Nothing here detaches the relationship. That differs from the
             ' CalculationReference setter below, which ignores Nothing.
-            CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("DRAROVOModel.CalculationComponent", "Calculation").Value = value
+            CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("TCMModel.CalculationComponent", "Calculation").Value = value
         End Set
     End Property
 
@@ -397,13 +397,13 @@ Public Class Component
     <DataMember()> _
     Public Property CalculationReference As EntityReference(Of Calculation)
         Get
-            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("DRAROVOModel.CalculationComponent", "Calculation")
+            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("TCMModel.CalculationComponent", "Calculation")
         End Get
         Set(value As EntityReference(Of Calculation))
             ' The setter lets a deserializer restore the reference. Nothing is skipped, so the
             ' existing relationship stays in place.
             If value IsNot Nothing Then
-                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of Calculation)("DRAROVOModel.CalculationComponent", "Calculation", value)
+                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of Calculation)("TCMModel.CalculationComponent", "Calculation", value)
             End If
         End Set
     End Property
@@ -411,19 +411,19 @@ Public Class Component
     <XmlIgnore()> _
     <SoapIgnore()> _
     <DataMember()> _
-    <EdmRelationshipNavigationProperty("DRAROVOModel", "ComponentComponentQuantity", "ComponentQuantity")> _
+    <EdmRelationshipNavigationProperty("TCMModel", "ComponentComponentQuantity", "ComponentQuantity")> _
     Public Property ComponentQuantities As EntityCollection(Of ComponentQuantity)
         Get
             ' GetRelatedCollection creates an empty collection when none exists, so this
             ' getter returns a collection rather than Nothing. An empty collection can also
             ' mean the quantities have not been loaded.
-            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of ComponentQuantity)("DRAROVOModel.ComponentComponentQuantity", "ComponentQuantity")
+            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of ComponentQuantity)("TCMModel.ComponentComponentQuantity", "ComponentQuantity")
         End Get
         Set(value As EntityCollection(Of ComponentQuantity))
             ' Like the reference setter, this only initializes a collection. Nothing leaves
             ' the current one untouched.
             If value IsNot Nothing Then
-                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of ComponentQuantity)("DRAROVOModel.ComponentComponentQuantity", "ComponentQuantity", value)
+                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of ComponentQuantity)("TCMModel.ComponentComponentQuantity", "ComponentQuantity", value)
             End If
         End Set
     End Property
@@ -431,14 +431,14 @@ Public Class Component
     <XmlIgnore()> _
     <SoapIgnore()> _
     <DataMember()> _
-    <EdmRelationshipNavigationProperty("DRAROVOModel", "ComponentResource", "Resource")> _
+    <EdmRelationshipNavigationProperty("TCMModel", "ComponentResource", "Resource")> _
     Public Property Resources As EntityCollection(Of Resource)
         Get
-            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of Resource)("DRAROVOModel.ComponentResource", "Resource")
+            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of Resource)("TCMModel.ComponentResource", "Resource")
         End Get
         Set(value As EntityCollection(Of Resource))
             If value IsNot Nothing Then
-                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of Resource)("DRAROVOModel.ComponentResource", "Resource", value)
+                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of Resource)("TCMModel.ComponentResource", "Resource", value)
             End If
         End Set
     End Property
@@ -446,20 +446,20 @@ Public Class Component
     <XmlIgnore()> _
     <SoapIgnore()> _
     <DataMember()> _
-    <EdmRelationshipNavigationProperty("DRAROVOModel", "ComponentBuildingElementComponent", "BuildingElementComponent")> _
+    <EdmRelationshipNavigationProperty("TCMModel", "ComponentBuildingElementComponent", "BuildingElementComponent")> _
     Public Property BuildingElementComponents As EntityCollection(Of BuildingElementComponent)
         Get
-            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of BuildingElementComponent)("DRAROVOModel.ComponentBuildingElementComponent", "BuildingElementComponent")
+            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of BuildingElementComponent)("TCMModel.ComponentBuildingElementComponent", "BuildingElementComponent")
         End Get
         Set(value As EntityCollection(Of BuildingElementComponent))
             If value IsNot Nothing Then
-                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of BuildingElementComponent)("DRAROVOModel.ComponentBuildingElementComponent", "BuildingElementComponent", value)
+                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of BuildingElementComponent)("TCMModel.ComponentBuildingElementComponent", "BuildingElementComponent", value)
             End If
         End Set
     End Property
 
     ''' <summary>
-    ''' Metadata information for the [DRAROVOModel.Component] entity.
+    ''' Metadata information for the [TCMModel.Component] entity.
     ''' </summary>
     Friend NotInheritable Class ComponentMetadata
 
@@ -495,7 +495,7 @@ End Class
 ''' optional links to rooms and other records by ID.
 ''' </summary>
 <Serializable()> _
-<EdmEntityType(NamespaceName:="DRAROVOModel", Name:="ComponentQuantity")> _
+<EdmEntityType(NamespaceName:="TCMModel", Name:="ComponentQuantity")> _
 <DataContract(IsReference:=True)> _
 Public Class ComponentQuantity
     Inherits EntityObject
@@ -748,14 +748,14 @@ Public Class ComponentQuantity
     <XmlIgnore()> _
     <SoapIgnore()> _
     <DataMember()> _
-    <EdmRelationshipNavigationProperty("DRAROVOModel", "ComponentComponentQuantity", "Component")> _
+    <EdmRelationshipNavigationProperty("TCMModel", "ComponentComponentQuantity", "Component")> _
     Public Property Component As Component
         Get
             ' Returns Nothing until the owning Component is loaded, attached or assigned.
-            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("DRAROVOModel.ComponentComponentQuantity", "Component").Value
+            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("TCMModel.ComponentComponentQuantity", "Component").Value
         End Get
         Set(value As Component)
-            CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("DRAROVOModel.ComponentComponentQuantity", "Component").Value = value
+            CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("TCMModel.ComponentComponentQuantity", "Component").Value = value
         End Set
     End Property
 
@@ -763,13 +763,13 @@ Public Class ComponentQuantity
     <DataMember()> _
     Public Property ComponentReference As EntityReference(Of Component)
         Get
-            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("DRAROVOModel.ComponentComponentQuantity", "Component")
+            Return CType(Me, IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("TCMModel.ComponentComponentQuantity", "Component")
         End Get
         Set(value As EntityReference(Of Component))
             ' Nothing is ignored, as for the other reference setter, so the current reference
             ' stays in place.
             If value IsNot Nothing Then
-                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of Component)("DRAROVOModel.ComponentComponentQuantity", "Component", value)
+                CType(Me, IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of Component)("TCMModel.ComponentComponentQuantity", "Component", value)
             End If
         End Set
     End Property

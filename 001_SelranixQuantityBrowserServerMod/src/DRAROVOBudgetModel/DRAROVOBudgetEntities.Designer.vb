@@ -4,23 +4,23 @@ Imports System.Data.EntityClient
 Imports System.ComponentModel
 Imports System.Xml.Serialization
 
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
     
-    Public Class DRAROVOBudgetEntities
+    Public Class TCMBudgetEntities
         Inherits ObjectContext
         
         Public Sub New()
-            MyBase.New("name=DRAROVOBudgetEntities", "DRAROVOBudgetEntities")
+            MyBase.New("name=TCMBudgetEntities", "TCMBudgetEntities")
             Me.ContextOptions.LazyLoadingEnabled = true
         End Sub
         
         Public Sub New(ByVal connectionString As String)
-            MyBase.New(connectionString, "DRAROVOBudgetEntities")
+            MyBase.New(connectionString, "TCMBudgetEntities")
             Me.ContextOptions.LazyLoadingEnabled = true
         End Sub
         
         Public Sub New(ByVal connection As EntityConnection)
-            MyBase.New(connection, "DRAROVOBudgetEntities")
+            MyBase.New(connection, "TCMBudgetEntities")
             Me.ContextOptions.LazyLoadingEnabled = true
         End Sub
         

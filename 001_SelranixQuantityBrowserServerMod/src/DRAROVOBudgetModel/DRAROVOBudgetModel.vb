@@ -5,7 +5,7 @@ Imports System.Runtime.Serialization
 Imports System.Xml.Serialization
 Imports System.ComponentModel.DataAnnotations
 
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
     
     ''' <summary>
     ''' An entity tracked by an object context. IsReference true lets the data-contract serializer
@@ -13,7 +13,7 @@ Namespace DRAROVOBudgetModel
     ''' library or working groups does not recurse forever. The navigation properties carry
     ''' XmlIgnore and SoapIgnore, so only the data-contract path carries related objects.
     ''' </summary>
-    <EdmEntityTypeAttribute(NamespaceName:="DRAROVOBudgetModel", Name:="ResourceTitle"),  _
+    <EdmEntityTypeAttribute(NamespaceName:="TCMBudgetModel", Name:="ResourceTitle"),  _
      Serializable(),  _
      DataContractAttribute(IsReference:=true)>  _
     Public Class ResourceTitle
@@ -117,19 +117,19 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary")>  _
         Public Property ProjectLetterLibrary() As ProjectLetterLibrary
             Get
                 ' The association name must equal the one in the navigation attribute above and in
                 ' the model. A mismatch is not caught when the code is built; it surfaces only
                 ' when the relationship is looked up.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("DRAROVOBudgetModel.ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary").Value
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("TCMBudgetModel.ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary").Value
             End Get
             Set
                 ' Assigning Nothing through this setter drops the link between this title and its
                 ' library. Assigning a library replaces any earlier one, because the reference
                 ' holds at most one entity.
-                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("DRAROVOBudgetModel.ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary").Value = value
+                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("TCMBudgetModel.ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary").Value = value
             End Set
         End Property
         
@@ -140,7 +140,7 @@ Namespace DRAROVOBudgetModel
          DataMemberAttribute()>  _
         Public Property ProjectLetterLibraryReference() As EntityReference(Of ProjectLetterLibrary)
             Get
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("DRAROVOBudgetModel.ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("TCMBudgetModel.ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary")
             End Get
             Set
                 ' A Nothing is skipped, so this setter can attach a reference object but never
@@ -148,7 +148,7 @@ Namespace DRAROVOBudgetModel
                 ' the reference. To change or drop the related library, use ProjectLetterLibrary
                 ' instead.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of ProjectLetterLibrary)("DRAROVOBudgetModel.ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of ProjectLetterLibrary)("TCMBudgetModel.ProjectLetterLibraryResourceTitle", "ProjectLetterLibrary", value)
                 End If
             End Set
         End Property
@@ -159,19 +159,19 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "ResourceTitleLetterWorkingGroup", "LetterWorkingGroup")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "ResourceTitleLetterWorkingGroup", "LetterWorkingGroup")>  _
         Public Property LetterWorkingGroups() As EntityCollection(Of LetterWorkingGroup)
             Get
                 ' Returns the collection held by the relationship manager, not a snapshot. Adding
                 ' or removing items changes which working groups are related to this title.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of LetterWorkingGroup)("DRAROVOBudgetModel.ResourceTitleLetterWorkingGroup", "LetterWorkingGroup")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of LetterWorkingGroup)("TCMBudgetModel.ResourceTitleLetterWorkingGroup", "LetterWorkingGroup")
             End Get
             Set
                 ' Nothing is skipped, as in ProjectLetterLibraryReference, so this setter cannot
                 ' detach the collection. It only initializes it, for example during
                 ' deserialization.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of LetterWorkingGroup)("DRAROVOBudgetModel.ResourceTitleLetterWorkingGroup", "LetterWorkingGroup", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of LetterWorkingGroup)("TCMBudgetModel.ResourceTitleLetterWorkingGroup", "LetterWorkingGroup", value)
                 End If
             End Set
         End Property
@@ -185,7 +185,7 @@ Namespace DRAROVOBudgetModel
     ''' LetterWorkingGroups. The association names differ, so copying code between the two classes
     ''' needs the strings changed as well.
     ''' </summary>
-    <EdmEntityTypeAttribute(NamespaceName:="DRAROVOBudgetModel", Name:="ResponsibilityTitle"),  _
+    <EdmEntityTypeAttribute(NamespaceName:="TCMBudgetModel", Name:="ResponsibilityTitle"),  _
      Serializable(),  _
      DataContractAttribute(IsReference:=true)>  _
     Public Class ResponsibilityTitle
@@ -280,15 +280,15 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary")>  _
         Public Property ProjectLetterLibrary() As ProjectLetterLibrary
             Get
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("DRAROVOBudgetModel.ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary").Value
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("TCMBudgetModel.ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary").Value
             End Get
             Set
                 ' Assigning Nothing drops the link to the library. The association name must match
                 ' the attribute above and the model.
-                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("DRAROVOBudgetModel.ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary").Value = value
+                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("TCMBudgetModel.ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary").Value = value
             End Set
         End Property
         
@@ -299,13 +299,13 @@ Namespace DRAROVOBudgetModel
          DataMemberAttribute()>  _
         Public Property ProjectLetterLibraryReference() As EntityReference(Of ProjectLetterLibrary)
             Get
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("DRAROVOBudgetModel.ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of ProjectLetterLibrary)("TCMBudgetModel.ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary")
             End Get
             Set
                 ' A Nothing is skipped, so this setter never clears the reference. Use
                 ' ProjectLetterLibrary to change it.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of ProjectLetterLibrary)("DRAROVOBudgetModel.ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of ProjectLetterLibrary)("TCMBudgetModel.ProjectLetterLibraryResponsibilityTitle", "ProjectLetterLibrary", value)
                 End If
             End Set
         End Property
@@ -316,16 +316,16 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "ResponsibilityTitleLetter", "Letter")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "ResponsibilityTitleLetter", "Letter")>  _
         Public Property Letters() As EntityCollection(Of Letter)
             Get
                 ' Returns the collection held by the relationship manager. Adding or removing
                 ' items changes which letters are related to this title.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of Letter)("DRAROVOBudgetModel.ResponsibilityTitleLetter", "Letter")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of Letter)("TCMBudgetModel.ResponsibilityTitleLetter", "Letter")
             End Get
             Set
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of Letter)("DRAROVOBudgetModel.ResponsibilityTitleLetter", "Letter", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of Letter)("TCMBudgetModel.ResponsibilityTitleLetter", "Letter", value)
                 End If
             End Set
         End Property
@@ -339,7 +339,7 @@ Namespace DRAROVOBudgetModel
     ''' non-nullable, which is why the factory takes exactly those three. IsReference true keeps the
     ''' links to Apartment, Project1 and the collections from looping during serialization.
     ''' </summary>
-    <EdmEntityTypeAttribute(NamespaceName:="DRAROVOBudgetModel", Name:="Space"),  _
+    <EdmEntityTypeAttribute(NamespaceName:="TCMBudgetModel", Name:="Space"),  _
      Serializable(),  _
      DataContractAttribute(IsReference:=true)>  _
     Public Class Space
@@ -881,17 +881,17 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "ApartmentSpace", "Apartment")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "ApartmentSpace", "Apartment")>  _
         Public Property Apartment() As Apartment
             Get
                 ' Returns Nothing when no apartment is related or the reference has not been
                 ' loaded into the context. Callers must check for Nothing before use.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Apartment)("DRAROVOBudgetModel.ApartmentSpace", "Apartment").Value
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Apartment)("TCMBudgetModel.ApartmentSpace", "Apartment").Value
             End Get
             Set
                 ' Assigning Nothing removes the link to the apartment. The association name must
                 ' stay equal to the one in the attribute above.
-                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Apartment)("DRAROVOBudgetModel.ApartmentSpace", "Apartment").Value = value
+                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Apartment)("TCMBudgetModel.ApartmentSpace", "Apartment").Value = value
             End Set
         End Property
         
@@ -902,13 +902,13 @@ Namespace DRAROVOBudgetModel
          DataMemberAttribute()>  _
         Public Property ApartmentReference() As EntityReference(Of Apartment)
             Get
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Apartment)("DRAROVOBudgetModel.ApartmentSpace", "Apartment")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Apartment)("TCMBudgetModel.ApartmentSpace", "Apartment")
             End Get
             Set
                 ' A Nothing is skipped, so this setter cannot clear the reference. Use Apartment
                 ' to change or drop the link.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of Apartment)("DRAROVOBudgetModel.ApartmentSpace", "Apartment", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of Apartment)("TCMBudgetModel.ApartmentSpace", "Apartment", value)
                 End If
             End Set
         End Property
@@ -919,15 +919,15 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "Project1Space", "Project1")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "Project1Space", "Project1")>  _
         Public Property Project1() As Project1
             Get
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Project1)("DRAROVOBudgetModel.Project1Space", "Project1").Value
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Project1)("TCMBudgetModel.Project1Space", "Project1").Value
             End Get
             Set
                 ' Assigning Nothing removes the link to Project1. The association name must stay
                 ' equal to the one in the attribute above.
-                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Project1)("DRAROVOBudgetModel.Project1Space", "Project1").Value = value
+                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Project1)("TCMBudgetModel.Project1Space", "Project1").Value = value
             End Set
         End Property
         
@@ -938,13 +938,13 @@ Namespace DRAROVOBudgetModel
          DataMemberAttribute()>  _
         Public Property Project1Reference() As EntityReference(Of Project1)
             Get
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Project1)("DRAROVOBudgetModel.Project1Space", "Project1")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Project1)("TCMBudgetModel.Project1Space", "Project1")
             End Get
             Set
                 ' A Nothing is skipped, so this setter only initializes the reference, as during
                 ' deserialization, and never clears it.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of Project1)("DRAROVOBudgetModel.Project1Space", "Project1", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of Project1)("TCMBudgetModel.Project1Space", "Project1", value)
                 End If
             End Set
         End Property
@@ -955,16 +955,16 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "SpaceLetterConnect", "LetterConnect")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "SpaceLetterConnect", "LetterConnect")>  _
         Public Property LetterConnects() As EntityCollection(Of LetterConnect)
             Get
                 ' Returns the collection held by the relationship manager. Adding or removing
                 ' items changes which LetterConnect rows are related to this space.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of LetterConnect)("DRAROVOBudgetModel.SpaceLetterConnect", "LetterConnect")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of LetterConnect)("TCMBudgetModel.SpaceLetterConnect", "LetterConnect")
             End Get
             Set
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of LetterConnect)("DRAROVOBudgetModel.SpaceLetterConnect", "LetterConnect", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of LetterConnect)("TCMBudgetModel.SpaceLetterConnect", "LetterConnect", value)
                 End If
             End Set
         End Property
@@ -975,18 +975,18 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "SpaceComponentQuantity1", "ComponentQuantity1")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "SpaceComponentQuantity1", "ComponentQuantity1")>  _
         Public Property ComponentQuantity1() As EntityCollection(Of ComponentQuantity1)
             Get
                 ' The property name reads like a single item but returns a collection. Adding or
                 ' removing items changes the relationship, not a copy.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of ComponentQuantity1)("DRAROVOBudgetModel.SpaceComponentQuantity1", "ComponentQuantity1")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of ComponentQuantity1)("TCMBudgetModel.SpaceComponentQuantity1", "ComponentQuantity1")
             End Get
             Set
                 ' Nothing is skipped, so the collection can be initialized but not detached
                 ' through this setter.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of ComponentQuantity1)("DRAROVOBudgetModel.SpaceComponentQuantity1", "ComponentQuantity1", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of ComponentQuantity1)("TCMBudgetModel.SpaceComponentQuantity1", "ComponentQuantity1", value)
                 End If
             End Set
         End Property

@@ -1,7 +1,7 @@
 Imports System.Data.Objects.DataClasses
 Imports System.Runtime.Serialization
 
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
 ''' <summary>
 ''' Entity for one resource quantity row. Its composite key is ProjectID, CalculationCode,
 ''' ComponentID, LocationCode and PricingWithResources, and no single column is unique on its own.
@@ -10,7 +10,7 @@ Namespace DRAROVOBudgetModel
 ''' twice in a graph is written once and later occurrences point back to it.
 ''' </summary>
 <Serializable()>
-<EdmEntityType(NamespaceName:="DRAROVOBudgetModel", Name:="QResourceQuantityWithLetterConnect")>
+<EdmEntityType(NamespaceName:="TCMBudgetModel", Name:="QResourceQuantityWithLetterConnect")>
 <DataContract(IsReference:=True)>
 Public Class QResourceQuantityWithLetterConnect
     Inherits EntityObject
@@ -417,7 +417,7 @@ Public Class QResourceQuantityWithLetterConnect
 End Class
 End Namespace
 
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
 ''' <summary>
 ''' Entity for one scheduled cost item. Its key spans ten columns: Quantity, LocationCode,
 ''' CalculationCode, Component_ID, ScheduleQuantity, UserName, LetterCode,
@@ -427,7 +427,7 @@ Namespace DRAROVOBudgetModel
 ''' intact during DataContract serialization.
 ''' </summary>
 <Serializable()>
-<EdmEntityType(NamespaceName:="DRAROVOBudgetModel", Name:="QScheduleCostItem")>
+<EdmEntityType(NamespaceName:="TCMBudgetModel", Name:="QScheduleCostItem")>
 <DataContract(IsReference:=True)>
 Public Class QScheduleCostItem
     Inherits EntityObject

@@ -7,15 +7,15 @@ Imports System.Data.Objects
 Imports System.Data.Objects.DataClasses
 Imports System.Runtime.Serialization
 Imports System.Xml.Serialization
-Imports SelraNix.QuantityBrowser.Server.Model.DRAROVOBudgetModel
+Imports SelraNix.QuantityBrowser.Server.Model.TCMBudgetModel
 
 
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
     
     '''<summary>
-    ''' There are no comments for Selranix.QuantityBrowser.Server.Model.DRAROVOBudgetModel.YleLetter in the schema.
+    ''' There are no comments for Selranix.QuantityBrowser.Server.Model.TCMBudgetModel.YleLetter in the schema.
     '''</summary>
-    <EdmEntityTypeAttribute(NamespaceName:="DRAROVOBudgetModel", Name:="YleLetter"),  _
+    <EdmEntityTypeAttribute(NamespaceName:="TCMBudgetModel", Name:="YleLetter"),  _
      DataContractAttribute(IsReference:=true),  _
      Serializable()>  _
     Public Class YleLetter
@@ -182,15 +182,15 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleLetterLibraryYleLetter", "YleLetterLibrary")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleLetterLibraryYleLetter", "YleLetterLibrary")>  _
         Public Property YleLetterLibrary() As YleLetterLibrary
             Get
                 ' Reads Nothing when the library is not set or not loaded. Assigning Nothing
                 ' through the setter removes the link to the library.
-                Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary").Value,YleLetterLibrary)
+                Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary").Value,YleLetterLibrary)
             End Get
             Set
-                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary").Value = value
+                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary").Value = value
             End Set
         End Property
         
@@ -201,13 +201,13 @@ Namespace DRAROVOBudgetModel
          DataMemberAttribute()>  _
         Public Property YleLetterLibraryReference() As EntityReference(Of YleLetterLibrary)
             Get
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary")
             End Get
             Set
                 ' Nothing is ignored so the existing reference object stays in place. The setter
                 ' exists only so the DataMember can be restored on deserialization.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary", value)
                 End If
             End Set
         End Property
@@ -218,18 +218,18 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleLetterYleWorkingGroup", "YleWorkingGroup")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleLetterYleWorkingGroup", "YleWorkingGroup")>  _
         Public Property YleWorkingGroups() As EntityCollection(Of YleWorkingGroup)
             Get
                 ' The relationship manager creates this collection on first access, so the getter
                 ' never returns Nothing.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleWorkingGroup)("DRAROVOBudgetModel.YleLetterYleWorkingGroup", "YleWorkingGroup")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleWorkingGroup)("TCMBudgetModel.YleLetterYleWorkingGroup", "YleWorkingGroup")
             End Get
             Set
                 ' Nothing is ignored, which leaves the current collection and its members
                 ' untouched.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleWorkingGroup)("DRAROVOBudgetModel.YleLetterYleWorkingGroup", "YleWorkingGroup", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleWorkingGroup)("TCMBudgetModel.YleLetterYleWorkingGroup", "YleWorkingGroup", value)
                 End If
             End Set
         End Property

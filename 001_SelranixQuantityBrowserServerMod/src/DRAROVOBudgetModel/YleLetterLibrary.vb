@@ -6,15 +6,15 @@ Imports System.Data.Objects
 Imports System.Data.Objects.DataClasses
 Imports System.Runtime.Serialization
 Imports System.Xml.Serialization
-Imports SelraNix.QuantityBrowser.Server.Model.DRAROVOBudgetModel
+Imports SelraNix.QuantityBrowser.Server.Model.TCMBudgetModel
 
 
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
     
     '''<summary>
-    ''' There are no comments for Selranix.QuantityBrowser.Server.Model.DRAROVOBudgetModel.YleLetterLibrary in the schema.
+    ''' There are no comments for Selranix.QuantityBrowser.Server.Model.TCMBudgetModel.YleLetterLibrary in the schema.
     '''</summary>
-    <EdmEntityTypeAttribute(NamespaceName:="DRAROVOBudgetModel", Name:="YleLetterLibrary"),  _
+    <EdmEntityTypeAttribute(NamespaceName:="TCMBudgetModel", Name:="YleLetterLibrary"),  _
      DataContractAttribute(IsReference:=true),  _
      Serializable()>  _
     Public Class YleLetterLibrary
@@ -314,20 +314,20 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleLetterLibraryYleLetter", "YleLetter")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleLetterLibraryYleLetter", "YleLetter")>  _
         Public Property YleLetters() As EntityCollection(Of YleLetter)
             Get
                 ' The child collections are created on first access and never return Nothing.
                 ' XmlIgnore and SoapIgnore keep them out of XML and SOAP output. DataContract
                 ' IsReference lets the library-letter cycle serialize by reference instead of
                 ' recursing.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleLetter)("DRAROVOBudgetModel.YleLetterLibraryYleLetter", "YleLetter")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleLetter)("TCMBudgetModel.YleLetterLibraryYleLetter", "YleLetter")
             End Get
             Set
                 ' Nothing is ignored so the existing collection survives. The setter is used when
                 ' the DataMember is deserialized.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleLetter)("DRAROVOBudgetModel.YleLetterLibraryYleLetter", "YleLetter", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleLetter)("TCMBudgetModel.YleLetterLibraryYleLetter", "YleLetter", value)
                 End If
             End Set
         End Property
@@ -338,16 +338,16 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleLetterLibraryYleRuleLibrary", "YleRuleLibrary")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleLetterLibraryYleRuleLibrary", "YleRuleLibrary")>  _
         Public Property YleRuleLibraries() As EntityCollection(Of YleRuleLibrary)
             Get
                 ' The rule-library link has the same first-access and serialization behavior as
                 ' YleLetters.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleRuleLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleRuleLibrary", "YleRuleLibrary")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleRuleLibrary)("TCMBudgetModel.YleLetterLibraryYleRuleLibrary", "YleRuleLibrary")
             End Get
             Set
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleRuleLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleRuleLibrary", "YleRuleLibrary", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleRuleLibrary)("TCMBudgetModel.YleLetterLibraryYleRuleLibrary", "YleRuleLibrary", value)
                 End If
             End Set
         End Property
@@ -358,16 +358,16 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleLetterLibraryYleResourceTitle", "YleResourceTitle")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleLetterLibraryYleResourceTitle", "YleResourceTitle")>  _
         Public Property YleResourceTitles() As EntityCollection(Of YleResourceTitle)
             Get
                 ' The resource-title collection is the other end of
                 ' YleResourceTitle.YleLetterLibrary.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleResourceTitle)("DRAROVOBudgetModel.YleLetterLibraryYleResourceTitle", "YleResourceTitle")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleResourceTitle)("TCMBudgetModel.YleLetterLibraryYleResourceTitle", "YleResourceTitle")
             End Get
             Set
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleResourceTitle)("DRAROVOBudgetModel.YleLetterLibraryYleResourceTitle", "YleResourceTitle", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleResourceTitle)("TCMBudgetModel.YleLetterLibraryYleResourceTitle", "YleResourceTitle", value)
                 End If
             End Set
         End Property
@@ -378,16 +378,16 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleLetterLibraryYleProcurementType", "YleProcurementType")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleLetterLibraryYleProcurementType", "YleProcurementType")>  _
         Public Property YleProcurementTypes() As EntityCollection(Of YleProcurementType)
             Get
                 ' The procurement-type collection is the other end of
                 ' YleProcurementType.YleLetterLibrary.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleProcurementType)("DRAROVOBudgetModel.YleLetterLibraryYleProcurementType", "YleProcurementType")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleProcurementType)("TCMBudgetModel.YleLetterLibraryYleProcurementType", "YleProcurementType")
             End Get
             Set
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleProcurementType)("DRAROVOBudgetModel.YleLetterLibraryYleProcurementType", "YleProcurementType", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleProcurementType)("TCMBudgetModel.YleLetterLibraryYleProcurementType", "YleProcurementType", value)
                 End If
             End Set
         End Property
@@ -398,16 +398,16 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleLetterLibraryYleResponsibilityTitle", "YleResponsibilityTitle")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleLetterLibraryYleResponsibilityTitle", "YleResponsibilityTitle")>  _
         Public Property YleResponsibilityTitles() As EntityCollection(Of YleResponsibilityTitle)
             Get
                 ' Created on first access like the other collections, so it is empty rather than
                 ' Nothing when no titles are linked.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleResponsibilityTitle)("DRAROVOBudgetModel.YleLetterLibraryYleResponsibilityTitle", "YleResponsibilityTitle")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleResponsibilityTitle)("TCMBudgetModel.YleLetterLibraryYleResponsibilityTitle", "YleResponsibilityTitle")
             End Get
             Set
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleResponsibilityTitle)("DRAROVOBudgetModel.YleLetterLibraryYleResponsibilityTitle", "YleResponsibilityTitle", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleResponsibilityTitle)("TCMBudgetModel.YleLetterLibraryYleResponsibilityTitle", "YleResponsibilityTitle", value)
                 End If
             End Set
         End Property

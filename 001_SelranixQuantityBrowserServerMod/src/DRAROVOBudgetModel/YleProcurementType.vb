@@ -7,15 +7,15 @@ Imports System.Data.Objects
 Imports System.Data.Objects.DataClasses
 Imports System.Runtime.Serialization
 Imports System.Xml.Serialization
-Imports SelraNix.QuantityBrowser.Server.Model.DRAROVOBudgetModel
+Imports SelraNix.QuantityBrowser.Server.Model.TCMBudgetModel
 
 
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
     
     '''<summary>
-    ''' There are no comments for Selranix.QuantityBrowser.Server.Model.DRAROVOBudgetModel.YleProcurementType in the schema.
+    ''' There are no comments for Selranix.QuantityBrowser.Server.Model.TCMBudgetModel.YleProcurementType in the schema.
     '''</summary>
-    <EdmEntityTypeAttribute(NamespaceName:="DRAROVOBudgetModel", Name:="YleProcurementType"),  _
+    <EdmEntityTypeAttribute(NamespaceName:="TCMBudgetModel", Name:="YleProcurementType"),  _
      DataContractAttribute(IsReference:=true),  _
      Serializable()>  _
     Public Class YleProcurementType
@@ -102,15 +102,15 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleLetterLibraryYleProcurementType", "YleLetterLibrary")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleLetterLibraryYleProcurementType", "YleLetterLibrary")>  _
         Public Property YleLetterLibrary() As YleLetterLibrary
             Get
                 ' Reads Nothing when the library is not loaded or not set. Assigning Nothing
                 ' through the setter removes the link.
-                Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary").Value,YleLetterLibrary)
+                Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary").Value,YleLetterLibrary)
             End Get
             Set
-                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary").Value = value
+                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary").Value = value
             End Set
         End Property
         
@@ -121,13 +121,13 @@ Namespace DRAROVOBudgetModel
          DataMemberAttribute()>  _
         Public Property YleLetterLibraryReference() As EntityReference(Of YleLetterLibrary)
             Get
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary")
             End Get
             Set
                 ' Nothing is ignored so the reference object is not replaced. The setter exists
                 ' for deserialization of the DataMember.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary", value)
                 End If
             End Set
         End Property

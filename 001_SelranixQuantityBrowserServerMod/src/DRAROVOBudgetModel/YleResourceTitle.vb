@@ -7,15 +7,15 @@ Imports System.Data.Objects
 Imports System.Data.Objects.DataClasses
 Imports System.Runtime.Serialization
 Imports System.Xml.Serialization
-Imports SelraNix.QuantityBrowser.Server.Model.DRAROVOBudgetModel
+Imports SelraNix.QuantityBrowser.Server.Model.TCMBudgetModel
 
 
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
     
     '''<summary>
-    ''' There are no comments for Selranix.QuantityBrowser.Server.Model.DRAROVOBudgetModel.YleResourceTitle in the schema.
+    ''' There are no comments for Selranix.QuantityBrowser.Server.Model.TCMBudgetModel.YleResourceTitle in the schema.
     '''</summary>
-    <EdmEntityTypeAttribute(NamespaceName:="DRAROVOBudgetModel", Name:="YleResourceTitle"),  _
+    <EdmEntityTypeAttribute(NamespaceName:="TCMBudgetModel", Name:="YleResourceTitle"),  _
      DataContractAttribute(IsReference:=true),  _
      Serializable()>  _
     Public Class YleResourceTitle
@@ -103,17 +103,17 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleResourceTitleYleWorkingGroup", "YleWorkingGroup")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleResourceTitleYleWorkingGroup", "YleWorkingGroup")>  _
         Public Property YleWorkingGroups() As EntityCollection(Of YleWorkingGroup)
             Get
                 ' Created by the relationship manager on first access, so it is never Nothing.
                 ' XmlIgnore and SoapIgnore keep the working groups out of XML and SOAP output.
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleWorkingGroup)("DRAROVOBudgetModel.YleResourceTitleYleWorkingGroup", "YleWorkingGroup")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of YleWorkingGroup)("TCMBudgetModel.YleResourceTitleYleWorkingGroup", "YleWorkingGroup")
             End Get
             Set
                 ' Nothing is ignored so the existing collection and its members stay in place.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleWorkingGroup)("DRAROVOBudgetModel.YleResourceTitleYleWorkingGroup", "YleWorkingGroup", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedCollection(Of YleWorkingGroup)("TCMBudgetModel.YleResourceTitleYleWorkingGroup", "YleWorkingGroup", value)
                 End If
             End Set
         End Property
@@ -124,15 +124,15 @@ Namespace DRAROVOBudgetModel
         <XmlIgnoreAttribute(),  _
          SoapIgnoreAttribute(),  _
          DataMemberAttribute(),  _
-         EdmRelationshipNavigationPropertyAttribute("DRAROVOBudgetModel", "YleLetterLibraryYleResourceTitle", "YleLetterLibrary")>  _
+         EdmRelationshipNavigationPropertyAttribute("TCMBudgetModel", "YleLetterLibraryYleResourceTitle", "YleLetterLibrary")>  _
         Public Property YleLetterLibrary() As YleLetterLibrary
             Get
                 ' Reads Nothing when the library is not set or not loaded. Assigning Nothing
                 ' through the setter removes this title from the library's YleResourceTitles.
-                Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary").Value,YleLetterLibrary)
+                Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary").Value,YleLetterLibrary)
             End Get
             Set
-                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary").Value = value
+                CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary").Value = value
             End Set
         End Property
         
@@ -143,13 +143,13 @@ Namespace DRAROVOBudgetModel
          DataMemberAttribute()>  _
         Public Property YleLetterLibraryReference() As EntityReference(Of YleLetterLibrary)
             Get
-                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary")
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary")
             End Get
             Set
                 ' Nothing is ignored, which keeps the current reference. The setter is used when
                 ' the DataMember is deserialized.
                 If (Not (value) Is Nothing) Then
-                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of YleLetterLibrary)("DRAROVOBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary", value)
+                    CType(Me,IEntityWithRelationships).RelationshipManager.InitializeRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary", value)
                 End If
             End Set
         End Property

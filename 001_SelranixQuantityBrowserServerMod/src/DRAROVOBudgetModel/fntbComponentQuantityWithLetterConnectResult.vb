@@ -1,14 +1,14 @@
 Imports System.ComponentModel.DataAnnotations
 Imports System.Data.Objects.DataClasses
 Imports System.Runtime.Serialization
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
 ''' <summary>
 ''' NamespaceName and Name must match the complex type in the conceptual model exactly, or the model
 ''' cannot bind this class to it. IsReference:=True makes the data contract serializer keep object
 ''' identity. One instance referenced twice is written once and read back as a single object.
 ''' </summary>
 <Serializable()>
-<EdmComplexTypeAttribute(NamespaceName:="DRAROVOBudgetModel", Name:="fntbComponentQuantityWithLetterConnectResult")>
+<EdmComplexTypeAttribute(NamespaceName:="TCMBudgetModel", Name:="fntbComponentQuantityWithLetterConnectResult")>
 <DataContractAttribute(IsReference:=True)>
 Public Class fntbComponentQuantityWithLetterConnectResult
     Inherits ComplexObject

@@ -1,13 +1,13 @@
 Imports System.ComponentModel.DataAnnotations
 Imports System.Data.Objects.DataClasses
 Imports System.Runtime.Serialization
-Namespace DRAROVOBudgetModel
+Namespace TCMBudgetModel
 ''' <summary>
 ''' NamespaceName and Name must match the model's complex type exactly. IsReference:=True keeps
 ''' object identity across data contract serialization, as in the quantity result type.
 ''' </summary>
 <Serializable()>
-<EdmComplexTypeAttribute(NamespaceName:="DRAROVOBudgetModel", Name:="fntbComponentWithLetterConnectResult")>
+<EdmComplexTypeAttribute(NamespaceName:="TCMBudgetModel", Name:="fntbComponentWithLetterConnectResult")>
 <DataContractAttribute(IsReference:=True)>
 Public Class fntbComponentWithLetterConnectResult
     Inherits ComplexObject
