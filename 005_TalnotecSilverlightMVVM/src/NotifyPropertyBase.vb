@@ -33,6 +33,27 @@ Public MustInherit Class NotifyPropertyBase : Implements INotifyPropertyChanged
 #End Region
 
 #Region "Value Setter Helper"
+    ''' <summary>
+    ''' The name of the property whose getter or setter calls this.
+    ''' </summary>
+    Protected Function GetPropertyName(<System.Runtime.CompilerServices.CallerMemberName> Optional ByVal vPropertyName As String = Nothing) As String
+        Return vPropertyName
+    End Function
+
+    ''' <summary>
+    ''' Notifies the property that the expression reads, e.g. NotifyPropertyChanged(Function() Name).
+    ''' </summary>
+    Protected Sub NotifyPropertyChanged(Of T)(ByVal voProperty As System.Linq.Expressions.Expression(Of Func(Of T)))
+        NotifyPropertyChanged(DirectCast(voProperty.Body, System.Linq.Expressions.MemberExpression).Member.Name)
+    End Sub
+
+    ''' <summary>
+    ''' Setter form without a name: the calling property's name is used.
+    ''' </summary>
+    Protected Function SetValueAndNotify(Of T)(ByRef vOriginalValue As T, ByVal vNewValue As T, Optional ByVal voExecuteIfChanged As Action = Nothing, <System.Runtime.CompilerServices.CallerMemberName> Optional ByVal vPropertyName As String = Nothing) As Boolean
+        Return SetValueAndNotify(vOriginalValue, vNewValue, vPropertyName, voExecuteIfChanged)
+    End Function
+
     Protected Function SetValueAndNotify(Of T)(ByRef vOriginalValue As T, ByVal vNewValue As T, ByVal vPropertyName As String) As Boolean
         Return SetValueAndNotify(vOriginalValue, vNewValue, vPropertyName, Nothing)
     End Function

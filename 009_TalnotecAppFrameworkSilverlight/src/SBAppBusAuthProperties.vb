@@ -9,6 +9,15 @@
 ''' can not handle this stuff.
 ''' </remarks>
 Public Class SBAppBusAuthProperties
+    ''' <summary>
+    ''' How the user signs in: with a user ID and password (SQL), or with the Windows account.
+    ''' DefaultLoginType (1) is AuthTypeSQL.
+    ''' </summary>
+    Public Enum LoginTypeEnum As Integer
+        AuthTypeSQL = 1
+        AuthTypeWindows = 2
+    End Enum
+
     Public Overridable ReadOnly Property DefaultUserID() As String
         Get
             Return ""

@@ -62,7 +62,7 @@ Public Class SBBusyIndicator
     Private Sub SaveFocus()
         ' A control chosen by the caller overrides automatic capture.
         If Not Me._IsUserSetFocusedControl Then
-            Dim loControl As Object = FocusManager.GetFocusedElement
+            Dim loControl As Object = Keyboard.FocusedElement
 
             ' Only a Control can receive Focus; anything else clears the saved target.
             If loControl IsNot Nothing AndAlso GetType(Control).IsAssignableFrom(loControl.GetType) Then

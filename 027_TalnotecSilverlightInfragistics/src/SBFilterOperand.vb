@@ -179,24 +179,24 @@ Public Class SBNumericEditorEquals(Of T)
 
     Protected Overrides Function SBFilteringExpression(ByVal value As Object) As System.Linq.Expressions.Expression(Of System.Func(Of T, Boolean))
 
-        Dim parameter As ParameterExpression = Expression.Parameter(GetType(T), "t")
+        Dim parameter As ParameterExpression = Linq.Expressions.Expression.Parameter(GetType(T), "t")
 
         ' The predicate holds this operand instance and finds GetRoundedValueIF by name with
         ' NonPublic flags, so renaming or changing that method's signature fails only at run time.
         ' Both sides go through the VB Conversions.ToDecimal before Decimal equality. Example:
         ' with Decimals 2, a row value of 10.004 matches the input "10".
-        Return Expression.Lambda(Of Func(Of T, Boolean))(
-                                    Expression.Equal(
-                                        Expression.Convert(
-                                                            Expression.Call(
-                                                                            Expression.Constant(Me),
+        Return Linq.Expressions.Expression.Lambda(Of Func(Of T, Boolean))(
+                                    Linq.Expressions.Expression.Equal(
+                                        Linq.Expressions.Expression.Convert(
+                                                            Linq.Expressions.Expression.Call(
+                                                                            Linq.Expressions.Expression.Constant(Me),
                                                                             GetType(SBNumericEditorFilterOperand(Of T)).GetMethod("GetRoundedValueIF", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(T)}, Nothing),
                                                                             {parameter}
                                                                             ),
                                                                             GetType(Decimal),
                                                                             GetType(Conversions).GetMethod("ToDecimal", BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static, Nothing, {GetType(Object)}, Nothing)
                                                                             ),
-                                                                            Expression.Convert(Expression.Constant(value), GetType(Decimal), GetType(Conversions).GetMethod("ToDecimal", BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static, Nothing, {GetType(Object)}, Nothing)),
+                                                                            Linq.Expressions.Expression.Convert(Linq.Expressions.Expression.Constant(value), GetType(Decimal), GetType(Conversions).GetMethod("ToDecimal", BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static, Nothing, {GetType(Object)}, Nothing)),
                                                                             True,
                                                                             GetType(Decimal).GetMethod("op_Equality", BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static, Nothing, {GetType(Decimal), GetType(Decimal)}, Nothing)
                                                                         ),
@@ -230,7 +230,7 @@ Public Class SBNumericEditorEquals(Of T)
         template = CType(xaml, XElement)
 
         ' The XAML is converted to text and parsed again, so every call creates a new template.
-        Return CType(System.Windows.Markup.XamlReader.Load(template.ToString), DataTemplate)
+        Return CType(System.Windows.Markup.XamlReader.Parse(template.ToString), DataTemplate)
 
     End Function
 #End Region

@@ -120,7 +120,7 @@ Public Class SBNumericEditorLesserOrEquals(Of T)
 </DataTemplate>
         ' Silverlight's XamlReader needs the namespace declarations on the root element, which
         ' is why they are written into the literal. A new template is parsed on every call.
-        Return CType(XamlReader.Load(xaml.ToString()), DataTemplate)
+        Return CType(XamlReader.Parse(xaml.ToString()), DataTemplate)
     End Function
 #End Region
 
@@ -239,7 +239,7 @@ Public Class SBNumericEditorGreaterOrEquals(Of T)
         <Rectangle Width="8" Height="1" Margin="0,1,0,0" Fill="{StaticResource FilterOperatorGlyphBrush}"/>
     </StackPanel>
 </DataTemplate>
-        Return CType(XamlReader.Load(xaml.ToString()), DataTemplate)
+        Return CType(XamlReader.Parse(xaml.ToString()), DataTemplate)
     End Function
 #End Region
 

@@ -44,7 +44,7 @@ Public Class SBNumericEditorGreaterThan(Of T)
     Protected Overrides Function GetIcon() As DataTemplate
         ' The template is parsed fresh per call. Its gradient brush is a local resource so the
         ' StaticResource resolves within the template.
-        Return System.Windows.Markup.XamlReader.Load(<DataTemplate xmlns="http://schemas.microsoft.com/client/2007" xmlns:x="http://schemas.microsoft.com/winfx/2006/xaml">
+        Return System.Windows.Markup.XamlReader.Parse(<DataTemplate xmlns="http://schemas.microsoft.com/client/2007" xmlns:x="http://schemas.microsoft.com/winfx/2006/xaml">
                                                          <StackPanel>
                                                              <StackPanel.Resources>
                                                                  <LinearGradientBrush x:Key="FilterOperatorGlyphBrush" StartPoint="0,0" EndPoint="0,1">

@@ -42,7 +42,7 @@ Public Class SBNumericEditorLesserThan(Of T)
         ' The XAML is parsed again on every call. The brush is declared in the StackPanel's
         ' resources so the Path's StaticResource resolves inside the template. The two stops at
         ' offset 0.37 give a hard colour edge.
-        Return System.Windows.Markup.XamlReader.Load(<DataTemplate xmlns="http://schemas.microsoft.com/client/2007" xmlns:x="http://schemas.microsoft.com/winfx/2006/xaml">
+        Return System.Windows.Markup.XamlReader.Parse(<DataTemplate xmlns="http://schemas.microsoft.com/client/2007" xmlns:x="http://schemas.microsoft.com/winfx/2006/xaml">
                                                          <StackPanel>
                                                              <StackPanel.Resources>
                                                                  <LinearGradientBrush x:Key="FilterOperatorGlyphBrush" StartPoint="0,0" EndPoint="0,1">

@@ -44,7 +44,7 @@ Public Class SBNumericEditorNotEquals(Of T)
     Protected Overrides Function GetIcon() As System.Windows.DataTemplate
         ' The XAML is rebuilt from the literal on each call. The brush resource must stay inside
         ' the StackPanel so the Path's StaticResource finds it.
-        Return System.Windows.Markup.XamlReader.Load(<DataTemplate xmlns="http://schemas.microsoft.com/client/2007" 
+        Return System.Windows.Markup.XamlReader.Parse(<DataTemplate xmlns="http://schemas.microsoft.com/client/2007" 
                                                         xmlns:x="http://schemas.microsoft.com/winfx/2006/xaml">
                                                            <StackPanel>
                                                                <StackPanel.Resources>

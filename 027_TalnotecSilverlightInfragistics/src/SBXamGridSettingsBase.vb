@@ -91,6 +91,16 @@ Public Class SBXamGridSettingsColumnWidth
 	End Function
 
 
+	Public Overrides Sub ApplySettings(ByVal stream As Stream)
+		Dim colWidths As ColumnWidthsWrapper = DeSerializeStreamToObject(Of ColumnWidthsWrapper)(stream)
+		For Each temp As KeyValuePair(Of String, Double) In colWidths.Widths
+			Dim col As Column = TryCast(XamGrid.Columns(temp.Key), Column)
+			If col IsNot Nothing Then
+				col.Width = New ColumnWidth(temp.Value, False)
+			End If
+		Next
+	End Sub
+
 	Private Function GetColumnWidths() As Dictionary(Of String, Double)
 		Dim dictionary As New Dictionary(Of String, Double)(XamGrid.Columns.Count)
 

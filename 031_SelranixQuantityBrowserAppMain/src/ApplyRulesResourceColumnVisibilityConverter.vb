@@ -14,7 +14,7 @@ Public Class ApplyRulesResourceColumnVisibilityConverter : Implements IValueConv
         ' that cannot convert to Short throws.
         Dim libraryType = CType(CType(value, Short), RIA.LetterLibraryType)
         Dim result As Windows.Visibility
-        If (libraryType = RIA.LetterLibraryType.Resource) Then
+        If (libraryType = RIA.LetterLibraryType.Budget) Then
             result = Visibility.Visible
         Else
             result = Visibility.Collapsed

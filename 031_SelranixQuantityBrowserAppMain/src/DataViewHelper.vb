@@ -475,6 +475,7 @@ Public Class DataViewHelper
     ''' ClassDescription headers.
     ''' </summary>
     Public Enum ViewOwnerEnum As Short
+        NotSet = -1
         BuildingElement = 0
         Component = 1
         Resource = 2
@@ -781,7 +782,7 @@ Public Class DataViewHelper
     ''' </summary>
     Public Shared Function CreateDatatemplate(ByVal vColumnDataKey As String) As DataTemplate
 
-        Dim lDatatemplate As DataTemplate = CType(XamlReader.Load("<DataTemplate" & vbNewLine _
+        Dim lDatatemplate As DataTemplate = CType(XamlReader.Parse("<DataTemplate" & vbNewLine _
                       & "                xmlns=""http://schemas.microsoft.com/client/2007"">" & vbNewLine _
                       & "                <TextBlock Text=""{Binding " & vColumnDataKey & "}""/>" & vbNewLine _
                       & "              </DataTemplate>"), DataTemplate)
@@ -796,7 +797,7 @@ Public Class DataViewHelper
     ''' </summary>
     Public Shared Function CreateStaticTextTooltip(ByVal vText As String) As DataTemplate
 
-        Dim lDatatemplate As DataTemplate = CType(XamlReader.Load("<DataTemplate" & vbNewLine _
+        Dim lDatatemplate As DataTemplate = CType(XamlReader.Parse("<DataTemplate" & vbNewLine _
                       & "                xmlns=""http://schemas.microsoft.com/client/2007"">" & vbNewLine _
                       & "                <TextBlock Text=""" & vText & """/>" & vbNewLine _
                       & "              </DataTemplate>"), DataTemplate)

@@ -182,7 +182,7 @@ Public Class DomainDataSourceManager
         Else
             Dim dds As DomainDataSource = sender
             Dim ddsData As DDSData = GetDDSDataByDomainDataSource(dds)
-            If ddsData IsNot Nothing AndAlso ddsData.LoadedCallback IsNot Nothing Then ddsData.LoadedCallback(e)
+            If ddsData IsNot Nothing AndAlso ddsData.LoadedCallback IsNot Nothing Then ddsData.LoadedCallback.Invoke(e)
         End If
 
         ' Complete loading in each case
@@ -229,7 +229,7 @@ Public Class DomainDataSourceManager
             Else
                 dds = sender
                 ddsData = GetDDSDataByDomainDataSource(dds)
-                If ddsData IsNot Nothing AndAlso ddsData.SubmittedCallback IsNot Nothing Then ddsData.SubmittedCallback(e)
+                If ddsData IsNot Nothing AndAlso ddsData.SubmittedCallback IsNot Nothing Then ddsData.SubmittedCallback.Invoke(e)
             End If
         Else
             If ViewModel IsNot Nothing Then ViewModel.HandleError(e.Error, My.Resources.ProdStrings.Title)

@@ -147,7 +147,7 @@ Public Class MoreActionsPopupManager
     ''' outside.
     ''' </summary>
     Public Function IsMoreActionsControlFocused() As Boolean
-        Dim focusedElement As Object = System.Windows.Input.FocusManager.GetFocusedElement()
+        Dim focusedElement As Object = System.Windows.Input.Keyboard.FocusedElement
 
         Select Case True
             Case Object.ReferenceEquals(focusedElement, Owner.MoreActionsButton)

@@ -54,6 +54,23 @@ Public NotInheritable Class NavigationConsts
 
             Return rbSuccess
         End Function
+
+        ''' <summary>
+        ''' Same rules for the library type key, which holds the type's number (as the navigator
+        ''' writes it); a number that is no LetterLibraryType member fails.
+        ''' </summary>
+        Public Shared Function TryParseLibraryType(ByVal voParams As IDictionary(Of String, String), ByRef vrLibraryType As Server.RIA.LetterLibraryType) As Boolean
+            Dim rbSuccess As Boolean = False
+            Dim viValue As Short
+
+            If (voParams(PARAM_LIBRARY_TYPE) IsNot Nothing) AndAlso Short.TryParse(voParams(PARAM_LIBRARY_TYPE).Trim(" "c, "/"c), viValue) _
+               AndAlso [Enum].IsDefined(GetType(Server.RIA.LetterLibraryType), viValue) Then
+                vrLibraryType = CType(viValue, Server.RIA.LetterLibraryType)
+                rbSuccess = True
+            End If
+
+            Return rbSuccess
+        End Function
     End Class
 
     Public Class QBPages

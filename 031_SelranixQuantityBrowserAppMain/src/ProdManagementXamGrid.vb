@@ -79,7 +79,7 @@ Public Class ProdManagementXamGrid
                         Dim rps As ScheduleLetter = e.Cell.Row.Data
 
                         ' Change font color if quantity is different from planner quantity
-                        If CompareQuantities(rps.Quantity, rps.PlannerQuantity) <> 0 Then
+                        If CalculationFormulas.CommonFormulas.CompareQuantities(rps.Quantity, rps.PlannerQuantity) <> 0 Then
                             e.Cell.Control.Foreground = System.Windows.Application.Current.Resources("GridErrorBrush")
                         End If
 

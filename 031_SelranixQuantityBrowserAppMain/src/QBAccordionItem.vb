@@ -20,7 +20,7 @@ Public Class QBAccordionItem
   Private Sub QBAccordionItem_Loaded(ByVal sender As Object, ByVal e As System.Windows.RoutedEventArgs) Handles Me.Loaded
     If UseLayoutSettings() Then
       ' With nothing stored the item opens selected, since the default passed is True.
-      Dim vSelected As Boolean = QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Boolean)("Accordion", Me.LayoutSettingsKey, True)
+      Dim vSelected As Boolean = clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Boolean)("Accordion", Me.LayoutSettingsKey, True)
       If Me.IsSelected <> vSelected Then
         ' Setting IsSelected raises Selected or Unselected; the flag keeps those handlers from
         ' writing back and saving the value that was just read.
@@ -47,8 +47,8 @@ Public Class QBAccordionItem
 
   Private Sub SaveSelected(ByVal vSelected As Boolean)
     If UseLayoutSettings() Then
-      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Boolean)("Accordion", Me.LayoutSettingsKey, vSelected)
-      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SaveSettings()
+      clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Boolean)("Accordion", Me.LayoutSettingsKey, vSelected)
+      clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SaveSettings()
     End If
   End Sub
 

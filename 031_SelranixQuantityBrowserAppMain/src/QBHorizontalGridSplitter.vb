@@ -25,11 +25,11 @@ Public Class QBHorizontalGridSplitter
       Dim value As Double
       Dim vGridLength As GridLength
       'Splitter 1
-      value = QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, 1.0)
+      value = clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, 1.0)
       vGridLength = New GridLength(value, GridUnitType.Star)
       vGrid.RowDefinitions(0).Height = vGridLength
       'Splitter 2
-      value = QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, 1.0)
+      value = clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, 1.0)
       Dim vGridLength2 As GridLength = New GridLength(value, GridUnitType.Star)
       vGrid.RowDefinitions(2).Height = vGridLength2
     End If
@@ -42,9 +42,9 @@ Public Class QBHorizontalGridSplitter
       Dim vGridLength2 As GridLength = vGrid.RowDefinitions(2).Height
       ' Only the number is kept, not the unit; LoadSplitter always restores it as star, so
       ' stored 300 and 150 come back as 300* and 150*, the same 2:1 ratio.
-      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, vGridLength.Value)
-      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, vGridLength2.Value)
-      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SaveSettings()
+      clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, vGridLength.Value)
+      clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, vGridLength2.Value)
+      clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SaveSettings()
     End If
   End Sub
 End Class

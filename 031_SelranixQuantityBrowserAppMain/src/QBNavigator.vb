@@ -123,11 +123,11 @@ Public Class QBNavigator
     ''' </summary>
     Public Sub OnShowConnect(ByVal vProjectID As Integer, ByVal vProjectLetterLibraryID As Integer, ByVal vLetterLibraryType As LetterLibraryType)
         Select Case vLetterLibraryType
-            Case Server.RIA.LetterLibraryType.WE_SCHEDULE
+            Case Server.RIA.LetterLibraryType.Scheduling
                 RaiseEvent ShowScheduleConnect(vProjectID, vProjectLetterLibraryID)
-            Case Server.RIA.LetterLibraryType.WE_PROCUREMENT
+            Case Server.RIA.LetterLibraryType.Procurement
                 RaiseEvent ShowProcurementConnect(vProjectID, vProjectLetterLibraryID)
-            Case Server.RIA.LetterLibraryType.WE_BUDGET
+            Case Server.RIA.LetterLibraryType.Budget
                 RaiseEvent ShowBudgetConnect(vProjectID, vProjectLetterLibraryID)
         End Select
     End Sub

@@ -29,7 +29,7 @@ Public Class QBPage
     Public Sub New()
 
         ' Turn off navigation caching
-        NavigationCacheMode = Navigation.NavigationCacheMode.Disabled
+        KeepAlive = False
         ' Takes the thread culture so bindings format numbers and dates for the user instead
         ' of the en-US default.
         Language = Windows.Markup.XmlLanguage.GetLanguage(System.Threading.Thread.CurrentThread.CurrentCulture.Name)
@@ -37,7 +37,7 @@ Public Class QBPage
     End Sub
 
 
-    Protected Overrides Sub OnNavigatedTo(ByVal e As System.Windows.Navigation.NavigationEventArgs)
+    Protected Overridable Sub OnNavigatedTo(ByVal e As System.Windows.Navigation.NavigationEventArgs)
         Dim ooRes As SBFunctionErrorResult = CheckUserAccess()
         If ooRes.HasError = False Then
             InitViewModel()

@@ -175,7 +175,7 @@ Public Class QBUIApp
     Private Sub _EServer_Navigation_ShowNormalUsers() Handles _EServer_Navigation.ShowNormalUsers
         ' Only TOCOAdmin may open the user list. For any other role the request is ignored
         ' without a message.
-        If clsApp.QBApp.QBAppBus.DataWS.UserRole = UserRoleEnum.TOCOAdmin Then
+        If clsApp.QBApp.QBAppBus.DataWS.UserRole = UserRoleEnum.Administrator Then
             Dim lURL As String
             lURL = "Users"
             Me.GoToURL(lURL)
@@ -187,12 +187,12 @@ Public Class QBUIApp
         lURL = "Projects"
         ' PersonnelAdmin never reaches the project list, and the request is silently dropped.
         ' The same rule guards the project user pages below.
-        If clsApp.QBApp.QBAppBus.DataWS.UserRole <> UserRoleEnum.PersonnelAdmin Then
+        If clsApp.QBApp.QBAppBus.DataWS.UserRole <> UserRoleEnum.None Then
             Me.GoToURL(lURL)
         End If
     End Sub
     Private Sub _EServer_Navigation_ShowProjectSpecificUsers(vProjectID As Integer) Handles _EServer_Navigation.ShowProjectSpecificUsers
-        If clsApp.QBApp.QBAppBus.DataWS.UserRole <> UserRoleEnum.PersonnelAdmin Then
+        If clsApp.QBApp.QBAppBus.DataWS.UserRole <> UserRoleEnum.None Then
             Dim lURL As String
             lURL = String.Format("Projects/{0}/Users", vProjectID.ToString)
             Me.GoToURL(lURL)
@@ -200,7 +200,7 @@ Public Class QBUIApp
 
     End Sub
     Private Sub _EServer_Navigation_ShowProjectSpecificUsersAdd(vProjectID As Integer) Handles _EServer_Navigation.ShowProjectSpecificUsersAdd
-        If clsApp.QBApp.QBAppBus.DataWS.UserRole <> UserRoleEnum.PersonnelAdmin Then
+        If clsApp.QBApp.QBAppBus.DataWS.UserRole <> UserRoleEnum.None Then
             Dim lURL As String
             lURL = String.Format("Projects/{0}/Users/Add", vProjectID.ToString)
             Me.GoToURL(lURL)
@@ -208,7 +208,7 @@ Public Class QBUIApp
 
     End Sub
     Private Sub _EServer_Navigation_ShowProjectSpecificUsersEdit(vProjectID As Integer, vUserID As String) Handles _EServer_Navigation.ShowProjectSpecificUsersEdit
-        If clsApp.QBApp.QBAppBus.DataWS.UserRole <> UserRoleEnum.PersonnelAdmin Then
+        If clsApp.QBApp.QBAppBus.DataWS.UserRole <> UserRoleEnum.None Then
             Dim lURL As String
             ' vUserID goes into the path as it is. GoToURL encodes it together with the rest
             ' of the URL.
@@ -328,7 +328,7 @@ Public Class QBUIApp
     Private Sub _EServer_Navigation_ShowNormalUserDelete(ByVal vUserID As String) Handles _EServer_Navigation.ShowNormalUserDelete
         ' Deleting a user is limited to TOCOAdmin, like the user list. Other roles get no
         ' navigation and no message.
-        If clsApp.QBApp.QBAppBus.DataWS.UserRole = UserRoleEnum.TOCOAdmin Then
+        If clsApp.QBApp.QBAppBus.DataWS.UserRole = UserRoleEnum.Administrator Then
             Dim lURL As String
             lURL = "Users/Delete"
             ' The user ID reaches the delete page through the session cache under the page key

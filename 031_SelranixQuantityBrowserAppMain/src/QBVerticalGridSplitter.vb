@@ -22,11 +22,11 @@ Public Class QBVerticalGridSplitter
     If UseLayoutSettings(False) Then
       Dim vGrid As Grid = CType(Me.Parent, Grid)
       'Splitter 1
-      Dim value As Double = QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, 1.0)
+      Dim value As Double = clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, 1.0)
       Dim vGridLength As GridLength = New GridLength(value, GridUnitType.Star)
       vGrid.ColumnDefinitions(0).Width = vGridLength
       'Splitter 2
-      value = QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, 1.0)
+      value = clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.GetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, 1.0)
       Dim vGridLength2 As GridLength = New GridLength(value, GridUnitType.Star)
       vGrid.ColumnDefinitions(2).Width = vGridLength2
     End If
@@ -39,9 +39,9 @@ Public Class QBVerticalGridSplitter
       Dim vGridLength2 As GridLength = vGrid.ColumnDefinitions(2).Width
       ' Only the number is kept, not the unit; LoadSplitter always restores it as star, so
       ' stored 300 and 150 come back as 300* and 150*, the same 2:1 ratio.
-      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, vGridLength.Value)
-      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, vGridLength2.Value)
-      QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SaveSettings()
+      clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter1, Me.LayoutSettingsKey, vGridLength.Value)
+      clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SetValue(Of Double)(STR_Splitter2, Me.LayoutSettingsKey, vGridLength2.Value)
+      clsApp.QBApp.QBAppBus.SettingsClientSide.SettingsIsolateStorage.SaveSettings()
     End If
   End Sub
 End Class

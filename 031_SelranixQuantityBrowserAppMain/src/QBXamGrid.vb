@@ -147,7 +147,7 @@ Public Class QBXamGrid
     Public Sub LoadLayoutSettingsIF()
         If Me.SaveLayoutSettings Then
             Dim fileName As String
-            Using oFileSystem As New Talnotec.FileSystem.SBIsolatedStorage(Talnotec.FileSystem.SBIsolatedStorage.IsolatedStorageType.Documents)
+            Using oFileSystem As New Talnotec.FileSystem.SBIsolatedStorage(Talnotec.FileSystem.SBIsolatedStorage.IsolatedStorageType.Application)
                 If oFileSystem.WasInitializationSuccesful() Then
                     Dim settingsColumnOrdering = New SBXamGridSettingsColumnOrdering(Me)
                     fileName = GetLayoutSettingsFileName() & KEY_ORDERS
@@ -174,7 +174,7 @@ Public Class QBXamGrid
     Public Sub SaveLayoutSettingsIF()
         If Me.SaveLayoutSettings Then
             Dim fileName As String
-            Using oFileSystem As New Talnotec.FileSystem.SBIsolatedStorage(Talnotec.FileSystem.SBIsolatedStorage.IsolatedStorageType.Documents)
+            Using oFileSystem As New Talnotec.FileSystem.SBIsolatedStorage(Talnotec.FileSystem.SBIsolatedStorage.IsolatedStorageType.Application)
                 If oFileSystem.WasInitializationSuccesful() Then
                     ' 1024 * 1024 = 1,048,576 is set before either file is written.
                     oFileSystem.QuotaIncrementPlus = 1024 * 1024

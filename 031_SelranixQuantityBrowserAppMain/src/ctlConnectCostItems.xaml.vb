@@ -61,11 +61,11 @@ Partial Public Class ctlConnectCostItems
         ' letter-code header and the TotalSum column depend on its LetterLibraryType. After
         ' Unloaded runs Terminate, _ViewModel is Nothing, so a later Loaded builds no columns.
         If _ViewModel IsNot Nothing Then
-            Me.CreateColumns(gridCostItemsBE, CostItemType.BuildingElements)
-            Me.CreateColumns(gridCostItemsC, CostItemType.Components)
-            Me.CreateColumns(gridCostItemsCQ, CostItemType.ComponentLocations)
-            Me.CreateColumns(gridCostItemsR, CostItemType.Resources)
-            Me.CreateColumns(gridCostItemsRQ, CostItemType.ResourceLocations)
+            Me.CreateColumns(gridCostItemsBE, CostItemType.BuildingElement)
+            Me.CreateColumns(gridCostItemsC, CostItemType.Component)
+            Me.CreateColumns(gridCostItemsCQ, CostItemType.ComponentQuantity)
+            Me.CreateColumns(gridCostItemsR, CostItemType.Resource)
+            Me.CreateColumns(gridCostItemsRQ, CostItemType.ResourceQuantity)
         End If
     End Sub
 
@@ -90,15 +90,15 @@ Partial Public Class ctlConnectCostItems
     ''' </summary>
     Private Sub VM_BeginLoadingCostItems(ByVal voCostItemTypeOptions As CostItemType) Handles _ViewModel.CostItemsLoaded
         Select Case voCostItemTypeOptions
-            Case CostItemType.BuildingElements
+            Case CostItemType.BuildingElement
                 Me.gridCostItemsBE.Visibility = Windows.Visibility.Visible
-            Case CostItemType.Components
+            Case CostItemType.Component
                 Me.gridCostItemsC.Visibility = Windows.Visibility.Visible
-            Case CostItemType.ComponentLocations
+            Case CostItemType.ComponentQuantity
                 Me.gridCostItemsCQ.Visibility = Windows.Visibility.Visible
-            Case CostItemType.Resources
+            Case CostItemType.Resource
                 Me.gridCostItemsR.Visibility = Windows.Visibility.Visible
-            Case CostItemType.ResourceLocations
+            Case CostItemType.ResourceQuantity
                 Me.gridCostItemsRQ.Visibility = Windows.Visibility.Visible
         End Select
     End Sub
@@ -115,7 +115,7 @@ Partial Public Class ctlConnectCostItems
         Me.gridCostItemsRQ.Visibility = Windows.Visibility.Collapsed
     End Sub
 
-    Private Sub _ViewModel_ProjectLoaded(ByVal sender As System.Object, ByVal e As Talnotec.Silverlight.Common.SBSingleValueEventArgs(Of Selranix.QuantityBrowser.Server.Model.BudgetProjectInfo)) Handles _ViewModel.ProjectLoaded
+    Private Sub _ViewModel_ProjectLoaded(ByVal sender As System.Object, ByVal e As SBSingleValueEventArgs(Of Selranix.QuantityBrowser.Server.Model.BudgetProjectInfo)) Handles _ViewModel.ProjectLoaded
 
     End Sub
 
@@ -257,9 +257,9 @@ Partial Public Class ctlConnectCostItems
             Case Windows.Visibility.Visible
                 Dim lvShowTotalSumValueIsTrue As Boolean
                 If TypeOf _ViewModel Is vmBudgetConnect Then
-                    lvShowTotalSumValueIsTrue = DirectCast(_ViewModel, vmBudgetConnect).SelectedCostItemTypeOption = CostItemType.ComponentLocations Or DirectCast(_ViewModel, vmBudgetConnect).SelectedCostItemTypeOption = CostItemType.ResourceLocations
+                    lvShowTotalSumValueIsTrue = DirectCast(_ViewModel, vmBudgetConnect).SelectedCostItemTypeOption = CostItemType.ComponentQuantity Or DirectCast(_ViewModel, vmBudgetConnect).SelectedCostItemTypeOption = CostItemType.ResourceQuantity
                 ElseIf TypeOf _ViewModel Is vmProcurementConnect Then
-                    lvShowTotalSumValueIsTrue = DirectCast(_ViewModel, vmProcurementConnect).SelectedCostItemTypeOption = CostItemType.ComponentLocations Or DirectCast(_ViewModel, vmProcurementConnect).SelectedCostItemTypeOption = CostItemType.ResourceLocations
+                    lvShowTotalSumValueIsTrue = DirectCast(_ViewModel, vmProcurementConnect).SelectedCostItemTypeOption = CostItemType.ComponentQuantity Or DirectCast(_ViewModel, vmProcurementConnect).SelectedCostItemTypeOption = CostItemType.ResourceQuantity
                 End If
                 If lvShowTotalSumValueIsTrue Then
                     Me.cmdShowTotalSums.Content = My.Resources.ProdStrings.Connect_btnShowTotalSumsHide
@@ -271,15 +271,15 @@ Partial Public Class ctlConnectCostItems
 
     Private Sub CreateColumns(ByVal voGrid As QBXamGrid, voCostItemTypeOptions As CostItemType)
         Select Case voCostItemTypeOptions
-            Case CostItemType.BuildingElements
+            Case CostItemType.BuildingElement
                 CreateBuildingElementColumns(voGrid)
-            Case CostItemType.Components
+            Case CostItemType.Component
                 CreateComponentColumns(voGrid)
-            Case CostItemType.ComponentLocations
+            Case CostItemType.ComponentQuantity
                 CreateComponentLocationsColumns(voGrid)
-            Case CostItemType.Resources
+            Case CostItemType.Resource
                 CreateResourceColumns(voGrid)
-            Case CostItemType.ResourceLocations
+            Case CostItemType.ResourceQuantity
                 CreateResourceLocationColumns(voGrid)
         End Select
         ' Layout settings are loaded only after every column for the type exists, so they can
@@ -407,7 +407,7 @@ Partial Public Class ctlConnectCostItems
     ''' </summary>
     Private Function GetLetterCodeColumnHeader(ByVal voLetterLibraryType As LetterLibraryType) As String
         Select Case voLetterLibraryType
-            Case LetterLibraryType.Schedule
+            Case LetterLibraryType.Scheduling
                 Return My.Resources.ProdStrings.ScheduleConnect_columnLetterCode
             Case LetterLibraryType.Procurement
                 Return My.Resources.ProdStrings.ProcurementConnect_columnLetterCode
@@ -479,7 +479,7 @@ Partial Public Class ctlConnectCostItems
         Dim lvDataTemplate As XElement = <DataTemplate xmlns="http://schemas.microsoft.com/client/2007" xmlns:x="http://schemas.microsoft.com/winfx/2006/xaml">
                                              <TextBlock Text=<%= vHeaderText %>/>
                                          </DataTemplate>
-        Return DirectCast(XamlReader.Load(lvDataTemplate.ToString), DataTemplate)
+        Return DirectCast(XamlReader.Parse(lvDataTemplate.ToString), DataTemplate)
     End Function
 
     Private Sub ctlConnectCostItems_Unloaded(sender As System.Object, e As System.Windows.RoutedEventArgs) Handles Me.Unloaded

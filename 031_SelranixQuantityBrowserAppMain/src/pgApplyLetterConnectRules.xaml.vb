@@ -155,7 +155,7 @@ Partial Public Class pgApplyLetterConnectRules
 		If proViewModel Is Nothing Then Return
 
 		Select Case proViewModel.LetterLibraryType
-			Case RIA.LetterLibraryType.Schedule
+			Case RIA.LetterLibraryType.Scheduling
 				gridRules.Columns.Item("LetterCode").HeaderText = ProdStrings.ApplyLetterConnectRules_Schedule_columnLetterCode
 				gridRules.Columns.Item("Sum").HeaderText = ProdStrings.ApplyLetterConnectRules_Schedule_columnSum
 

@@ -8,4 +8,18 @@ Partial Public Class pgBudgetConnect
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
     Friend WithEvents ctlConnectCostItems1 As Global.Selranix.QuantityBrowser.AppMain.ctlConnectCostItems
+    Private _contentLoaded As Boolean
+
+    '''<summary>
+    '''InitializeComponent
+    '''</summary>
+    <System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+    Public Sub InitializeComponent()
+        If _contentLoaded Then
+            Return
+        End If
+        _contentLoaded = True
+        Global.System.Windows.Application.LoadComponent(Me, New Global.System.Uri("/Selranix.QuantityBrowser.AppMain;component/pgBudgetConnect.xaml", Global.System.UriKind.Relative))
+        Me.ctlConnectCostItems1 = CType(Me.FindName("ctlConnectCostItems1"), Global.Selranix.QuantityBrowser.AppMain.ctlConnectCostItems)
+    End Sub
 End Class

@@ -95,10 +95,10 @@ Partial Public Class pgBudgetManagement
         If _viewmodel IsNot Nothing Then
 
             CreateColumnAndSetItemsSource(gridBudgetCostItemComponents, _
-                                          LetterQuantitySumLevel.ComponentLocation)
+                                          LetterQuantitySumLevel.Component)
 
             CreateColumnAndSetItemsSource(gridBudgetCostItemResources, _
-                                          LetterQuantitySumLevel.ResourceLocation)
+                                          LetterQuantitySumLevel.Resource)
 
         End If
 
@@ -263,11 +263,11 @@ Partial Public Class pgBudgetManagement
         menuItemQuantitySourceResource.IsEnabled = True
 
         Select Case voCostItemType
-            Case LetterQuantitySumLevel.ComponentLocation
+            Case LetterQuantitySumLevel.Component
                 menuItemQuantitySourceComponent.Icon = GetMenuCheckedIcon()
                 menuItemQuantitySourceResource.Icon = GetMenuUncheckedImage()
                 menuItemQuantitySourceComponent.IsEnabled = False
-            Case LetterQuantitySumLevel.ResourceLocation
+            Case LetterQuantitySumLevel.Resource
                 menuItemQuantitySourceResource.Icon = GetMenuCheckedIcon()
                 menuItemQuantitySourceComponent.Icon = GetMenuUncheckedImage()
                 menuItemQuantitySourceResource.IsEnabled = False
@@ -454,8 +454,8 @@ Partial Public Class pgBudgetManagement
         ' The Sum column and the three sum menu items are hidden only when the selected and loaded
         ' quantity sources are different location types. In every other combination they are
         ' shown.
-        If (vmBudget.SelectedQuantitySourceType = LetterQuantitySumLevel.ComponentLocation AndAlso vmBudget.LoadedQuantitySourceType = LetterQuantitySumLevel.ResourceLocation) OrElse _
-                (vmBudget.SelectedQuantitySourceType = LetterQuantitySumLevel.ResourceLocation AndAlso vmBudget.LoadedQuantitySourceType = LetterQuantitySumLevel.ComponentLocation) Then
+        If (vmBudget.SelectedQuantitySourceType = LetterQuantitySumLevel.Component AndAlso vmBudget.LoadedQuantitySourceType = LetterQuantitySumLevel.Resource) OrElse _
+                (vmBudget.SelectedQuantitySourceType = LetterQuantitySumLevel.Resource AndAlso vmBudget.LoadedQuantitySourceType = LetterQuantitySumLevel.Component) Then
             prGridVisibility = Visibility.Collapsed
         Else
             prGridVisibility = Visibility.Visible
@@ -467,9 +467,9 @@ Partial Public Class pgBudgetManagement
 
         ' Only the grid matching the loaded source type is visible. When the loaded type is
         ' neither location type, both grids collapse.
-        If (vmBudget.LoadedQuantitySourceType = LetterQuantitySumLevel.ComponentLocation AndAlso grid Is Me.gridBudgetCostItemComponents) Then
+        If (vmBudget.LoadedQuantitySourceType = LetterQuantitySumLevel.Component AndAlso grid Is Me.gridBudgetCostItemComponents) Then
             grid.Visibility = Visibility.Visible
-        ElseIf vmBudget.LoadedQuantitySourceType = LetterQuantitySumLevel.ResourceLocation AndAlso grid Is Me.gridBudgetCostItemResources Then
+        ElseIf vmBudget.LoadedQuantitySourceType = LetterQuantitySumLevel.Resource AndAlso grid Is Me.gridBudgetCostItemResources Then
             grid.Visibility = Visibility.Visible
         Else
             grid.Visibility = Visibility.Collapsed
@@ -494,9 +494,9 @@ Partial Public Class pgBudgetManagement
                                               ByVal voCostItemTypeOptions As LetterQuantitySumLevel)
         Try
             Select Case voCostItemTypeOptions
-                Case LetterQuantitySumLevel.ComponentLocation
+                Case LetterQuantitySumLevel.Component
                     CreateComponentLocationsColumns(voGrid)
-                Case LetterQuantitySumLevel.ResourceLocation
+                Case LetterQuantitySumLevel.Resource
                     CreateResourceLocationColumns(voGrid)
             End Select
 
@@ -747,9 +747,9 @@ Partial Public Class pgBudgetManagement
         ' Picks the data source of the loaded quantity source type, which is the one feeding the
         ' visible cost item grid.
         Select Case lvm.LoadedQuantitySourceType
-            Case LetterQuantitySumLevel.ComponentLocation
+            Case LetterQuantitySumLevel.Component
                 loDDS = lvm.DDSComponents
-            Case LetterQuantitySumLevel.ResourceLocation
+            Case LetterQuantitySumLevel.Resource
                 loDDS = lvm.DDSResources
         End Select
 

@@ -106,4 +106,28 @@ Partial Public Class pgCopyLetterConnections
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
     Friend WithEvents cmdCopyToAll As Global.Selranix.QuantityBrowser.AppMain.ImageButton1
+    Private _contentLoaded As Boolean
+
+    '''<summary>
+    '''InitializeComponent
+    '''</summary>
+    <System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+    Public Sub InitializeComponent()
+        If _contentLoaded Then
+            Return
+        End If
+        _contentLoaded = True
+        Global.System.Windows.Application.LoadComponent(Me, New Global.System.Uri("/Selranix.QuantityBrowser.AppMain;component/pgCopyLetterConnections.xaml", Global.System.UriKind.Relative))
+        Me.root = CType(Me.FindName("root"), Global.Selranix.QuantityBrowser.AppMain.QBPage)
+        Me.biIsLoading = CType(Me.FindName("biIsLoading"), Global.System.Windows.Controls.BusyIndicator)
+        Me.borderPageBorder = CType(Me.FindName("borderPageBorder"), Global.System.Windows.Controls.Border)
+        Me.LayoutRoot = CType(Me.FindName("LayoutRoot"), Global.System.Windows.Controls.Grid)
+        Me.ctlHeader1 = CType(Me.FindName("ctlHeader1"), Global.Selranix.QuantityBrowser.AppMain.ctlHeader)
+        Me.gridProjects = CType(Me.FindName("gridProjects"), Global.Selranix.QuantityBrowser.AppMain.QBXamGrid)
+        Me.rdbYes = CType(Me.FindName("rdbYes"), Global.System.Windows.Controls.RadioButton)
+        Me.rdbNo = CType(Me.FindName("rdbNo"), Global.System.Windows.Controls.RadioButton)
+        Me.ctlSeparator2 = CType(Me.FindName("ctlSeparator2"), Global.Selranix.QuantityBrowser.AppMain.ctlSeparator)
+        Me.cmdCopyToUnassigned = CType(Me.FindName("cmdCopyToUnassigned"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+        Me.cmdCopyToAll = CType(Me.FindName("cmdCopyToAll"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+    End Sub
 End Class

@@ -61,4 +61,23 @@ Partial Public Class pgLetterLibrarySelection
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
     Friend WithEvents cmdCancel As Global.Selranix.QuantityBrowser.AppMain.ImageButton1
+    Private _contentLoaded As Boolean
+
+    '''<summary>
+    '''InitializeComponent
+    '''</summary>
+    <System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+    Public Sub InitializeComponent()
+        If _contentLoaded Then
+            Return
+        End If
+        _contentLoaded = True
+        Global.System.Windows.Application.LoadComponent(Me, New Global.System.Uri("/Selranix.QuantityBrowser.AppMain;component/pgLetterLibrarySelection.xaml", Global.System.UriKind.Relative))
+        Me.LayoutRoot = CType(Me.FindName("LayoutRoot"), Global.System.Windows.Controls.Grid)
+        Me.tabctrl = CType(Me.FindName("tabctrl"), Global.Selranix.QuantityBrowser.AppMain.SBTabControl)
+        Me.ctlCreateLibrary = CType(Me.FindName("ctlCreateLibrary"), Global.Selranix.QuantityBrowser.AppMain.ctlCreateLetterLibrary)
+        Me.ctlChooseLibrary = CType(Me.FindName("ctlChooseLibrary"), Global.Selranix.QuantityBrowser.AppMain.ctlChooseLetterLibrary)
+        Me.cmdSave = CType(Me.FindName("cmdSave"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+        Me.cmdCancel = CType(Me.FindName("cmdCancel"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+    End Sub
 End Class

@@ -19,7 +19,7 @@ Partial Public Class pgOtherConnect
 
 #Region "Events"
 
-    Protected Overrides Sub OnNavigatedTo(ByVal e As System.Windows.Navigation.NavigationEventArgs)
+    Protected Overridable Sub OnNavigatedTo(ByVal e As System.Windows.Navigation.NavigationEventArgs)
     End Sub
 
 #End Region

@@ -151,4 +151,33 @@ Partial Public Class pgOtherManagement
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
     Friend WithEvents cmdDeleteWorkGroup As Global.Selranix.QuantityBrowser.AppMain.ImageButton1
+    Private _contentLoaded As Boolean
+
+    '''<summary>
+    '''InitializeComponent
+    '''</summary>
+    <System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+    Public Sub InitializeComponent()
+        If _contentLoaded Then
+            Return
+        End If
+        _contentLoaded = True
+        Global.System.Windows.Application.LoadComponent(Me, New Global.System.Uri("/Selranix.QuantityBrowser.AppMain;component/pgOtherManagement.xaml", Global.System.UriKind.Relative))
+        Me.root = CType(Me.FindName("root"), Global.Selranix.QuantityBrowser.AppMain.QBPage)
+        Me.LayoutRoot = CType(Me.FindName("LayoutRoot"), Global.System.Windows.Controls.Grid)
+        Me.ctlHeader1 = CType(Me.FindName("ctlHeader1"), Global.Selranix.QuantityBrowser.AppMain.ctlHeader)
+        Me.cmdAdd = CType(Me.FindName("cmdAdd"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+        Me.cmdDelete = CType(Me.FindName("cmdDelete"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+        Me.cmdConnect = CType(Me.FindName("cmdConnect"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+        Me.cmdUpdateLocations = CType(Me.FindName("cmdUpdateLocations"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+        Me.gridManagement = CType(Me.FindName("gridManagement"), Global.Selranix.QuantityBrowser.AppMain.ProdManagementXamGrid)
+        Me.tabCtrlScheduleLetterProperties = CType(Me.FindName("tabCtrlScheduleLetterProperties"), Global.System.Windows.Controls.TabControl)
+        Me.gridCostItems = CType(Me.FindName("gridCostItems"), Global.Selranix.QuantityBrowser.AppMain.ProdCostItemXamGrid)
+        Me.cmdAddConnect = CType(Me.FindName("cmdAddConnect"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+        Me.cmdDeleteConnect = CType(Me.FindName("cmdDeleteConnect"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+        Me.tabWorkGroup = CType(Me.FindName("tabWorkGroup"), Global.System.Windows.Controls.TabItem)
+        Me.gridWorkingGroupResources = CType(Me.FindName("gridWorkingGroupResources"), Global.Selranix.QuantityBrowser.AppMain.QBXamGrid)
+        Me.cmdAddWorkGroup = CType(Me.FindName("cmdAddWorkGroup"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+        Me.cmdDeleteWorkGroup = CType(Me.FindName("cmdDeleteWorkGroup"), Global.Selranix.QuantityBrowser.AppMain.ImageButton1)
+    End Sub
 End Class

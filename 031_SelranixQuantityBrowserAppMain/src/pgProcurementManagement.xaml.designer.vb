@@ -136,7 +136,7 @@ Partial Public Class pgProcurementManagement
     '''<summary>
     '''txtMemo control.
     '''</summary>
-    Friend WithEvents txtMemo As Global.Talnotec.Silverlight.ui.SBTextChangedTextBox
+    Friend WithEvents txtMemo As Global.Selranix.QuantityBrowser.AppMain.SBTextChangedTextBox
 
     '''<summary>
     '''tabPreliminaryPlan control.
@@ -206,7 +206,7 @@ Partial Public Class pgProcurementManagement
             Me.gridProcurementCostItemComponents = CType(Me.FindName("gridProcurementCostItemComponents"), Global.Selranix.QuantityBrowser.AppMain.ProdCostItemXamGrid)
             Me.gridProcurementCostItemResources = CType(Me.FindName("gridProcurementCostItemResources"), Global.Selranix.QuantityBrowser.AppMain.ProdCostItemXamGrid)
             Me.tabMemo = CType(Me.FindName("tabMemo"), Global.System.Windows.Controls.TabItem)
-            Me.txtMemo = CType(Me.FindName("txtMemo"), Global.Talnotec.Silverlight.ui.SBTextChangedTextBox)
+            Me.txtMemo = CType(Me.FindName("txtMemo"), Global.Selranix.QuantityBrowser.AppMain.SBTextChangedTextBox)
             Me.tabPreliminaryPlan = CType(Me.FindName("tabPreliminaryPlan"), Global.System.Windows.Controls.TabItem)
             Me.gridProcurementPrecursivePlan = CType(Me.FindName("gridProcurementPrecursivePlan"), Global.Selranix.QuantityBrowser.AppMain.QBXamGrid)
             Me.popupSaveAddonDataConfirmGrid = CType(Me.FindName("popupSaveAddonDataConfirm"), Global.System.Windows.Controls.Grid)

@@ -243,7 +243,7 @@ Partial Public Class pgProcurementManagement
         Dim voVM = DirectCast(Me._viewmodel, vmProcurementManagement)
         ' The casts here and below depend on the index order fixed in ManagementContextMenuItems
         ' and ContextSubMenuItems.
-        Dim DetailLevelItem = DirectCast(ContextMenuService.GetManager(Me.gridProcurementManagement).ContextMenu.Items(ManagementContextMenuItems.DetailLevel), XamMenuItem)
+        Dim DetailLevelItem = DirectCast(Infragistics.Controls.Menus.ContextMenuService.GetManager(Me.gridProcurementManagement).ContextMenu.Items(ManagementContextMenuItems.DetailLevel), XamMenuItem)
 
         Dim LowestLevelItem = DirectCast((DetailLevelItem.Items(ContextSubMenuItems.Component)), XamMenuItem)
         Dim HighestLevelItem = DirectCast((DetailLevelItem.Items(ContextSubMenuItems.Resource)), XamMenuItem)
@@ -280,7 +280,7 @@ Partial Public Class pgProcurementManagement
     Private Sub UpdateQuantitySourceContextMenuItems(ByVal grid As QBXamGrid, ByVal voCostItemType As LetterQuantitySumLevel, ByVal quantitySourceItemIndex As Integer)
         'ei saa grid-i kontekst menüüd, sest ta on juba loodud ja selle kohta enam ressursse ega komponente peale ei lisa!
         'Kontekstimenüü teeme ise
-        Dim VolumeSourceItem = DirectCast(ContextMenuService.GetManager(grid).ContextMenu.Items(quantitySourceItemIndex), XamMenuItem)
+        Dim VolumeSourceItem = DirectCast(Infragistics.Controls.Menus.ContextMenuService.GetManager(grid).ContextMenu.Items(quantitySourceItemIndex), XamMenuItem)
 
         ' Item 0 stands for Component and item 1 for Resource in every menu this is called for.
         Dim CreatedVolumeItem = DirectCast((VolumeSourceItem.Items(0)), XamMenuItem)
@@ -404,7 +404,7 @@ Partial Public Class pgProcurementManagement
         End If
 
         'Summa tulba nähtavus kontekstimenüüdes
-        Dim contextMenu = ContextMenuService.GetManager(grid).ContextMenu
+        Dim contextMenu = Infragistics.Controls.Menus.ContextMenuService.GetManager(grid).ContextMenu
         ' The sum commands in the menu follow the Sum column's visibility, so they cannot be used
         ' while that column is hidden.
         Dim SetSumCheckedForAll = DirectCast((contextMenu.Items(CostItemContextMenuItems.SetSumCheckedForAll)), XamMenuItem)

@@ -177,7 +177,7 @@ Partial Public Class pgProject
         If Not prSuppressInternalEvents Then
 
             'Get the button
-            Dim loButtonToSelect As Button = DirectCast(panButtons.Children.Where(Function(loBut) DirectCast(loBut, Button).IsEnabled And loBut.Visibility = Windows.Visibility.Visible).Skip(CInt(Slider1.Value) - 1).FirstOrDefault, Button)
+            Dim loButtonToSelect As Button = DirectCast(panButtons.Children.Cast(Of UIElement)().Where(Function(loBut) DirectCast(loBut, Button).IsEnabled And loBut.Visibility = Windows.Visibility.Visible).Skip(CInt(Slider1.Value) - 1).FirstOrDefault, Button)
             ' A value past the last such button selects nothing.
             If IsNothing(loButtonToSelect) Then Exit Sub
             HoverButton(loButtonToSelect, False)

@@ -18,7 +18,7 @@ Public Class pgProjects
 
         ' The Observer role is always denied with error -999999; other roles fall through to the
         ' base check.
-        If clsApp.QBApp.QBAppBus.DataWS.UserRole = Server.UserRoleEnum.Observer Then
+        If clsApp.QBApp.QBAppBus.DataWS.UserRole = Server.UserRoleEnum.TemporaryUser Then
             errorResults = New Talnotec.Common.Bus.SBFunctionErrorResult
             errorResults.SBErr.SetError(-999999, My.Resources.UIStrings.String13)
         Else

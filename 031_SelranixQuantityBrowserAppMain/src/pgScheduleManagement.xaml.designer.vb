@@ -35,7 +35,7 @@ Partial Public Class pgScheduleManagement
     Friend WithEvents tabCostItems As System.Windows.Controls.TabItem
     Friend WithEvents gridScheduleCostItem As Selranix.QuantityBrowser.AppMain.ProdCostItemXamGrid
     Friend WithEvents tabMemo As System.Windows.Controls.TabItem
-    Friend WithEvents txtMemo As Talnotec.Silverlight.ui.Toolkit.SBTextChangedTextBox
+    Friend WithEvents txtMemo As Global.Selranix.QuantityBrowser.AppMain.SBTextChangedTextBox
     Friend WithEvents tabWorkGroup As System.Windows.Controls.TabItem
     Friend WithEvents gridScheduleWorkingGroupResource As Selranix.QuantityBrowser.AppMain.QBXamGrid
     Friend WithEvents winUseCostEstimateConfirm As Infragistics.Controls.Interactions.XamDialogWindow
@@ -81,7 +81,7 @@ Partial Public Class pgScheduleManagement
             Me.tabCostItems = CType(Me.FindName("tabCostItems"), System.Windows.Controls.TabItem)
             Me.gridScheduleCostItem = CType(Me.FindName("gridScheduleCostItem"), Selranix.QuantityBrowser.AppMain.ProdCostItemXamGrid)
             Me.tabMemo = CType(Me.FindName("tabMemo"), System.Windows.Controls.TabItem)
-            Me.txtMemo = CType(Me.FindName("txtMemo"), Talnotec.Silverlight.ui.Toolkit.SBTextChangedTextBox)
+            Me.txtMemo = CType(Me.FindName("txtMemo"), Global.Selranix.QuantityBrowser.AppMain.SBTextChangedTextBox)
             Me.tabWorkGroup = CType(Me.FindName("tabWorkGroup"), System.Windows.Controls.TabItem)
             Me.gridScheduleWorkingGroupResource = CType(Me.FindName("gridScheduleWorkingGroupResource"), Selranix.QuantityBrowser.AppMain.QBXamGrid)
             Me.winUseCostEstimateConfirm = CType(Me.FindName("winUseCostEstimateConfirm"), Infragistics.Controls.Interactions.XamDialogWindow)

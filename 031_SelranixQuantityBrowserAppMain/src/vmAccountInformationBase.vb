@@ -92,7 +92,7 @@ Public MustInherit Class vmAccountInformationBase
 
     Public Sub EmailAccountInformation(ByVal vProjectID As Integer)
 
-        Dim loProgramAccess As Server.RIA.QBContext = _BApp.DataWS.CreateProgramAccessConnection
+        Dim loProgramAccess As Server.RIA.QBProgramAccessContext = _BApp.DataWS.CreateProgramAccessConnection
 
         ' vProjectID travels as the operation's user state, and the completion handler reads it
         ' back to navigate.

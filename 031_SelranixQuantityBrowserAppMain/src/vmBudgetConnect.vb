@@ -40,11 +40,11 @@ Public Class vmBudgetConnect
     ''' The budget screen offers exactly these five types, in this order.
     ''' </summary>
     Protected Overrides Sub FillCostItemTypeOptions(voCostItemTypeOptions As System.Collections.ObjectModel.ObservableCollection(Of CostItemType))
-        voCostItemTypeOptions.Add(CostItemType.Structure)
-        voCostItemTypeOptions.Add(CostItemType.Real)
-        voCostItemTypeOptions.Add(CostItemType.Collective)
-        voCostItemTypeOptions.Add(CostItemType.Detail)
-        voCostItemTypeOptions.Add(CostItemType.ResourceBulk)
+        voCostItemTypeOptions.Add(CostItemType.BuildingElement)
+        voCostItemTypeOptions.Add(CostItemType.Component)
+        voCostItemTypeOptions.Add(CostItemType.ComponentQuantity)
+        voCostItemTypeOptions.Add(CostItemType.Resource)
+        voCostItemTypeOptions.Add(CostItemType.ResourceQuantity)
     End Sub
 
     Protected Overrides Function GetBreadCrumb2Text() As String
@@ -108,7 +108,7 @@ Public Class vmBudgetConnect
         ' empty and the flag True. A location is identified by BuildingElementID, ComponentID,
         ' CalculationCode, SpaceID and Location, plus the previous code, so the server can find
         ' the link it replaces.
-        RIA.UpdateCostItemLetterConnection(CostItemType.Collective, _
+        RIA.UpdateCostItemLetterConnection(CostItemType.ComponentQuantity, _
                                            voComponentLocation.BuildingElementID, _
                                            voComponentLocation.ComponentID, _
                                            "", "", "", "", "", _
@@ -148,7 +148,7 @@ Public Class vmBudgetConnect
     ''' A new state controller is created for every loaded project, so its lock state always belongs
     ''' to the current ProjectID.
     ''' </summary>
-    Private Sub vmBudgetConnect_ProjectLoaded(sender As Object, e As Infrastructure.SL.SBSingleValueEventArgs(Of BudgetProjectInfo)) Handles Me.ProjectLoaded
+    Private Sub vmBudgetConnect_ProjectLoaded(sender As Object, e As SBSingleValueEventArgs(Of BudgetProjectInfo)) Handles Me.ProjectLoaded
         TCMCostControlStateController = New TCMCostControlStateContoller(_BApp, e.Value.ProjectID, Me)
         TCMCostControlStateController.LoadPublishToTCMCostControlState()
     End Sub
@@ -174,11 +174,11 @@ Public Class vmBudgetConnect
         CompleteLoading()
     End Sub
 
-    Private Sub _TCMCostControlStateController_PublishToTCMCostControlStateChanged(sender As Object, e As Infrastructure.SL.SBSingleValueEventArgs(Of Server.RIA.ProjectPublishToTCMCostControlState)) Handles _TCMCostControlStateController.PublishToTCMCostControlStateChanged
+    Private Sub _TCMCostControlStateController_PublishToTCMCostControlStateChanged(sender As Object, e As SBSingleValueEventArgs(Of Server.RIA.ProjectPublishToTCMCostControlState)) Handles _TCMCostControlStateController.PublishToTCMCostControlStateChanged
 
         ' Only the Published state sets the lock. No other state clears it here, so once locked
         ' the screen stays locked for the life of this view model.
-        If e.Value = Server.RIA.ProjectPublishToTCMCostControlState.Published Then
+        If e.Value = Server.RIA.ProjectPublishToTCMCostControlState.PublishedFromProduction Then
             IsLocked = True
         End If
     End Sub

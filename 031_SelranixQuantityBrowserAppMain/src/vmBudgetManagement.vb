@@ -162,7 +162,7 @@ Public Class vmBudgetManagement
     ''' the call does nothing. On error the letters are not loaded, but CompleteLoading runs in
     ''' both cases.
     ''' </summary>
-    Protected Sub LoadLetters(ByVal vProjectLetterLibraryID As Integer, ByVal vLoadCostClass As Boolean)
+    Protected Overloads Sub LoadLetters(ByVal vProjectLetterLibraryID As Integer, ByVal vLoadCostClass As Boolean)
 
         If vLoadCostClass = True Then
             If StartLoading() Then
@@ -213,7 +213,7 @@ Public Class vmBudgetManagement
     Protected Sub MyBase_CostItemsRemoved(ByVal voCostItem As IEnumerable(Of LetterConnectComponentLocation)) Handles MyBase.ComponentsRemoved
         CancelAllSubmits()
 
-        If SelectedQuantitySourceType = LetterQuantitySumLevel.KMA Then
+        If SelectedQuantitySourceType = LetterQuantitySumLevel.Component Then
             'As Quantity was changed here we should handle QuantityLocked property of parent letter and parent letter Quantity
             SetQuantityLockedForBudgetLetter(SelectedLetter, HasSumChecks(GetEntitySet(Of LetterConnectComponentLocation)(DDSComponents)))
             ReCalculateSumForBudgetLetter(SelectedLetter, GetEntitySet(Of LetterConnectComponentLocation)(DDSComponents))
@@ -234,7 +234,7 @@ Public Class vmBudgetManagement
 
         CancelAllSubmits()
 
-        If SelectedQuantitySourceType = LetterQuantitySumLevel.KMAPlusResources Then
+        If SelectedQuantitySourceType = LetterQuantitySumLevel.Resource Then
             SetQuantityLockedForBudgetLetter(SelectedLetter, HasSumChecks(GetEntitySet(Of LetterConnectResourceLocation)(DDSResources)))
             ReCalculateSumForBudgetLetter(SelectedLetter, GetEntitySet(Of LetterConnectResourceLocation)(DDSResources))
         End If
@@ -402,7 +402,7 @@ Public Class vmBudgetManagement
     End Sub
 
     Protected Overrides Sub NavigateToConnect(ByVal vProjectID As Integer, ByVal vProjectLetterLibraryID As Integer)
-        Navigator.OnShowConnect(vProjectID, vProjectLetterLibraryID, LetterLibraryType.ProductionBudget)
+        Navigator.OnShowConnect(vProjectID, vProjectLetterLibraryID, LetterLibraryType.Budget)
     End Sub
 
     ''' <summary>
@@ -589,7 +589,7 @@ Public Class vmBudgetManagement
 
     Public Overrides ReadOnly Property LetterLibraryType As LetterLibraryType
         Get
-            Return LetterLibraryType.ProductionBudget
+            Return LetterLibraryType.Budget
         End Get
     End Property
 
@@ -668,7 +668,7 @@ Public Class vmBudgetManagement
     ''' </summary>
     Private Sub PublishToTCM()
 
-        If Me.TCMCostControlStateContoller.PublishToTCMCostControlState = ProjectPublishToTCMCostControlState.IsNotPublished Then
+        If Me.TCMCostControlStateContoller.PublishToTCMCostControlState = ProjectPublishToTCMCostControlState.PublishDisabled Then
             Me.Navigator.OnShowMessage(My.Resources.ProdStrings.String117, My.Resources.ProdStrings.Title)
             Exit Sub
         End If
@@ -677,14 +677,14 @@ Public Class vmBudgetManagement
             Dim qrContext As BudgetContext = Me._BApp.DataWS.CreateBudgetConnection()
             Dim bRecreateTCMplusBCM As Boolean = False
 
-            If Me.TCMCostControlStateContoller.PublishToTCMCostControlState = ProjectPublishToTCMCostControlState.IsPublishedButTCMplusBCMExist Then
+            If Me.TCMCostControlStateContoller.PublishToTCMCostControlState = ProjectPublishToTCMCostControlState.UnPublishedFromProduction Then
                 Dim vlResult = MessageBoxResult.None
                 Me.Navigator.OnShowMessageWithResult(My.Resources.ProdStrings.String121, My.Resources.ProdStrings.Title, vlResult)
                 bRecreateTCMplusBCM = If(vlResult = MessageBoxResult.OK, True, False)
             End If
 
             Dim blCreateNewCostControl As Boolean = True
-            If Me.TCMCostControlStateContoller.PublishToTCMCostControlState = ProjectPublishToTCMCostControlState.IsPublished Then
+            If Me.TCMCostControlStateContoller.PublishToTCMCostControlState = ProjectPublishToTCMCostControlState.PublishedFromProduction Then
                 blCreateNewCostControl = False
             End If
 
@@ -771,7 +771,7 @@ Public Class vmBudgetManagement
 
         ' Only IsPublished locks editing. IsPublishedButTCMplusBCMExist and every other state
         ' unlock it.
-        If e.Value = ProjectPublishToTCMCostControlState.IsPublished Then
+        If e.Value = ProjectPublishToTCMCostControlState.PublishedFromProduction Then
             Me.IsLocked = True
         Else
             Me.IsLocked = False

@@ -262,7 +262,7 @@ Public MustInherit Class vmConnectBase(Of ComponentLocationType As Entity)
     Public Overridable Sub ShowReadMoreAboutConnectWindow(ByVal letterLibraryType As LetterLibraryType)
         ' Other library types show no help.
         Select Case letterLibraryType
-            Case LetterLibraryType.Schedule
+            Case LetterLibraryType.Scheduling
                 Navigator.OnShowHelp(My.Resources.ProdStrings.Title, My.Resources.ProdStrings.Schedule_Title, My.Resources.ProdStrings.Help_Schedule)
             Case LetterLibraryType.Budget
                 Navigator.OnShowHelp(My.Resources.ProdStrings.Title, My.Resources.ProdStrings.Budget_Title, My.Resources.ProdStrings.Help_Budget)

@@ -116,7 +116,7 @@ Public Class vmCopyLetterConnections
 
                                 'Redirect if controled lib and schedule is schedule and locked.
                                 'Only copy from an source if source is not locked
-                                If vLetterLibraryType = LetterLibraryType.Schedules AndAlso proProjectInfo.ScheduleLocked Then
+                                If vLetterLibraryType = LetterLibraryType.Scheduling AndAlso proProjectInfo.ScheduleLocked Then
                                     NavigateToConnect(vLetterLibraryType, vProjectID, vProjectLetterLibraryID)
                                 Else
                                     'Everything is OK so we can load the projects
@@ -196,7 +196,7 @@ Public Class vmCopyLetterConnections
                                ' destination, so connections are only copied between libraries of
                                ' one type.
                                Select Case vLetterLibraryType
-                                   Case QuantityBrowser.Server.RIA.LetterLibraryType.Schedules
+                                   Case QuantityBrowser.Server.RIA.LetterLibraryType.Scheduling
                                        vSourceProjectLetterLibraryID = voSourceInfo.SchedulingLetterLibrary.Value
                                        Exit Select
 
@@ -289,7 +289,7 @@ Public Class vmCopyLetterConnections
         Dim vEQuery As EntityQuery(Of ProjectBasicData) = Nothing
 
         Select Case prLetterLibraryType
-            Case LetterLibraryType.Schedules
+            Case LetterLibraryType.Scheduling
                 vEQuery = vBCtx.GetProjectsWithScheduleLetterLibraryQuery(prProjectID)
                 Exit Select
 

@@ -45,7 +45,7 @@ Public Class vmDeleteNormalUser
 
     End Sub
 
-    Public Overrides Sub InitializeWithParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As Talnotec.AppFramework.Silverlight.SessionCache)
+    Public Overrides Sub InitializeWithParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As SessionCache)
         Dim lsParam As String = String.Empty
 
         ' Without a user ID the page returns to the normal users list.
@@ -56,7 +56,7 @@ Public Class vmDeleteNormalUser
         End If
     End Sub
 
-    Protected Overrides Function CheckParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As Talnotec.AppFramework.Silverlight.SessionCache) As Boolean
+    Protected Overrides Function CheckParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As SessionCache) As Boolean
         Dim lsUserID As String = String.Empty
 
         lsUserID = voSessionCache.ReadPageParameter_String("Users/Delete", "userid")

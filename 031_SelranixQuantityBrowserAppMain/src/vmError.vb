@@ -32,12 +32,12 @@ Public Class vmError
 #End Region
 
 #Region " Initialization "
-    Protected Overrides Function CheckParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As Talnotec.AppFramework.Silverlight.SessionCache) As Boolean
+    Protected Overrides Function CheckParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As SessionCache) As Boolean
         ' Accepts any parameters; missing values fall back in InitializeWithParams.
         Return True
     End Function
 
-    Public Overrides Sub InitializeWithParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As Talnotec.AppFramework.Silverlight.SessionCache)
+    Public Overrides Sub InitializeWithParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As SessionCache)
         ' The URL is decoded before use.
         prGotoURL = HttpUtility.UrlDecode(voSessionCache.ReadPageParameter_String("Error", "errorgotourl"))
 

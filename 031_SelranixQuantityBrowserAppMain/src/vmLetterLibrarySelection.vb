@@ -151,13 +151,13 @@ Public Class vmLetterLibrarySelection
                                   ' A type not listed here leaves HeaderText and
                                   ' prProjectNameHeaderType unchanged.
                                   Select Case vLetterLibraryType
-                                      Case LetterLibraryType.YleScheduling
+                                      Case LetterLibraryType.Scheduling
                                           HeaderText = My.Resources.ProdStrings.String25 'Scheduling management
                                           prProjectNameHeaderType = My.Resources.ProdStrings.String84 'Scheduling set
-                                      Case LetterLibraryType.YleProcurement
+                                      Case LetterLibraryType.Procurement
                                           HeaderText = My.Resources.ProdStrings.String58 'Procurement management
                                           prProjectNameHeaderType = My.Resources.ProdStrings.String85 'Procurement set
-                                      Case LetterLibraryType.YleBudget
+                                      Case LetterLibraryType.Budget
                                           HeaderText = My.Resources.ProdStrings.String87  'Budget
                                           prProjectNameHeaderType = My.Resources.ProdStrings.String86 'Budget set
                                   End Select
@@ -390,11 +390,11 @@ Public Class vmLetterLibrarySelection
     ''' </summary>
     Private Sub NavigateToManagement(vProjectID As Int32, vProjectLetterLibraryID As Int32, vLetterLibraryType As LetterLibraryType)
         Select Case vLetterLibraryType
-            Case LetterLibraryType.YleScheduling
+            Case LetterLibraryType.Scheduling
                 Navigator.OnShowScheduleManagement(vProjectID, vProjectLetterLibraryID)
-            Case LetterLibraryType.YleProcurement
+            Case LetterLibraryType.Procurement
                 Navigator.OnShowProcurementManagement(vProjectID, vProjectLetterLibraryID)
-            Case LetterLibraryType.YleBudget
+            Case LetterLibraryType.Budget
                 Navigator.OnShowBudgetManagement(vProjectID, vProjectLetterLibraryID)
         End Select
     End Sub
@@ -414,11 +414,11 @@ Public Class vmLetterLibrarySelection
                          If Not voResult.HasError Then
                              Dim projectInfo As BudgetProjectInfo = CType(voResult.AllEntities.First, BudgetProjectInfo)
                              Select Case vLetterLibraryType
-                                 Case Selranix.QuantityBrowser.Server.RIA.LetterLibraryType.YleScheduling
+                                 Case Selranix.QuantityBrowser.Server.RIA.LetterLibraryType.Scheduling
                                      NavigateToManagement(vProjectID, projectInfo.SchedulingLetterLibrary.Value, vLetterLibraryType)
-                                 Case Selranix.QuantityBrowser.Server.RIA.LetterLibraryType.YleProcurement
+                                 Case Selranix.QuantityBrowser.Server.RIA.LetterLibraryType.Procurement
                                      NavigateToManagement(vProjectID, projectInfo.ProcurementLetterLibrary.Value, vLetterLibraryType)
-                                 Case Selranix.QuantityBrowser.Server.RIA.LetterLibraryType.YleBudget
+                                 Case Selranix.QuantityBrowser.Server.RIA.LetterLibraryType.Budget
                                      NavigateToManagement(vProjectID, projectInfo.BudgetLetterLibrary.Value, vLetterLibraryType)
                              End Select
                          Else

@@ -291,14 +291,14 @@ Public MustInherit Class vmLoginBase
         ' A temporary user's password is decrypted before it is sent. The mode is ProjectUser
         ' whatever the Windows flag is.
         If _IsTempUserLogin Then
-            lsPGPW = SBCrypt3.IB1300StringCrypt(Password, "JEE", SBCrypt3.SBCryptModeEnum.ModeDecrypt)
-            liAuthMode = AuthModeEnum.ProjectUser
+            lsPGPW = SBCrypt3.IB1300StringCrypt(Password, "JEE", SBCrypt3.SBCryptModeEnum.Decrypt)
+            liAuthMode = AuthModeEnum.Temporary
         Else
             lsPGPW = Password
             If UseWindowsAccount Then
-                liAuthMode = AuthModeEnum.AD2Project
+                liAuthMode = AuthModeEnum.Windows
             Else
-                liAuthMode = AuthModeEnum.QBrowser
+                liAuthMode = AuthModeEnum.Normal
             End If
         End If
 

@@ -132,11 +132,11 @@ Public Class vmMain
         Terminate()
     End Sub
 
-    Public Overrides Sub InitializeWithParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As Selranix.QuantityBrowser.Bus.SessionCache)
+    Public Overrides Sub InitializeWithParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As SessionCache)
         'Do nothing
     End Sub
 
-    Protected Overrides Function CheckParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As Selranix.QuantityBrowser.Bus.SessionCache) As Boolean
+    Protected Overrides Function CheckParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As SessionCache) As Boolean
         Return True
     End Function
 

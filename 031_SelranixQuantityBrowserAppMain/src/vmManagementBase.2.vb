@@ -1589,8 +1589,8 @@ Public MustInherit Class vmManagementBase(Of LetterType As {New, Entity}, Compon
     ''' whole, so bindings see one change.
     ''' </summary>
     Private Sub LoadAddons()
-        If LetterLibraryType = LetterLibraryType.Central OrElse _
-            LetterLibraryType = LetterLibraryType.Sector Then
+        If LetterLibraryType = LetterLibraryType.Budget OrElse _
+            LetterLibraryType = LetterLibraryType.Procurement Then
             If Me.StartLoading Then
                 Dim ctx = _BApp.DataWS.CreateBudgetConnection
 

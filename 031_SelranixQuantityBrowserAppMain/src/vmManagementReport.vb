@@ -37,7 +37,7 @@ Public Class vmManagementReport
 
     Private prProjectLetterLibraryID As Integer
     Private prProjectID As Integer
-    Private prLetterLibraryType As LetterLibraryType = LetterLibraryType.ProjectLetters
+    Private prLetterLibraryType As LetterLibraryType = LetterLibraryType.Normal
     Private ProjectInfo As BudgetProjectInfo
 
 #End Region
@@ -83,10 +83,10 @@ Public Class vmManagementReport
         Me.Initialize()
     End Sub
 
-    Public Overrides Sub InitializeWithParams(ByVal voParams As System.Collections.Generic.IDictionary(Of String, String), ByVal voSessionCache As Talnotec.AppFramework.Silverlight.SessionCache)
+    Public Overrides Sub InitializeWithParams(ByVal voParams As System.Collections.Generic.IDictionary(Of String, String), ByVal voSessionCache As SessionCache)
     End Sub
 
-    Protected Overrides Function CheckParams(ByVal voParams As System.Collections.Generic.IDictionary(Of String, String), ByVal voSessionCache As Talnotec.AppFramework.Silverlight.SessionCache) As Boolean
+    Protected Overrides Function CheckParams(ByVal voParams As System.Collections.Generic.IDictionary(Of String, String), ByVal voSessionCache As SessionCache) As Boolean
         Return True
     End Function
 
@@ -242,7 +242,7 @@ Public Class vmManagementReport
         If voRpt IsNot Nothing Then
             ' Static values are not stored, because they are always reset from DefaultValue
             ' when filters load.
-            For Each ctr As ReportCriteria In (From c As ReportCriteria In voRpt.CriteriaList Where c.CriteriaType <> CriteriaType.StaticValue)
+            For Each ctr As ReportCriteria In (From c As ReportCriteria In voRpt.CriteriaList Where c.CriteriaType <> CriteriaType.Hidden)
                 CType(_BApp.SettingsClientSide, SBAppSettingClientSide).SettingsIsolateStorage.SetValue(Of String)("vmManagementReport", GetReportCriteriaIsolatedStorageKey(ctr), ctr.UserValue)
             Next
         End If
@@ -341,7 +341,7 @@ Public Class vmManagementReport
                     Case Else
                         ' Static criteria always take their default value. All other criteria
                         ' restore their stored value, or "" when none is stored.
-                        If c.CriteriaType = CriteriaType.StaticValue Then
+                        If c.CriteriaType = CriteriaType.Hidden Then
                             c.UserValue = c.DefaultValue
                         Else
                             c.UserValue = CType(_BApp.SettingsClientSide, SBAppSettingClientSide).SettingsIsolateStorage.GetValue(Of String)("vmManagementReport", Me.GetReportCriteriaIsolatedStorageKey(c), "")

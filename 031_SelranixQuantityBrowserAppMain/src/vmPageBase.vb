@@ -190,7 +190,7 @@ Public MustInherit Class vmPageBase
     Protected Overridable Sub CheckLocationSnapshopChanged(projectID As Integer, libraryType As LetterLibraryType, callback As Action)
         ' Only quantity libraries have a location snapshot to check. Other types go straight to
         ' the callback.
-        If libraryType = LetterLibraryType.Quantity Then
+        If libraryType = LetterLibraryType.Scheduling Then
             If StartLoading() Then
                 _BApp.DataWS.CreateBudgetConnection.GetLocationSnapshotChanged(projectID, Sub(result As InvokeOperation(Of Boolean))
                                                                                                If Not result.HasError Then

@@ -61,11 +61,11 @@ Public Class vmProcurementConnect
     Protected Overrides Sub FillCostItemTypeOptions(voCostItemTypeOptions As System.Collections.ObjectModel.ObservableCollection(Of CostItemType))
 
         ' The order here dictates the order in the dropdown box!
-        voCostItemTypeOptions.Add(CostItemType.W)
-        voCostItemTypeOptions.Add(CostItemType.U)
-        voCostItemTypeOptions.Add(CostItemType.P)
-        voCostItemTypeOptions.Add(CostItemType.B)
-        voCostItemTypeOptions.Add(CostItemType.F)
+        voCostItemTypeOptions.Add(CostItemType.BuildingElement)
+        voCostItemTypeOptions.Add(CostItemType.Component)
+        voCostItemTypeOptions.Add(CostItemType.ComponentQuantity)
+        voCostItemTypeOptions.Add(CostItemType.Resource)
+        voCostItemTypeOptions.Add(CostItemType.ResourceQuantity)
 
     End Sub
 
@@ -151,13 +151,13 @@ Public Class vmProcurementConnect
     End Function
 
     ''' <summary>
-    ''' CostItemType.P is always sent, whatever type is chosen in the dropdown. The location's
+    ''' CostItemType.ComponentQuantity is always sent, whatever type is chosen in the dropdown. The location's
     ''' old code goes with the new one.
     ''' </summary>
     Protected Overrides Sub UpdateComponentLocationLetterConnection(voComponentLocation As CostItemLocationBasic, vPreviousCode As String, vCode As String, vProjectLetterLibraryID As Integer, voResult As Action(Of InvokeOperation(Of Boolean)), vUserState As Object)
 
         ' Update the database -> update the letter code (connection)!
-        RIA.UpdateCostItemLetterConnection(CostItemType.P, voComponentLocation.BuildingElementID, voComponentLocation.ComponentID, "", "", "", "", "", True, voComponentLocation.CalculationCode, voComponentLocation.SpaceID, voComponentLocation.Location, vPreviousCode, vCode, vProjectLetterLibraryID, voResult, vUserState)
+        RIA.UpdateCostItemLetterConnection(CostItemType.ComponentQuantity, voComponentLocation.BuildingElementID, voComponentLocation.ComponentID, "", "", "", "", "", True, voComponentLocation.CalculationCode, voComponentLocation.SpaceID, voComponentLocation.Location, vPreviousCode, vCode, vProjectLetterLibraryID, voResult, vUserState)
 
     End Sub
 

@@ -306,7 +306,7 @@ Public Class vmProductionProject
                     If Not result.HasError Then
                         If result.Value Then
                             'Snapshot changed, popup dialog to pick snapshot
-                            Navigator.OnShowProjectLocationSnapshotChanged(voProject.ProjectID, voProject.SchedulingLetterLibrary.Value, LetterLibraryType.ScheduleManagement)
+                            Navigator.OnShowProjectLocationSnapshotChanged(voProject.ProjectID, voProject.SchedulingLetterLibrary.Value, LetterLibraryType.Scheduling)
                         Else
                             'Snapshot unchanged, navigate directly to management screen
                             Navigator.OnShowScheduleManagement(voProject.ProjectID, voProject.SchedulingLetterLibrary.Value)
@@ -323,7 +323,7 @@ Public Class vmProductionProject
 
         Else
             'Need to pick letter
-            Me.Navigator.OnShowLetterLibrarySelection(voProject.ProjectID, LetterLibraryType.ScheduleManagement)
+            Me.Navigator.OnShowLetterLibrarySelection(voProject.ProjectID, LetterLibraryType.Scheduling)
         End If
 
     End Sub
@@ -336,7 +336,7 @@ Public Class vmProductionProject
             Navigator.OnShowProcurementManagement(voProject.ProjectID, voProject.ProcurementLetterLibrary.Value)
         Else
             'Need to pick letter
-            Navigator.OnShowLetterLibrarySelection(voProject.ProjectID, LetterLibraryType.ProcurementManagement)
+            Navigator.OnShowLetterLibrarySelection(voProject.ProjectID, LetterLibraryType.Procurement)
         End If
     End Sub
 
@@ -348,7 +348,7 @@ Public Class vmProductionProject
             Navigator.OnShowBudgetManagement(voProject.ProjectID, voProject.BudgetLetterLibrary.Value)
         Else
             'Need to pick letter
-            Navigator.OnShowLetterLibrarySelection(voProject.ProjectID, LetterLibraryType.BudgetManagement)
+            Navigator.OnShowLetterLibrarySelection(voProject.ProjectID, LetterLibraryType.Budget)
         End If
     End Sub
 

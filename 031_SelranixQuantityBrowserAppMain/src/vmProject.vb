@@ -416,7 +416,7 @@ Public Class vmProject
         Get
             Dim vbCanGo As Boolean
 
-            If _BApp.DataWS.UserRole = UserRoleEnum.Viewer Then
+            If _BApp.DataWS.UserRole = UserRoleEnum.TemporaryUser Then
                 vbCanGo = False
             Else
                 vbCanGo = True

@@ -67,7 +67,7 @@ Public Class vmProjectElement
     ''' Requires "id" (project) and "elementid", both Int32, e.g. id=12 and elementid=345. The
     ''' fields change only when both parse, so a partial failure keeps the previous IDs.
     ''' </summary>
-    Protected Overrides Function CheckParams(ByVal voParams As Global.System.Collections.Generic.IDictionary(Of String, String), ByVal voSessionCache As Talnotec.AppFramework.Silverlight.SessionCache) As Boolean
+    Protected Overrides Function CheckParams(ByVal voParams As Global.System.Collections.Generic.IDictionary(Of String, String), ByVal voSessionCache As SessionCache) As Boolean
         Dim rv As Boolean
         Dim lProjId As Integer
         Dim lElementId As Integer

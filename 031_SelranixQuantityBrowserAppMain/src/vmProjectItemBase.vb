@@ -128,7 +128,7 @@ Public MustInherit Class vmProjectItemBase
             ' This step does not wait for the project info load above, so views load and the first
             ' query starts while the header may still be pending. Associates get no detailed
             ' views.
-            Dim viShowDetailedView As Boolean = _BApp.DataWS.UserRole <> UserRoleEnum.Associate
+            Dim viShowDetailedView As Boolean = _BApp.DataWS.UserRole <> UserRoleEnum.TemporaryUser
             _Views = DataViewHelper.LoadFromSettings(prOwner, viShowDetailedView)
             If _Views.Count > 0 Then
                 ' Restores the last used view by name. If that view is gone or no name is stored,

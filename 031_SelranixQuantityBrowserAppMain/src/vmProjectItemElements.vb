@@ -18,7 +18,7 @@ Public Class vmProjectItemElements
 
     End Sub
 
-    Public Overrides Sub InitializeWithParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As Selranix.QuantityBrowser.Bus.SessionCache)
+    Public Overrides Sub InitializeWithParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As SessionCache)
         MyBase.InitializeWithParams(voParams, voSessionCache)
 
     End Sub

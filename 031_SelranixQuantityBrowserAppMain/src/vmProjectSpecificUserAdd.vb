@@ -117,7 +117,7 @@ Public Class vmProjectSpecificUserAdd
     End Property
 
     Private Sub SaveUser()
-        Dim lcPWDToSend As String = IB1300StringCrypt(Me.Password, "CRYPT_KEY_PLACEHOLDER", SBCryptModeEnum.Client)
+        Dim lcPWDToSend As String = IB1300StringCrypt(Me.Password, "CRYPT_KEY_PLACEHOLDER", SBCryptModeEnum.Encrypt)
 
         Me._BApp.DataWS.CreateProgramAccessConnection.AddProjectSpecificUser(prProjectID, Me.Email, Me.Email, lcPWDToSend, Me.ExpirationDate, _
                                                                              AddressOf SaveUserCompleted, Nothing)
@@ -129,7 +129,7 @@ Public Class vmProjectSpecificUserAdd
             If Not voRes.Value.HasError And voRes.Value.ReturnValue Then
                 Me.Navigator.OnGoBack()
             Else
-                If voRes.Value.ErrorCode = ErrorCodeEnum.Problem1 Then
+                If voRes.Value.ErrorCode = ErrorCodeEnum.DuplicateID Then
                     Me.Navigator.OnShowError(My.Resources.QMStrings.String21, My.Resources.QMStrings.String64)
                 Else
                     Me.Navigator.OnShowError(My.Resources.QMStrings.String21, "")

@@ -95,7 +95,7 @@ Public Class vmProjectSpecificUserEdit
                 Dim loUser As ProjectTemporaryUserData = voResult.Entities.First
 
                 Me.Email = loUser.Email
-                Dim lcPWD As String = IB1300StringCrypt(loUser.Password, "CRYPT_KEY_PLACEHOLDER", SBCryptModeEnum.Server)
+                Dim lcPWD As String = IB1300StringCrypt(loUser.Password, "CRYPT_KEY_PLACEHOLDER", SBCryptModeEnum.Decrypt)
                 Me.Password = lcPWD
                 Me.ExpirationDate = loUser.ExpireDate
                 Me.UserAccountExpires = loUser.ExpireDate.HasValue

@@ -164,7 +164,7 @@ Public Class vmProjectSpecificUsers
         End If
     End Sub
 
-    Protected Overrides Function CheckParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As Talnotec.Silverlight.ui.SessionCache) As Boolean
+    Protected Overrides Function CheckParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As SessionCache) As Boolean
 
         Dim lsID = String.Empty
         Dim liID As Integer

@@ -54,7 +54,7 @@ Public Class vmProjects
                                                      Function()
                                                          Dim Tulos = False
                                                          If Not IsNothing(Me.SelectedFinishedProject) Then
-                                                             If Me._BApp.DataWS.UserRole = Server.UserRoleEnum.MainUser Then
+                                                             If Me._BApp.DataWS.UserRole = Server.UserRoleEnum.Administrator Then
                                                                  Tulos = True
                                                              Else
                                                                  Tulos = Me.SelectedFinishedProject.IsOwner
@@ -126,7 +126,7 @@ Public Class vmProjects
                         End Sub
 
         If TEMPPI_TUOTANTO = False Then
-            Dim oContext = QBApp.QBAppBus.DataWS.CreateConnection
+            Dim oContext = clsApp.QBApp.QBAppBus.DataWS.CreateConnection
             oContext.Load(Of ProjectBasicData)(oContext.GetProjectsQuery, AllResult, Nothing)
         Else
             ' Budget production server connection
@@ -154,7 +154,7 @@ Public Class vmProjects
                             End If
                         End Sub
 
-        Dim oContext = QBApp.QBAppBus.DataWS.CreateConnection
+        Dim oContext = clsApp.QBApp.QBAppBus.DataWS.CreateConnection
         oContext.Load(Of ProjectBasicData)(oContext.GetFinishedProjectsQuery, FinResult, Nothing)
     End Sub
 
@@ -232,7 +232,7 @@ Public Class vmProjects
         LoadBudgetProject(vProjectID,
                           Sub(ByVal voProject As Model.BudgetProjectInfo)
                               If voProject IsNot Nothing Then
-                                  CalculateLetterValuesChained(voProject, LetterLibraryType.PAO)
+                                  CalculateLetterValuesChained(voProject, LetterLibraryType.Scheduling)
                               Else
                                   ' When the budget server has no such project, the user is told
                                   ' and all three lists are reloaded so they match the server
@@ -350,7 +350,7 @@ Public Class vmProjects
     Private Sub ContinueLetterValuesChainOrNavigate(ByVal voProject As Model.BudgetProjectInfo,
                                                     ByVal vLetterLibraryType As LetterLibraryType)
         Select Case vLetterLibraryType
-            Case LetterLibraryType.Urakoitsija
+            Case LetterLibraryType.Budget
                 If Me.prIsUpdating = 0 Then Me.NavigateToProject(voProject.ProjectID)
             Case Else
                 Me.CalculateLetterValuesChained(voProject, Me.GetNextLetterLibraryType(vLetterLibraryType))
@@ -362,9 +362,9 @@ Public Class vmProjects
         ' This fixes the chain order, PAO to SE_Toimitila to Urakoitsija. Any other input gives
         ' None.
         Select Case vCurrentType
-            Case LetterLibraryType.PAO : Return LetterLibraryType.SE_Toimitila
-            Case LetterLibraryType.SE_Toimitila : Return LetterLibraryType.Urakoitsija
-            Case Else : Return LetterLibraryType.None
+            Case LetterLibraryType.Scheduling : Return LetterLibraryType.Procurement
+            Case LetterLibraryType.Procurement : Return LetterLibraryType.Budget
+            Case Else : Return LetterLibraryType.Normal
         End Select
     End Function
 
@@ -409,7 +409,7 @@ Public Class vmProjects
     ' Temporarily here: Show Users Tab
     Public ReadOnly Property ShowUsersCommand As Boolean
         Get
-            Return (Me._BApp.DataWS.UserRole = Server.UserRoleEnum.MainUser) ' Only for special useronly
+            Return (Me._BApp.DataWS.UserRole = Server.UserRoleEnum.Administrator) ' Only for special useronly
         End Get
     End Property
 
@@ -442,7 +442,7 @@ Public Class vmProjects
             If Not Me.StartLoading Then Exit Sub
             ' Passing False clears the finished flag, which reopens the project. The call runs
             ' only after the user confirms with OK.
-            QBApp.QBAppBus.DataWS.CreateConnection.SetProjectFinished(Me.SelectedFinishedProject.ProjectID, False,
+            clsApp.QBApp.QBAppBus.DataWS.CreateConnection.SetProjectFinished(Me.SelectedFinishedProject.ProjectID, False,
                                                                       Sub(voRes As InvokeOperation(Of Boolean))
                                                                           Me.CompleteLoading()
                                                                           If Not voRes.HasError Then

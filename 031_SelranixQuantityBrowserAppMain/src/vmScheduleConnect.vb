@@ -41,9 +41,9 @@ Public Class vmScheduleConnect
     ''' Only these three types can be chosen here, in this order.
     ''' </summary>
     Protected Overrides Sub FillCostItemTypeOptions(ByVal voCostItemTypeOptions As System.Collections.ObjectModel.ObservableCollection(Of Server.RIA.CostItemType))
-        voCostItemTypeOptions.Add(CostItemType.Scheduling)
-        voCostItemTypeOptions.Add(CostItemType.Unit)
-        voCostItemTypeOptions.Add(CostItemType.Activity)
+        voCostItemTypeOptions.Add(CostItemType.BuildingElement)
+        voCostItemTypeOptions.Add(CostItemType.Component)
+        voCostItemTypeOptions.Add(CostItemType.ComponentQuantity)
     End Sub
 
     Protected Overrides Function GetBreadCrumb2Text() As String
@@ -106,7 +106,7 @@ Public Class vmScheduleConnect
     Protected Overrides Sub UpdateComponentLocationLetterConnection(ByVal voComponentLocation As Server.Model.ScheduleCostItemLocationBasic, ByVal vPreviousCode As String, ByVal vCode As String, ByVal vProjectLetterLibraryID As Integer, ByVal voResult As System.Action(Of System.ServiceModel.DomainServices.Client.InvokeOperation(Of Boolean)), ByVal vUserState As Object)
         ' The type sent is always Activity, whatever type the location has. The connection is
         ' updated from vPreviousCode to vCode in the given library.
-        RIA.UpdateCostItemLetterConnection(CostItemType.Activity, voComponentLocation.BuildingElementID, voComponentLocation.ComponentID, "", "", "", "", "", True, voComponentLocation.CalculationCode, voComponentLocation.SpaceID, voComponentLocation.Location, vPreviousCode, vCode, vProjectLetterLibraryID, voResult, vUserState)
+        RIA.UpdateCostItemLetterConnection(CostItemType.ComponentQuantity, voComponentLocation.BuildingElementID, voComponentLocation.ComponentID, "", "", "", "", "", True, voComponentLocation.CalculationCode, voComponentLocation.SpaceID, voComponentLocation.Location, vPreviousCode, vCode, vProjectLetterLibraryID, voResult, vUserState)
     End Sub
 #End Region
 

@@ -237,7 +237,7 @@ Public Class vmScheduleManagement
 
     Protected Overrides Sub NavigateToConnect(ByVal vProjectID As Integer, ByVal vProjectLetterLibraryID As Integer)
         OnNavigating(Sub()
-                         Navigator.OnShowConnect(vProjectID, vProjectLetterLibraryID, R.LetterLibraryType.ScheduleLetterLibrary)
+                         Navigator.OnShowConnect(vProjectID, vProjectLetterLibraryID, R.LetterLibraryType.Scheduling)
                      End Sub)
     End Sub
 
@@ -358,7 +358,7 @@ Public Class vmScheduleManagement
 
     Private Sub UpdateProjectLocations(ByVal vProjectID As Integer, ByVal vProjectLetterLibraryID As Integer)
         OnNavigating(Sub()
-                         Navigator.OnShowUpdateProjectLocation(vProjectID, vProjectLetterLibraryID, R.LetterLibraryType.ScheduleLetterLibrary)
+                         Navigator.OnShowUpdateProjectLocation(vProjectID, vProjectLetterLibraryID, R.LetterLibraryType.Scheduling)
                      End Sub)
     End Sub
 
@@ -1135,7 +1135,7 @@ Public Class vmScheduleManagement
 
     Public Overrides ReadOnly Property LetterLibraryType As R.LetterLibraryType
         Get
-            Return R.LetterLibraryType.ScheduleLetterLibrary
+            Return R.LetterLibraryType.Scheduling
         End Get
     End Property
 

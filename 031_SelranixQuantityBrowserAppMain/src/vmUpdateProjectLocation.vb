@@ -100,7 +100,7 @@ Public Class vmUpdateProjectLocation : Inherits vmPageBase
                                                                                             ' A locked schedule cannot be reordered, so the page
                                                                                             ' goes straight to management without loading
                                                                                             ' locations.
-                                                                                            If vLetterLibraryType = LetterLibraryType.Schedule AndAlso proProjectInfo.ScheduleLocked Then
+                                                                                            If vLetterLibraryType = LetterLibraryType.Scheduling AndAlso proProjectInfo.ScheduleLocked Then
                                                                                                 NavigateToManagement(vProjectID, vProjectLetterLibraryID, vLetterLibraryType)
                                                                                             Else
                                                                                                 ' Nothing is passed, so no location is reselected
@@ -238,7 +238,7 @@ Public Class vmUpdateProjectLocation : Inherits vmPageBase
         ' Only the schedule type has a target. For any other type, Save and Cancel stay on
         ' this page.
         Select Case vLetterLibraryType
-            Case LetterLibraryType.Schedule
+            Case LetterLibraryType.Scheduling
 
                 Navigator.OnShowScheduleManagement(prProjectID, prProjectLetterLibraryID)
 

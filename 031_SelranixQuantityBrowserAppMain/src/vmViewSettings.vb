@@ -228,7 +228,7 @@ Public Class vmViewSettings
   Public ReadOnly Property ShowGroup() As Boolean
     Get
       If Not IsNothing(Me.SelectedView) AndAlso SelectedView.IsDetailedView Then
-        Return prOwner <> enuDataviewOwner.BuildingElement
+        Return prOwner <> ViewOwnerEnum.BuildingElement
       End If
       Return False
     End Get
@@ -406,7 +406,7 @@ Public Class vmViewSettings
   ''' Every role except User sees prices and hours.
   ''' </summary>
   Private Function ShowPricesAndHours() As Boolean
-    Return Me._BApp.DataWS.UserRole <> UserRoleEnum.User
+    Return Me._BApp.DataWS.UserRole <> UserRoleEnum.RestrictedUser
   End Function
 
   ''' <summary>
@@ -613,10 +613,10 @@ Public Class vmViewSettings
   Public ReadOnly Property ShowAllCostClasses() As Boolean
     Get
       ' Only non-User roles, and only for building elements and components, see all cost classes.
-      If _BApp.DataWS.UserRole <> UserRoleEnum.User Then
+      If _BApp.DataWS.UserRole <> UserRoleEnum.RestrictedUser Then
         'Admin or Client see all costclasses.
         Select Case Me.prOwner
-          Case enuDataviewOwner.BuildingElement, ViewOwnerEnum.Component
+          Case ViewOwnerEnum.BuildingElement, ViewOwnerEnum.Component
             Return True
         End Select
       End If

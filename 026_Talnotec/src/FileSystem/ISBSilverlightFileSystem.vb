@@ -13,6 +13,9 @@ Namespace FileSystem
         Function Write() As SBFunctionErrorResult
         Function Read() As SBFunctionResult(Of IO.Stream)
         Function DeleteFile() As SBFunctionErrorResult
+        Property DataToWrite As IO.Stream
+        Property FilePath As String
+        ReadOnly Property IsFileSystemEnabled As Boolean
 
     End Interface
 End Namespace

@@ -22,7 +22,7 @@ Public Class SBIsolatedStorage
 
    Protected _DataToWrite As System.IO.Stream
 
-   Public Overridable Property DataToWrite As System.IO.Stream
+   Public Overridable Property DataToWrite As System.IO.Stream Implements ISBSilverlightFileSystem.DataToWrite
       Get
          Return _DataToWrite
       End Get
@@ -31,7 +31,7 @@ Public Class SBIsolatedStorage
       End Set
    End Property
 
-   Public Property FilePath As String
+   Public Property FilePath As String Implements ISBSilverlightFileSystem.FilePath
    ''' <summary>
    ''' Extra bytes added on top of every quota increase request.
    ''' </summary>
@@ -58,10 +58,10 @@ Public Class SBIsolatedStorage
             Case IsolatedStorageType.Application
                ' An enum value other than these two leaves ISFile as Nothing without recording an
                ' exception.
-               ISFile = IsolatedStorageFile.GetUserStoreForApplication()
+               ISFile = SilverlightIsolatedStorageFile.GetUserStoreForApplication()
 
             Case IsolatedStorageType.Site
-               ISFile = IsolatedStorageFile.GetUserStoreForSite()
+               ISFile = SilverlightIsolatedStorageFile.GetUserStoreForSite()
 
          End Select
 
@@ -146,7 +146,7 @@ Public Class SBIsolatedStorage
       Return vSBTempOperationResult
    End Function
 
-   Public Overridable ReadOnly Property IsFileSystemEnabled As Boolean
+   Public Overridable ReadOnly Property IsFileSystemEnabled As Boolean Implements ISBSilverlightFileSystem.IsFileSystemEnabled
       Get
          Return IsolatedStorageFile.IsEnabled
       End Get

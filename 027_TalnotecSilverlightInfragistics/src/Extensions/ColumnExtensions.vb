@@ -3,6 +3,7 @@ Imports Infragistics.Controls.Grids
 
 Namespace Extensions
     Public Module ColumnExtensions
+        <System.Runtime.CompilerServices.Extension()>
         Public Sub SetFilterOperand(ByVal voColumn As TextColumn)
             If Not voColumn Is Nothing AndAlso Not voColumn.FilterColumnSettings Is Nothing AndAlso Not voColumn.DataType Is Nothing Then
                 Dim loType As Type = voColumn.DataType
@@ -27,6 +28,7 @@ Namespace Extensions
             End If
         End Sub
 
+        <System.Runtime.CompilerServices.Extension()>
         Public Sub SetColumnWidth(ByVal voColumn As Column, ByVal vWidth As String)
             ' "auto" is matched in any case, but "*" must match exactly. A null width throws here.
             If vWidth.ToLower = "auto" Then
@@ -45,6 +47,7 @@ Namespace Extensions
             End If
         End Sub
 
+        <System.Runtime.CompilerServices.Extension()>
         Public Sub AddCheckBoxColumn(ByVal voColumnCollection As ColumnBaseCollection, _
                                      ByVal vKey As String, ByVal vHeader As String, _
                                      ByVal vIsReadOnly As Boolean, ByVal vWidth As String)
@@ -62,6 +65,7 @@ Namespace Extensions
             End If
         End Sub
 
+        <System.Runtime.CompilerServices.Extension()>
         Public Sub AddTextColumn(ByVal voColumnCollection As ColumnBaseCollection, _
                                  ByVal vKey As String, ByVal vHeader As String, _
                                  ByVal vIsReadOnly As Boolean, ByVal vWidth As String)
@@ -75,6 +79,7 @@ Namespace Extensions
             End If
         End Sub
 
+        <System.Runtime.CompilerServices.Extension()>
         Public Sub AddUTCDateColumn(ByVal voColumnCollection As ColumnBaseCollection, _
                                      ByVal vKey As String, ByVal vHeader As String, _
                                      ByVal vIsReadOnly As Boolean, ByVal vWidth As String)
@@ -86,6 +91,7 @@ Namespace Extensions
             End If
         End Sub
 
+        <System.Runtime.CompilerServices.Extension()>
         Public Sub AddNumericTextColumn(ByVal voColumnCollection As ColumnBaseCollection, _
                                         ByVal vKey As String, ByVal vHeader As String, _
                                         ByVal vIsReadOnly As Boolean, ByVal vWidth As String, ByVal vFormatString As String)
@@ -101,6 +107,7 @@ Namespace Extensions
             End If
         End Sub
 
+        <System.Runtime.CompilerServices.Extension()>
         Public Sub AddSBXamNumericEditorTemplateColumn(ByVal voColumnCollection As ColumnBaseCollection, _
                                                            ByVal vKey As String, ByVal vHeader As String, _
                                                            ByVal vIsReadOnly As Boolean, ByVal vWidth As String, _
@@ -116,10 +123,10 @@ Namespace Extensions
 
                 ' Each template string is parsed at run time, so malformed markup only fails when
                 ' this column is added.
-                loColumn.FilterItemTemplate = System.Windows.Markup.XamlReader.Load(CreateSBXamNumericEditorFilterItemDataTemplate.ToString)
-                loColumn.FilterEditorTemplate = System.Windows.Markup.XamlReader.Load(CreateSBXamNumericEditorFilterEditorDataTemplate(vDecimals).ToString)
-                loColumn.ItemTemplate = System.Windows.Markup.XamlReader.Load(CreateSBXamNumericEditorItemDataTemplate(vKey, vStringFormat).ToString)
-                loColumn.EditorTemplate = System.Windows.Markup.XamlReader.Load(CreateSBXamNumericEditorEditorDataTemplate(vKey, vDecimals).ToString)
+                loColumn.FilterItemTemplate = System.Windows.Markup.XamlReader.Parse(CreateSBXamNumericEditorFilterItemDataTemplate.ToString)
+                loColumn.FilterEditorTemplate = System.Windows.Markup.XamlReader.Parse(CreateSBXamNumericEditorFilterEditorDataTemplate(vDecimals).ToString)
+                loColumn.ItemTemplate = System.Windows.Markup.XamlReader.Parse(CreateSBXamNumericEditorItemDataTemplate(vKey, vStringFormat).ToString)
+                loColumn.EditorTemplate = System.Windows.Markup.XamlReader.Parse(CreateSBXamNumericEditorEditorDataTemplate(vKey, vDecimals).ToString)
 
                 voColumnCollection.Add(loColumn)
             End If
@@ -128,6 +135,7 @@ Namespace Extensions
         ''' <summary>
         ''' The comparison is on Key only. An empty collection returns False.
         ''' </summary>
+        <System.Runtime.CompilerServices.Extension()>
         Public Function ColumnExists(ByVal columnCollection As ColumnBaseCollection, ByVal columnKey As String) As Boolean
             Dim fc = (From f As ColumnBase In columnCollection
                       Where f.Key = columnKey

@@ -64,13 +64,13 @@ Namespace Server.Model
         ''' </summary>
         Public Property IsReady() As Boolean
             Get
-                Return Me.State = PlannerLetterState.Ready
+                Return Me.State = Server.RIA.ProcurementLetterStateEnum.Completed
             End Get
             Set(value As Boolean)
                 If value Then
-                    Me.State = PlannerLetterState.Ready
+                    Me.State = Server.RIA.ProcurementLetterStateEnum.Completed
                 Else
-                    Me.State = PlannerLetterState.NotReady
+                    Me.State = Server.RIA.ProcurementLetterStateEnum.InProgress
                 End If
                 ' This is raised even when State already held the target value and its setter did
                 ' nothing. When State does change, OnPropertyChanged raises IsReady as well, so

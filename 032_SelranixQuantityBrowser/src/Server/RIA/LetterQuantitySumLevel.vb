@@ -1,8 +1,9 @@
 Namespace Server.RIA
 ''' <summary>
-''' Values start at 1, so an unset value of 0 matches no member.
+''' Detail (0) is no sum level: the quantities come from the letter's own rows.
 ''' </summary>
 Public Enum LetterQuantitySumLevel As Short
+    Detail = 0
     Component = 1
     Resource = 2
 End Enum
