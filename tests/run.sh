@@ -3,7 +3,7 @@
 # and closes with the totals as one line "N passed, N failed".
 set -uo pipefail
 cd "$(dirname "$0")/.."
-export MONO_IOMAP=all
+export MONO_IOMAP=all MONO_GAC_PREFIX="$PWD/.run/efgac"
 mkdir -p .run
 if [ -f stubs/SqlServer/start.sh ]; then
   bash stubs/SqlServer/start.sh || { echo "SQL Server stand-in did not start"; exit 1; }
