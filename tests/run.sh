@@ -8,7 +8,9 @@ mkdir -p .run
 if [ -f stubs/SqlServer/start.sh ]; then
   bash stubs/SqlServer/start.sh || { echo "SQL Server stand-in did not start"; exit 1; }
 fi
-dotnet test QuantitySuite.sln 2>&1 | tee .run/test.log
+# The test projects share the stand-in's TCM database: one test project at a time.
+dotnet build QuantitySuite.sln >/dev/null || dotnet build QuantitySuite.sln
+dotnet test QuantitySuite.sln --no-build -m:1 2>&1 | tee .run/test.log
 rc=${PIPESTATUS[0]}
 awk '/Passed:|Failed:/ && /Total:/ {
        for (i = 1; i <= NF; i++) { g = $(i+1); gsub(",", "", g)
