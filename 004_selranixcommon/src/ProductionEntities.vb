@@ -5,7 +5,7 @@ Imports System.Data.Objects
 ''' Every set name given as a string here must match an entity set in the model, or the lookup fails
 ''' at run time.
 ''' </summary>
-Public Class ProductionEntities
+Partial Public Class ProductionEntities
     Inherits ObjectContext
 
     Public Sub New()

@@ -114,7 +114,7 @@ Public Class clsBAssembly
         vsSql.Append("DELETE * FROM MaaraRivi WHERE Alakohde_ID = ")
         vsSql.Append(BusToSQL_Int(vCalculationID))
         '
-        Dim voStrFunct As SBFunctionResult(Of String) = SQLExecute(vsSql.ToString, voConnection, voTrans)
+        Dim voStrFunct As SBFunctionResult(Of Long) = SQLExecute(vsSql.ToString, voConnection, voTrans)
         If Not voStrFunct.HasError(voFunk.SBErr) Then
             voFunk.ReturnValue = True
         Else
@@ -138,7 +138,7 @@ Public Class clsBAssembly
             ' Rows are limited to the listed IDs and also to rows that have no MRSijainti row.
             vsSql.Append(") AND ID NOT IN (SELECT MaaraRivi_ID FROM MRSijainti WHERE MaaraRivi_ID = MaaraRivi.ID)")
             '
-            Dim voStrFunct As SBFunctionResult(Of String) = SQLExecute(vsSql.ToString, voConnection, voTrans)
+            Dim voStrFunct As SBFunctionResult(Of Long) = SQLExecute(vsSql.ToString, voConnection, voTrans)
             If Not voStrFunct.HasError(voFunk.SBErr) Then
                 voFunk.ReturnValue = True
             Else
@@ -160,7 +160,7 @@ Public Class clsBAssembly
         vsSql.Append("DELETE * FROM Rakenne WHERE Alakohde_ID = ")
         vsSql.Append(BusToSQL_Int(vCalculationID))
         '
-        Dim voStrFunct As SBFunctionResult(Of String) = SQLExecute(vsSql.ToString, voConnection, voTrans)
+        Dim voStrFunct As SBFunctionResult(Of Long) = SQLExecute(vsSql.ToString, voConnection, voTrans)
         If Not voStrFunct.HasError(voFunk.SBErr) Then
             voFunk.ReturnValue = True
         Else

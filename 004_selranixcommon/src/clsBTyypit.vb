@@ -78,6 +78,19 @@ Public Class clsBTyypit
         enuQuantityManager = 2
         enuTCMTuotanto = 4
         enuQuantityBrowser = 8
+        'Laskentamoodit, joissa projekti voi olla (HaeOnkoProjektiMuissaLaskelmissa); 0 on tarjouslaskenta kuten enuOhjelmaMoodi.eniTarjousLaskentaEE
+        enuCostEstimation = 0
+        enuCostObservation = 16
+        enuOfferCalculator = 32
+        enuCostPlanAndProgress = 64
+    End Enum
+
+    'Projektin oikeusasteet, samat numerot kuin pnuProjectGroupRights (YleSAKayttajatProjektiRyhma.OikeusTaso)
+    Public Enum enuProjektiOikeudet As Integer
+        enuProjektiKatseleva = 1
+        enuProjektiMuuttava = 2
+        enuProjektiRyhmanMuuttava = 2
+        enuProjektiOmistaja = 3
     End Enum
 
 

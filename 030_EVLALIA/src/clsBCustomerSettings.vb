@@ -123,7 +123,7 @@ Public Class clsBCustomerSettings
                                                 Optional ByVal voTransaction As SqlTransaction = Nothing)
 
         ' vReturnTime is passed straight to the date formatting.
-        SetCustomerFieldValue("ArvoD", SBFormat.BusToSQL_Date(vValue, vReturnTime, enuFormatDatabasetype.SQLView), vProjectID, vCode, voConnection, voTransaction)
+        SetCustomerFieldValue("ArvoD", SBFormat.BusToSQL_Date(vValue, vReturnTime, enuFormatDatabasetype.eniSQLServer), vProjectID, vCode, voConnection, voTransaction)
 
     End Sub
 

@@ -168,7 +168,7 @@ ExitAddress:
         oResponse.ProjectTagNames = New ProjectTagNames()
         Dim iTagType As Short
         Select Case vAssemblyType
-            Case AssemblyTypeEnum.ASSEMBLY
+            Case AssemblyTypeEnum.BUILDINGELEMENT
                 iTagType = 2
             Case AssemblyTypeEnum.COMPONENT
                 iTagType = 1
@@ -266,7 +266,7 @@ ExitAddress:
 
     Private Shared Function ReturnTagType(vAssemblyType As AssemblyTypeEnum) As Short
         Select Case vAssemblyType
-            Case AssemblyTypeEnum.ASSEMBLY
+            Case AssemblyTypeEnum.BUILDINGELEMENT
                 Return 2
             Case AssemblyTypeEnum.COMPONENT
                 Return 1

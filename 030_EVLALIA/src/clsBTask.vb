@@ -834,13 +834,13 @@ Public Class clsBTask
             ' An unset Date arrives as Date.MinValue and is stored as NULL. Any other value is
             ' written as sent.
             If Not vStartDate.Equals(Date.MinValue) Then
-                vSqlCom.Append(", StartDate = " & BusToSQL_Date(vStartDate, True, enuFormatDatabasetype.SQLServer))
+                vSqlCom.Append(", StartDate = " & BusToSQL_Date(vStartDate, True, enuFormatDatabasetype.eniSQLServer))
             Else
                 vSqlCom.Append(", StartDate = Null ")
             End If
 
             If Not vEndDate.Equals(Date.MinValue) Then
-                vSqlCom.Append(", EndDate = " & BusToSQL_Date(vEndDate, True, enuFormatDatabasetype.SQLServer))
+                vSqlCom.Append(", EndDate = " & BusToSQL_Date(vEndDate, True, enuFormatDatabasetype.eniSQLServer))
             Else
                 vSqlCom.Append(", EndDate = Null ")
             End If
@@ -882,8 +882,8 @@ Public Class clsBTask
         Dim vSqlCom As New StringBuilder
 
         vSqlCom.Append("UPDATE LitteraConnect SET ")
-        vSqlCom.Append("StartDate = " & BusToSQL_Date(vStartDate, True, enuFormatDatabasetype.SQLServer))
-        vSqlCom.Append(", EndDate = " & BusToSQL_Date(vEndDate, True, enuFormatDatabasetype.SQLServer))
+        vSqlCom.Append("StartDate = " & BusToSQL_Date(vStartDate, True, enuFormatDatabasetype.eniSQLServer))
+        vSqlCom.Append(", EndDate = " & BusToSQL_Date(vEndDate, True, enuFormatDatabasetype.eniSQLServer))
 
         ' The row is identified by library, letter code, component, location code, building
         ' element and space. If no row matches, the update silently affects nothing, and the
@@ -933,7 +933,7 @@ Public Class clsBTask
         Dim vSqlCom As New StringBuilder
 
         vSqlCom.Append("UPDATE ProjektiLitteraNimikkeisto SET ")
-        vSqlCom.Append("PlannerDataDate = " & BusToSQL_Date(vPlannerDataDate, True, enuFormatDatabasetype.SQLServer))
+        vSqlCom.Append("PlannerDataDate = " & BusToSQL_Date(vPlannerDataDate, True, enuFormatDatabasetype.eniSQLServer))
 
         vSqlCom.Append(" WHERE ProjektiLitteraNimikkeisto_ID = " & BusToSQL_Int(vProjectLetterLibraryID))
 

@@ -31,6 +31,12 @@ Public Class SBDBUser
         pniNTLogin
         pniNTGroup
         pniSQLServer
+        ' Other names of the same types, as the admin site uses them.
+        pniNTUser = pniNTLogin
+        NTUser = pniNTLogin
+        NTGroup = pniNTGroup
+        SQLServerAuthentication = pniSQLServer
+        SQLServerLogin = pniSQLServer
     End Enum
 
     ''' <summary>
@@ -44,6 +50,9 @@ Public Class SBDBUser
         eniSQL2008
         eniSQL2012
         eniSQL2014
+        ' Other names of eniUnKnown (a version not read or not recognised).
+        NotSet = eniUnKnown
+        Null = eniUnKnown
     End Enum
 
     ''' <summary>

@@ -737,7 +737,7 @@ Namespace QuariRex
       vLause = SQLTKTyypinMukaisetKomennotAseta(vLause, vTietokannanTyyppi)
 
       Select Case vTietokannanTyyppi
-        Case SBWebDbSettings.pnuADOTietokannanTyyppi.pniMicrosoftAccess
+        Case SBWebDbSettings.pnuADOTietokannanTyyppi.pniAccess
           vLause = AccessKonvertoinnit(vLause)
         Case SBWebDbSettings.pnuADOTietokannanTyyppi.pniMicrosoftSQLServer
           vLause = SQLServerKonvertoinnit(vLause)

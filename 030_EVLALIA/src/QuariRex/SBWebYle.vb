@@ -142,7 +142,7 @@ Public Class SBWebYle
             YLEFormatSQLB = 0
         End If
     End Function
-    Public Shared Function YLEFormatSQLN(ByVal vNumero As Object, ByVal vTyyppi As Integer, Optional ByVal vFormat As String = Nothing, Optional ByVal vKasitteleMiinusYksiNullina As Boolean = False) As String
+    Public Shared Function YLEFormatSQLN(ByVal vNumero As Object, Optional ByVal vTyyppi As Integer = 3, Optional ByVal vFormat As String = Nothing, Optional ByVal vKasitteleMiinusYksiNullina As Boolean = False) As String
         Dim tsuNumero As String
         Dim tsmNumero As String
         If Not (IsNothing(vNumero)) Then
@@ -251,7 +251,7 @@ Public Class SBWebYle
     ''' digits are kept, the rightmost comma or dot is replaced by the YLEPalautaWindowsErotin
     ''' character, and everything else is dropped. A minus sign is lost too, so "-5kg" gives "5".
     ''' </summary>
-    Public Shared Function YLEFormatN(ByVal vArvo As Object, ByVal vTyyppi As Integer, Optional ByVal vRoundDesimals As Integer = 0, Optional ByVal vTyhjanArvo As Object = 0) As Object
+    Public Shared Function YLEFormatN(ByVal vArvo As Object, Optional ByVal vTyyppi As Integer = 3, Optional ByVal vRoundDesimals As Integer = 0, Optional ByVal vTyhjanArvo As Object = 0) As Object
         Dim Apu As String
         Dim vTuloste As Object
 

@@ -207,7 +207,7 @@ Public Class ciSettings
         Dim loSQL = New Text.StringBuilder
 
         loSQL.Append("UPDATE YleSettings SET ")
-        loSQL.Append(" NumberValue = " & SBFormat.BusToSQL_Num(vValue))
+        loSQL.Append(" NumberValue = " & SBFormat.BusToSQL_Dbl(vValue))
         loSQL.Append(" WHERE " & VMY_SETTINGS_SECTION & " = " & SBFormat.BusToSQL_S_DB(vSection))
         loSQL.Append(" AND " & VMY_SETTINGS_KEY & " = " & SBFormat.BusToSQL_S_DB(vKey))
 
@@ -222,7 +222,7 @@ Public Class ciSettings
                 loSQL.Append("INSERT INTO YleSettings SELECT ")
                 loSQL.Append(SBFormat.BusToSQL_S_DB(vSection) & " AS TCMSection, ")
                 loSQL.Append(SBFormat.BusToSQL_S_DB(vKey) & " AS TCMKey, ")
-                loSQL.Append(SBFormat.BusToSQL_Num(vValue) & " AS NumberValue ")
+                loSQL.Append(SBFormat.BusToSQL_Dbl(vValue) & " AS NumberValue ")
 
                 loResult2 = Nothing
                 loResult2 = SBDB.SQLExecute(loSQL.ToString, voConnection)

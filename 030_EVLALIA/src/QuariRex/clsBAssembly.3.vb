@@ -433,7 +433,7 @@ Partial Public Class clsBAssembly
                     ' The gate above guarantees at least one column was appended before this, so
                     ' the leading comma always follows a column. The timestamp is written on every
                     ' update.
-                    loSQL.Append(", AikaLeima = " & SBFormat.BusToSQL_Date(Now))
+                    loSQL.Append(", AikaLeima = " & SBFormat.BusToSQL_Date(Now, True, enuFormatDatabasetype.eniSQLServer))
 
                     loSQL.Append(" WHERE Rakenne_ID = " & SBFormat.BusToSQL_Int(lnAssemblyTemplateID))
 

@@ -176,7 +176,7 @@ Partial Public Class clsBAssembly
                         End If
                         lsSQL.Append(" Muistio = " & SBFormat.BusToSQL_S_DB(lsXMLRetDescription))
                     End If
-                    lsSQL.Append(", AikaLeima = " & SBFormat.BusToSQL_Date(Now, True, enuFormatDatabasetype.FD_SEKUNDI_ISO))
+                    lsSQL.Append(", AikaLeima = " & SBFormat.BusToSQL_Date(Now, True, enuFormatDatabasetype.eniSQLServer))
                     lsSQL.Append(" WHERE ID = " & SBFormat.BusToSQL_Int(lnRetID))
 
                     ' A connection is opened and closed for each template. A failure is logged in

@@ -20,7 +20,7 @@ Partial Public Class clsBAssembly
     ''' first failed step. With no digitized rows nothing is deleted and True is returned. Reads use
     ''' the port's current connection and transaction.
     ''' </summary>
-    Private Function UpdateComponentQuantityFromBuildingElementComponent(ByVal viSession As Talnotec.Common.Shared.ciSession, _
+    Private Function UpdateComponentQuantityFromBuildingElementComponent(ByVal viSession As ciSession, _
                                                                            ByVal vRaErittely_ID As Integer, _
                                                                            ByVal vMaararivi_ID As Integer, _
                                                                            ByVal vRakenne_ID As Integer, _
@@ -155,7 +155,7 @@ Partial Public Class clsBAssembly
     ''' affected formula and factor assemblies. All writes share one transaction, committed only
     ''' when every step succeeds and rolled back otherwise.
     ''' </summary>
-    Public Function ClearExistingQuantities(ByVal viSession As Talnotec.Common.Shared.ciSession,
+    Public Function ClearExistingQuantities(ByVal viSession As ciSession,
                                             ByVal vProjectID As Integer,
                                             ByVal vCalculationID As Integer,
                                             ByVal SourceName As String,
@@ -388,7 +388,7 @@ Partial Public Class clsBAssembly
     ''' <returns>True is location is valid, else false on error</returns>
     ''' <remarks>Code could be to Bproject object as there is now function for handling location checks and defaultcodes.
     ''' Still, will not do that now</remarks>
-    Public Function CheckAssemblyLocation(ByVal viSession As Talnotec.Common.Shared.ciSession, _
+    Public Function CheckAssemblyLocation(ByVal viSession As ciSession, _
                                             ByVal vLocationID As String, _
                                             ByVal vAssemblyID As Integer, _
                                             ByVal vAssemblyType As EVLALIA.TCMXMLResponse.ChildItemAssemblyTemplateTypeEnum, _
@@ -458,7 +458,7 @@ Partial Public Class clsBAssembly
     ''' RaErittely rows, and the value returned for it must be 1. Any other value is logged as
     ''' multiple instances. A null or empty location list counts as valid.
     ''' </summary>
-    Private Function CheckChildAssembliesForBuildingElementByLocation(ByVal viSession As Talnotec.Common.Shared.ciSession, _
+    Private Function CheckChildAssembliesForBuildingElementByLocation(ByVal viSession As ciSession, _
                                                                ByVal vRakenne_ID As Integer, _
                                                                ByVal voLocations() As EVLALIA.TCMXMLResponse.Location, _
                                                                ByVal voLogiWriter As EVLALIA.QuariRex.clsBWriteLog) As Boolean
@@ -534,7 +534,7 @@ Partial Public Class clsBAssembly
     ''' every instance passes, because the loop stops at the first failure. A null or empty list
     ''' counts as valid.
     ''' </summary>
-    Private Function CheckChildAssembliesForBuildingElement(ByVal viSession As Talnotec.Common.Shared.ciSession, _
+    Private Function CheckChildAssembliesForBuildingElement(ByVal viSession As ciSession, _
                                                             ByVal vRakenne_ID As Integer, _
                                                             ByVal voAssemblyInstanceList() As EVLALIA.TCMXMLResponse.AssemblyInstance, _
                                                             ByVal voLogiWriter As EVLALIA.QuariRex.clsBWriteLog) As Boolean
@@ -599,12 +599,12 @@ Partial Public Class clsBAssembly
     ''' <param name="vAssemblyID">ID of assembly</param>
     ''' <param name="vAssemblyType">Component, Calculation</param>
     ''' <param name="vParentAssembly">TRUE if we are checking parent assembly id</param>
-    Public Function IsValidAssembly(ByVal viSession As Talnotec.Common.Shared.ciSession, _
+    Public Function IsValidAssembly(ByVal viSession As ciSession, _
                                     ByVal vAssemblyID As Integer, _
                                     ByVal vAssemblyType As TCMXMLResponse.AssemblyTypeEnum, _
                                     ByVal vParentAssembly As Boolean, _
                                     ByVal vAdditionalWhere As String, _
-                                    ByVal vSetError As Boolean) As Boolean
+                                    Optional ByVal vSetError As Boolean = True) As Boolean
         'Check if this Assembly template id is valid.
         Dim vlSQL As String = Nothing
         Dim vlDs As New DataSet

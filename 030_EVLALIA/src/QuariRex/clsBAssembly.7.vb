@@ -5,7 +5,7 @@ Imports System.Text
 Namespace QuariRex
 Partial Public Class clsBAssembly
 
-    Public Function GetComponentAssembly(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Public Function GetComponentAssembly(ByVal viSession As ciSession, _
                                          ByVal vProjectID As Integer, _
                                          ByVal vAssemblyTemplateID As Integer, _
                                          ByVal vParentAssemblyTemplateID As Integer, _
@@ -137,7 +137,7 @@ Partial Public Class clsBAssembly
     ''' MRSijainti row holds it. A new row is tagged CQS_ILINK. Every step runs on proDBPort's
     ''' current connection and transaction, so a caller can roll all of them back together.
     ''' </summary>
-    Public Function InsertBuildingElementComponentQuantity(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Public Function InsertBuildingElementComponentQuantity(ByVal viSession As ciSession, _
                                                            ByVal vRaErittelyID As Integer, _
                                                            ByVal vMaararivi_ID As Integer, _
                                                            ByVal vMaara As Double, _
@@ -307,7 +307,7 @@ Partial Public Class clsBAssembly
     ''' Returns -1 on failure, and vUusiID receives the new MRSijainti key. The four Object
     ''' parameters are optional; each column is added only when its value is not empty or null.
     ''' </summary>
-    Private Function InsertComponentQuantityFromBuildingElement(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Private Function InsertComponentQuantityFromBuildingElement(ByVal viSession As ciSession, _
                                                                 ByVal vRaErittely_ID As Integer, _
                                                                 ByVal vMaararivi_ID As Integer, _
                                                                 ByVal vSijaintiTunnus As String, _
@@ -390,7 +390,7 @@ Partial Public Class clsBAssembly
     ''' built from formatted values. Updating zero rows is reported as a request parameter error,
     ''' not as success.
     ''' </summary>
-    Private Function UpdateBuildingElementComponentConsumption(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Private Function UpdateBuildingElementComponentConsumption(ByVal viSession As ciSession, _
                                                                ByVal vRAErittelyWhere As String, _
                                                                ByVal vMaaralahde As pnuQuantitySource, _
                                                                ByVal vMenekki As Double, _
@@ -441,7 +441,7 @@ Partial Public Class clsBAssembly
     ''' Tila_Tunnus and sets MaaraLahde to QS_ILINK. The returned row count lets the caller choose
     ''' between insert, cleanup or done.
     ''' </summary>
-    Private Function UpdateComponentQuantityFromBuildingElement(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Private Function UpdateComponentQuantityFromBuildingElement(ByVal viSession As ciSession, _
                                                                 ByVal vRaErittely_ID As Integer, _
                                                                 ByVal vMaararivi_ID As Integer, _
                                                                 ByVal vSijaintiTunnus As String, _
@@ -493,7 +493,7 @@ Partial Public Class clsBAssembly
     ''' vWhere is appended as raw SQL. Deleting zero rows counts as success; only -1 from SQLExecute
     ''' is a failure.
     ''' </summary>
-    Private Function DeleteComponentQuantityWithWhere(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Private Function DeleteComponentQuantityWithWhere(ByVal viSession As ciSession, _
                                                       ByVal vWhere As String, _
                                                       ByVal voLogiWriter As clsBWriteLog) As Boolean
 
@@ -528,7 +528,7 @@ Partial Public Class clsBAssembly
     ''' Only Maara is changed, plus UserName on newer schemas; CreateTime and SourceApplication are
     ''' kept. Updating zero rows counts as success.
     ''' </summary>
-    Private Function UpdateComponentQuantityWithWhere(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Private Function UpdateComponentQuantityWithWhere(ByVal viSession As ciSession, _
                                                       ByVal vQuantity As Double, _
                                                       ByVal vWhere As String, _
                                                       ByVal voLogiWriter As clsBWriteLog) As Boolean
@@ -571,7 +571,7 @@ Partial Public Class clsBAssembly
     ''' Works on RaSijainti, the building element's own locations, not on component quantity rows.
     ''' vWhere is appended as raw SQL, and deleting zero rows counts as success.
     ''' </summary>
-    Private Function DeleteBuildingElementQuantityWithWhere(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Private Function DeleteBuildingElementQuantityWithWhere(ByVal viSession As ciSession, _
                                                             ByVal vWhere As String, _
                                                             ByVal voLogiWriter As clsBWriteLog) As Boolean
 
@@ -606,7 +606,7 @@ Partial Public Class clsBAssembly
     ''' Returns the affected row count rather than a Boolean, so that callers can tell zero rows
     ''' from failure. Any value of -1 or below is an error.
     ''' </summary>
-    Private Function UpdateBuildingElementQuantityWithWhere(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Private Function UpdateBuildingElementQuantityWithWhere(ByVal viSession As ciSession, _
                                                             ByVal vQuantity As Double, _
                                                             ByVal vWhere As String, _
                                                             ByVal voLogiWriter As clsBWriteLog) As Integer
@@ -648,7 +648,7 @@ Partial Public Class clsBAssembly
     ''' Writes the digitized quantity in RaEDigitointi. Updating zero rows counts as success, and
     ''' vWhere is appended as raw SQL.
     ''' </summary>
-    Private Function UpdateBuildingElementComponentQuantityWithWhere(ByVal viSession As EVLALIA.SBSession.ciSession, _
+    Private Function UpdateBuildingElementComponentQuantityWithWhere(ByVal viSession As ciSession, _
                                                                      ByVal vQuantity As Double, _
                                                                      ByVal vWhere As String, _
                                                                      ByVal voLogiWriter As clsBWriteLog) As Boolean

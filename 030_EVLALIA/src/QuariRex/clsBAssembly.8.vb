@@ -24,7 +24,7 @@ Partial Public Class clsBAssembly
 
         Try
 
-            sSQL.Append("UPDATE RAERittely WITH (ROWLOCK) SET Menekki = " & BusToSQL_Dbl(vFactor) & " WHERE ")
+            sSQL.Append("UPDATE RAERittely WITH (ROWLOCK) SET Menekki = " & SBFormat.BusToSQL_Dbl(vFactor) & " WHERE ")
             sSQL.Append(vWhere)
 
             If proDBPort.SQLExecute(sSQL.ToString(), proDBPort.Connection, proDBPort.Transaction) > -1 Then
@@ -104,7 +104,7 @@ Partial Public Class clsBAssembly
     End Sub
 
     Public Function RakenneSijainnitRatkaise(ByVal viSession As ciSession, _
-                                                 ByVal vRakenneID, _
+                                                 ByVal vRakenneID As Object, _
                                                  ByVal vRAErittelyLisaWhere As String, _
                                                  ByVal vOletusSijaintiTunnus As String, _
                                                  ByVal voLogiWriter As clsBWriteLog) As Boolean
@@ -496,7 +496,7 @@ Partial Public Class clsBAssembly
 
     Private Function RakenneSijaintiRatkaise(ByVal viSession As ciSession, _
                                               ByVal vRakenneID As Integer, _
-                                              ByVal vRaErittelyID, _
+                                              ByVal vRaErittelyID As Object, _
                                               ByVal vRaErittelyMaaraRiviID As Integer, _
                                               ByVal vRaErittelyMaaraLahde As pnuQuantitySource, _
                                               ByVal vRaErittelyMenekki As Double, _
@@ -506,8 +506,8 @@ Partial Public Class clsBAssembly
                                               ByRef vcKasitellytMRSijaintiIDt As Collection, _
                                               ByRef vcKasitellytMaaraRiviIDt As Collection, _
                                               ByRef vRaErittelyKaavaEiSisallaMaaraa As Boolean, _
-                                              ByVal vRASijaintiOsamittaID, _
-                                              ByVal vRASijaintiKalusteVarusteID, _
+                                              ByVal vRASijaintiOsamittaID As Object, _
+                                              ByVal vRASijaintiKalusteVarusteID As Object, _
                                               ByVal vRASijaintiSourceApplication As String, _
                                               ByVal vOletusSijainti As String, _
                                               ByVal voLogiWriter As clsBWriteLog) As Boolean
@@ -585,10 +585,10 @@ Partial Public Class clsBAssembly
         Return visValid
     End Function
     Private Function GetSpaceInformation(ByVal viSession As ciSession, _
-                                         ByVal vRASijaintiOsamittaID, _
-                                         ByVal vRASijaintiKalusteVarusteID, _
-                                         ByRef vTilaID, _
-                                         ByRef vTilaTunnus) As Boolean
+                                         ByVal vRASijaintiOsamittaID As Object, _
+                                         ByVal vRASijaintiKalusteVarusteID As Object, _
+                                         ByRef vTilaID As Object, _
+                                         ByRef vTilaTunnus As Object) As Boolean
         Dim vDS As New DataSet
         Dim sSQL As New System.Text.StringBuilder
         Dim visValid As Boolean

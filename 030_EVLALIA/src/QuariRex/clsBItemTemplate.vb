@@ -40,7 +40,7 @@ Public Class clsBItemTemplate
             'korjaus otettu käytännöksi tässä kohtaa ja tästä eteenpäin. Tällä korjauksella laskelman tulostuksen kokonaiskustannus ja 
             'tuloste muodostavat nyt täsmälleen saman kustannuksen.
             Select Case vAssemblyType
-                Case ChildItemAssemblyTemplateTypeEnum.BUILDING_ELEMENT
+                Case ChildItemAssemblyTemplateTypeEnum.BUILDINGELEMENT
                     GetChildItemList = GetItemListByBuildingElement(viSession, vAssemblyID, vTemplateFilter, vGetGroups, vGetSimpleCostTemplate)
                 Case ChildItemAssemblyTemplateTypeEnum.COMPONENT
                     GetChildItemList = GetItemListByComponent(viSession, vAssemblyID, vTemplateFilter, vGetGroups, vGetSimpleCostTemplate)
@@ -110,7 +110,7 @@ Public Class clsBItemTemplate
         lsbSQL.Append(" AND MRSSijainti_Tunnus = " & YLEFormatSQLS(vLocationID, True))
 
         Select Case vAssemblyType
-            Case ChildItemAssemblyTemplateTypeEnum.BUILDING_ELEMENT
+            Case ChildItemAssemblyTemplateTypeEnum.BUILDINGELEMENT
                 ' A building element is matched through the specification rows that belong to the
                 ' structure id, not through the item rows directly.
                 lsbSQL.Append(" AND RAEID IN (SELECT RaErittely_ID FROM RaErittely WHERE Rakenne_ID = " & YLEFormatSQLN(vAssemblyID, 3, , False) & ") ")

@@ -666,7 +666,7 @@ Namespace QuariRex
         End Function
 
 
-        Public Shared Function CheckUserPermissionForProject(ByVal viSession As ciSession, ByVal vProjectID As Integer, ByVal vPermissionLevel As pnuProjectPermission, ByVal vHasToBeActiveProject As Boolean) As Boolean
+        Public Shared Function CheckUserPermissionForProject(ByVal viSession As ciSession, ByVal vProjectID As Integer, ByVal vPermissionLevel As pnuProjectPermission, Optional ByVal vHasToBeActiveProject As Boolean = True) As Boolean
 
             CheckUserPermissionForProject = False
 
@@ -723,7 +723,7 @@ Namespace QuariRex
 
                             Dim lnProjectID As Integer
                             Dim loSaveResult As SBFunctionResult(Of Integer)
-                            loSaveResult = selranix.common.clsBProject.SaveProject(loConnection, pnuEditointiTila.pniEditointiTilaUusi, lnProjectID, loProjectDR.ReturnValue, False, True, viSession.UserName)
+                            loSaveResult = selranix.common.clsBProject.SaveProject(loConnection, pnuEditointiTila.pniEditointiTilaLisays, lnProjectID, loProjectDR.ReturnValue, False, True, viSession.UserName, False)
                             If Not loSaveResult.HasError() Then
                                 'Disable duplicate codes
                                 Dim loFunctionResult As SBFunctionErrorResult
@@ -914,7 +914,7 @@ Namespace QuariRex
                 If Not loVar.HasError Then
                     If loVar.ReturnValue Then
                         'GalteDoristrator is allowed to add projekt to any project group
-                        Using loYleEntities As DRAROVOYleEntities = viSession.ReturnYleEntities()
+                        Using loYleEntities As TCMYleEntities = viSession.ReturnYleEntities()
 
                             Dim lcID As String
                             lcID = (From g As YleProjektiRyhma In loYleEntities.YleProjektiRyhma

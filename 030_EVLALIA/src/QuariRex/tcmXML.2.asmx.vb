@@ -10,7 +10,7 @@ Imports EVLALIA.EVLALIA.AssemblyEditManager
 Imports EVLALIA.TCMXMLResponse.CommonNativeTypes
 
 Namespace QuariRex
-Partial Public Class tcmXML
+Partial Public Class drarovoXML
     Inherits WebService
 
     ''' <summary>

@@ -27,7 +27,7 @@ Imports EVLALIA.modtcmXML
 
 Namespace QuariRex
 
-Partial Public Class tcmXML
+Partial Public Class drarovoXML
     Inherits System.Web.Services.WebService
 
 #Region "Web Services"

@@ -11,7 +11,7 @@ Imports talnotec.db.SBDataSource
 Imports talnotec.Common.Bus
 
 Namespace QuariRex
-Partial Public Class tcmXML
+Partial Public Class drarovoXML
     Inherits System.Web.Services.WebService
 
 #Region "Web Service Methods 7"

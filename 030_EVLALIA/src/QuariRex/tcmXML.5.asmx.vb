@@ -17,7 +17,7 @@ Imports System.Linq
 Imports EVLALIA.QuariRex
 
 Namespace QuariRex
-Partial Public Class tcmXML
+Partial Public Class drarovoXML
     Inherits System.Web.Services.WebService
 
     <WebMethod(EnableSession:=True)> _

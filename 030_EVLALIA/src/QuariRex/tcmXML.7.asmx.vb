@@ -9,7 +9,7 @@ Imports EVLALIA.TCMXMLResponse
 Imports Altalin.ifcToTableDBTransfer
 
 Namespace QuariRex
-Partial Public Class tcmXML
+Partial Public Class drarovoXML
     Inherits System.Web.Services.WebService
 
 
@@ -41,7 +41,7 @@ Partial Public Class tcmXML
                     ' pass. A bad session therefore reports its own error first, not -100019.
                     If Not IsNothing(Me.tcmXMLHeaderRequest) Then
                         If Not IsNothing(Me.tcmXMLHeaderRequest.Project) Then
-                            Dim voDB As New talnotec.db.net4.SBWebDBPort(puoSessions.pucSessions.Item(vSessionID).puoDBSettings.ConnectionString)
+                            Dim voDB As New SBWebDBPort(puoSessions.pucSessions.Item(vSessionID).puoDBSettings.ConnectionString)
                             Dim voIconY As New clsBYle(voDB)
                             Dim voProject As New clsBProject(voDB)
                             voAssembly = New clsBAssembly(voDB, voIconY)

@@ -22,11 +22,18 @@ Imports EVLALIA.TCMDefaults
 
 
 Namespace QuariRex
-    Partial Public Class tcmXML
+    Partial Public Class drarovoXML
         Inherits System.Web.Services.WebService
 
-        Private proBXML As clsBXML
-        Public tcmXMLHeaderRequest As tcmXML.RequestContext
+        ''' <summary>The tcmXML methods name their SOAP header this way; it is the same header SetHeader reads.</summary>
+        Public Property tcmXMLHeaderRequest As RequestContext
+            Get
+                Return drarovoXMLHeaderRequest
+            End Get
+            Set(value As RequestContext)
+                drarovoXMLHeaderRequest = value
+            End Set
+        End Property
 
         '*********************************************************************************
         '*

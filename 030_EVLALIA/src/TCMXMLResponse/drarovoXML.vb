@@ -569,7 +569,7 @@ Namespace QuariRex
         Private Function CheckChildItemAssemblyTemplateType(ByVal AssemblyType As ChildItemAssemblyTemplateTypeEnum) As Boolean
 
             Select Case AssemblyType
-                Case ChildItemAssemblyTemplateTypeEnum.NONE, ChildItemAssemblyTemplateTypeEnum.COMPONENT
+                Case ChildItemAssemblyTemplateTypeEnum.BUILDINGELEMENT, ChildItemAssemblyTemplateTypeEnum.COMPONENT
                     Return True
                 Case Else
                     Return False
@@ -580,7 +580,7 @@ Namespace QuariRex
         Private Function CheckAssemblyTemplateType(ByVal AssemblyTemplateType As AssemblyTemplateTypeEnum) As Boolean
 
             Select Case AssemblyTemplateType
-                Case AssemblyTemplateTypeEnum.NONE, AssemblyTemplateTypeEnum.COMPONENT
+                Case AssemblyTemplateTypeEnum.BUILDINGELEMENT, AssemblyTemplateTypeEnum.COMPONENT
                     Return True
                 Case Else
                     Return False
@@ -594,7 +594,7 @@ Namespace QuariRex
         Private Function CheckParentAssemblyType(ByVal AssemblyTemplateType As ParentAssemblyTypeEnum) As Boolean
 
             Select Case AssemblyTemplateType
-                Case ParentAssemblyTypeEnum.NONE
+                Case ParentAssemblyTypeEnum.BUILDINGELEMENT
                     Return True
                 Case Else
                     Return False
@@ -605,7 +605,7 @@ Namespace QuariRex
         Private Function CheckAssemblyType(ByVal AssemblyType As AssemblyTypeEnum) As Boolean
 
             Select Case AssemblyType
-                Case AssemblyTypeEnum.NONE, AssemblyTypeEnum.COMPONENT
+                Case AssemblyTypeEnum.BUILDINGELEMENT, AssemblyTypeEnum.COMPONENT
                     Return True
                 Case Else
                     Return False

@@ -180,6 +180,8 @@ Public Class SBCrypt3
         enuEncrypt = Encrypt
         enuDecrypt = Decrypt
         mDeCrypt = Decrypt
+        ' The admin site's name for the checksummed mode that EnCrypt uses.
+        EncryptWithSalt = EncryptBase3x53
     End Enum
 
     ''' <summary>

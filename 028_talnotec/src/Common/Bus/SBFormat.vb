@@ -1327,6 +1327,11 @@ Public Class SBFormat
         Return BusToSQL_Date(vValue, vReturnTime, vDatabasetype, Nothing)
     End Function
 
+    '''<summary>SQL Server form (CONVERT(DATETIME, 'mm/dd/yyyy', 101)), as selranix.common calls it.</summary>
+    Public Shared Function BusToSQL_Date(ByVal vValue As Date?, Optional ByVal vReturnTime As Boolean = False) As String
+        Return BusToSQL_Date(vValue, vReturnTime, enuFormatDatabasetype.eniSQLServer, Nothing)
+    End Function
+
     '''<summary>Muodostetaan tietokantaan tallentamista varten päivämäärä SQL-muodolliseksi.
     '''</summary>
     ''' <param name="vValue">Arvo, joka muokataan tietokannan tukemaan muotoon.</param>

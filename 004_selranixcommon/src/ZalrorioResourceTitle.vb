@@ -1,0 +1,95 @@
+' Entity class ZalrorioResourceTitle of the production model (ProductionEntities), the counterpart of YleResourceTitle
+' under the other table prefix; same shape, own table.
+Option Strict Off
+Option Explicit On
+
+Imports System
+Imports System.Data.Objects
+Imports System.Data.Objects.DataClasses
+Imports System.Runtime.Serialization
+
+''' <summary>
+''' No Metadata Documentation available.
+''' </summary>
+<EdmEntityTypeAttribute(NamespaceName:="TCMModel", Name:="ZalrorioResourceTitle"),  _
+ DataContractAttribute(IsReference:=true),  _
+ Serializable()>  _
+Public Class ZalrorioResourceTitle
+    Inherits EntityObject
+    
+    #Region "Factory Method"
+    
+    '''<summary>
+    '''Create a new ZalrorioResourceTitle object.
+    '''</summary>
+    '''<param name="zalrorioResourceTitle_ID">Initial value of ZalrorioResourceTitle_ID.</param>
+    '''<param name="code">Initial value of Code.</param>
+    '''<param name="zalrorioLitteraNimikkeisto_ID">Initial value of ZalrorioLitteraNimikkeisto_ID.</param>
+    Public Shared Function CreateYleResourceTitle(ByVal zalrorioResourceTitle_ID As Global.System.Guid, ByVal code As String, ByVal zalrorioLitteraNimikkeisto_ID As Integer) As ZalrorioResourceTitle
+        Dim resourceTitle As New ZalrorioResourceTitle()
+        resourceTitle.ZalrorioResourceTitle_ID = zalrorioResourceTitle_ID
+        resourceTitle.Code = code
+        resourceTitle.ZalrorioLitteraNimikkeisto_ID = zalrorioLitteraNimikkeisto_ID
+        Return resourceTitle
+    End Function
+
+    #End Region
+
+    #Region "Primitive Properties"
+    
+    '''<summary>
+    '''No Metadata Documentation available.
+    '''</summary>
+    <EdmScalarPropertyAttribute(EntityKeyProperty:=true, IsNullable:=false),  _
+     DataMemberAttribute()>  _
+    Public Property ZalrorioResourceTitle_ID() As Global.System.Guid
+        Get
+            Return Me._YleResourceTitle_ID
+        End Get
+        Set
+            If (Me._YleResourceTitle_ID <> value) Then
+                Me.ReportPropertyChanging("ZalrorioResourceTitle_ID")
+                Me._YleResourceTitle_ID = StructuralObject.SetValidValue(value, "ZalrorioResourceTitle_ID")
+                Me.ReportPropertyChanged("ZalrorioResourceTitle_ID")
+            End If
+        End Set
+    End Property
+    Private _YleResourceTitle_ID As Global.System.Guid
+    
+    '''<summary>
+    '''No Metadata Documentation available.
+    '''</summary>
+    <EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=false),  _
+     DataMemberAttribute()>  _
+    Public Property Code() As String
+        Get
+            Return Me._Code
+        End Get
+        Set
+            Me.ReportPropertyChanging("Code")
+            Me._Code = StructuralObject.SetValidValue(value, false, "Code")
+            Me.ReportPropertyChanged("Code")
+        End Set
+    End Property
+    Private _Code As String
+    
+    '''<summary>
+    '''No Metadata Documentation available.
+    '''</summary>
+    <EdmScalarPropertyAttribute(EntityKeyProperty:=false, IsNullable:=false),  _
+     DataMemberAttribute()>  _
+    Public Property ZalrorioLitteraNimikkeisto_ID() As Integer
+        Get
+            Return Me._YleLitteraNimikkeisto_ID
+        End Get
+        Set
+            Me.ReportPropertyChanging("ZalrorioLitteraNimikkeisto_ID")
+            Me._YleLitteraNimikkeisto_ID = StructuralObject.SetValidValue(value, "ZalrorioLitteraNimikkeisto_ID")
+            Me.ReportPropertyChanged("ZalrorioLitteraNimikkeisto_ID")
+        End Set
+    End Property
+    Private _YleLitteraNimikkeisto_ID As Integer
+
+    #End Region
+
+End Class

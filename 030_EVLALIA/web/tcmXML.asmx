@@ -1,0 +1,1 @@
+<%@ WebService Class="EVLALIA.QuariRex.drarovoXML" %>

@@ -1,0 +1,156 @@
+Imports EVLALIA.QuariRex
+Imports EVLALIA.TCMXMLResponse
+
+''' <summary>
+''' The service's jobs behind its session and licence checks (which the service tests show holding):
+''' the business classes the web methods call, with a session as createSession makes it, and the
+''' responses clsBXML builds from their rows. Each test makes its own project in the stand-in's TCM.
+''' </summary>
+Public Class JobTests
+
+    <Fact>
+    Public Sub Locations_AddedToProject_AreListedInOrder()
+        Const PROJECT As Integer = 930001
+        NewProject(PROJECT)
+        Try
+            Dim loSession As ciSession = NewSession()
+            Dim loError As New SBWebErr
+            clsBProjectData.AddLocationList(loSession, PROJECT, {New Location With {.Code = "B", .Description = "Floor 2"},
+                                                                 New Location With {.Code = "A", .Description = "Floor 1"}}, New clsBWriteLog, loError)
+            ' An existing location keeps its place and gets the new description.
+            clsBProjectData.AddLocationList(loSession, PROJECT, {New Location With {.Code = "B", .Description = "Second floor"}}, New clsBWriteLog, loError)
+
+            Dim loProject As New clsBProject(New SBWebDBPort(loSession.puoDBSettings.ConnectionString))
+            Dim loList As LocationListResponse = New clsBXML().FillLocationListResponse(loProject.GetLocationList(loSession, PROJECT, True, "JarjestysNro"), 1)
+
+            Assert.Equal({"B", "A"}, loList.Locations.Select(Function(l) l.Code).ToArray)
+            Assert.Equal({"Second floor", "Floor 1"}, loList.Locations.Select(Function(l) l.Description).ToArray)
+            Assert.Equal({1, 2}, loList.Locations.Select(Function(l) l.Order).ToArray)
+        Finally
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Calculations_OfProject_AreListed()
+        Const PROJECT As Integer = 930002
+        Dim lnCalculation As Integer = NewProject(PROJECT)
+        Try
+            Dim loSession As ciSession = NewSession()
+            Dim loProject As New clsBProject(New SBWebDBPort(loSession.puoDBSettings.ConnectionString))
+            Dim loList = New clsBXML().FillProjectCalculationListResponse(loProject.GetProjectCalculationList(loSession, PROJECT, False, ""), 0)
+
+            Dim loCalculation As Calculation = Assert.Single(loList.Calculations)
+            Assert.Equal(CLng(lnCalculation), loCalculation.ID)
+            Assert.Equal("LASK1", loCalculation.Code)
+            Assert.Equal("Calculation 1", loCalculation.Name)
+        Finally
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ComponentQuantities_AreListedWithTheirLocations()
+        Const PROJECT As Integer = 930004
+        Dim lnCalculation As Integer = NewProject(PROJECT)
+        Try
+            Dim lnComponent As Integer = CInt(Execute("INSERT INTO MaaraRivi (Alakohde_ID, Koodi, Selite, Yksikko, ErittelyTunnukset) VALUES (@p0, 'K1', 'Wall', 'm2', 'G1,G2'); SELECT SCOPE_IDENTITY()", lnCalculation))
+            Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'A', 2.5)", lnComponent)
+            Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'B', 1.5)", lnComponent)
+            Dim loSession As ciSession = NewSession()
+            Dim loDBPort As New SBWebDBPort(loSession.puoDBSettings.ConnectionString)
+            Dim loAssembly As New clsBAssembly(loDBPort, New clsBYle(loDBPort))
+
+            ' Template: identification and groups; instance: quantity and locations (as getAssemblyQuantityList maps its filters).
+            Dim loDS As DataSet = loAssembly.GetAssemblyList(loSession, PROJECT, lnCalculation, AssemblyTypeEnum.COMPONENT, True, False, False, False,
+                                                             False, True, True, False, False, False, True, False)
+            Dim loComposite As AssemblyComposite = Assert.Single(New clsBXML().FillAssemblyQuantityListResponse(loDS, AssemblyTypeEnum.COMPONENT, 1 Or 128, 1 Or 2, False, False, False).AssemblyComposites)
+
+            Assert.Equal("K1", loComposite.AssemblyTemplate.AssemblyIdentification.Code)
+            Assert.Equal({"G1", "G2"}, loComposite.AssemblyTemplate.Groups.Select(Function(g) g.Code).ToArray)
+            Assert.Equal(4.0, loComposite.AssemblyInstance.Quantity.Value)
+            Assert.Equal({"A", "B"}, loComposite.AssemblyInstance.Locations.Select(Function(l) l.Code).ToArray)
+            Assert.Equal({2.5, 1.5}, loComposite.AssemblyInstance.Locations.Select(Function(l) l.Quantity.Value).ToArray)
+        Finally
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CostGroups_OfProject_AreListedWithLaborFlag()
+        Const PROJECT As Integer = 930006
+        NewProject(PROJECT)
+        Try
+            Execute("INSERT INTO KustannusLaji (Projekti_ID, Tunnus, Selite, TyoKasittely, SosiaaliKuluPros) VALUES (@p0, 'T', 'Labour', -1, 60)", PROJECT)
+            Execute("INSERT INTO KustannusLaji (Projekti_ID, Tunnus, Selite, TyoKasittely, SosiaaliKuluPros) VALUES (@p0, 'A', 'Materials', 0, NULL)", PROJECT)
+            Dim loSession As ciSession = NewSession()
+            Dim loProject As New clsBProject(New SBWebDBPort(loSession.puoDBSettings.ConnectionString))
+            Dim loGroups As CostGroup() = New clsBXML().FillCostGroupListResponse(loProject.GetCostGroupList(loSession, PROJECT)).CostGroups
+
+            Assert.Equal({"A", "T"}, loGroups.Select(Function(g) g.Code).ToArray)
+            Assert.False(loGroups(0).Time)
+            Assert.True(loGroups(1).Time)
+            Assert.Equal(60.0, loGroups(1).EmployerExpensePercent)
+        Finally
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ComponentTemplates_AreListedWithTheirTags()
+        Const PROJECT As Integer = 930007
+        Dim lnCalculation As Integer = NewProject(PROJECT)
+        Try
+            Dim lnComponent As Integer = CInt(Execute("INSERT INTO MaaraRivi (Alakohde_ID, Koodi, Selite, Yksikko, Osakoodi) VALUES (@p0, 'K2', 'Slab', 'm3', 'C20'); SELECT SCOPE_IDENTITY()", lnCalculation))
+            Execute("INSERT INTO ComponentTag (Component_ID, OrderNumber, TagValue) VALUES (@p0, 2, 'North')", lnComponent)
+            Dim loSession As ciSession = NewSession()
+            Dim loDBPort As New SBWebDBPort(loSession.puoDBSettings.ConnectionString)
+            Dim loAssembly As New clsBAssembly(loDBPort, New clsBYle(loDBPort))
+
+            ' Identification, classification, quantity template and tags, as getAssemblyQuantityTemplateList maps ElementFilter 1+2+4+256.
+            Dim lnFilter As Integer = 1 Or 2 Or 4 Or 256
+            Dim loDS As DataSet = loAssembly.GetAssemblyTemplateList(loSession, PROJECT, lnCalculation, AssemblyTemplateTypeEnum.COMPONENT,
+                                                                     True, True, True, False, False, False, False, False, True)
+            Dim loTemplate As AssemblyTemplate = Assert.Single(New clsBXML().FillAssemblyQuantityTemplateListResponse(loDS, AssemblyQuantityTemplateTypeEnum.COMPONENT, lnFilter, False, False, False).AssemblyTemplates)
+
+            Assert.Equal(CLng(lnComponent), loTemplate.ID)
+            Assert.Equal("COMPONENT", loTemplate.AssemblyType)
+            Assert.Equal("Slab", loTemplate.AssemblyIdentification.CodeDescription)
+            Assert.Equal("North", loTemplate.AssemblyIdentification.Tag2)
+            Assert.Equal("C20", loTemplate.ClassificationReference.ReferencedItem)
+            Assert.Equal("m3", loTemplate.QuantityTemplate.UnitCode)
+        Finally
+            Execute("DELETE FROM ComponentTag WHERE Component_ID IN (SELECT ID FROM MaaraRivi WHERE Alakohde_ID = @p0)", PROJECT * 10)
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ScheduleResources_OfPublishedProject_AreListed_OtherProjectIsRefused()
+        Const PROJECT As Integer = 930008
+        NewProject(PROJECT)
+        Try
+            Dim lnLibrary As Integer = CInt(Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi) VALUES (@p0, 'AIK', 1); SELECT SCOPE_IDENTITY()", PROJECT))
+            Execute("INSERT INTO ResourceTitle (Code, ProjektiLitteraNimikkeisto_ID) VALUES ('Mason', @p0)", lnLibrary)
+            Execute("INSERT INTO ResourceTitle (Code, ProjektiLitteraNimikkeisto_ID) VALUES ('Carpenter', @p0)", lnLibrary)
+            Dim loSession As ciSession = NewSession()
+            Dim loError As New SBWebErr
+
+            ' A project not published to the planner has no schedule: it is refused.
+            Assert.Null(clsBTask.getScheduleResourceLibraryList(loSession, PROJECT, New clsBWriteLog, loError))
+            Assert.Equal(-100006L, loError.VirheNro)
+
+            Execute("SET IDENTITY_INSERT Asiakaskentta ON; INSERT INTO Asiakaskentta (Asiakaskentta_ID, Tunnus, Projekti_ID, ArvoN) SELECT COALESCE(MAX(Asiakaskentta_ID), 0) + 1, 'enuAKPROJPublishedToPlanner', @p0, -1 FROM Asiakaskentta; SET IDENTITY_INSERT Asiakaskentta OFF", PROJECT)
+            loError = New SBWebErr
+            Dim loList = clsBTask.getScheduleResourceLibraryList(loSession, PROJECT, New clsBWriteLog, loError)
+            Assert.False(loError.HasError)
+            Assert.Equal({"Carpenter", "Mason"}, loList.Resources.Select(Function(r) r.Code).ToArray)
+        Finally
+            Execute("DELETE FROM Asiakaskentta WHERE Projekti_ID = @p0", PROJECT)
+            Execute("DELETE FROM ResourceTitle WHERE ProjektiLitteraNimikkeisto_ID IN (SELECT ProjektiLitteraNimikkeisto_ID FROM ProjektiLitteraNimikkeisto WHERE Projekti_ID = @p0)", PROJECT)
+            Execute("DELETE FROM ProjektiLitteraNimikkeisto WHERE Projekti_ID = @p0", PROJECT)
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+End Class
