@@ -5,7 +5,7 @@ Imports System.Data.Objects
 ''' Every set name given as a string here must match an entity set in the model, or the lookup fails
 ''' at run time.
 ''' </summary>
-Partial Public Class ProductionEntities
+Public Class ProductionEntities
     Inherits ObjectContext
 
     Public Sub New()
@@ -31,143 +31,143 @@ Partial Public Class ProductionEntities
         Me.ContextOptions.LazyLoadingEnabled = True
     End Sub
 
-    Public ReadOnly Property ZalrorioLitteranimikkeisto As ObjectSet(Of ZalrorioLitteranimikkeisto)
+    Public ReadOnly Property YleLitteranimikkeisto As ObjectSet(Of YleLitteranimikkeisto)
         Get
-            If _ZalrorioLitteranimikkeisto Is Nothing Then
+            If _YleLitteranimikkeisto Is Nothing Then
                 ' Created on first access and then reused for the life of this context. The other
                 ' set properties follow the same pattern.
-                _ZalrorioLitteranimikkeisto = MyBase.CreateObjectSet(Of ZalrorioLitteranimikkeisto)("ZalrorioLitteranimikkeisto")
+                _YleLitteranimikkeisto = MyBase.CreateObjectSet(Of YleLitteranimikkeisto)("YleLitteranimikkeisto")
             End If
-            Return _ZalrorioLitteranimikkeisto
+            Return _YleLitteranimikkeisto
         End Get
     End Property
 
-    Private _ZalrorioLitteranimikkeisto As ObjectSet(Of ZalrorioLitteranimikkeisto)
+    Private _YleLitteranimikkeisto As ObjectSet(Of YleLitteranimikkeisto)
 
-    Public ReadOnly Property ZalrorioLitterarivi As ObjectSet(Of ZalrorioLitterarivi)
+    Public ReadOnly Property YleLitterarivi As ObjectSet(Of YleLitterarivi)
         Get
-            If _ZalrorioLitterarivi Is Nothing Then
-                _ZalrorioLitterarivi = MyBase.CreateObjectSet(Of ZalrorioLitterarivi)("ZalrorioLitterarivi")
+            If _YleLitterarivi Is Nothing Then
+                _YleLitterarivi = MyBase.CreateObjectSet(Of YleLitterarivi)("YleLitterarivi")
             End If
-            Return _ZalrorioLitterarivi
+            Return _YleLitterarivi
         End Get
     End Property
 
-    Private _ZalrorioLitterarivi As ObjectSet(Of ZalrorioLitterarivi)
+    Private _YleLitterarivi As ObjectSet(Of YleLitterarivi)
 
-    Public ReadOnly Property ZalrorioNimikkeisto As ObjectSet(Of ZalrorioNimikkeisto)
+    Public ReadOnly Property YleNimikkeisto As ObjectSet(Of YleNimikkeisto)
         Get
-            If _ZalrorioNimikkeisto Is Nothing Then
-                _ZalrorioNimikkeisto = MyBase.CreateObjectSet(Of ZalrorioNimikkeisto)("ZalrorioNimikkeisto")
+            If _YleNimikkeisto Is Nothing Then
+                _YleNimikkeisto = MyBase.CreateObjectSet(Of YleNimikkeisto)("YleNimikkeisto")
             End If
-            Return _ZalrorioNimikkeisto
+            Return _YleNimikkeisto
         End Get
     End Property
 
-    Private _ZalrorioNimikkeisto As ObjectSet(Of ZalrorioNimikkeisto)
+    Private _YleNimikkeisto As ObjectSet(Of YleNimikkeisto)
 
-    Public ReadOnly Property ZalrorioSaannosto As ObjectSet(Of ZalrorioSaannosto)
+    Public ReadOnly Property YleSaannosto As ObjectSet(Of YleSaannosto)
         Get
-            If _ZalrorioSaannosto Is Nothing Then
-                _ZalrorioSaannosto = MyBase.CreateObjectSet(Of ZalrorioSaannosto)("ZalrorioSaannosto")
+            If _YleSaannosto Is Nothing Then
+                _YleSaannosto = MyBase.CreateObjectSet(Of YleSaannosto)("YleSaannosto")
             End If
-            Return _ZalrorioSaannosto
+            Return _YleSaannosto
         End Get
     End Property
 
-    Private _ZalrorioSaannosto As ObjectSet(Of ZalrorioSaannosto)
+    Private _YleSaannosto As ObjectSet(Of YleSaannosto)
 
-    Public ReadOnly Property ZalrorioSaannostorivi As ObjectSet(Of ZalrorioSaannostorivi)
+    Public ReadOnly Property YleSaannostorivi As ObjectSet(Of YleSaannostorivi)
         Get
-            If _ZalrorioSaannostorivi Is Nothing Then
-                _ZalrorioSaannostorivi = MyBase.CreateObjectSet(Of ZalrorioSaannostorivi)("ZalrorioSaannostorivi")
+            If _YleSaannostorivi Is Nothing Then
+                _YleSaannostorivi = MyBase.CreateObjectSet(Of YleSaannostorivi)("YleSaannostorivi")
             End If
-            Return _ZalrorioSaannostorivi
+            Return _YleSaannostorivi
         End Get
     End Property
 
-    Private _ZalrorioSaannostorivi As ObjectSet(Of ZalrorioSaannostorivi)
+    Private _YleSaannostorivi As ObjectSet(Of YleSaannostorivi)
 
-    Public ReadOnly Property ZalrorioResourceTitle As ObjectSet(Of ZalrorioResourceTitle)
+    Public ReadOnly Property YleResourceTitle As ObjectSet(Of YleResourceTitle)
         Get
-            If _ZalrorioResourceTitle Is Nothing Then
-                _ZalrorioResourceTitle = MyBase.CreateObjectSet(Of ZalrorioResourceTitle)("ZalrorioResourceTitle")
+            If _YleResourceTitle Is Nothing Then
+                _YleResourceTitle = MyBase.CreateObjectSet(Of YleResourceTitle)("YleResourceTitle")
             End If
-            Return _ZalrorioResourceTitle
+            Return _YleResourceTitle
         End Get
     End Property
 
-    Private _ZalrorioResourceTitle As ObjectSet(Of ZalrorioResourceTitle)
+    Private _YleResourceTitle As ObjectSet(Of YleResourceTitle)
 
-    Public ReadOnly Property ZalrorioResponsibilityTitle As ObjectSet(Of ZalrorioResponsibilityTitle)
+    Public ReadOnly Property YleResponsibilityTitle As ObjectSet(Of YleResponsibilityTitle)
         Get
-            If _ZalrorioResponsibilityTitle Is Nothing Then
-                _ZalrorioResponsibilityTitle = MyBase.CreateObjectSet(Of ZalrorioResponsibilityTitle)("ZalrorioResponsibilityTitle")
+            If _YleResponsibilityTitle Is Nothing Then
+                _YleResponsibilityTitle = MyBase.CreateObjectSet(Of YleResponsibilityTitle)("YleResponsibilityTitle")
             End If
-            Return _ZalrorioResponsibilityTitle
+            Return _YleResponsibilityTitle
         End Get
     End Property
 
-    Private _ZalrorioResponsibilityTitle As ObjectSet(Of ZalrorioResponsibilityTitle)
+    Private _YleResponsibilityTitle As ObjectSet(Of YleResponsibilityTitle)
 
-    Public ReadOnly Property ZalrorioProcurementType As ObjectSet(Of ZalrorioProcurementType)
+    Public ReadOnly Property YleProcurementType As ObjectSet(Of YleProcurementType)
         Get
-            If _ZalrorioProcurementType Is Nothing Then
-                _ZalrorioProcurementType = MyBase.CreateObjectSet(Of ZalrorioProcurementType)("ZalrorioProcurementType")
+            If _YleProcurementType Is Nothing Then
+                _YleProcurementType = MyBase.CreateObjectSet(Of YleProcurementType)("YleProcurementType")
             End If
-            Return _ZalrorioProcurementType
+            Return _YleProcurementType
         End Get
     End Property
 
-    Private _ZalrorioProcurementType As ObjectSet(Of ZalrorioProcurementType)
+    Private _YleProcurementType As ObjectSet(Of YleProcurementType)
 
-    Public ReadOnly Property ZalrorioWorkingGroup As ObjectSet(Of ZalrorioWorkingGroup)
+    Public ReadOnly Property YleWorkingGroup As ObjectSet(Of YleWorkingGroup)
         Get
-            If _ZalrorioWorkingGroup Is Nothing Then
-                _ZalrorioWorkingGroup = MyBase.CreateObjectSet(Of ZalrorioWorkingGroup)("ZalrorioWorkingGroup")
+            If _YleWorkingGroup Is Nothing Then
+                _YleWorkingGroup = MyBase.CreateObjectSet(Of YleWorkingGroup)("YleWorkingGroup")
             End If
-            Return _ZalrorioWorkingGroup
+            Return _YleWorkingGroup
         End Get
     End Property
 
-    Private _ZalrorioWorkingGroup As ObjectSet(Of ZalrorioWorkingGroup)
+    Private _YleWorkingGroup As ObjectSet(Of YleWorkingGroup)
 
-    Public Sub AddToZalrorioLitteranimikkeisto(ByVal zalrorioLitteranimikkeisto As ZalrorioLitteranimikkeisto)
+    Public Sub AddToYleLitteranimikkeisto(ByVal yleLitteranimikkeisto As YleLitteranimikkeisto)
         ' Puts the entity in the Added state under this set. Nothing reaches the database until
         ' SaveChanges is called on this context.
-        MyBase.AddObject("ZalrorioLitteranimikkeisto", zalrorioLitteranimikkeisto)
+        MyBase.AddObject("YleLitteranimikkeisto", yleLitteranimikkeisto)
     End Sub
 
-    Public Sub AddToZalrorioLitterarivi(ByVal zalrorioLitterarivi As ZalrorioLitterarivi)
-        MyBase.AddObject("ZalrorioLitterarivi", zalrorioLitterarivi)
+    Public Sub AddToYleLitterarivi(ByVal yleLitterarivi As YleLitterarivi)
+        MyBase.AddObject("YleLitterarivi", yleLitterarivi)
     End Sub
 
-    Public Sub AddToZalrorioNimikkeisto(ByVal zalrorioNimikkeisto As ZalrorioNimikkeisto)
-        MyBase.AddObject("ZalrorioNimikkeisto", zalrorioNimikkeisto)
+    Public Sub AddToYleNimikkeisto(ByVal yleNimikkeisto As YleNimikkeisto)
+        MyBase.AddObject("YleNimikkeisto", yleNimikkeisto)
     End Sub
 
-    Public Sub AddToZalrorioSaannosto(ByVal zalrorioSaannosto As ZalrorioSaannosto)
-        MyBase.AddObject("ZalrorioSaannosto", zalrorioSaannosto)
+    Public Sub AddToYleSaannosto(ByVal yleSaannosto As YleSaannosto)
+        MyBase.AddObject("YleSaannosto", yleSaannosto)
     End Sub
 
-    Public Sub AddToZalrorioSaannostorivi(ByVal zalrorioSaannostorivi As ZalrorioSaannostorivi)
-        MyBase.AddObject("ZalrorioSaannostorivi", zalrorioSaannostorivi)
+    Public Sub AddToYleSaannostorivi(ByVal yleSaannostorivi As YleSaannostorivi)
+        MyBase.AddObject("YleSaannostorivi", yleSaannostorivi)
     End Sub
 
-    Public Sub AddToZalrorioResourceTitle(ByVal zalrorioResourceTitle As ZalrorioResourceTitle)
-        MyBase.AddObject("ZalrorioResourceTitle", zalrorioResourceTitle)
+    Public Sub AddToYleResourceTitle(ByVal yleResourceTitle As YleResourceTitle)
+        MyBase.AddObject("YleResourceTitle", yleResourceTitle)
     End Sub
 
-    Public Sub AddToZalrorioResponsibilityTitle(ByVal zalrorioResponsibilityTitle As ZalrorioResponsibilityTitle)
-        MyBase.AddObject("ZalrorioResponsibilityTitle", zalrorioResponsibilityTitle)
+    Public Sub AddToYleResponsibilityTitle(ByVal yleResponsibilityTitle As YleResponsibilityTitle)
+        MyBase.AddObject("YleResponsibilityTitle", yleResponsibilityTitle)
     End Sub
 
-    Public Sub AddToZalrorioProcurementType(ByVal zalrorioProcurementType As ZalrorioProcurementType)
-        MyBase.AddObject("ZalrorioProcurementType", zalrorioProcurementType)
+    Public Sub AddToYleProcurementType(ByVal yleProcurementType As YleProcurementType)
+        MyBase.AddObject("YleProcurementType", yleProcurementType)
     End Sub
 
-    Public Sub AddToZalrorioWorkingGroup(ByVal zalrorioWorkingGroup As ZalrorioWorkingGroup)
-        MyBase.AddObject("ZalrorioWorkingGroup", zalrorioWorkingGroup)
+    Public Sub AddToYleWorkingGroup(ByVal yleWorkingGroup As YleWorkingGroup)
+        MyBase.AddObject("YleWorkingGroup", yleWorkingGroup)
     End Sub
 
 End Class

@@ -1,5 +1,3 @@
-' Entity class YleLitteranimikkeisto of the production model (ProductionEntities), the counterpart of ZalrorioLitteranimikkeisto
-' under the other table prefix; same shape, own table.
 Imports System.Data.EntityClient
 Imports System.Data.Objects
 Imports System.Data.Objects.DataClasses
@@ -27,7 +25,7 @@ Public Class YleLitteranimikkeisto
     '''<param name="valmiusasteprosenttikaytossa">Initial value of the Valmiusasteprosenttikaytossa property.</param>
     '''<param name="nimikkeistoTyyppi">Initial value of the NimikkeistoTyyppi property.</param>
     '''<param name="oletus">Initial value of the Oletus property.</param>
-    Public Shared Function CreateZalrorioLitteranimikkeisto(ByVal id As Global.System.Int32, ByVal selite As Global.System.String, ByVal yleNimikkeisto_ID As Global.System.String, ByVal sosiaalikulutMukanaSummissa As Global.System.Int16, ByVal valmiusasteprosenttikaytossa As Global.System.Int16, ByVal nimikkeistoTyyppi As Global.System.Int16, ByVal oletus As Global.System.Int16) As YleLitteranimikkeisto
+    Public Shared Function CreateYleLitteranimikkeisto(ByVal id As Global.System.Int32, ByVal selite As Global.System.String, ByVal yleNimikkeisto_ID As Global.System.String, ByVal sosiaalikulutMukanaSummissa As Global.System.Int16, ByVal valmiusasteprosenttikaytossa As Global.System.Int16, ByVal nimikkeistoTyyppi As Global.System.Int16, ByVal oletus As Global.System.Int16) As YleLitteranimikkeisto
         Dim yleLitteranimikkeisto As YleLitteranimikkeisto = New YleLitteranimikkeisto()
         yleLitteranimikkeisto.ID = id
         yleLitteranimikkeisto.Selite = selite
@@ -86,15 +84,15 @@ Public Class YleLitteranimikkeisto
      DataMemberAttribute()>  _
     Public Property YleNimikkeisto_ID() As Global.System.String
         Get
-            Return Me._ZalrorioNimikkeisto_ID
+            Return Me._YleNimikkeisto_ID
         End Get
         Set
             Me.ReportPropertyChanging("YleNimikkeisto_ID")
-            Me._ZalrorioNimikkeisto_ID = StructuralObject.SetValidValue(value, false, "YleNimikkeisto_ID")
+            Me._YleNimikkeisto_ID = StructuralObject.SetValidValue(value, false, "YleNimikkeisto_ID")
             Me.ReportPropertyChanged("YleNimikkeisto_ID")
         End Set
     End Property
-    Private _ZalrorioNimikkeisto_ID As Global.System.String
+    Private _YleNimikkeisto_ID As Global.System.String
     
     '''<summary>
     '''No Metadata Documentation available.

@@ -1,5 +1,3 @@
-' Entity class YleLitterarivi of the production model (ProductionEntities), the counterpart of ZalrorioLitterarivi
-' under the other table prefix; same shape, own table.
 Imports System.Data.EntityClient
 Imports System.Data.Objects
 Imports System.Data.Objects.DataClasses
@@ -23,7 +21,7 @@ Public Class YleLitterarivi
     '''<param name="yleLitteranimikkeisto_ID">Initial value of the YleLitteranimikkeisto_ID property.</param>
     '''<param name="tunnus">Initial value of the Tunnus property.</param>
     '''<param name="kapasiteetti">Initial value of the Kapasiteetti property.</param>
-    Public Shared Function CreateZalrorioLitterarivi(ByVal id As Global.System.Int32, ByVal yleLitteranimikkeisto_ID As Global.System.Int32, ByVal tunnus As Global.System.String, ByVal kapasiteetti As Global.System.Double) As YleLitterarivi
+    Public Shared Function CreateYleLitterarivi(ByVal id As Global.System.Int32, ByVal yleLitteranimikkeisto_ID As Global.System.Int32, ByVal tunnus As Global.System.String, ByVal kapasiteetti As Global.System.Double) As YleLitterarivi
         Dim yleLitterarivi As YleLitterarivi = New YleLitterarivi()
         yleLitterarivi.ID = id
         yleLitterarivi.YleLitteranimikkeisto_ID = yleLitteranimikkeisto_ID
@@ -62,15 +60,15 @@ Public Class YleLitterarivi
      DataMemberAttribute()>  _
     Public Property YleLitteranimikkeisto_ID() As Global.System.Int32
         Get
-            Return Me._ZalrorioLitteranimikkeisto_ID
+            Return Me._YleLitteranimikkeisto_ID
         End Get
         Set
             Me.ReportPropertyChanging("YleLitteranimikkeisto_ID")
-            Me._ZalrorioLitteranimikkeisto_ID = StructuralObject.SetValidValue(value, "YleLitteranimikkeisto_ID")
+            Me._YleLitteranimikkeisto_ID = StructuralObject.SetValidValue(value, "YleLitteranimikkeisto_ID")
             Me.ReportPropertyChanged("YleLitteranimikkeisto_ID")
         End Set
     End Property
-    Private _ZalrorioLitteranimikkeisto_ID As Global.System.Int32
+    Private _YleLitteranimikkeisto_ID As Global.System.Int32
     
     '''<summary>
     '''No Metadata Documentation available.

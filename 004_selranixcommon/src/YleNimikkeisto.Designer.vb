@@ -1,5 +1,3 @@
-' Entity class YleNimikkeisto of the production model (ProductionEntities), the counterpart of ZalrorioNimikkeisto
-' under the other table prefix; same shape, own table.
 Imports System.Data.EntityClient
 Imports System.Data.Objects
 Imports System.Data.Objects.DataClasses
@@ -29,7 +27,7 @@ Public Class YleNimikkeisto
     '''<param name="keskiTuntiAnsio">Initial value of the KeskiTuntiAnsio property.</param>
     '''<param name="tyyppi">Initial value of the Tyyppi property.</param>
     '''<param name="kayttoLiittymaAsetus">Initial value of the KayttoLiittymaAsetus property.</param>
-    Public Shared Function CreateZalrorioNimikkeisto(ByVal id As Global.System.String, ByVal muutosvarausHuomioidaanTarkkailussa As Global.System.Int16, ByVal muutosvarausLaskunSummiin As Global.System.Int16, ByVal perustaUudetLitterat As Global.System.Int16, ByVal litteraJarjestelmaNumero As Global.System.String, ByVal sosiaaliKulunNayttoKL As Global.System.String, ByVal sosiaaliKuluLitteraTunnus As Global.System.String, ByVal keskiTuntiAnsio As Global.System.Double, ByVal tyyppi As Global.System.Int16, ByVal kayttoLiittymaAsetus As Global.System.Int32) As YleNimikkeisto
+    Public Shared Function CreateYleNimikkeisto(ByVal id As Global.System.String, ByVal muutosvarausHuomioidaanTarkkailussa As Global.System.Int16, ByVal muutosvarausLaskunSummiin As Global.System.Int16, ByVal perustaUudetLitterat As Global.System.Int16, ByVal litteraJarjestelmaNumero As Global.System.String, ByVal sosiaaliKulunNayttoKL As Global.System.String, ByVal sosiaaliKuluLitteraTunnus As Global.System.String, ByVal keskiTuntiAnsio As Global.System.Double, ByVal tyyppi As Global.System.Int16, ByVal kayttoLiittymaAsetus As Global.System.Int32) As YleNimikkeisto
         Dim yleNimikkeisto As YleNimikkeisto = New YleNimikkeisto()
         yleNimikkeisto.ID = id
         yleNimikkeisto.MuutosvarausHuomioidaanTarkkailussa = muutosvarausHuomioidaanTarkkailussa
