@@ -156,6 +156,10 @@ End Class
 Friend Class FileReaderWrapper
     Inherits ReaderWrapper
 
+    Friend Sub New(ByRef TheAddon As IAddonModule)
+        MyBase.New(TheAddon)
+    End Sub
+
     Friend Shadows ReadOnly Property IsValid() As Boolean
         Get
             If Me.oAddon Is Nothing Then Return False
@@ -194,6 +198,10 @@ End Class
 
 Friend Class FileWriterWrapper
     Inherits WriterWrapper
+
+    Friend Sub New(ByRef TheAddon As IAddonModule)
+        MyBase.New(TheAddon)
+    End Sub
 
     Friend Shadows ReadOnly Property IsValid() As Boolean
         Get

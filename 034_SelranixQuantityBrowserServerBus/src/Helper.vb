@@ -17,7 +17,7 @@ Public Class Helper
     ''' touched here, so any value set earlier stays.
     ''' </summary>
     Public Shared Sub CopySystemError(ByVal Err As ErrObject, ByRef Result As Altalin.Models.Result)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = Err.Source
         Result.ErrorNumber = CStr(Err.Number)
         Result.ErrorDescription = Err.Description
@@ -28,7 +28,7 @@ Public Class Helper
     ''' reach the caller even if a result type is a structure.
     ''' </summary>
     Public Shared Sub CopySystemExeption(ByVal ex As Exception, ByRef Result As Altalin.Models.Result)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = ex.Source
         Result.ErrorNumber = ""
         Result.ErrorDescription = ex.Message
@@ -45,7 +45,7 @@ Public Class Helper
     ''' result type reports errors alike.
     ''' </summary>
     Public Shared Sub CopySystemExeption(ByVal ex As Exception, ByRef Result As Altalin.Models.Connection.ProjectListResult)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = ex.Source
         Result.ErrorNumber = ""
         Result.ErrorDescription = ex.Message
@@ -54,7 +54,7 @@ Public Class Helper
         End If
     End Sub
     Public Shared Sub CopySystemExeption(ByVal ex As Exception, ByRef Result As Altalin.Models.Library.GroupListResult)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = ex.Source
         Result.ErrorNumber = ""
         Result.ErrorDescription = ex.Message
@@ -63,7 +63,7 @@ Public Class Helper
         End If
     End Sub
     Public Shared Sub CopySystemExeption(ByVal ex As Exception, ByRef Result As Altalin.Models.Library.TemplateListResult)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = ex.Source
         Result.ErrorNumber = ""
         Result.ErrorDescription = ex.Message
@@ -72,7 +72,7 @@ Public Class Helper
         End If
     End Sub
     Public Shared Sub CopySystemExeption(ByVal ex As Exception, ByRef Result As Altalin.Models.Library.UnitDefinitionListResult)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = ex.Source
         Result.ErrorNumber = ""
         Result.ErrorDescription = ex.Message
@@ -81,7 +81,7 @@ Public Class Helper
         End If
     End Sub
     Public Shared Sub CopySystemExeption(ByVal ex As Exception, ByRef Result As Altalin.Models.Project.ProjectModelResult)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = ex.Source
         Result.ErrorNumber = ""
         Result.ErrorDescription = ex.Message
@@ -90,7 +90,7 @@ Public Class Helper
         End If
     End Sub
     Public Shared Sub CopySystemExeption(ByVal ex As Exception, ByRef Result As Altalin.Models.Connection.ProjectResult)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = ex.Source
         Result.ErrorNumber = ""
         Result.ErrorDescription = ex.Message
@@ -99,7 +99,7 @@ Public Class Helper
         End If
     End Sub
     Public Shared Sub CopySystemExeption(ByVal ex As Exception, ByRef Result As Altalin.Models.Library.CostGroupListResult)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = ex.Source
         Result.ErrorNumber = ""
         Result.ErrorDescription = ex.Message
@@ -108,7 +108,7 @@ Public Class Helper
         End If
     End Sub
     Public Shared Sub CopySystemExeption(ByVal ex As Exception, ByRef Result As Altalin.Models.Library.LibraryModelResult)
-        Result.ResultType = Altalin.Enumerations.ResultType.SystemError
+        Result.ResultType = Altalin.Enumerations.ResultType.Failed
         Result.ErrorSource = ex.Source
         Result.ErrorNumber = ""
         Result.ErrorDescription = ex.Message

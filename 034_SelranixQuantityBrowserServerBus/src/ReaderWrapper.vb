@@ -10,6 +10,10 @@ Imports Altalin.Utilities
 
 Friend Class ReaderWrapper : Inherits AddonWrapper
 
+	Friend Sub New(ByRef TheAddon As IAddonModule)
+		MyBase.New(TheAddon)
+	End Sub
+
 #Region " Constants "
 
 	''' <summary>
@@ -328,31 +332,31 @@ Friend Class ReaderWrapper : Inherits AddonWrapper
 	Friend Function TestConnection(ByRef TheConnection As ConnectionBase) As TestConnectionResult
 		' The validity check runs outside the Try. It therefore yields the fixed missing-reader
 		' text rather than an exception message.
-		If Not IsValid Then Return New TestConnectionResult With {.ResultType = ResultType.Error, .ErrorDescription = ERROR_READER_MISSING}
+		If Not IsValid Then Return New TestConnectionResult With {.ResultType = ResultType.Failed, .ErrorDescription = ERROR_READER_MISSING}
 		Try
 			' The connection is passed on by reference. A replacement made by the plug-in reaches
 			' the caller only if the interface method also takes it by reference.
 			Return (TryCast(oAddon, IReader)).TestConnection(TheConnection)
 		Catch ex As Exception
-			Return New TestConnectionResult With {.ResultType = ResultType.Error, .ErrorDescription = ex.Message}
+			Return New TestConnectionResult With {.ResultType = ResultType.Failed, .ErrorDescription = ex.Message}
 		End Try
 	End Function
 
 	Friend Function Connect(ByRef TheConnection As ConnectionBase) As ConnectionResult
-		If Not IsValid Then Return New ConnectionResult With {.ResultType = ResultType.Error, .ErrorDescription = ERROR_READER_MISSING}
+		If Not IsValid Then Return New ConnectionResult With {.ResultType = ResultType.Failed, .ErrorDescription = ERROR_READER_MISSING}
 		Try
 			Return (TryCast(oAddon, IReader)).Connect(TheConnection)
 		Catch ex As Exception
-			Return New ConnectionResult With {.ResultType = ResultType.Error, .ErrorDescription = ex.Message}
+			Return New ConnectionResult With {.ResultType = ResultType.Failed, .ErrorDescription = ex.Message}
 		End Try
 	End Function
 
 	Friend Function Disconnect() As Result
-		If Not IsValid Then Return New Result With {.ResultType = ResultType.Error, .ErrorDescription = ERROR_READER_MISSING}
+		If Not IsValid Then Return New Result With {.ResultType = ResultType.Failed, .ErrorDescription = ERROR_READER_MISSING}
 		Try
 			Return (TryCast(oAddon, IReader)).Disconnect()
 		Catch ex As Exception
-			Return New ConnectionResult With {.ResultType = ResultType.Error, .ErrorDescription = ex.Message}
+			Return New ConnectionResult With {.ResultType = ResultType.Failed, .ErrorDescription = ex.Message}
 		End Try
 	End Function
 
@@ -361,16 +365,16 @@ Friend Class ReaderWrapper : Inherits AddonWrapper
 	''' does not implement IProjectModelReader, or a plug-in failure.
 	''' </summary>
 	Friend Function GetProjectModel() As ProjectModelResult
-		If Not IsValid Then Return New ProjectModelResult With {.ResultType = ResultType.Error, .ErrorDescription = ERROR_READER_MISSING}
+		If Not IsValid Then Return New ProjectModelResult With {.ResultType = ResultType.Failed, .ErrorDescription = ERROR_READER_MISSING}
 
 		Try
 			' This check sits inside the Try, so an exception from the type test is also turned
 			' into an error result.
-			If Not IsProjectModelReader Then Return New ProjectModelResult With {.ResultType = ResultType.Error, .ErrorDescription = ERROR_READER_NOT_PROJECT_MODEL_READER}
+			If Not IsProjectModelReader Then Return New ProjectModelResult With {.ResultType = ResultType.Failed, .ErrorDescription = ERROR_READER_NOT_PROJECT_MODEL_READER}
 
 			Return CType(oAddon, IProjectModelReader).GetProjectModel()
 		Catch ex As Exception
-			Return New ProjectModelResult With {.ResultType = ResultType.Error, .ErrorDescription = ex.Message}
+			Return New ProjectModelResult With {.ResultType = ResultType.Failed, .ErrorDescription = ex.Message}
 		End Try
 	End Function
 
@@ -378,14 +382,14 @@ Friend Class ReaderWrapper : Inherits AddonWrapper
 	''' Same three error paths as GetProjectModel, using the library model interface.
 	''' </summary>
 	Friend Function GetLibraryModel() As LibraryModelResult
-		If Not IsValid Then Return New LibraryModelResult With {.ResultType = ResultType.Error, .ErrorDescription = ERROR_READER_MISSING}
+		If Not IsValid Then Return New LibraryModelResult With {.ResultType = ResultType.Failed, .ErrorDescription = ERROR_READER_MISSING}
 
 		Try
-			If Not IsLibraryModelReader Then Return New LibraryModelResult With {.ResultType = ResultType.Error, .ErrorDescription = ERROR_READER_NOT_LIBRARY_MODEL_READER}
+			If Not IsLibraryModelReader Then Return New LibraryModelResult With {.ResultType = ResultType.Failed, .ErrorDescription = ERROR_READER_NOT_LIBRARY_MODEL_READER}
 
 			Return CType(oAddon, ILibraryModelReader).GetLibraryModel()
 		Catch ex As Exception
-			Return New LibraryModelResult With {.ResultType = ResultType.Error, .ErrorDescription = ex.Message}
+			Return New LibraryModelResult With {.ResultType = ResultType.Failed, .ErrorDescription = ex.Message}
 		End Try
 	End Function
 

@@ -91,14 +91,14 @@ Public Class ServerReader
             ' GetLibraryModel.
             lProjectResult = proServerReaderBase.getProjectInfo(voApp, projectID)
             ' A nothing result from the project read is passed on as nothing, with no error text.
-            If lProjectResult.ResultType = Enumerations.ResultType.failure Then
-                oResult.ResultType = Enumerations.ResultType.failure
+            If lProjectResult.ResultType = Enumerations.ResultType.Failed Then
+                oResult.ResultType = Enumerations.ResultType.Failed
                 oResult.ErrorDescription = "Failed to read project info"
                 oResult.ErrorDetails = lProjectResult.ToString
 
                 Return oResult
-            ElseIf lProjectResult.ResultType = Enumerations.ResultType.nothing Then
-                oResult.ResultType = Enumerations.ResultType.nothing
+            ElseIf lProjectResult.ResultType = Enumerations.ResultType.Empty Then
+                oResult.ResultType = Enumerations.ResultType.Empty
                 Return oResult
             End If
             lProject = lProjectResult.Payload
@@ -112,15 +112,15 @@ Public Class ServerReader
             ' unmatched ones to it. If this moved after the instance reads, no item instance would
             ' find its library template.
             lOtherResult = GetLibraryModel(oResult.Payload.ServerConnection.Project, projectID, voApp)
-            If lOtherResult.ResultType = Enumerations.ResultType.failure Then
-                oResult.ResultType = Enumerations.ResultType.failure
+            If lOtherResult.ResultType = Enumerations.ResultType.Failed Then
+                oResult.ResultType = Enumerations.ResultType.Failed
                 oResult.ErrorDescription = "Failed to read library"
                 lOtherResult.toStringIndentLevel = 1
                 oResult.ErrorDetails = lOtherResult.ToString
 
                 Return oResult
-            ElseIf lOtherResult.ResultType = Enumerations.ResultType.nothing Then
-                oResult.ResultType = Enumerations.ResultType.nothing
+            ElseIf lOtherResult.ResultType = Enumerations.ResultType.Empty Then
+                oResult.ResultType = Enumerations.ResultType.Empty
                 Return oResult
             End If
             lLibraryModel = lOtherResult.Payload
@@ -136,8 +136,8 @@ Public Class ServerReader
                 ' Locations are optional. A failure or nothing leaves LocationDictionary as it
                 ' was, and the read goes on.
                 lLocationResult = proServerReaderBase.getLocationList(voApp, projectID)
-                If Not lLocationResult.ResultType = Enumerations.ResultType.failure Then
-                    If Not lLocationResult.ResultType = Enumerations.ResultType.nothing Then
+                If Not lLocationResult.ResultType = Enumerations.ResultType.Failed Then
+                    If Not lLocationResult.ResultType = Enumerations.ResultType.Empty Then
                         oResult.Payload.LocationDictionary = lLocationResult.Payload
                     End If
                 End If
@@ -152,14 +152,14 @@ Public Class ServerReader
                 ' by-location are passed on to that read and are never both true, because the
                 ' Active2 and Active8 setters exclude each other.
                 lInstanceResult = GetInstanceList(voApp, projectID, bBuildingElements, False, False, bChildComponents, False, bByLocation)
-                If lInstanceResult.ResultType = Enumerations.ResultType.failure Then
-                    oResult.ResultType = Enumerations.ResultType.failure
+                If lInstanceResult.ResultType = Enumerations.ResultType.Failed Then
+                    oResult.ResultType = Enumerations.ResultType.Failed
                     oResult.ErrorDescription = "Failed to read building elements"
                     lInstanceResult.toStringIndentLevel = 1
                     oResult.ErrorDetails = lInstanceResult.ToString
 
                     Return oResult
-                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.nothing Then
+                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.Empty Then
                     ' An empty dictionary rather than Nothing keeps the final count check working
                     ' when the project has no building elements.
                     oResult.Payload.BuildingElementInstanceDictionary = New Project.BuildingElementInstanceDictionary
@@ -176,14 +176,14 @@ Public Class ServerReader
                 ' The child items flag decides whether each component comes with its child item
                 ' instances, which are matched against the library below.
                 lInstanceResult = GetInstanceList(voApp, projectID, False, bComponents, False, False, bChildItems, bByLocation)
-                If lInstanceResult.ResultType = Enumerations.ResultType.failure Then
-                    oResult.ResultType = Enumerations.ResultType.failure
+                If lInstanceResult.ResultType = Enumerations.ResultType.Failed Then
+                    oResult.ResultType = Enumerations.ResultType.Failed
                     oResult.ErrorDescription = "Failed to read components"
                     lInstanceResult.toStringIndentLevel = 1
                     oResult.ErrorDetails = lInstanceResult.ToString
 
                     Return oResult
-                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.nothing Then
+                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.Empty Then
                     oResult.Payload.ComponentInstanceDictionary = New Project.ComponentInstanceDictionary
                 Else
                     '''--------------------------------------------------------------------------------------------
@@ -229,14 +229,14 @@ Public Class ServerReader
             '''--------------------------------------------------------------------------------------------
             If bItems Then
                 lInstanceResult = GetInstanceList(voApp, projectID, False, False, bItems, False, False, bByLocation)
-                If lInstanceResult.ResultType = Enumerations.ResultType.failure Then
-                    oResult.ResultType = Enumerations.ResultType.failure
+                If lInstanceResult.ResultType = Enumerations.ResultType.Failed Then
+                    oResult.ResultType = Enumerations.ResultType.Failed
                     oResult.ErrorDescription = "Failed to read items"
                     lInstanceResult.toStringIndentLevel = 1
                     oResult.ErrorDetails = lInstanceResult.ToString
 
                     Return oResult
-                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.nothing Then
+                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.Empty Then
                     oResult.Payload.ItemInstanceDictionary = New Project.ItemInstanceDictionary
                 Else
 
@@ -275,13 +275,13 @@ Public Class ServerReader
             '''--------------------------------------------------------------------------------------------
             If bBudgetTasks Then
                 lInstanceResult = proServerReaderBase.GetBudgetTaskList(voApp, projectID, projectLetterLibraryID)
-                If lInstanceResult.ResultType = Enumerations.ResultType.failure Then
+                If lInstanceResult.ResultType = Enumerations.ResultType.Failed Then
                     oResult.ErrorDescription = "Failed to read budget tasks"
                     lInstanceResult.toStringIndentLevel = 1
                     oResult.ErrorDetails = lInstanceResult.ToString
 
                     Return oResult
-                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.nothing Then
+                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.Empty Then
                     oResult.Payload.BudgetTaskDictionary = New Project.BudgetTaskDictionary
                 Else
                     ''''--------------------------------------------------------------------------------------------
@@ -385,13 +385,13 @@ Public Class ServerReader
             '''--------------------------------------------------------------------------------------------
             If bProcurementPackages Then
                 lInstanceResult = proServerReaderBase.GetProcurementTaskList(voApp, projectID, projectLetterLibraryID)
-                If lInstanceResult.ResultType = Enumerations.ResultType.failure Then
+                If lInstanceResult.ResultType = Enumerations.ResultType.Failed Then
                     oResult.ErrorDescription = "Failed to read procurement tasks"
                     lInstanceResult.toStringIndentLevel = 1
                     oResult.ErrorDetails = lInstanceResult.ToString
 
                     Return oResult
-                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.nothing Then
+                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.Empty Then
                     oResult.Payload.ProcurementTaskDictionary = New Project.ProcurementTaskDictionary
                 Else
                     oResult.Payload.ProcurementTaskDictionary = lInstanceResult.ProcurementTaskList
@@ -403,13 +403,13 @@ Public Class ServerReader
             '''--------------------------------------------------------------------------------------------
             If bGenericTaskAssignments Then
                 lInstanceResult = proServerReaderBase.GetGenericTaskAssignmentList(voApp, projectID)
-                If lInstanceResult.ResultType = Enumerations.ResultType.failure Then
+                If lInstanceResult.ResultType = Enumerations.ResultType.Failed Then
                     oResult.ErrorDescription = "Failed to read generig task assignments"
                     lInstanceResult.toStringIndentLevel = 1
                     oResult.ErrorDetails = lInstanceResult.ToString
 
                     Return oResult
-                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.nothing Then
+                ElseIf lInstanceResult.ResultType = Enumerations.ResultType.Empty Then
                     oResult.Payload.GenericTaskAssignmentDictionary = New Project.GenericTaskAssignmentDictionary
                 Else
                     oResult.Payload.GenericTaskAssignmentDictionary = lInstanceResult.GenericTaskAssignmentList
@@ -427,7 +427,7 @@ Public Class ServerReader
                 oResult.Payload.ProcurementTaskDictionary.Count = 0 And _
                 oResult.Payload.GenericTaskAssignmentDictionary.Count = 0 _
                 Then
-                oResult.ResultType = Enumerations.ResultType.nothing
+                oResult.ResultType = Enumerations.ResultType.Empty
                 Return oResult
             End If
         Catch exp As Exception
@@ -467,7 +467,7 @@ Public Class ServerReader
             oUnitList = proServerReaderBase.GetUnitList(voApp, projectID)
             ' Units are taken on success or unknown. Any other result leaves the default unit
             ' dictionary.
-            If oUnitList.ResultType = Enumerations.ResultType.success Or oUnitList.ResultType = Enumerations.ResultType.unknown Then
+            If oUnitList.ResultType = Enumerations.ResultType.OK Or oUnitList.ResultType = Enumerations.ResultType.unknown Then
                 oResult.Payload.UnitDefinitionDictionary = oUnitList.Payload
             End If
 
@@ -478,7 +478,7 @@ Public Class ServerReader
                 oCostGroupList = proServerReaderBase.GetCostGroupList(voApp, projectID)
                 ' Only success is taken here, so unknown leaves the default cost group dictionary,
                 ' unlike the unit read.
-                If oCostGroupList.ResultType = Enumerations.ResultType.success Then
+                If oCostGroupList.ResultType = Enumerations.ResultType.OK Then
                     oResult.Payload.CostGroupDictionary = oCostGroupList.Payload
                 End If
             End If
@@ -491,7 +491,7 @@ Public Class ServerReader
 
                 oGroupListResult = proServerReaderBase.GetGroupList(voApp, projectID)
 
-                If oGroupListResult.ResultType = Enumerations.ResultType.success Then
+                If oGroupListResult.ResultType = Enumerations.ResultType.OK Then
                     ' Groups are bucketed by Category. A category entry is created for the first
                     ' group that names it and reused for the rest.
                     For Each lGroup As Library.Group In oGroupListResult.Payload.Values
@@ -520,14 +520,14 @@ Public Class ServerReader
                 ' templates of components are matched against ItemTemplateDictionary and appended
                 ' to it.
                 oTemplateList = proServerReaderBase.GetItemTemplateList(voApp, projectID)
-                If oTemplateList.ResultType = Enumerations.ResultType.failure Then
-                    oResult.ResultType = Enumerations.ResultType.failure
+                If oTemplateList.ResultType = Enumerations.ResultType.Failed Then
+                    oResult.ResultType = Enumerations.ResultType.Failed
                     oResult.ErrorDescription = "Failed to read items"
                     oTemplateList.toStringIndentLevel = 1
                     oResult.ErrorDetails = oTemplateList.ToString
 
                     Return oResult
-                ElseIf oTemplateList.ResultType = Enumerations.ResultType.nothing Then
+                ElseIf oTemplateList.ResultType = Enumerations.ResultType.Empty Then
                     ' An empty dictionary lets the child item matching below and in
                     ' GetProjectModel add templates to it.
                     oResult.Payload.ItemTemplateDictionary = New Library.ItemTemplateDictionary
@@ -542,14 +542,14 @@ Public Class ServerReader
             '''--------------------------------------------------------------------------------------------
             If bComponents Or bChildComponents Then
                 oTemplateList = proServerReaderBase.GetComponentTemplateList(voApp, projectID)
-                If oTemplateList.ResultType = Enumerations.ResultType.failure Then
-                    oResult.ResultType = Enumerations.ResultType.failure
+                If oTemplateList.ResultType = Enumerations.ResultType.Failed Then
+                    oResult.ResultType = Enumerations.ResultType.Failed
                     oResult.ErrorDescription = "Failed to read components"
                     oTemplateList.toStringIndentLevel = 1
                     oResult.ErrorDetails = oTemplateList.ToString
 
                     Return oResult
-                ElseIf oTemplateList.ResultType = Enumerations.ResultType.nothing Then
+                ElseIf oTemplateList.ResultType = Enumerations.ResultType.Empty Then
                     ' With budget tasks on, an empty non-unique dictionary is created and
                     ' ComponentTemplateDictionary keeps its default.
                     If bBudgetTasks Then
@@ -573,9 +573,9 @@ Public Class ServerReader
                             oTemplateList = proServerReaderBase.GetChildItemTemplateList(voApp, projectID, lParent)
                             ' A failure or nothing for one component's child items does not stop
                             ' the read. That template keeps its ChildItemTemplates as they were.
-                            If oTemplateList.ResultType = Enumerations.ResultType.failure Then
+                            If oTemplateList.ResultType = Enumerations.ResultType.Failed Then
                             Else
-                                If Not oTemplateList.ResultType = Enumerations.ResultType.nothing Then
+                                If Not oTemplateList.ResultType = Enumerations.ResultType.Empty Then
                                     For Each lChildItem As Library.ChildItemTemplate In oTemplateList.ChildItemTemplateList.Values
                                         'check whether childtemplate 
                                         Dim bItemTemplateFound As Boolean = False
@@ -615,15 +615,15 @@ Public Class ServerReader
             '''--------------------------------------------------------------------------------------------
             If bBuildingElements Then
                 oTemplateList = proServerReaderBase.GetBuildingElementTemplateList(voApp, projectID)
-                If oTemplateList.ResultType = Enumerations.ResultType.failure Then
-                    oResult.ResultType = Enumerations.ResultType.failure
+                If oTemplateList.ResultType = Enumerations.ResultType.Failed Then
+                    oResult.ResultType = Enumerations.ResultType.Failed
                     oResult.ErrorDescription = "Failed to read building elements"
                     oTemplateList.toStringIndentLevel = 1
                     oResult.ErrorDetails = oTemplateList.ToString
 
 
                     Return oResult
-                ElseIf oTemplateList.ResultType = Enumerations.ResultType.nothing Then
+                ElseIf oTemplateList.ResultType = Enumerations.ResultType.Empty Then
                     oResult.Payload.BuildingElementTemplateDictionary = New Library.BuildingElementTemplateDictionary
                 Else
                     oResult.Payload.BuildingElementTemplateDictionary = oTemplateList.BuildingElementTemplateList
@@ -638,9 +638,9 @@ Public Class ServerReader
                             Dim lParent As New Library.TemplateReference(lBuildingElemntTemplate)
 
                             oTemplateList = proServerReaderBase.GetChildComponentTemplateList(voApp, projectID, lParent)
-                            If oTemplateList.ResultType = Enumerations.ResultType.failure Then
+                            If oTemplateList.ResultType = Enumerations.ResultType.Failed Then
                             Else
-                                If Not oTemplateList.ResultType = Enumerations.ResultType.nothing Then
+                                If Not oTemplateList.ResultType = Enumerations.ResultType.Empty Then
 
                                     ' remove child components if component template does not exist
                                     lArrayListMissingEmbeddedComponents = New ArrayList
@@ -687,7 +687,7 @@ Public Class ServerReader
                Not bBudgetTasks And _
                Not bProcurementPackages And _
                Not bGenericTaskAssignments Then
-                oResult.ResultType = Enumerations.ResultType.nothing
+                oResult.ResultType = Enumerations.ResultType.Empty
             End If
         Catch exp As Exception
             ' An exception is copied into the result, which is then returned like any other.
@@ -730,14 +730,14 @@ Public Class ServerReader
                 ' Without a parent template there is no child list to read, so the result is
                 ' nothing.
                 If oParentTemplateForChildComponents Is Nothing Then
-                    oResult.ResultType = Enumerations.ResultType.nothing
+                    oResult.ResultType = Enumerations.ResultType.Empty
                 End If
             ElseIf childItems Then
                 If oParentTemplateForChildItems Is Nothing Then
-                    oResult.ResultType = Enumerations.ResultType.nothing
+                    oResult.ResultType = Enumerations.ResultType.Empty
                 End If
             Else
-                oResult.ResultType = Enumerations.ResultType.nothing
+                oResult.ResultType = Enumerations.ResultType.Empty
             End If
         Catch exp As Exception
             ' An exception is stored on the result rather than thrown.
@@ -1343,6 +1343,40 @@ Public Class ServerReader
             bLibraryLabor = value
         End Set
     End Property
+    ''' <summary>
+    ''' The reader switch of one writer type, through the reader interface's own Active, so that
+    ''' child components and by-location stay exclusive.
+    ''' </summary>
+    Public Property Active(ByVal vWriterType As PxWriterType) As Boolean
+        Get
+            Select Case vWriterType
+                Case PxWriterType.enuBuildingElement : Return Me.Active
+                Case PxWriterType.enuComponent : Return Active1
+                Case PxWriterType.enuChildComponent : Return Active2
+                Case PxWriterType.enuItem : Return Active3
+                Case PxWriterType.enuChildItem : Return Active4
+                Case PxWriterType.enuBudgetTask : Return Active5
+                Case PxWriterType.enuGenericTaskAssignment : Return Active6
+                Case PxWriterType.enuProcurementPackage : Return Active7
+                Case PxWriterType.enuByLocation : Return Active8
+            End Select
+            Return False
+        End Get
+        Set(ByVal value As Boolean)
+            Select Case vWriterType
+                Case PxWriterType.enuBuildingElement : Me.Active = value
+                Case PxWriterType.enuComponent : Active1 = value
+                Case PxWriterType.enuChildComponent : Active2 = value
+                Case PxWriterType.enuItem : Active3 = value
+                Case PxWriterType.enuChildItem : Active4 = value
+                Case PxWriterType.enuBudgetTask : Active5 = value
+                Case PxWriterType.enuGenericTaskAssignment : Active6 = value
+                Case PxWriterType.enuProcurementPackage : Active7 = value
+                Case PxWriterType.enuByLocation : Active8 = value
+            End Select
+        End Set
+    End Property
+
     ''' <summary>
     ''' GetProjectModel copies this value into every ProjectModelResult payload.
     ''' </summary>

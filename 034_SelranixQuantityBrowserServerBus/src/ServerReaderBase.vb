@@ -141,7 +141,7 @@ Public Class ServerReaderBase
                     Next
                     oResult.ResultType = Enumerations.ResultType.OK
                 Else
-                    oResult.ResultType = Enumerations.ResultType.NO_DATA
+                    oResult.ResultType = Enumerations.ResultType.Empty
                 End If
 
             End Using
@@ -187,7 +187,7 @@ Public Class ServerReaderBase
                     Next
                     oResult.ResultType = Enumerations.ResultType.OK
                 Else
-                    oResult.ResultType = Enumerations.ResultType.NO_DATA
+                    oResult.ResultType = Enumerations.ResultType.Empty
                 End If
 
 
@@ -212,7 +212,7 @@ Public Class ServerReaderBase
                     Next
                     oResult.ResultType = Enumerations.ResultType.OK
                 Else
-                    oResult.ResultType = Enumerations.ResultType.NO_DATA
+                    oResult.ResultType = Enumerations.ResultType.Empty
                 End If
 
             End Using
@@ -247,7 +247,7 @@ Public Class ServerReaderBase
         Return oResult
     End Function
 #Region "Instances"
-    Public Function GetGenericTaskAssignmentList(voapp As Misc.QBWebAppBus, projectID As System.Int32) As Altalin.Models.Project.InstanceListResult
+    Public Function GetGenericTaskAssignmentList(voapp As QBWebAppBus, projectID As System.Int32) As Altalin.Models.Project.InstanceListResult
         Dim oResult As New Altalin.Models.Project.InstanceListResult
         Try
             Using qbQuery As New Misc.ServerReaderQuery(voapp.DataDB)
@@ -268,7 +268,7 @@ Public Class ServerReaderBase
                     Next
                     oResult.ResultType = Enumerations.ResultType.OK
                 Else
-                    oResult.ResultType = Enumerations.ResultType.NO_DATA
+                    oResult.ResultType = Enumerations.ResultType.Empty
                 End If
 
             End Using
@@ -285,7 +285,7 @@ Public Class ServerReaderBase
     ''' <param name="voapp"></param>
     ''' <param name="projectID"></param>
     ''' <returns></returns>
-    Public Function GetProcurementTaskList(voapp As Misc.QBWebAppBus, projectID As System.Int32, projectLetterLibraryID As System.Int32) As Altalin.Models.Project.InstanceListResult
+    Public Function GetProcurementTaskList(voapp As QBWebAppBus, projectID As System.Int32, projectLetterLibraryID As System.Int32) As Altalin.Models.Project.InstanceListResult
         Dim oResult As New Altalin.Models.Project.InstanceListResult
         Try
             Using qbQuery As New Misc.ServerReaderQuery(voapp.DataDB)
@@ -300,7 +300,7 @@ Public Class ServerReaderBase
                     Next
                     oResult.ResultType = Enumerations.ResultType.OK
                 Else
-                    oResult.ResultType = Enumerations.ResultType.NO_DATA
+                    oResult.ResultType = Enumerations.ResultType.Empty
                 End If
 
             End Using
@@ -325,7 +325,7 @@ Public Class ServerReaderBase
                     Next
                     oResult.ResultType = Enumerations.ResultType.OK
                 Else
-                    oResult.ResultType = Enumerations.ResultType.NO_DATA
+                    oResult.ResultType = Enumerations.ResultType.Empty
                 End If
             End Using
         Catch ex As Exception
@@ -380,7 +380,7 @@ Public Class ServerReaderBase
             Dim oProject As Connection.Project
             ' Projects are requested with READ rights for the current user and their NT groups.
             ' Administrators are flagged separately in the call below.
-            Dim user_projects As Common.TCMCommonType.Rights.TCMProjectRights = Common.TCMCommonType.Rights.TCMProjectRights.READ
+            Dim user_projects As Common.TCMCommonType.Rights.TCMProjectRights = Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD
 
 
             Dim oTempList As IEnumerable(Of ProjectBasicData) = Nothing

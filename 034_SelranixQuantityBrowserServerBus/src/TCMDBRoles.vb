@@ -82,7 +82,7 @@ Public Class TCMDBRoles
                                                                                lcMasterUser,
                                                                                lcMasterUserPW,
                                                                                "",
-                                                                               SBAppDataDBAuthProperties.SBDBAuthMode.SqlServerLogin).ConnectionString
+                                                                               SBAppDataDBAuthProperties.SBDBAuthMode.USER).ConnectionString
 
             Dim loConnection As New SqlClient.SqlConnection(lcDataDBConnStr)
             If vOpen Then
@@ -161,7 +161,7 @@ Public Class TCMDBRoles
     ''' </summary>
     Public Function InitializeTCMRoles() As SBFunctionErrorResult
         Dim loReply As New SBFunctionErrorResult
-        If _QBWebAppBus.DataDB.SourceProperties.AuthMode = SBAppDataDBAuthProperties.SBDBAuthMode.SqlServerRecognizedUser Then
+        If _QBWebAppBus.DataDB.SourceProperties.AuthMode = SBAppDataDBAuthProperties.SBDBAuthMode.TEMPORARY Then
             Me.IsTemporaryUser = True
             Return loReply
         Else
@@ -194,7 +194,7 @@ Public Class TCMDBRoles
                     ' ----------------------------------------------------------------------------------------------------
                     'NOTE: below only code that will unpacks NT login to windows groups if authentication mode is MSWindows NT
                     ' ----------------------------------------------------------------------------------------------------
-                    If _QBWebAppBus.DataDB.SourceProperties.AuthMode = SBAppDataDBAuthProperties.SBDBAuthMode.MSWindowsNT AndAlso Not Me.IsGalteDoristrator Then
+                    If _QBWebAppBus.DataDB.SourceProperties.AuthMode = SBAppDataDBAuthProperties.SBDBAuthMode.WINDOWS AndAlso Not Me.IsGalteDoristrator Then
                         ' The group lookup runs on the signed-in user's own connection, with the
                         ' master user's credentials passed alongside.
                         Using loMeDataDBCon As SqlClient.SqlConnection = _QBWebAppBus.DataDB.CreateConnection(True)

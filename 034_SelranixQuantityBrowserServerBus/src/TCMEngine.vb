@@ -53,13 +53,13 @@ Public Class TCMEngine
         Get
 
             If Not IsNothing(_License) Then
-                Helper.WriteToDebugLog("Licenseholder: " & _License.LicenseHolder, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
-                Helper.WriteToDebugLog("Licensekey: " & If(String.IsNullOrEmpty(_License.LicenseKey), "(empty)", "(set)"), "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                Common.Helper.WriteToDebugLog("Licenseholder: " & _License.LicenseHolder, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                Common.Helper.WriteToDebugLog("Licensekey: " & If(String.IsNullOrEmpty(_License.LicenseKey), "(empty)", "(set)"), "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
 
                 If _Addons Is Nothing Then
                     _Addons = New Addons
 
-                    Helper.WriteToDebugLog("Loading addons ", "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                    Common.Helper.WriteToDebugLog("Loading addons ", "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
 
                     _Addons.LoadAddons(addOnsDir)
 
@@ -68,7 +68,7 @@ Public Class TCMEngine
                     Dim loRemoveTheseAddons As New ArrayList()
                     'For Readers
                     For Each l_aReaderClass As IReader In _Addons.Readers
-                        Helper.WriteToDebugLog("Loaded reader " & l_aReaderClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                        Common.Helper.WriteToDebugLog("Loaded reader " & l_aReaderClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
 
                         ' For readers Enabled is checked first, so a disabled reader is never
                         ' asked to Activate.
@@ -83,21 +83,21 @@ Public Class TCMEngine
 
                     'For Writers
                     For Each l_aWriterClass As IWriter In _Addons.Writers
-                        Helper.WriteToDebugLog("Loaded writer " & l_aWriterClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                        Common.Helper.WriteToDebugLog("Loaded writer " & l_aWriterClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
 
                         ' Only file writers are kept, because export always goes through
                         ' IFileWriter in WriteToFile.
                         If Not TypeOf l_aWriterClass Is IFileWriter Then
                             loRemoveTheseAddons.Add(l_aWriterClass)
-                            Helper.WriteToDebugLog("Not a filewriter " & l_aWriterClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                            Common.Helper.WriteToDebugLog("Not a filewriter " & l_aWriterClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
                         Else
                             If Not l_aWriterClass.Enabled Then
                                 loRemoveTheseAddons.Add(l_aWriterClass)
-                                Helper.WriteToDebugLog("Writer not enabled " & l_aWriterClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                                Common.Helper.WriteToDebugLog("Writer not enabled " & l_aWriterClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
                             Else
                                 If Not l_aWriterClass.Activate(_License) Then
                                     loRemoveTheseAddons.Add(l_aWriterClass)
-                                    Helper.WriteToDebugLog("No license for " & l_aWriterClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                                    Common.Helper.WriteToDebugLog("No license for " & l_aWriterClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
                                 End If
                             End If
                         End If
@@ -106,7 +106,7 @@ Public Class TCMEngine
 
                     'For Extensions
                     For Each l_aExtensionClass As IExtension In _Addons.Extensions
-                        Helper.WriteToDebugLog("Loaded extension " & l_aExtensionClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                        Common.Helper.WriteToDebugLog("Loaded extension " & l_aExtensionClass.ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
 
                         ' Extensions are activated before Enabled is checked, so Activate runs
                         ' even for disabled extensions.
@@ -120,13 +120,13 @@ Public Class TCMEngine
                     Next
 
                     For Each l_aAddonModule As Object In loRemoveTheseAddons
-                        Helper.WriteToDebugLog("Unloading " & CType(l_aAddonModule, IAddonModule).ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                        Common.Helper.WriteToDebugLog("Unloading " & CType(l_aAddonModule, IAddonModule).ProductName, "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
                         _Addons.UnbloadAddon(CType(l_aAddonModule, IAddonModule))
                     Next
 
                 End If
             Else
-                Helper.WriteToDebugLog("License info not initialized! ", "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
+                Common.Helper.WriteToDebugLog("License info not initialized! ", "TCMEngine.Addons", _QBWebAppBus.DebugLogDir)
             End If
             Return _Addons
         End Get
@@ -147,17 +147,17 @@ Public Class TCMEngine
                 loServerInfo = loResult.ReturnValue
                 Dim licholder As String = _QBWebAppBus.Settings.TCMDBSettings.LicenseHolder(loServerInfo.Server, loServerInfo.DataBase)
                 Dim licKey As String = _QBWebAppBus.Settings.TCMDBSettings(loServerInfo.Server, loServerInfo.DataBase)
-                Helper.WriteToDebugLog("Licenseholder: " & licholder, "TCMEngine.InitializeTCMEngine", _QBWebAppBus.DebugLogDir)
+                Common.Helper.WriteToDebugLog("Licenseholder: " & licholder, "TCMEngine.InitializeTCMEngine", _QBWebAppBus.DebugLogDir)
                 ' Only whether the key is set is logged, so the key itself never reaches the debug
                 ' log.
-                Helper.WriteToDebugLog("Licensekey: " & If(String.IsNullOrEmpty(licKey), "(empty)", "(set)"), "TCMEngine.InitializeTCMEngine", _QBWebAppBus.DebugLogDir)
+                Common.Helper.WriteToDebugLog("Licensekey: " & If(String.IsNullOrEmpty(licKey), "(empty)", "(set)"), "TCMEngine.InitializeTCMEngine", _QBWebAppBus.DebugLogDir)
 
                 _License = New License(licholder, licKey, True, WEBAPPKEY, WEBAPPVALUE)
 
                 If License.IsTamperedWith Then
                     _License = Nothing
                     Altalin.Utilities.EventLog.AddError(My.Resources.ERROR_TAMPEREDWITH_LICENSE, APPLICATION_DISPLAYNAME)
-                    Helper.WriteToDebugLog("License is tampered! ", "TCMEngine.InitializeTCMEngine", _QBWebAppBus.DebugLogDir)
+                    Common.Helper.WriteToDebugLog("License is tampered! ", "TCMEngine.InitializeTCMEngine", _QBWebAppBus.DebugLogDir)
                 End If
 
                 ' An invalid licence is dropped only when both holder and key are filled in. With
@@ -165,7 +165,7 @@ Public Class TCMEngine
                 If License IsNot Nothing AndAlso Not License.IsValid AndAlso (License.LicenseHolder <> "" And License.LicenseKey <> "") Then
                     _License = Nothing
                     Altalin.Utilities.EventLog.AddError(My.Resources.ERROR_INVALID_LICENSE, APPLICATION_DISPLAYNAME)
-                    Helper.WriteToDebugLog("License not valid! ", "TCMEngine.InitializeTCMEngine", _QBWebAppBus.DebugLogDir)
+                    Common.Helper.WriteToDebugLog("License not valid! ", "TCMEngine.InitializeTCMEngine", _QBWebAppBus.DebugLogDir)
                 End If
 
             End If
@@ -239,7 +239,7 @@ Public Class TCMEngine
         ' From here on every exit after a successful Connect calls Disconnect. A failed Connect
         ' returns without it.
         With writerWrapper
-            If .Connect(settings).ResultType = ResultType.ERROR Then
+            If .Connect(settings).ResultType = ResultType.Failed Then
                 fileName = ""
 
                 ' log the events
@@ -262,18 +262,18 @@ Public Class TCMEngine
             End If
 
             Select Case writeResult.ResultType
-                Case ResultType.ERROR, ResultType.EXCEPTION
+                Case ResultType.Failed
                     ' log the events
                     EventLog.AddError(My.Resources.ERROR_WRITE_CREATING_OUTPUT_FAILED, APPLICATION_DISPLAYNAME)
                     writerWrapper.Disconnect()
                     Return ""
-                Case ResultType.EMPTY_WARNING
+                Case ResultType.Empty
                     ' log the events
                     EventLog.AddError(My.Resources.WARNING_CANNOT_WRITE_EMPTY_OUTPUT, APPLICATION_DISPLAYNAME)
                     writerWrapper.Disconnect()
                     Return ""
                 ' Warnings abort the export without an event log entry.
-                Case ResultType.WARNING
+                Case ResultType.Warnings
                     writerWrapper.Disconnect()
                     Return ""
             End Select
@@ -289,12 +289,12 @@ Public Class TCMEngine
             End If
 
             Select Case writeResult.ResultType
-                Case ResultType.ERROR, ResultType.EXCEPTION
+                Case ResultType.Failed
                     ' log the events
                     EventLog.AddError(My.Resources.ERROR_WRITING_FAILED, APPLICATION_DISPLAYNAME)
                     writerWrapper.Disconnect()
                     Return ""
-                Case ResultType.WARNING
+                Case ResultType.Warnings
                     writerWrapper.Disconnect()
                     Return ""
             End Select

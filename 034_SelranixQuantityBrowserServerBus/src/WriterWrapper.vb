@@ -20,6 +20,10 @@ Imports Selranix.QuantityBrowser.Server.Model
 Friend Class WriterWrapper
     Inherits AddonWrapper
 
+    Friend Sub New(ByRef TheAddon As IAddonModule)
+        MyBase.New(TheAddon)
+    End Sub
+
 #Region "Error constants"
     ''' <summary>
     ''' These texts are written into ErrorDescription of returned results. They are Friend so code
@@ -675,7 +679,7 @@ Friend Class WriterWrapper
         If IsValid = False Then
             Return New ConnectionResult With _
             {
-                .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+                .ResultType = ResultType.Failed,
                 .ErrorDescription = ERROR_WRITER_MISSING
             }
         End If
@@ -687,7 +691,7 @@ Friend Class WriterWrapper
         Catch ex As Exception
             Return New ConnectionResult With _
            {
-           .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+           .ResultType = ResultType.Failed,
            .ErrorDescription = ex.Message
            }
         End Try
@@ -703,7 +707,7 @@ Friend Class WriterWrapper
         If IsValid = False Then
             Return New Result With _
             {
-                .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+                .ResultType = ResultType.Failed,
                 .ErrorDescription = ERROR_WRITER_MISSING
             }
         End If
@@ -713,7 +717,7 @@ Friend Class WriterWrapper
             If IsLibraryModelWriter = False Then
                 Return New Result With _
                 {
-                    .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+                    .ResultType = ResultType.Failed,
                     .ErrorDescription = ERROR_WRITER_NOT_LIBRARY_MODEL_WRITER
                 }
             End If
@@ -721,7 +725,7 @@ Friend Class WriterWrapper
         Catch ex As Exception
             Return New Result With _
             {
-            .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+            .ResultType = ResultType.Failed,
             .ErrorDescription = ex.Message
             }
         End Try
@@ -736,7 +740,7 @@ Friend Class WriterWrapper
         If IsValid = False Then
             Return New Result With _
             {
-                .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+                .ResultType = ResultType.Failed,
                 .ErrorDescription = ERROR_WRITER_MISSING
             }
         End If
@@ -745,7 +749,7 @@ Friend Class WriterWrapper
             If IsProjectModelWriter = False Then
                 Return New Result With _
                 {
-                    .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+                    .ResultType = ResultType.Failed,
                     .ErrorDescription = ERROR_WRITER_NOT_PROJECT_MODEL_WRITER
                 }
             End If
@@ -753,7 +757,7 @@ Friend Class WriterWrapper
         Catch ex As Exception
             Return New Result With _
             {
-            .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+            .ResultType = ResultType.Failed,
             .ErrorDescription = ex.Message
             }
         End Try
@@ -767,7 +771,7 @@ Friend Class WriterWrapper
         If IsValid = False Then
             Return New Result With _
             {
-                .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+                .ResultType = ResultType.Failed,
                 .ErrorDescription = ERROR_WRITER_MISSING
             }
         End If
@@ -777,7 +781,7 @@ Friend Class WriterWrapper
         Catch ex As Exception
             Return New Result With _
            {
-           .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+           .ResultType = ResultType.Failed,
            .ErrorDescription = ex.Message
            }
         End Try
@@ -792,7 +796,7 @@ Friend Class WriterWrapper
         If IsValid = False Then
             Return New Result With _
             {
-                .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+                .ResultType = ResultType.Failed,
                 .ErrorDescription = ERROR_WRITER_MISSING
             }
         End If
@@ -802,7 +806,7 @@ Friend Class WriterWrapper
         Catch ex As Exception
             Return New Result With _
            {
-           .ResultType = ResultType.ERROR_LOGIC_VALIDATION,
+           .ResultType = ResultType.Failed,
            .ErrorDescription = ex.Message
            }
         End Try

@@ -33,6 +33,7 @@ Public Class CommonType
         SelectOption = 3
         FreeText = 4
         DateCalendar = 5
+        PriceAt = 6
 
     End Enum
 

@@ -22,7 +22,7 @@ Partial Public Class ProjectQuery
 
             For Each voComponent In voComponents
 
-                Dim vOrig = (From re In ComponentProductionLetters Where re.Component_ID = voComponent.ComponentID)
+                Dim vOrig = (From re In ComponentProductionLetters Where re.Maararivi_ID = voComponent.ComponentID)
                 If vOrig.Count > 0 Then
 
                     'Schedules

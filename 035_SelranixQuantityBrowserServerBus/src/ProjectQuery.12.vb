@@ -16,7 +16,7 @@ Partial Public Class ProjectQuery
         ' With no rows, every resource keeps the values it came in with.
         If otmpdata.Count > 0 Then
             For Each resource As ResourceDetailed In voResources
-                Dim oAdd = otmpdata.Where(Function(c) c.BuildingElementComponentCostClass_ID = resource.ResourceID AndAlso c.NimikkeistoTyyppi = 1).Select(Function(c) c)
+                Dim oAdd = otmpdata.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi = 1).Select(Function(c) c)
                 If oAdd.Count > 0 Then
 
                     ' Codes are de-duplicated before joining. For example, rows with codes A, B, A
@@ -52,7 +52,7 @@ Partial Public Class ProjectQuery
 
                 ' This runs even when no schedule rows matched. Procurement and budget links are
                 ' filled independently of schedule links.
-                Dim oFirst = otmpdata.Where(Function(c) c.BuildingElementComponentCostClass_ID = resource.ResourceID AndAlso c.NimikkeistoTyyppi <> 1)
+                Dim oFirst = otmpdata.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi <> 1)
 
                 If oFirst.Count > 0 Then
 

@@ -65,7 +65,7 @@ Partial Public Class ProjectQuery
             End Using
 
             ' Only the Muokkaus level grants editing. Any other level leaves CanEdit False.
-            If oProjectRightLevel = enuOGuuRight.Muokkaus Then
+            If oProjectRightLevel = TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE Then
                 ReturnProjectInfo.CanEdit = True
             End If
 

@@ -14,7 +14,7 @@ Partial Public Class ProjectQuery
   Public Function ReturnQBrowserProjectOwner(ProjectID As Integer) As String
 
     Dim vtulos = From ow In _ObjectContext.Asiakaskenttas
-                   Where ow.Projekti_ID = ProjectID AndAlso ow.Tunnus = MfgCoreEnums.enuAKPROJQBrowserOwner
+                   Where ow.Projekti_ID = ProjectID AndAlso ow.Tunnus = Bus.Common.TCMCommonType.CustomerFieldType.QBrowserProjectOwner
                  Select ow.ArvoS
 
     ' Returns Nothing when the project has no owner row; if several rows match, one of them is

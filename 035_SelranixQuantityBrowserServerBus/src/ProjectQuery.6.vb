@@ -121,7 +121,7 @@ Partial Public Class ProjectQuery : Implements IDisposable
                         ' past the ninth give 10 and up. Both go to Case Else and are added to
                         ' LaborCostClassOther. For example, the class at position 0 in
                         ' PCCLcache fills LaborCostClass1.
-                        cost_class_index = PCCLcache.IndexOf(PCCLcache.Where(Function(c As ProjectCostClass) c.CostClassCode = be_ccp.CostClassCode).FirstOrDefault) + 1
+                        cost_class_index = PCCLcache.IndexOf(PCCLcache.Where(Function(c As ProjectCostClass) c.Code = be_ccp.CostClassCode).FirstOrDefault) + 1
                         '0 means no cost class for this labor cost class
                         Select Case cost_class_index
                             Case 1 : be.LaborCostClass1 = be_ccp.TotalPriceIncSoc

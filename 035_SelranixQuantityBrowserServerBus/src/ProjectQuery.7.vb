@@ -12,7 +12,7 @@ Partial Public Class ProjectQuery
             For Each aobj In voBuildingElements
                 ' The lambdas below use this local copy rather than the loop variable.
                 Dim loObject = aobj
-                Dim loScheduleQueryResult = loQueyResult.Where(Function(lc) lc.Id_BuildingElement = loObject.BuildingElement.RecID)
+                Dim loScheduleQueryResult = loQueyResult.Where(Function(lc) lc.Rakenne_ID = loObject.BuildingElementID)
                 If loScheduleQueryResult.Count > 0 Then
                     ' Rows with type 1 fill the schedule fields, type 2 the procurement fields and
                     ' type 3 the budget fields.
@@ -71,7 +71,7 @@ Partial Public Class ProjectQuery
         If loResult.Count > 0 Then
             For Each aobj In voBuildingElements
                 Dim loObject = aobj
-                Dim lnDetails = loResult.Where(Function(lc) lc.Id_Element = loObject.BuildingElement.RecID)
+                Dim lnDetails = loResult.Where(Function(lc) lc.Rakenne_ID = loObject.BuildingElementID)
                 Dim loCodes = lnDetails.Select(Function(s) s.Tila)
                 ' Unlike the codes above, this joins with "; " and keeps duplicates. An element
                 ' with no rows gets an empty string.
@@ -85,7 +85,7 @@ Partial Public Class ProjectQuery
         If loResult.Count > 0 Then
             For Each aobj In voComponents
                 Dim loObject = aobj
-                Dim lnDetails = loResult.Where(Function(lc) lc.Id_Component = loObject.Component.RecID)
+                Dim lnDetails = loResult.Where(Function(lc) lc.Maararivi_ID = loObject.ComponentID)
                 Dim loCodes = lnDetails.Select(Function(s) s.Tila)
                 loObject.SpaceCode = String.Join("; ", loCodes)
             Next
@@ -98,7 +98,7 @@ Partial Public Class ProjectQuery
         If loResult.Count > 0 Then
             For Each aobj In voResources
                 Dim loObject = aobj
-                Dim lnDetails = loResult.Where(Function(lc) lc.Id_Component = loObject.Component.RecID)
+                Dim lnDetails = loResult.Where(Function(lc) lc.Maararivi_ID = loObject.Component_ID)
                 Dim loCodes = lnDetails.Select(Function(s) s.Tila)
                 loObject.SpaceCode = String.Join("; ", loCodes)
             Next

@@ -84,7 +84,7 @@ Partial Public Class ProjectQuery
                     For Each costClassTotal In (From clpp In costClassPriceResults Where clpp.ClassCode = co.ClassCode AndAlso clpp.Code = co.Code Select clpp.CostClassCode, clpp.TotalPriceIncSoc)
                         Dim colIndex As Integer
                         Dim cCItem As ProjectCostClass
-                        cCItem = (From cc As ProjectCostClass In laborCostClass Where cc.CostClassCode = costClassTotal.CostClassCode).FirstOrDefault
+                        cCItem = (From cc As ProjectCostClass In laborCostClass Where cc.Code = costClassTotal.CostClassCode).FirstOrDefault
 
                         ' Column order follows the list from the cost class lookup. A code not in
                         ' that list makes IndexOf return -1, so colIndex is 0 and the price goes

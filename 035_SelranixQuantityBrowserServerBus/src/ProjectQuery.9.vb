@@ -125,7 +125,7 @@ Partial Public Class ProjectQuery
 
                     For Each element In costRows
 
-                        Dim projectCostclass = (From p In projectCostclasses Where p.CostClass_ID = element.CostClassCode).FirstOrDefault
+                        Dim projectCostclass = (From p In projectCostclasses Where p.Code = element.CostClassCode).FirstOrDefault
                         ' The column follows the class's position in projectCostclasses, so the
                         ' list's order decides the mapping. A code not in the list gives IndexOf
                         ' -1, so index 0, which lands in the Other column with every class past

@@ -62,7 +62,7 @@ Partial Public Class ServerReaderQuery
             loCostGroupList = (From cc In loBCContext.CostClass1 Where cc.ProjectID = projectID Order By cc.Tunnus Select New TC.Library.CostGroup With {.Code = cc.Tunnus, _
                                                 .Name = cc.Selite, _
                                                 .EmployerExpensePercent = cc.SosiaaliKuluPros, _
-                                                .Time = Convert.ToBoolean(cc.TyoKasittely)}).ToList
+                                                .Time = cc.TyoKasittely <> 0}).ToList
         End Using
 
         Return loCostGroupList
@@ -261,6 +261,55 @@ Partial Public Class ServerReaderQuery
 
     End Function
 
+    ''' <summary>
+    ''' The resources of one procurement letter, summed per resource over the letter's cost items, with
+    ''' the sales lot (unit and net content) of the resource: 30 m2 of a resource sold in 10 m2 packs
+    ''' gives sales quantity 3 and a sales price of 10 unit prices.
+    ''' </summary>
+    Private Function ReturnProcurementTaskResourceList(ByVal projectID As Integer, ByVal projectLetterLibraryID As Integer, ByVal letterCode As String) As List(Of ProcurementTaskResource)
+
+        Dim loProcurementTaskResourceList As List(Of ProcurementTaskResource) = New List(Of ProcurementTaskResource)
+
+        Using loBCContext As TMD.TCMBudgetEntities = New TMD.TCMBudgetEntities(_DataDB.SourceProperties.EntityConnectionString("TCMBudgetModel"))
+
+            Dim loQuantities = (From QS In loBCContext.QResourceCostItems
+                                Join P In loBCContext.Resource1 On QS.Resource_ID Equals P.ResourceID
+                                Where QS.ProjektiLitteraNimikkeisto_ID = projectLetterLibraryID And QS.LetterCode = letterCode
+                                Order By QS.ResourceNumber
+                                Group By QS.Resource_ID, P.ComponentID Into g = Group
+                                Select g, Quantity = (Aggregate dt In g Into Sum(CDbl(dt.QS.Quantity)))).ToList
+
+            For Each item In loQuantities
+
+                Dim loProcurementTaskResource As New ProcurementTaskResource
+                Dim loQS = item.g.FirstOrDefault
+
+                loProcurementTaskResource.LetterCode = letterCode
+                loProcurementTaskResource.ResourceID = loQS.QS.Resource_ID.Value
+                loProcurementTaskResource.ComponentID = loQS.P.ComponentID
+                loProcurementTaskResource.Code = loQS.QS.ResourceNumber
+                loProcurementTaskResource.Name = loQS.QS.Name
+                loProcurementTaskResource.Unit = loQS.QS.Unit
+                loProcurementTaskResource.Quantity = item.Quantity
+                loProcurementTaskResource.CostPerUnit = If(loQS.QS.PricePerUnit.HasValue, loQS.QS.PricePerUnit.Value, 0)
+
+                Dim lnSalesContent As Double = If(loQS.P.MyyntiEranNettoSisalto.HasValue, loQS.P.MyyntiEranNettoSisalto.Value, 0)
+                If lnSalesContent > 0 Then
+                    loProcurementTaskResource.SalesQuantity = item.Quantity / lnSalesContent
+                    loProcurementTaskResource.SalesUnit = loQS.P.MyyntiEranYksikko
+                    loProcurementTaskResource.SalesCostPerUnit = loProcurementTaskResource.CostPerUnit * lnSalesContent
+                End If
+
+                loProcurementTaskResourceList.Add(loProcurementTaskResource)
+
+            Next
+
+        End Using
+
+        Return loProcurementTaskResourceList
+
+    End Function
+
     Public Function ReturnProcurementTaskList(ByVal projectID As Integer, ByVal projectLetterLibraryID As Integer) As List(Of TPROJ.ProcurementTask)
 
         Dim loProcurementTaskList As List(Of TPROJ.ProcurementTask) = New List(Of TPROJ.ProcurementTask)
@@ -282,7 +331,7 @@ Partial Public Class ServerReaderQuery
             ' PrecursivePlan row; letters with neither are left out. When QuantityLocked is
             ' set, detail level 1 takes ComponentQuantity and any other level takes
             ' ResourceQuantity; otherwise the letter's own LetterQuantity is used.
-            Dim loProcurementLetterList2 = (From L In loBCContext.QProcurementLetters Where L.ProjektiLitteraNimikkeisto_ID = projectLetterLibraryID And (loUsedLetterCodeList.Contains(L.Code) Or loUsedLetterIdList.Contains(L.Letter_ID)) Order By L.Code Select New ProcurementLetter With {.LetterID = L.Letter_ID, .Code = L.Code, .Name = L.Name, .Unit = L.Unit, .Memo = L.Muistio, .PreliminaryPlanTotalSum = L.PrecursivePlanTotalSum, .ProcurementType_ID = L.ProcurementType_ID, .KuaTotalSum = L.KuaTotalPrice, .Quantity = If(Convert.ToBoolean(L.QuantityLocked), If(loDetailLevel = 1, L.ComponentQuantity, L.ResourceQuantity), L.LetterQuantity), .DetailLevel = L.DetailLevel, .StartDate = L.StartDate, .EndDate = L.EndDate}).ToList
+            Dim loProcurementLetterList2 = (From L In loBCContext.QProcurementLetters Where L.ProjektiLitteraNimikkeisto_ID = projectLetterLibraryID And (loUsedLetterCodeList.Contains(L.Code) Or loUsedLetterIdList.Contains(L.Letter_ID)) Order By L.Code Select New ProcurementLetter With {.LetterID = L.Letter_ID, .Code = L.Code, .Name = L.Name, .Unit = L.Unit, .Memo = L.Muistio, .PreliminaryPlanTotalSum = L.PrecursivePlanTotalSum, .ProcurementType_ID = L.ProcurementType_ID, .KuaTotalSum = L.KuaTotalPrice, .Quantity = If(L.QuantityLocked <> 0, If(loDetailLevel = 1, L.ComponentQuantity, L.ResourceQuantity), L.LetterQuantity), .DetailLevel = L.DetailLevel, .StartDate = L.StartDate, .EndDate = L.EndDate}).ToList
             ' Procurement types are loaded once per library, so the type lookup for each task
             ' runs in memory without a query per task.
             Dim loProcureTypeList = (From T In loBCContext.ProcurementTypes Where T.ProjektiLitteraNimikkeisto_ID = projectLetterLibraryID Select New With {.ProcurementType_ID = T.ProcurementType_ID, .Code = T.Code}).ToList
@@ -311,11 +360,11 @@ Partial Public Class ServerReaderQuery
                 lloProcurementTask.UnitDefinition = New TLIB.UnitDefinition(loQS.Unit)
 
                 lloProcurementTask.EstimatedPrice = New TLIB.TotalCost
-                lloProcurementTask.EstimatedPrice.TotalCost = loQS.KuaTotalSum
+                lloProcurementTask.EstimatedPrice.Total_Cost = loQS.KuaTotalSum
 
 
                 lloProcurementTask.PlannedPrice = New TLIB.TotalCost
-                lloProcurementTask.PlannedPrice.TotalCost = loQS.PreliminaryPlanTotalSum
+                lloProcurementTask.PlannedPrice.Total_Cost = loQS.PreliminaryPlanTotalSum
 
                 ' Construction dates are set only when the letter has them; otherwise the task
                 ' keeps its defaults.
@@ -467,7 +516,7 @@ Partial Public Class ServerReaderQuery
                     ' This is the unit price less the discount percentage, e.g. 50 with a 10 %
                     ' discount gives 50 * 90 / 100 = 45. A missing price gives 0 and a missing
                     ' discount counts as no discount. Quantity is not part of this value.
-                    lloGenericTaskAssignment.EstimatedPrice.TotalCost = If(loTechGroupingItem.ResourcePricePerUnit.HasValue, loTechGroupingItem.ResourcePricePerUnit.Value, 0) * ((100 - If(loTechGroupingItem.ResourceDiscountPercentage.HasValue, loTechGroupingItem.ResourceDiscountPercentage.Value, 0)) / 100)
+                    lloGenericTaskAssignment.EstimatedPrice.Total_Cost = If(loTechGroupingItem.ResourcePricePerUnit.HasValue, loTechGroupingItem.ResourcePricePerUnit.Value, 0) * ((100 - If(loTechGroupingItem.ResourceDiscountPercentage.HasValue, loTechGroupingItem.ResourceDiscountPercentage.Value, 0)) / 100)
                     ' Only DetailLevel 2 sets this flag to 1; a null or any other level gives
                     ' 0.
                     lloGenericTaskAssignment.ProcurementInItemLevel = If(loTechGroupingItem.DetailLevel.HasValue AndAlso loTechGroupingItem.DetailLevel.Value = 2, 1, 0)
@@ -522,12 +571,12 @@ Partial Public Class ServerReaderQuery
 
             Dim loCostClassList As List(Of ProjectCostClass) = Nothing
 
-            Dim loLetterList = (From L In loBCContext.QBudgetLetters Where L.ProjektiLitteraNimikkeisto_ID = projectLetterLibraryID Order By L.Code Select New BudgetLetter With {.LetterID = L.Letter_ID, .Code = L.Code, .Name = L.Name, .Unit = L.Unit, .Memo = L.Muistio, .Quantity = If(Convert.ToBoolean(L.QuantityLocked), If(loDetailLevel = 1, L.ComponentQuantity, L.ResourceQuantity), L.LetterQuantity)}).ToList
+            Dim loLetterList = (From L In loBCContext.QBudgetLetters Where L.ProjektiLitteraNimikkeisto_ID = projectLetterLibraryID Order By L.Code Select New BudgetLetter With {.LetterID = L.Letter_ID, .Code = L.Code, .Name = L.Name, .Unit = L.Unit, .Memo = L.Muistio, .Quantity = If(L.QuantityLocked <> 0, If(loDetailLevel = 1, L.ComponentQuantity, L.ResourceQuantity), L.LetterQuantity)}).ToList
             Dim loLetterByCostClassList = (From CC In loBCContext.QBudgetLetterByCostClasses Where CC.ProjektiLitteraNimikkeisto_ID = projectLetterLibraryID Select CC).ToList
 
             ' Only cost classes with TyoKasittely set are loaded. For any other class the
             ' lookup below returns Nothing, and its hours are never added.
-            loCostClassList = (From cc In loBCContext.CostClass1 Where cc.ProjectID = projectID And Convert.ToBoolean(cc.TyoKasittely) = True Order By cc.Tunnus Select New ProjectCostClass With {.Code = cc.Tunnus, .Definition = cc.Selite, .SocExpPercent = cc.SosiaaliKuluPros, .UseHours = Convert.ToBoolean(cc.TyoKasittely)}).ToList
+            loCostClassList = (From cc In loBCContext.CostClass1 Where cc.ProjectID = projectID And cc.TyoKasittely <> 0 Order By cc.Tunnus Select New ProjectCostClass With {.Code = cc.Tunnus, .Definition = cc.Selite, .SocExpPercent = cc.SosiaaliKuluPros, .UseHours = cc.TyoKasittely <> 0}).ToList
 
             For Each loQS In loLetterList
 

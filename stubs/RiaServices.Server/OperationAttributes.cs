@@ -1,0 +1,30 @@
+// Stand-in for WCF RIA Services (System.ServiceModel.DomainServices.Server): the attributes that mark a
+// domain service method as a query, an invoke operation or the insert/update/delete method of an entity type.
+using System;
+
+namespace System.ServiceModel.DomainServices.Server
+{
+    [AttributeUsage(AttributeTargets.Method, AllowMultiple = false, Inherited = true)]
+    public sealed class QueryAttribute : Attribute
+    {
+        public bool IsComposable { get; set; }
+        public bool HasSideEffects { get; set; }
+        public bool IsDefault { get; set; }
+        public int ResultLimit { get; set; }
+    }
+
+    [AttributeUsage(AttributeTargets.Method, AllowMultiple = false, Inherited = true)]
+    public sealed class InvokeAttribute : Attribute
+    {
+        public bool HasSideEffects { get; set; }
+    }
+
+    [AttributeUsage(AttributeTargets.Method, AllowMultiple = false, Inherited = true)]
+    public sealed class InsertAttribute : Attribute { }
+
+    [AttributeUsage(AttributeTargets.Method, AllowMultiple = false, Inherited = true)]
+    public sealed class UpdateAttribute : Attribute { }
+
+    [AttributeUsage(AttributeTargets.Method, AllowMultiple = false, Inherited = true)]
+    public sealed class DeleteAttribute : Attribute { }
+}
