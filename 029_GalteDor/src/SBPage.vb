@@ -10,7 +10,7 @@ Public MustInherit Class SBPage
 
     Public proApp As GalteDor.Admin.SBWebApp
 
-    Public MustOverride Sub VirheNayta(ByRef voSBErr As GalteDor.Admin.SBWebErr)
+    Public MustOverride Sub VirheNayta(ByRef voSBErr As talnotec.Common.Web.SBWebErr)
     Public MustOverride Sub VirheNayta(ByRef voSBErr As SBErr)
     Public MustOverride Sub VirheKirjoita(ByVal vErr As Int64, ByVal vError As String)
 

@@ -13,6 +13,13 @@ Public Class SBUserControl
         SetAppIfNeeded()
     End Sub
 
+    ''' <summary>The session's UI helpers (proApp.UIS).</summary>
+    Protected ReadOnly Property UIS() As GalteDor.Admin.SBWebUIMain
+        Get
+            Return proApp.UIS
+        End Get
+    End Property
+
     Public Sub SetAppIfNeeded()
         If IsNothing(proApp) Then proApp = Admin.SBWebModule.GWebApp
     End Sub

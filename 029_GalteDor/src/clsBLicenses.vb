@@ -577,6 +577,11 @@ Public Class clsBLicenses
         enuiLinkProject = 0
         enuTCMBrowser = 1
         enuTCMProduction = 2
+        ' Other names the pages use.
+        eniTCMBrowserLicense = enuTCMBrowser
+        eniTCMProductionLicense = enuTCMProduction
+        Production = enuTCMProduction
+        ProductionPlan = enuTCMProduction
     End Enum
 
     Private Enum pnuType0CodeProgramRights1

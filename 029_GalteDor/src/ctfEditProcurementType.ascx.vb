@@ -16,7 +16,7 @@ Public Class ctfEditProcurementType
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' priParams must be loaded before FillInformation and the save path read it.
-        LoadParameters(clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProcurementType)
+        LoadParameters(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProcurementType)
         ' Filled only on first load so that a postback keeps what the user typed.
         If Not IsPostBack Then
             Dim result As SBFunctionErrorResult = FillInformation()
@@ -51,7 +51,7 @@ Public Class ctfEditProcurementType
                         lblHeading2.Text = String.Format(GetLocalResourceObject("VIE00002").ToString(), libTitle)
                     Case SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationUpdate
                         Dim code As String
-                        code = (From ed In ctx.YleProcurementType Where ed.YleProcurementType_ID = priParams.EditGuidID Select ed.Code).FirstOrDefault
+                        code = (From ed In ctx.YleProcurementType Where ed.YleProcurementType_ID = priParams.EditGuidID Select ProcurementCode = ed.Code).FirstOrDefault
                         ' If the edited row is not found, the heading and code box keep their
                         ' markup defaults.
                         If Not IsNothing(code) Then
@@ -99,9 +99,9 @@ Public Class ctfEditProcurementType
 
         page.SelectedProcurementLibraryID = priParams.ProductionLibraryID
         ' The list page is given the same library before loading, so it reopens on that library.
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuKontrolliLomakeTyyppi.eniProcurementType, page, 0)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniProcurementType, page, 0)
 
-        proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniProcurementType)
+        proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniProcurementType)
     End Sub
 
     Private Sub cmdSave_Click(ByVal sender As Object, ByVal e As EventArgs) Handles cmdSave.Click

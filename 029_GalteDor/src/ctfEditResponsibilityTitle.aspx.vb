@@ -48,7 +48,7 @@ Public Class ctfEditResponsibilityTitle
                         lblHeading2.Text = String.Format(Me.GetLocalResourceObject("VIE00002").ToString(), header)
                     Case Admin.SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationUpdate
                         Dim code As String = (From ed In entities.YleResponsibilityTitle
-                                            Where ed.YleResponsibilityTitle_ID = [priParams].EditGuidID Select ed.Code).FirstOrDefault()
+                                            Where ed.YleResponsibilityTitle_ID = [priParams].EditGuidID Select TitleCode = ed.Code).FirstOrDefault()
 
                         ' If the edited code is not found, the heading stays unset and the text
                         ' box stays empty.

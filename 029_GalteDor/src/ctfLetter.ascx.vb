@@ -258,7 +258,7 @@ Public Class ctfLetter
         tsParametrit.ProductionLibraryID = vLibraryID
 
         proApp.UIS.puCTFParameters.ParametriSivuAseta(tcmPageCode.YleLetter, tsParametrit, 0)
-        proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionLetter)
+        proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionLetter)
     End Sub
     Private Sub Add(ByVal vLibraryID As Integer)
         Dim tsParametrit As New clsUIEditProductionLetter
@@ -270,7 +270,7 @@ Public Class ctfLetter
         tsParametrit.ProductionLibraryID = vLibraryID
 
         proApp.UIS.puCTFParameters.ParametriSivuAseta(tcmPageCode.YleLetter, tsParametrit, 0)
-        proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionLetter)
+        proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionLetter)
     End Sub
     Private Function Delete(ByVal vID As Integer) As SBFunctionErrorResult
         Dim lResult As New SBFunctionErrorResult

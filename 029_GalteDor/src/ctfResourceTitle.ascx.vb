@@ -26,7 +26,7 @@ Partial Public Class ctfResourceTitle
     Protected Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         ' This runs on every load, including postbacks, so priParams is available to the event
         ' handlers.
-        LoadParameters(clsBtyypit.enuKontrolliLomakeTyyppi.eniScheduleResource)
+        LoadParameters(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniScheduleResource)
         If Not IsPostBack Then
             Dim ler As SBFunctionErrorResult
 
@@ -180,7 +180,7 @@ Partial Public Class ctfResourceTitle
         uiParam.ProductionLibraryID = vLibraryID
 
         proApp.UIS.puCTFParameters.ParametriSivuAseta(72, uiParam, 0)
-        proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleResource)
+        proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleResource)
     End Sub
 
     Private Sub Add(vLibraryID As Integer)
@@ -189,7 +189,7 @@ Partial Public Class ctfResourceTitle
         uiParam.ProductionLibraryID = vLibraryID
         proApp.UIS.puCTFParameters.ParametriSivuAseta(72, uiParam, 0)
 
-        proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleResource)
+        proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleResource)
     End Sub
 
 

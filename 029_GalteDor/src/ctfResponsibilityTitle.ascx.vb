@@ -25,7 +25,7 @@ Public Class ctfResponsibilityTitle
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Parameters are loaded on every request, before FillInformation reads priParams.
-        Me.LoadParameters(clsBtyypit.enuKontrolliLomakeTyyppi.eniResponsibilityTitle)
+        Me.LoadParameters(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniResponsibilityTitle)
         If Not IsPostBack Then
             Dim vResult = Me.FillInformation(True)
             If vResult.HasError Then
@@ -161,13 +161,13 @@ Public Class ctfResponsibilityTitle
         Dim r As New clsUIEditResponsibilityTitle With {.EditState = Admin.SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationUpdate,
                                                     .EditGuidID = vID, .ProductionLibraryID = vLibraryID}
         proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditResponsibilityTitle, r, 0)
-        proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditResponsibilityTitle)
+        proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditResponsibilityTitle)
     End Sub
 
     Private Sub Add(vLibraryID As Integer)
         Dim r As New clsUIEditResponsibilityTitle With {.EditState = Admin.SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationInsert, .ProductionLibraryID = vLibraryID}
         proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditResponsibilityTitle, r, 0)
-        proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditResponsibilityTitle)
+        proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditResponsibilityTitle)
     End Sub
 
     Private Function Delete(ByVal vID As Guid) As SBFunctionErrorResult

@@ -23,7 +23,7 @@ Partial Class ctfRule
     End Class
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        LoadParameters(clsBtyypit.enuKontrolliLomakeTyyppi.eniProductionRuleLibrary)
+        LoadParameters(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniProductionRuleLibrary)
         ' Headings and the data bind run on the first load only. After a delete, the grid is
         ' rebound by DeleteRule instead.
         If Not IsPostBack Then
@@ -139,8 +139,8 @@ Partial Class ctfRule
         End If
 
         If lEntityType <> 0 Then
-            proApp.UIS.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuCTyyppi.enCEditProductionRuleLibrary, objUnitParam, 0)
-            proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionRuleLibrary)
+            proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuCTyyppi.enCEditProductionRuleLibrary, objUnitParam, 0)
+            proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionRuleLibrary)
         End If
     End Sub
 
@@ -149,8 +149,8 @@ Partial Class ctfRule
 
         objUnitParam.ProductionLibraryType = priParams.ProductionLibraryType
         objUnitParam.RuleID = vRuleID
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuCTyyppi.enCProductionRuleRows, objUnitParam, 0)
-        proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniProductionRuleRows)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuCTyyppi.enCProductionRuleRows, objUnitParam, 0)
+        proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniProductionRuleRows)
     End Sub
 
     Private Function DeleteRule(ByVal vID As Integer) As SBFunctionErrorResult

@@ -138,10 +138,10 @@ Public Class ctfRuleRows
                                          Where _
                                          rule.ID = priParams.RuleID _
                                          Select _
-                                         .YleNimikkeisto_ID = yl.YleNimikkeisto_ID _
-                                         , .YleLitteraNimikkeisto_ID = yl.ID _
-                                         , .LetterLibraryDefinition = yl.Selite _
-                                         , .RuleDefinition = rule.Selite _
+                                         YleNimikkeisto_ID = yl.YleNimikkeisto_ID _
+                                         , YleLitteraNimikkeisto_ID = yl.ID _
+                                         , LetterLibraryDefinition = yl.Selite _
+                                         , RuleDefinition = rule.Selite _
                                          ).FirstOrDefault
 
                     If Not IsNothing(voQueryRule) Then

@@ -51,7 +51,7 @@ Public Class ctfShiftHours
             Dim lresReturnValue As SBFunctionResult(Of Double)
             lresReturnValue = Admin.ciSettings.ReturnNumberSettingValue("TCMTuotanto", "ShiftHours", 0, lobjConnection)
             If lresReturnValue.HasError(ReturnValue.SBErr) Then Return ReturnValue
-            txtLength.Text = SBFormat.BusToUi_Dbl(lresReturnValue.ReturnValue)
+            txtLength.Text = SBFormat.BusToUi_Dbl(lresReturnValue.ReturnValue, 2, True)
 
         End Using
 

@@ -123,7 +123,7 @@ Partial Class ctfQMUpdateProjectCalculations
         Dim loResultCalculations As SBFunctionResult(Of dsProject.AlaKohdeDataTable)
 
         ' The project ID is converted to an integer before the lookup.
-        loResultCalculations = clsBProject.ReturnCalculationsByProjectIDDT(voConnection, SBFormat.RecoToBus_Int(priParametrisivu.Project_ID))
+        loResultCalculations = selranix.common.clsBProject.ReturnCalculationsByProjectIDDT(voConnection, SBFormat.RecoToBus_Int(priParametrisivu.Project_ID))
         If Not loResultCalculations.HasError Then
             loCalculationData = loResultCalculations.ReturnValue
             dgProjectCalculations.DataSource = loCalculationData
@@ -223,7 +223,7 @@ Partial Class ctfQMUpdateProjectCalculations
 
             liResult = talnotec.db.SBDB.OpenConnection(loConnection, proApp.DB.ReturnConnectionString())
             If Not liResult.HasError Then
-                loResult2 = clsBProject.DeleteProjectCalculation(loConnection, vID)
+                loResult2 = selranix.common.clsBProject.DeleteProjectCalculation(loConnection, vID)
                 If loResult2.HasError Then
                     loResult.SBErr.SetError(loResult2.SBErr)
                 End If

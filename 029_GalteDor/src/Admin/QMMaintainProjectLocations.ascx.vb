@@ -162,7 +162,7 @@ Public Class ctfQMMaintainProjectLocations
         Dim loRes As New SBFunctionErrorResult
         Dim loFRes As SBFunctionResult(Of dsProject.SijaintiDataTable)
 
-        loFRes = clsBProject.ReturnLocationByIDDT(voConnection, SBFormat.RecoToBus_Int(priParametrisivu.Sub_ID))
+        loFRes = selranix.common.clsBProject.ReturnLocationByIDDT(voConnection, SBFormat.RecoToBus_Int(priParametrisivu.Sub_ID))
 
         If Not loFRes.HasError Then
             If loFRes.ReturnValue.Rows.Count = 1 Then
@@ -220,7 +220,7 @@ Public Class ctfQMMaintainProjectLocations
                     If loRes.ReturnValue Then
                         Select Case priParametrisivu.EditointiTila
                             Case clsBtyypit.pnuEditointiTila.pniEditointiTilaLisays
-                                Dim loFRes1 As SBFunctionResult(Of Int64) = clsBProject.AddProjectLocation(ppConnection, _
+                                Dim loFRes1 As SBFunctionResult(Of Int64) = selranix.common.clsBProject.AddProjectLocation(ppConnection, _
                                                                 vCode, vDesc, vProjekti_ID)
                                 If loFRes1.HasError Then
                                     loRes.SBErr.SetError(loFRes1.SBErr)
@@ -246,11 +246,11 @@ Public Class ctfQMMaintainProjectLocations
                                     ' transaction. If either update fails, both are rolled back,
                                     ' so the code never differs between the location and the
                                     ' places that use it.
-                                    Dim loFRes1 As SBFunctionErrorResult = clsBProject.UpdateProjectLocation(loConn, loTrans, vID, vCode, vDesc)
+                                    Dim loFRes1 As SBFunctionErrorResult = selranix.common.clsBProject.UpdateProjectLocation(loConn, loTrans, vID, vCode, vDesc)
 
                                     If Not loFRes1.HasError Then
                                         If vbUpdateOtherLocationDetails Then
-                                            Dim loFRes2 As SBFunctionErrorResult = clsBProject.UpdateLocationCodeToOther(loConn, loTrans, _
+                                            Dim loFRes2 As SBFunctionErrorResult = selranix.common.clsBProject.UpdateLocationCodeToOther(loConn, loTrans, _
                                                                                                                          vProjekti_ID, _
                                                                                                                          vOriginalCode, _
                                                                                                                          vCode)
@@ -299,13 +299,13 @@ Public Class ctfQMMaintainProjectLocations
                 loConn = ppConnection
                 loTrans = ppConnection.BeginTransaction
 
-                Dim loFRes As SBFunctionErrorResult = clsBProject.UpdateProjectLocation(loConn, loTrans, vID, vCode, vDesc)
+                Dim loFRes As SBFunctionErrorResult = selranix.common.clsBProject.UpdateProjectLocation(loConn, loTrans, vID, vCode, vDesc)
 
                 If Not loFRes.HasError Then
                     ' No usage check is repeated here. The rename of usages relies on the check
                     ' made when Save first asked for confirmation, and it always uses
                     ' priParametrisivu.OriginalCode.
-                    Dim loFRes1 As SBFunctionErrorResult = clsBProject.UpdateLocationCodeToOther(loConn, loTrans, _
+                    Dim loFRes1 As SBFunctionErrorResult = selranix.common.clsBProject.UpdateLocationCodeToOther(loConn, loTrans, _
                                                                                 vProjekti_ID, priParametrisivu.OriginalCode, _
                                                                                 vCode)
                     If loFRes1.HasError Then
@@ -362,7 +362,7 @@ Public Class ctfQMMaintainProjectLocations
                         locTehtavaID = priParametrisivu.Sub_ID
                 End Select
 
-                Dim loFRes As SBFunctionResult(Of Boolean) = clsBProject.IsUniqueLocationCodeForProject(voConnection, vProject_ID, vCode, locTehtavaID)
+                Dim loFRes As SBFunctionResult(Of Boolean) = selranix.common.clsBProject.IsUniqueLocationCodeForProject(voConnection, vProject_ID, vCode, locTehtavaID)
                 If Not loFRes.HasError Then
                     If loFRes.ReturnValue Then
                         loRes.ReturnValue = True
@@ -386,7 +386,7 @@ Public Class ctfQMMaintainProjectLocations
                         If vCode.ToUpper <> vOriginalCode.ToUpper Then
                             'Takaisinjuoksu, jossa tarkastetaan voidaanko koodi muuttaa.
                             If Not loRes.HasError Then
-                                Dim loFRes As SBFunctionResult(Of Boolean) = clsBProject.IsLocationCodeInUseWithProject(voConnection, _
+                                Dim loFRes As SBFunctionResult(Of Boolean) = selranix.common.clsBProject.IsLocationCodeInUseWithProject(voConnection, _
                                                                                                    vProject_ID, vOriginalCode)
 
                                 If Not loFRes.HasError Then

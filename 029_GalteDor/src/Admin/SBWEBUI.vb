@@ -44,7 +44,7 @@ Public Class SBWEBUICombo
         Return vRivi
     End Function
 
-    Public Shared Sub TaytaInputComboon(ByRef vocombo As DropDownList, ByVal vTeksti As String, ByVal vValue As String, ByVal vArvoHaetaanTekstilla As Boolean, Optional ByVal vLisaaArvoJosPuuttuuCombosta As Boolean = True)
+    Public Shared Sub TaytaInputComboon(ByRef vocombo As DropDownList, Optional ByVal vTeksti As String = "", Optional ByVal vValue As String = "", Optional ByVal vArvoHaetaanTekstilla As Boolean = False, Optional ByVal vLisaaArvoJosPuuttuuCombosta As Boolean = True)
         If vocombo.Items.Count > 0 Then
 
             ' A DropDownList allows only one selected item, so the current one is cleared before
@@ -94,7 +94,7 @@ Public Class SBWEBUICombo
     End Sub
 
     Public Shared Sub LisaaTietueComboon(ByVal vocombo As DropDownList, ByVal vTeksti As String, _
-                                         ByVal vValue As String, ByVal vIndex As Integer)
+                                         Optional ByVal vValue As String = "", Optional ByVal vIndex As Integer = -1)
 
         ' An index of -1 or past the end appends. For example, with 3 items, index 5 adds the
         ' entry at position 3.

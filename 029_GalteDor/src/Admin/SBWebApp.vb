@@ -486,7 +486,7 @@ Public Class SBWebApp
     Dim uReturn As Boolean = False
     Dim uIni As New SBWebINIReader("")
     Dim uTmp As String
-    Dim uIniDir As Object = Configuration.ConfigurationManager.AppSettings.Get("INIDir")  'Tästä data C:\TOCO\Settings\
+    Dim uIniDir As Object = System.Configuration.ConfigurationManager.AppSettings.Get("INIDir")  'Tästä data C:\TOCO\Settings\
 
     If Len(Trim(CStr(uIniDir))) = 0 Then
       uIniDir = ReturnDefaultIniDir()
@@ -723,7 +723,7 @@ Public Class SBWebApp
   End Function
 
   Public Function HelpFilePath(vHelpFile As String) As String
-    Dim uHTMLPath As String = Configuration.ConfigurationManager.AppSettings("HelpHtmlPath")  'Tähän data Help/
+    Dim uHTMLPath As String = System.Configuration.ConfigurationManager.AppSettings("HelpHtmlPath")  'Tähän data Help/
     Dim uFullPath As String
     If Len(Trim(uHTMLPath)) = 0 Then
       uHTMLPath = "Help/"

@@ -24,6 +24,7 @@ Inherits SBWebErr
       pniNTLogin = 0
       pniNTGroup = 1
       pniSQLServer = 2
+      pniNTUser = pniNTLogin
    End Enum
 
    Public Const VMY_DB_DATAREADER As String = "db_datareader"
@@ -319,7 +320,7 @@ Inherits SBWebErr
    ''' <history>
    ''' 13.02.2010 vOnlyUseIfSysAdmin lisätty.
    ''' </history>
-   Public Function ReturnMasterDBConnectionString(ByVal vDatabase As String, ByVal vAlwaysUseSystemAccount As Boolean, Optional ByVal vOnlyUseIfSysAdmin As Boolean = False) As String
+   Public Function ReturnMasterDBConnectionString(ByVal vDatabase As String, Optional ByVal vAlwaysUseSystemAccount As Boolean = False, Optional ByVal vOnlyUseIfSysAdmin As Boolean = False) As String
 
    Dim vmyUser As String
    Dim vmyPW As String
@@ -1882,7 +1883,7 @@ Inherits SBWebErr
                                                 ByVal vShowNTGroupMembers As Boolean,
                                                 ByVal vOtaSysAdminKayttajatMukaan As Boolean,
                                                 ByVal vDBMasterUser As String,
-                                                ByVal vDB As String) As SBFunctionResult(Of dsLogins)
+                                                Optional ByVal vDB As String = "") As SBFunctionResult(Of dsLogins)
 
       ReturnSQLServerLogins = New SBFunctionResult(Of dsLogins)
       Dim vmyDs As New dsLogins

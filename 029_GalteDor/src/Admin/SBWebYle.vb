@@ -2,6 +2,7 @@ Imports System.Web.UI
 
 Namespace Admin
 Public Class SBWebYle
+    Inherits talnotec.Common.Bus.SBFormat
 
     <DebuggerStepThrough()>
     Public Shared Function YLEReturnPhysicalDir(ByVal vPath As String) As String
@@ -192,7 +193,7 @@ Public Class SBWebYle
         Return intTrueFalse
     End Function
 
-    Public Shared Function YLEFormatSQLN(ByVal vNumero As Object, ByVal vTyyppi As Integer, Optional ByVal vFormat As String = Nothing, Optional ByVal vKasitteleMiinusYksiNullina As Boolean = False) As String
+    Public Shared Function YLEFormatSQLN(ByVal vNumero As Object, Optional ByVal vTyyppi As Integer = VariantType.Integer, Optional ByVal vFormat As String = Nothing, Optional ByVal vKasitteleMiinusYksiNullina As Boolean = False) As String
         Dim strTmp As String
 
         If Not IsNothing(vNumero) Then
@@ -311,7 +312,7 @@ Public Class SBWebYle
         Return nTmpArvo
     End Function
 
-    Public Shared Function YLEFormatN(ByVal vArvo As Object, ByVal vTyyppi As Integer, Optional ByVal vFormat As String = Nothing, Optional ByVal vTyhjanArvo As Object = 0) As Object
+    Public Shared Function YLEFormatN(ByVal vArvo As Object, Optional ByVal vTyyppi As Integer = VariantType.Integer, Optional ByVal vFormat As String = Nothing, Optional ByVal vTyhjanArvo As Object = 0) As Object
         Dim strTmp, strTeksti As String
         Dim lngErotinMerkki, lngAsc As Integer
         Dim blnOnkoErotin As Boolean
@@ -640,7 +641,7 @@ Public Class SBWebYle
 
     End Function
 
-    Public Shared Function YLEYhdistaMJ(ByVal valiM1 As String, ByVal valiM2 As String, ByVal valiErotin As String) As String
+    Public Shared Function YLEYhdistaMJ(ByVal valiM1 As String, ByVal valiM2 As String, Optional ByVal valiErotin As String = " WHERE ") As String
         Dim strTmpName As String
 
         If Len(Trim(valiM1)) Then

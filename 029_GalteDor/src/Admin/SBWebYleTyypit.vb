@@ -57,5 +57,18 @@ Public Class SBWebYleTyypit
         pniDataBaseOperationDelete
         pniDataBaseOperationGet
     End Enum
+    ''' <summary>Classification system types (YleNimikkeisto.Tyyppi), as clsBtyypit.enuNimikkeistoTyyppi.</summary>
+    Public Enum pnuLibraryTypeTypes As Short
+        pniLibraryTypeTypeNormal = clsBtyypit.enuNimikkeistoTyyppi.enuNormaali
+        pniLibraryTypeTypeEce = clsBtyypit.enuNimikkeistoTyyppi.enuRakennusosalaskelma
+    End Enum
+
+    ''' <summary>Production (letter) library types, as clsBtyypit.LetterLibraryType.</summary>
+    Public Enum pnuProductionLibrary As Short
+        enuPRODTYPE_COMMON = clsBtyypit.LetterLibraryType.Scheduling
+        enuPRODTYPE_EPISODES = clsBtyypit.LetterLibraryType.Procurement
+        enuPRODTYPE_PLANT = clsBtyypit.LetterLibraryType.Budget
+    End Enum
+
 End Class
 End Namespace

@@ -9,7 +9,7 @@ Imports selranix.common.dsLibraryType
 Namespace Admin
     Public Class clsBLibraryType
         Public SBErr As SBWebErr
-        Private proApp As SBWebApp = GalteDor.SBWebModule.GWebApp
+        Private proApp As SBWebApp = SBWebModule.GWebApp
         Private prMyClassName As String = "clsBLibraryType"
 
         Public Sub New()
@@ -408,7 +408,7 @@ Namespace Admin
             End If
         End Function
 
-        Public Function UpdateStandardCandidate(ByVal vYleNimikkeisto_ID As String, ByVal vStandardiEhdokas_Alakohde_ID) As Boolean
+        Public Function UpdateStandardCandidate(ByVal vYleNimikkeisto_ID As String, ByVal vStandardiEhdokas_Alakohde_ID As Object) As Boolean
             Dim SQLstring As String
 
             SQLstring = "UPDATE YleNimikkeisto SET "

@@ -749,7 +749,7 @@ ByVal vOldID As String) As Boolean
     End Function
 
     Public Function ReturnYleRakennustyyppiDataReader _
-    (ByVal vWhere As String, ByVal vOrderBy As String) As SqlDataReader
+    (ByVal vWhere As String, Optional ByVal vOrderBy As String = "") As SqlDataReader
 
         Dim vSQL As String
         vSQL = "SELECT * FROM YleRakennustyyppi"
@@ -806,8 +806,8 @@ ByVal vOldID As String) As Boolean
     Public Function FillYleRakennusTyyppiCombo(ByVal voCombo As DropDownList, _
                                         ByVal vOnlyChildren As Boolean, _
                                         ByVal vLisaaKaikkiValinta As Boolean, _
-                                        ByVal vKaikkiTeksti As String, _
-                                        ByVal vVainOtsikot As Boolean) As Boolean
+                                        Optional ByVal vKaikkiTeksti As String = "", _
+                                        Optional ByVal vVainOtsikot As Boolean = False) As Boolean
 
         Dim vOrderBy As String
         Dim vWhere As String

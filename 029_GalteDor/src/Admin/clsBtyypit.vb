@@ -90,6 +90,67 @@ Public Class clsBtyypit
         eniCostCategory = 78
         eniAddressArea = 79
         eniSelectLetterExportFile = 80
+        ' Older names of the same forms, as clsUILoadPage and a few pages still use them.
+        enAcceptedOffer = eniEditLibrarySection
+        enAddressArea = eniAddressArea
+        enArea = eniArea
+        enAreaGroups = eniAreaGroup
+        enAssignment = eniAssignment
+        enBackupSecurityKey = eniBackupSecurityKey
+        enBatchOperation = eniECEBatch
+        enCompanyEdit = eniEditArea
+        enCostCategory = eniCostCategory
+        enCostLibrary = eniEditLibraryType
+        enEditTenderOtherBatch = eniEditTenderOtherBatch
+        enExecution = eniCostType
+        enHPTBW = eniUserRights
+        enKeyQuantities = eniKeyQuantities
+        enLibrarySections = eniLibrarySections
+        enLibraryType = eniLibraryType
+        enManSocExpenses = eniManSocExpences
+        enOwner = eniSelectLogin
+        enProject = eniEditCostType
+        enProjectDefaultValues = eniProjectDefaultValues
+        enProjectGroupB1 = eniSelectMaintenanceInformation
+        enProjectGroupB2 = eniSelectBackUpFile
+        enProjectGroupBB = eniMaintenanceBackUp
+        enProjectGroupLE = eniSelectLetterExportFile
+        enProjectGroups = eniProjectGroup
+        enProjectReferences = eniEditStandardCandidate
+        enQMMaintainCalculations = eniQMMaintainProjectCalculations
+        enQMMaintainProjectLocations = eniQMMaintainProjectLocations
+        enQMPBrowser = eniQMProjectBrowser
+        enQMPBrowserCalculations = eniQMUpdateProjectCalculations
+        enQMPBrowserLocations = eniQMUpdateProjectLocations
+        enQMPBrowserProperties = eniQMUpdateProjectProperties
+        enQMPBrowserUpdate = eniQMUpdateProjectBrowser
+        enQuestion = eniQuestion
+        enReportGroups = eniYleReportHeading
+        enResourceArchitectureType = eniExecutionType
+        enResourceAreaType = eniStructureTypeVariable
+        enResourceBuildingType = eniEditBuildingType
+        enResourceDefaultValues = eniResourceDefaultValues
+        enResourceFinancingType = eniFinancingType
+        enResourceProjectType = eniProjectType
+        enResourceReference = eniBuildingTypes
+        enResourceReference1 = eniEditStandardProject
+        enResourceReference2 = eniStandardProjects
+        enResourceUpdateRule = eniResourceUpdateRule
+        enSelectProject = eniSelectProject
+        enStandardCandidate = eniStandardCandidate
+        enStandardCandidateAreaPercents = eniAreaPercent
+        enTCMSettingsData = eniTCMSettings
+        enTenderOtherBatch = eniTenderOtherBatch
+        enTypeCategory = eniTypeCategory
+        enUpdateReportLines = eniUpdateProjectReportHeaders
+        eniCompanyPage = eniCompany
+        eniDRAROVOSettings = eniTCMSettings
+        eniGroups = eniGroupPage
+        eniProjectPassword = eniQMProjectPassword
+        eniQMUpdateProjectPropertiesPage = eniQMUpdateProjectProperties
+        eniQuestionForm = eniQuestion
+        eniStart = eniStartPage
+        eniProductionLibraryType = eniProductionLibrary
     End Enum
 
     Public Enum pnuSelectMaintenanceType As Short
@@ -100,6 +161,7 @@ Public Class clsBtyypit
     Public Enum enuNimikkeistoTyyppi As Short
         enuNormaali = 0
         enuRakennusosalaskelma = 1
+        enuLaskelma = enuNormaali
     End Enum
 
     ''' <summary>
@@ -191,6 +253,7 @@ Public Class clsBtyypit
         pniPROJECTNORIGHTS = 0
         pniPROJECTREAD
         pniPROJECTWRITE
+        pniDisallowFinancing = pniPROJECTWRITE
     End Enum
 
     ''' <summary>
@@ -277,6 +340,9 @@ Public Class clsBtyypit
         eniYlePanosHinnasto_OmaTunnus = 1
         eniYlePanosHinnasto_ID = 2
         eniKustannusLajiYhdistelma = 4
+        eniOwnCode = eniYlePanosHinnasto_OmaTunnus
+        eniResNo = eniYlePanosHinnasto_ID
+        eniBandResGroupType = eniKustannusLajiYhdistelma
     End Enum
 
     ''' <summary>

@@ -40,10 +40,10 @@ Public Class clsUILoadPage
     Public Sub UpdateOtherPageLataa(ByVal voSender As UserControl, ByVal viParametrisivu As clsUIParameters.clsUIParamUpdateOther)
         ' The parameters must be stored before the redirect. Response.Redirect with one argument
         ' ends the response, so no line after it in this method runs.
-        proUI.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuKontrolliLomakeTyyppi.eniTenderOtherBatch, viParametrisivu, 0)
+        proUI.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuKontrolliLomakeTyyppi.eniUpdateOther, viParametrisivu, 0)
         ' VB's & turns the enum into its numeric value, so FORM carries a number and not the
         ' member name. Renumbering the enum changes every address built here.
-        Dim vsUrl As String = "?FORM=" & clsBtyypit.enuKontrolliLomakeTyyppi.eniTenderOtherBatch
+        Dim vsUrl As String = "?FORM=" & clsBtyypit.enuKontrolliLomakeTyyppi.eniUpdateOther
         ' CODE comes after FORM in every address built here. GROUP, BACKUP, Percent and LLTYPE,
         ' where present, follow CODE.
         vsUrl = vsUrl + "&" + LomakeIDURLMuodosta()

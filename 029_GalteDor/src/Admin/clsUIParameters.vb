@@ -1085,6 +1085,8 @@ Namespace Admin
                 Cost
                 [Production]
                 Information
+                ' The general (administration) view.
+                Admin = Common
             End Enum
         End Class
 

@@ -156,7 +156,7 @@ Partial Public Class ctfCompany
             End If
         Else
             Delete = False
-            proApp.UIS.puMainForm.VirheKirjoita(-999997, talnotec.Common.Bus.SBWebLanguage.FormatLanguageString(GalteDor.Resources.Resource.VIE00351, "Organisaationimike on käytössä hankeilla. Ei voida poistaa.", "", "", ""))
+            proApp.UIS.puMainForm.VirheKirjoita(-999997, SBWebLanguage.FormatLanguageString(GalteDor.Resources.Resource.VIE00351, "Organisaationimike on käytössä hankeilla. Ei voida poistaa.", "", "", ""))
         End If
         objBB = Nothing
 

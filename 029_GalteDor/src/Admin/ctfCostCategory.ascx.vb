@@ -164,7 +164,7 @@ Partial Public Class ctfCostCategory
             End If
         Else
             Delete = False
-            proApp.UIS.puMainForm.VirheKirjoita(-999997, talnotec.Common.Bus.SBWebLanguage.FormatLanguageString(GalteDor.Resources.Resource.VIE00398, "Kalleusluokka on käytössä hankkeilla. Ei voida poistaa.", "", "", ""))
+            proApp.UIS.puMainForm.VirheKirjoita(-999997, SBWebLanguage.FormatLanguageString(GalteDor.Resources.Resource.VIE00398, "Kalleusluokka on käytössä hankkeilla. Ei voida poistaa.", "", "", ""))
         End If
         objBB = Nothing
 

@@ -18,10 +18,10 @@ Partial Public Class ctfEditStandardCandidate
         If IsNothing(ViewState("VMY_VS_PARAM_ASETETTU")) Then
             ' On the first request the page parameters come from the shared parameter store, and
             ' the marker key below makes every later postback read them from ViewState instead.
-            Me.priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniEditStandardCandidate, 0), GalteDor.clsUIParameters.clsUIEditStandardCandidate)
+            Me.priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniEditStandardCandidate, 0), clsUIParameters.clsUIEditStandardCandidate)
             ' With nothing stored for this form type, a new empty parameter object is used so the
             ' rest of the page never sees Nothing.
-            If IsNothing(Me.priParametrisivu) Then Me.priParametrisivu = New GalteDor.clsUIParameters.clsUIEditStandardCandidate
+            If IsNothing(Me.priParametrisivu) Then Me.priParametrisivu = New clsUIParameters.clsUIEditStandardCandidate
             Me.priParametrisivu.AsetaViewStateen(ViewState)
             ViewState("VMY_VS_PARAM_ASETETTU") = -1
         Else

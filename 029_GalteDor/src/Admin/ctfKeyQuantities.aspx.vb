@@ -5,7 +5,7 @@ Namespace Admin
 Public Class ctfKeyQuantities
     Inherits SBUserControl
 
-    Protected WithEvents CtlFormHeader1 As Global.GalteDor.ctlFormHeader
+    Protected WithEvents CtlFormHeader1 As Global.GalteDor.Admin.ctlFormHeader
     Protected WithEvents lblHeading2 As Global.System.Web.UI.WebControls.Label
     Protected WithEvents Label4 As Global.System.Web.UI.WebControls.Label
     Protected WithEvents lnbAddKeyQuantity As Global.System.Web.UI.WebControls.LinkButton

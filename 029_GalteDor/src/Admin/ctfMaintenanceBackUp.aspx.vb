@@ -5,7 +5,7 @@ Namespace Admin
 Partial Public Class ctfMaintenanceBackUp
     Inherits SBUserControl
 
-    Protected WithEvents CtlFormHeader1 As Global.GalteDor.ctlFormHeader
+    Protected WithEvents CtlFormHeader1 As Global.GalteDor.Admin.ctlFormHeader
     Protected WithEvents tblHeader As Global.System.Web.UI.HtmlControls.HtmlTable
     Protected WithEvents lblHeading2 As Global.System.Web.UI.WebControls.Label
     Protected WithEvents lblDone As Global.System.Web.UI.WebControls.Label

@@ -8,7 +8,7 @@ Partial Public Class ctfManSocExpences
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents CtlFormHeader1 As Global.GalteDor.ctlFormHeader
+    Protected WithEvents CtlFormHeader1 As Global.GalteDor.Admin.ctlFormHeader
 
     '''<summary>
     '''lblHeading2 control.

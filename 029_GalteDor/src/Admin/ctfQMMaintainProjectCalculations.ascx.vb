@@ -108,7 +108,7 @@ Partial Class ctfQMMaintainProjectCalculations
 
 
         If Not loReturn.HasError Then
-            loReturnResult = clsBProject.ReturnCalculationsByIDDT(voConnection, SBFormat.RecoToBus_Int(priParametrisivu.Sub_ID))
+            loReturnResult = selranix.common.clsBProject.ReturnCalculationsByIDDT(voConnection, SBFormat.RecoToBus_Int(priParametrisivu.Sub_ID))
             If Not loReturnResult.HasError Then
                 loKohteet = loReturnResult.ReturnValue
                 ' Every row overwrites the text boxes, so with several rows the last one wins.
@@ -162,12 +162,12 @@ Partial Class ctfQMMaintainProjectCalculations
                 If Not loReturn.HasError AndAlso loReturn.ReturnValue Then
                     Select Case priParametrisivu.EditointiTila
                         Case clsBtyypit.pnuEditointiTila.pniEditointiTilaLisays
-                            loReturnLong = clsBProject.AddProjectCalculation(loConnection, txtCode.Text, txtName.Text, priParametrisivu.Project_ID, txtDesc.Text, True)
+                            loReturnLong = selranix.common.clsBProject.AddProjectCalculation(loConnection, txtCode.Text, txtName.Text, priParametrisivu.Project_ID, txtDesc.Text, True)
                             If loReturnLong.HasError Then
                                 loReturn.SBErr.SetError(loReturnLong.SBErr)
                             End If
                         Case clsBtyypit.pnuEditointiTila.pniEditointiTilaMuutos
-                            loReturnEr = clsBProject.UpdateProjectCalculation(loConnection, priParametrisivu.Sub_ID, txtCode.Text, txtName.Text, txtDesc.Text, -1S)
+                            loReturnEr = selranix.common.clsBProject.UpdateProjectCalculation(loConnection, priParametrisivu.Sub_ID, txtCode.Text, txtName.Text, txtDesc.Text, -1S)
                             If loReturnEr.HasError Then
                                 loReturn.SBErr.SetError(loReturnEr.SBErr)
                             End If
@@ -210,7 +210,7 @@ Partial Class ctfQMMaintainProjectCalculations
             Else
                 lnuCalculation_ID = Nothing
             End If
-            loReturnResult = clsBProject.IsUniqueCalculationCodeForProject(voConnection, priParametrisivu.Project_ID, txtCode.Text, lnuCalculation_ID)
+            loReturnResult = selranix.common.clsBProject.IsUniqueCalculationCodeForProject(voConnection, priParametrisivu.Project_ID, txtCode.Text, lnuCalculation_ID)
             If Not loReturnResult.HasError Then
                 If Not loReturnResult.ReturnValue Then
                     loReturn.ReturnValue = False

@@ -63,7 +63,7 @@ Partial Class ctfQMProjectBrowser
     End Sub
 
     Private Sub SetUserRights()
-        If proApp.USER.DRAROVORestrictedUser Then
+        If proApp.USER.TCMRestrictedUser Then
             dgProjects.Columns(6).Visible = False
         End If
     End Sub
@@ -552,7 +552,7 @@ OngelmaSirkkeli:
                 ' MUUTEN POISTOTARKISTUS
                 If Not loErrorResult.HasError() And Not lbProtected_AskPW Then
 
-                    Dim loCanDeleteResult As talnotec.Common.Bus.SBFunctionResult(Of Boolean) = selranix.common.clsBProject.CanUserDeleteProject(loConnection, vProject_ID, proApp.USER.GalteDor, proApp.USER.DRAROVORestrictedUser(), proApp.USER.UserAndNTGroupLoginWhere())
+                    Dim loCanDeleteResult As talnotec.Common.Bus.SBFunctionResult(Of Boolean) = selranix.common.clsBProject.CanUserDeleteProject(loConnection, vProject_ID, proApp.USER.GalteDor, proApp.USER.TCMRestrictedUser(), proApp.USER.UserAndNTGroupLoginWhere())
                     If Not loCanDeleteResult.HasError() Then
                         If loCanDeleteResult.ReturnValue Then
                             lbDeletable = True
@@ -819,7 +819,7 @@ OngelmaSirkkeli:
     ''' </summary>
     Protected Function GridGetProjectAccessRight(vAccessRight As clsBtyypit.pnuProjectRights) As Boolean
         Dim lbRight As Boolean = False
-        If proApp.USER.DRAROVORestrictedUser Then
+        If proApp.USER.TCMRestrictedUser Then
             lbRight = False
         Else
             Select Case vAccessRight
@@ -867,7 +867,7 @@ OngelmaSirkkeli:
                 Dim loOpenResult As talnotec.Common.Bus.SBFunctionResult(Of Boolean) = talnotec.db.SBDB.OpenConnection(loConnection, proApp.DB.ReturnConnectionString())
                 If Not loOpenResult.HasError() Then
 
-                    Dim loHasUserAnyRightToProjectGroupResult As talnotec.Common.Bus.SBFunctionResult(Of Boolean) = selranix.common.clsBOther.HasUserAnyRightToProjectGroup(loConnection, proApp.USER.GalteDor, proApp.USER.UserAndNTGroupLoginWhere(), selranix.common.clsBTyypit.pnuProjectGroupRights.pniWrite)
+                    Dim loHasUserAnyRightToProjectGroupResult As talnotec.Common.Bus.SBFunctionResult(Of Boolean) = selranix.common.clsBOther.HasUserAnyRightToProjectGroup(loConnection, proApp.USER.GalteDor, proApp.USER.UserAndNTGroupLoginWhere(), selranix.common.clsBTyypit.pnuProjectGroupRights.enuWrite)
                     If loHasUserAnyRightToProjectGroupResult.HasError() Then
                         loFunction.SBErr.SetError(loHasUserAnyRightToProjectGroupResult.SBErr)
                     Else

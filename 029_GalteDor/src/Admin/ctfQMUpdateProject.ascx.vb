@@ -92,7 +92,7 @@ Public Class ctfQMUpdateProject
 
         Dim loRV As New SBFunctionErrorResult
 
-        Dim loPR As SBFunctionResult(Of dsProject.ProjektiDataTable) = clsBProject.ReturnProjectByIDDT(proApp.DB.Connection, SBFormat.RecoToBus_Int(priParametrisivu.Edit_Editoitavan_ID))
+        Dim loPR As SBFunctionResult(Of dsProject.ProjektiDataTable) = selranix.common.clsBProject.ReturnProjectByIDDT(proApp.DB.Connection, SBFormat.RecoToBus_Int(priParametrisivu.Edit_Editoitavan_ID))
 
         If loPR.HasError = False Then
             ' If no row is returned the text boxes stay empty. If several rows come back, the last

@@ -175,7 +175,7 @@ Public Class ctfQMUpdateProjectProperties
 
 
             vlrResult = Nothing
-            vlrResult = SBDB.CloseConnection(vlpConnection)
+            SBDB.CloseConnection(vlpConnection)
         End Using
 
         ' This runs after the Using block, so the connection is closed before the password page
@@ -586,7 +586,7 @@ Public Class ctfQMUpdateProjectProperties
             End If
 
 
-            vlrConncetionResult = SBDB.CloseConnection(vlpConnection)
+            SBDB.CloseConnection(vlpConnection)
             vlrConncetionResult = Nothing
 
         End Using

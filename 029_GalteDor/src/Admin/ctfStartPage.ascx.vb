@@ -273,7 +273,7 @@ Public Class ctfStartPage
             Dim t As selranix.common.clsBTyypit.LetterLibraryType
             ' t is reassigned before each subtitle group, so every library, letter and rule link
             ' gets the type of the group it follows.
-            t = selranix.common.clsBTyypit.LetterLibraryType.Production
+            t = selranix.common.clsBTyypit.LetterLibraryType.Scheduling
 
             ctlTool.AddSubTitle(Me.GetLocalResourceObject("VIE00013").ToString)
             ' The "&TYPE=" suffix assumes the returned URL already has a query string.
@@ -285,7 +285,7 @@ Public Class ctfStartPage
             ctlTool.AddLink(Me.GetLocalResourceObject("VIE00009").ToString, proApp.UIS.puLoadPage.URLForPage(clsBtyypit.enuKontrolliLomakeTyyppi.eniScheduleShiftHours), True, "", "")
 
             ' 2 = Hankinta
-            t = selranix.common.clsBTyypit.LetterLibraryType.Purchasing
+            t = selranix.common.clsBTyypit.LetterLibraryType.Procurement
 
             ctlTool.AddSubTitle(Me.GetLocalResourceObject("VIE00014").ToString)
             ctlTool.AddLink(Me.GetLocalResourceObject("VIE00024").ToString, proApp.UIS.puLoadPage.URLForPage(clsBtyypit.enuKontrolliLomakeTyyppi.eniProductionLibrary) & "&TYPE=" & CInt(t), True, "", "")
@@ -295,7 +295,7 @@ Public Class ctfStartPage
             ctlTool.AddLink(Me.GetLocalResourceObject("VIE00011").ToString, proApp.UIS.puLoadPage.URLForPage(clsBtyypit.enuKontrolliLomakeTyyppi.eniResponsibilityTitle), True, "", "")
 
             ' 3 = Rahoitusanalyysit
-            t = selranix.common.clsBTyypit.LetterLibraryType.Analysis
+            t = selranix.common.clsBTyypit.LetterLibraryType.Budget
 
             ctlTool.AddSubTitle(Me.GetLocalResourceObject("VIE00020").ToString)
             ctlTool.AddLink(Me.GetLocalResourceObject("VIE00021").ToString, proApp.UIS.puLoadPage.URLForPage(clsBtyypit.enuKontrolliLomakeTyyppi.eniProductionLibrary) & "&TYPE=" & CInt(t), True, "", "")

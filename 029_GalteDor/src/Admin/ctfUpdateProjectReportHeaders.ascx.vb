@@ -40,7 +40,7 @@ Namespace Admin
             ' back from ViewState, or the select-all flag is lost.
             If IsNothing(Me.ViewState("VMY_VS_PARAM_ASETETTU")) Then
                 priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(
-                    GalteDor.BUS.clsBtyypit.enuKontrolliLomakeTyyppi.eniUpdateProjectReportHeaders, 0), clsUIParameters.clsUIUpdateProjectReportHeaders)
+                    clsBtyypit.enuKontrolliLomakeTyyppi.eniUpdateProjectReportHeaders, 0), clsUIParameters.clsUIUpdateProjectReportHeaders)
 
                 If IsNothing(priParametrisivu) Then
                     priParametrisivu = New clsUIParameters.clsUIUpdateProjectReportHeaders
@@ -60,7 +60,7 @@ Namespace Admin
                 dgProjects.Columns(pniSarake.eniTunnus).ItemStyle.CssClass = "SBTableBold"
                 dgProjects.Columns(pniSarake.eniVersio).ItemStyle.CssClass = "SBTableBold"
 
-                CtlFormHeader1.Paivita(GalteDor.BUS.clsBtyypit.pnuMainHeading.eniClassificationSystems)
+                CtlFormHeader1.Paivita(clsBtyypit.pnuMainHeading.eniClassificationSystems)
                 TaytaNimikkeistoCombo()
 
                 BindGrid()
@@ -375,7 +375,7 @@ Namespace Admin
 
 
         Private Sub cmdCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
-            proApp.UIS.puLoadPage.PageLataa(Me, GalteDor.BUS.clsBtyypit.enuKontrolliLomakeTyyppi.eniStartPage)
+            proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniStartPage)
         End Sub
 
         Private Sub cmdUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdUpdate.Click

@@ -12,7 +12,7 @@ Partial Public Class ctfUser
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents CtlFormHeader1 As Global.GalteDor.ctlFormHeader
+    Protected WithEvents CtlFormHeader1 As Global.GalteDor.Admin.ctlFormHeader
 
     '''<summary>
     '''Table4 control.
@@ -435,7 +435,7 @@ Partial Public Class ctfUser
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents CtlSelectServerLogin1 As Global.GalteDor.ctlSelectServerLogin
+    Protected WithEvents CtlSelectServerLogin1 As Global.GalteDor.Admin.ctlSelectServerLogin
 
     '''<summary>
     '''cmdSave control.

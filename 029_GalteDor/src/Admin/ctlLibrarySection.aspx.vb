@@ -216,7 +216,7 @@ Public Class ctlLibrarySection
                     tblCell.Controls.Add(lblSpacer)
 
                     Dim vCheckImage As New Image
-                    vCheckImage.ImageUrl = puImagePath.ImageCheckOn()
+                    vCheckImage.ImageUrl = proApp.UIS.puImagePath.ImageCheckOn()
                     vCheckImage.ImageAlign = ImageAlign.Bottom
                     tblCell.Controls.Add(vCheckImage)
                 End If
@@ -231,7 +231,7 @@ Public Class ctlLibrarySection
 
                 'Image that has nothing to do with Expanding Collapsing...
                 Dim vImage As New Image
-                vImage.ImageUrl = puImagePath.Document()
+                vImage.ImageUrl = proApp.UIS.puImagePath.Document()
                 vImage.ImageAlign = ImageAlign.Bottom
                 tblCell.Controls.Add(vImage)
 
@@ -265,7 +265,7 @@ Public Class ctlLibrarySection
                     tblCell.Controls.Add(lblSpacer)
 
                     Dim vCheckImage As New Image
-                    vCheckImage.ImageUrl = puImagePath.ImageCheckOn()
+                    vCheckImage.ImageUrl = proApp.UIS.puImagePath.ImageCheckOn()
                     vCheckImage.ImageAlign = ImageAlign.Bottom
                     tblCell.Controls.Add(vCheckImage)
                 End If
@@ -505,11 +505,11 @@ Public Class ctlLibrarySection
                 If Not IsNothing(vImg) Then
                     Dim vImageName As String = prParentIDForControl & "_" & i & "|Image"
                     If vAuki Then
-                        vImg.ImageUrl = puImagePath.Folder()
+                        vImg.ImageUrl = proApp.UIS.puImagePath.Folder()
                         vImg.Attributes.Add("onMouseOver", "ImgOver(this, 'F_O')")
                         vImg.Attributes.Add("onMouseOut", "ImgOut(this, 'F_O')")
                     Else
-                        vImg.ImageUrl = puImagePath.FolderClosed()
+                        vImg.ImageUrl = proApp.UIS.puImagePath.FolderClosed()
                         vImg.Attributes.Add("onMouseOver", "ImgOver(this, 'F_C')")
                         vImg.Attributes.Add("onMouseOut", "ImgOut(this, 'F_C')")
                     End If

@@ -21,7 +21,7 @@ Partial Public Class frmLogin
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents CtlSBErr1 As Global.ctlSBErr
+    Protected WithEvents CtlSBErr1 As Global.GalteDor.Admin.ctlSBErr
     
     '''<summary>
     '''imgLogo control.

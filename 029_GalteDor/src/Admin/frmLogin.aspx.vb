@@ -35,10 +35,10 @@ Public Class frmLogin
             sLng = Request.QueryString("Lng")
             ' Any value other than enuQM, including a missing one, selects TCM mode.
             sAppMode = SBFormat.UiToBus_Short(Request.QueryString("AppMode"))
-            If sAppMode = Bus.clsBtyypit.pnuAppMode.enuQM Then
-                proApp.AppMode = Bus.clsBtyypit.pnuAppMode.enuQM
+            If sAppMode = clsBtyypit.pnuAppMode.enuQM Then
+                proApp.AppMode = clsBtyypit.pnuAppMode.enuQM
             Else
-                proApp.AppMode = Bus.clsBtyypit.pnuAppMode.enuTCM
+                proApp.AppMode = clsBtyypit.pnuAppMode.enuTCM
             End If
             imgLogo.ImageUrl = proApp.UIS.puImagePath.ImageLogo
 
@@ -83,7 +83,7 @@ Public Class frmLogin
         ' Empty id and password with the Windows flag set, so the Windows account is used.
         If proApp.Login("", "", True, bCheckLoginRights, bError) Then
             'kirjautuminen OK:
-            proApp.UIS.puLoadPage.PageLataa(Me, Bus.clsBtyypit.enuKontrolliLomakeTyyppi.eniStartPage)
+            proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniStartPage)
         ElseIf bCheckLoginRights Then
             'you don't have login rights
             CtlSBErr1.Visible = True
@@ -168,13 +168,13 @@ Public Class frmLogin
             sCopyParams = "?Database_ID=" & proApp.Database_ID
         End If
 
-        If proApp.AppMode = Bus.clsBtyypit.pnuAppMode.enuQM Then
+        If proApp.AppMode = clsBtyypit.pnuAppMode.enuQM Then
             If Len(Trim(sCopyParams)) Then
                 sCopyParams = sCopyParams & "&"
             Else
                 sCopyParams = "?"
             End If
-            sCopyParams = sCopyParams & "AppMode=" & Bus.clsBtyypit.pnuAppMode.enuQM
+            sCopyParams = sCopyParams & "AppMode=" & clsBtyypit.pnuAppMode.enuQM
         End If
 
         oCookie("Login_URLP") = sCopyParams
@@ -201,13 +201,13 @@ Public Class frmLogin
                 bConnectionGalteDor = True
             End If
 
-            If proApp.AppMode = Bus.clsBtyypit.pnuAppMode.enuQM Then
-                proApp.UIS.puLoadPage.PageLataa(Me, Bus.clsBtyypit.enuKontrolliLomakeTyyppi.eniQMProjectBrowser)
+            If proApp.AppMode = clsBtyypit.pnuAppMode.enuQM Then
+                proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniQMProjectBrowser)
             Else
                 If bConnectionGalteDor = True Then
-                    proApp.UIS.puLoadPage.PageLataa(Me, Bus.clsBtyypit.enuKontrolliLomakeTyyppi.eniStartPage)
+                    proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniStartPage)
                 Else
-                    proApp.UIS.puLoadPage.PageLataa(Me, Bus.clsBtyypit.enuKontrolliLomakeTyyppi.eniTCMSettings)
+                    proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniTCMSettings)
                 End If
             End If
         Else
@@ -269,9 +269,9 @@ Public Class frmLogin
 
         sTitle = "TCM"
         ' Falls back to "TCM" when AppMode is neither mode. The QM title is not localized.
-        If proApp.AppMode = Bus.clsBtyypit.pnuAppMode.enuTCM Then
+        If proApp.AppMode = clsBtyypit.pnuAppMode.enuTCM Then
             sTitle = SBWebLanguage.FormatLanguageString(Resources.Resource.TITLE, "TCM Server (<1>)", proApp.DB.Database, "", "")
-        ElseIf proApp.AppMode = Bus.clsBtyypit.pnuAppMode.enuQM Then
+        ElseIf proApp.AppMode = clsBtyypit.pnuAppMode.enuQM Then
             sTitle = String.Format("TCM Express Server ({0})", proApp.DB.Database)
         End If
 

@@ -24,13 +24,13 @@ Public Class frmLogout
             sCopyParams = "?Database_ID=" & proApp.Database_ID
         End If
 
-        If proApp.AppMode = Bus.clsBtyypit.pnuAppMode.enuQM Then
+        If proApp.AppMode = clsBtyypit.pnuAppMode.enuQM Then
             If Len(Trim(sCopyParams)) Then
                 sCopyParams = sCopyParams & "&"
             Else
                 sCopyParams = "?"
             End If
-            sCopyParams = sCopyParams & "AppMode=" & Bus.clsBtyypit.pnuAppMode.enuQM
+            sCopyParams = sCopyParams & "AppMode=" & clsBtyypit.pnuAppMode.enuQM
         End If
         Me.lnkKirjaudu.NavigateUrl = "frmLogin.aspx" & sCopyParams
     End Sub

@@ -1,0 +1,1 @@
+<%@ Application Inherits="GalteDor.Admin.Global" %>

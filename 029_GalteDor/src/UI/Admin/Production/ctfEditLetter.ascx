@@ -1,0 +1,17 @@
+<%@ Control AutoEventWireup="false" Inherits="GalteDor.ctfEditLetter" %>
+<%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
+<div class="ctf">
+  <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
+  <table id="tblHeader" runat="server">
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="" /></td></tr>
+    <tr><td><asp:Label ID="lblCode" runat="server" Text="Code" /></td></tr>
+    <tr><td><asp:TextBox ID="txtCode" runat="server" /></td></tr>
+    <tr><td><asp:Label ID="lblDefinition" runat="server" Text="Definition" /></td></tr>
+    <tr><td><asp:TextBox ID="txtDefinition" runat="server" /></td></tr>
+    <tr><td><asp:Label ID="lblUnit" runat="server" Text="Unit" /></td></tr>
+    <tr><td><asp:TextBox ID="txtUnit" runat="server" /></td></tr>
+    <tr><td><asp:Button ID="cmdSaveNew" runat="server" Text="Save New" /></td></tr>
+    <tr><td><asp:Button ID="cmdSave" runat="server" Text="Save" /></td></tr>
+    <tr><td><asp:Button ID="cmdCancel" runat="server" Text="Cancel" /></td></tr>
+  </table>
+</div>

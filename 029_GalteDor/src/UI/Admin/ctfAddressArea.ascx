@@ -1,0 +1,16 @@
+<%@ Control AutoEventWireup="false" Inherits="GalteDor.Admin.ctfAddressArea" %>
+<%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
+<div class="ctf">
+  <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></div>
+  <div><asp:Label ID="Label1" runat="server" Text="" /></div>
+  <div><asp:LinkButton ID="lnbAddAddressArea" runat="server" Text="Add Address Area" /></div>
+  <div><asp:Label ID="Label2" runat="server" Text="" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:DataGrid ID="dgAddressArea" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
+      <HeaderStyle CssClass="SBGridHeader" />
+      <Columns>
+        <asp:BoundColumn DataField="YleAddressArea_ID" HeaderText="Yle Address Area ID" />
+      </Columns>
+    </asp:DataGrid></div>
+</div>

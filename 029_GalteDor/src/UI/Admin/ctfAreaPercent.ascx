@@ -1,0 +1,16 @@
+<%@ Control AutoEventWireup="false" Inherits="GalteDor.Admin.ctfAreaPercent" %>
+<%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
+<div class="ctf">
+  <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:DataGrid ID="dgAreaPercent" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
+      <HeaderStyle CssClass="SBGridHeader" />
+      <Columns>
+        <asp:BoundColumn DataField="ID" HeaderText="ID" />
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridHaeImageURL("DATAGRIDEDIT") %>' /></ItemTemplate></asp:TemplateColumn>
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridHaeImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
+      </Columns>
+    </asp:DataGrid></div>
+  <div><asp:Button ID="cmdSulje" runat="server" Text="Sulje" /></div>
+</div>

@@ -1,0 +1,21 @@
+<%@ Control AutoEventWireup="false" Inherits="GalteDor.Admin.ctfLibraryType" %>
+<%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
+<div class="ctf">
+  <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="" /></div>
+  <div><asp:Label ID="Label1" runat="server" Text="" /></div>
+  <div><asp:LinkButton ID="lnbAddLibraryType" runat="server" Text="Add Library Type" /></div>
+  <div><asp:Label ID="Label2" runat="server" Text="" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="" /></div>
+  <div><asp:Image ID="imgOletus" runat="server" /></div>
+  <div><asp:Label ID="lblHelp2" runat="server" Text="" /></div>
+  <div><asp:DataGrid ID="dgLibraryType" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
+      <HeaderStyle CssClass="SBGridHeader" />
+      <Columns>
+        <asp:BoundColumn DataField="Oletus" HeaderText="Oletus" />
+        <asp:BoundColumn DataField="YleNimikkeisto_ID" HeaderText="Yle Nimikkeisto ID" />
+        <asp:BoundColumn DataField="Tyyppi" HeaderText="Tyyppi" />
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridHaeImageURL("DATAGRIDEDIT") %>' /> <asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridHaeImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
+      </Columns>
+    </asp:DataGrid></div>
+</div>

@@ -1,0 +1,13 @@
+<%@ Control AutoEventWireup="false" Inherits="GalteDor.Admin.ctfStandardCandidate" %>
+<%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
+<div class="ctf">
+  <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:DataGrid ID="dgStandardCandidate" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
+      <HeaderStyle CssClass="SBGridHeader" />
+      <Columns>
+        <!-- TODO columns -->
+      </Columns>
+    </asp:DataGrid></div>
+</div>

@@ -1,0 +1,22 @@
+<%@ Control AutoEventWireup="false" Inherits="GalteDor.Admin.ctfUpdateProjectReportHeaders" %>
+<%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
+<div class="ctf">
+  <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:Label ID="lblNimikkeisto" runat="server" Text="Nimikkeisto" /></div>
+  <div><asp:DropDownList ID="ddlNimikkeisto" runat="server" AutoPostBack="true" /></div>
+  <div><asp:Label ID="lblValiOtsikko" runat="server" Text="Vali Otsikko" /></div>
+  <div><asp:DataGrid ID="dgProjects" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
+      <HeaderStyle CssClass="SBGridHeader" />
+      <Columns>
+        <asp:BoundColumn DataField="ID" HeaderText="ID" />
+        <asp:BoundColumn DataField="Valitse" HeaderText="Valitse" />
+        <asp:BoundColumn DataField="Tunnus" HeaderText="Tunnus" />
+        <asp:BoundColumn DataField="Versio" HeaderText="Versio" />
+        <asp:BoundColumn DataField="Nimi" HeaderText="Nimi" />
+      </Columns>
+    </asp:DataGrid></div>
+  <div><asp:Button ID="cmdUpdate" runat="server" Text="Update" /></div>
+  <div><asp:Button ID="cmdCancel" runat="server" Text="Cancel" /></div>
+</div>

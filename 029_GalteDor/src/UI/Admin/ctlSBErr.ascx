@@ -1,0 +1,6 @@
+<%@ Control AutoEventWireup="false" Inherits="GalteDor.Admin.ctlSBErr" %>
+<table id="tblError" runat="server" class="SBErrorTable">
+  <tr>
+    <td><asp:PlaceHolder ID="PlaceHolder1" runat="server" /></td>
+  </tr>
+</table>
