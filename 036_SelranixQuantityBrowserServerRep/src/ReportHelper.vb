@@ -434,7 +434,7 @@ Partial Public Class ReportHelper
     End Function
     Private Function GetValidARObjectName(name As String) As String
         If Not String.IsNullOrEmpty(name) Then
-            Dim provider = New Microsoft.CodeDom.Providers.DotNetCompilerPlatform.VBCodeProvider()
+            Dim provider = New Microsoft.VisualBasic.VBCodeProvider()
             If Not provider.IsValidIdentifier(name) Then
                 ' Every character that is not a letter or digit becomes an underscore, and a
                 ' leading digit gets an underscore prefix. Example: "1 Total" becomes
