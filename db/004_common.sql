@@ -246,9 +246,10 @@ GO
 
 IF OBJECT_ID(N'dbo.YleNimikkeistoRyhmaCalculationRule', N'U') IS NULL
 CREATE TABLE [dbo].[YleNimikkeistoRyhmaCalculationRule] (
-    [ID] int NOT NULL,
+    [YleNimikkeistoRyhmaCalculationRule_ID] int NOT NULL,
     [YleNimikkeistoRyhma_ID] int NOT NULL,
-    CONSTRAINT [PK_YleNimikkeistoRyhmaCalculationRule] PRIMARY KEY ([ID])
+    [YleNimikkeistoRyhma_Rule_ID] int NOT NULL,
+    CONSTRAINT [PK_YleNimikkeistoRyhmaCalculationRule] PRIMARY KEY ([YleNimikkeistoRyhmaCalculationRule_ID])
 )
 GO
 

@@ -26,14 +26,6 @@ IF NOT EXISTS (SELECT 1 FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_SCHEMA = 'db
     ALTER TABLE [dbo].[YleRakennusTyyppi] ADD [AlaTunnus] nvarchar(255) NULL
 GO
 
-IF NOT EXISTS (SELECT 1 FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_SCHEMA = 'dbo' AND LOWER(TABLE_NAME) = 'ylenimikkeistoryhmacalculationrule' AND LOWER(COLUMN_NAME) = 'ylenimikkeistoryhmacalculationrule_id')
-    ALTER TABLE [dbo].[YleNimikkeistoRyhmaCalculationRule] ADD [YleNimikkeistoRyhmaCalculationRule_ID] int NULL
-GO
-
-IF NOT EXISTS (SELECT 1 FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_SCHEMA = 'dbo' AND LOWER(TABLE_NAME) = 'ylenimikkeistoryhmacalculationrule' AND LOWER(COLUMN_NAME) = 'ylenimikkeistoryhma_rule_id')
-    ALTER TABLE [dbo].[YleNimikkeistoRyhmaCalculationRule] ADD [YleNimikkeistoRyhma_Rule_ID] int NULL
-GO
-
 -- Tables of 029.
 IF OBJECT_ID(N'dbo.YleSAKayttajat', N'U') IS NULL
 CREATE TABLE [dbo].[YleSAKayttajat] (

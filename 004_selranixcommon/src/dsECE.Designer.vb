@@ -1,13 +1,14 @@
 Option Strict Off
 Option Explicit On
 'Typed data set dsECE in the generated style of System.Data.Design.TypedDataSetGenerator: the tables, columns and
-'adapter queries that the code of this part calls.
+'adapter queries that the code of this part and the admin site's ECE batch pages (029) call.
 
 Partial Public Class dsECE
     Inherits Global.System.Data.DataSet
 
     Private tableYleNimikkeistoRyhma As YleNimikkeistoRyhmaDataTable
     Private tableYleNimikkeistoRyhmaCalculationRule As YleNimikkeistoRyhmaCalculationRuleDataTable
+    Private relationYleNimikkeistoRyhma_YleNimikkeistoRyhmaCalculationRule As Global.System.Data.DataRelation
 
     Public Sub New()
         MyBase.New
@@ -16,6 +17,8 @@ Partial Public Class dsECE
         MyBase.Tables.Add(Me.tableYleNimikkeistoRyhma)
         Me.tableYleNimikkeistoRyhmaCalculationRule = New YleNimikkeistoRyhmaCalculationRuleDataTable()
         MyBase.Tables.Add(Me.tableYleNimikkeistoRyhmaCalculationRule)
+        Me.relationYleNimikkeistoRyhma_YleNimikkeistoRyhmaCalculationRule = New Global.System.Data.DataRelation("YleNimikkeistoRyhma_YleNimikkeistoRyhmaCalculationRule", New Global.System.Data.DataColumn() {Me.tableYleNimikkeistoRyhma.IDColumn}, New Global.System.Data.DataColumn() {Me.tableYleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_IDColumn}, false)
+        Me.Relations.Add(Me.relationYleNimikkeistoRyhma_YleNimikkeistoRyhmaCalculationRule)
     End Sub
 
     <Global.System.ComponentModel.DesignerSerializationVisibility(Global.System.ComponentModel.DesignerSerializationVisibility.Content)>  _
@@ -39,6 +42,8 @@ Partial Public Class dsECE
         Private columnYleNimikkeisto_ID As Global.System.Data.DataColumn
         Private columnTunnus As Global.System.Data.DataColumn
         Private columnSelite As Global.System.Data.DataColumn
+        Private columnCalculateWithPercent As Global.System.Data.DataColumn
+        Private columnIncludeVAT As Global.System.Data.DataColumn
 
         Public Sub New()
             MyBase.New
@@ -72,6 +77,18 @@ Partial Public Class dsECE
             End Get
         End Property
 
+        Public ReadOnly Property CalculateWithPercentColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnCalculateWithPercent
+            End Get
+        End Property
+
+        Public ReadOnly Property IncludeVATColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnIncludeVAT
+            End Get
+        End Property
+
         <Global.System.ComponentModel.Browsable(false)>  _
         Public ReadOnly Property Count() As Integer
             Get
@@ -93,6 +110,10 @@ Partial Public Class dsECE
             Return CType(Me.NewRow,YleNimikkeistoRyhmaRow)
         End Function
 
+        Public Function FindByID(ByVal ID As Integer) As YleNimikkeistoRyhmaRow
+            Return CType(Me.Rows.Find(New Object() {ID}),YleNimikkeistoRyhmaRow)
+        End Function
+
         Public Overrides Function Clone() As Global.System.Data.DataTable
             Dim cln As YleNimikkeistoRyhmaDataTable = CType(MyBase.Clone,YleNimikkeistoRyhmaDataTable)
             cln.InitVars
@@ -108,6 +129,8 @@ Partial Public Class dsECE
             Me.columnYleNimikkeisto_ID = MyBase.Columns("YleNimikkeisto_ID")
             Me.columnTunnus = MyBase.Columns("Tunnus")
             Me.columnSelite = MyBase.Columns("Selite")
+            Me.columnCalculateWithPercent = MyBase.Columns("CalculateWithPercent")
+            Me.columnIncludeVAT = MyBase.Columns("IncludeVAT")
         End Sub
 
         Private Sub InitClass()
@@ -119,6 +142,10 @@ Partial Public Class dsECE
             MyBase.Columns.Add(Me.columnTunnus)
             Me.columnSelite = New Global.System.Data.DataColumn("Selite", GetType(String), Nothing, Global.System.Data.MappingType.Element)
             MyBase.Columns.Add(Me.columnSelite)
+            Me.columnCalculateWithPercent = New Global.System.Data.DataColumn("CalculateWithPercent", GetType(Short), Nothing, Global.System.Data.MappingType.Element)
+            MyBase.Columns.Add(Me.columnCalculateWithPercent)
+            Me.columnIncludeVAT = New Global.System.Data.DataColumn("IncludeVAT", GetType(Short), Nothing, Global.System.Data.MappingType.Element)
+            MyBase.Columns.Add(Me.columnIncludeVAT)
             Me.Constraints.Add(New Global.System.Data.UniqueConstraint("Constraint1", New Global.System.Data.DataColumn() {Me.columnID}, true))
             Me.columnID.AllowDBNull = false
         End Sub
@@ -250,12 +277,55 @@ Partial Public Class dsECE
             Me(Me.tableYleNimikkeistoRyhma.SeliteColumn) = Global.System.Convert.DBNull
         End Sub
 
+        Public Property CalculateWithPercent() As Short
+            Get
+                If Me.IsNull(Me.tableYleNimikkeistoRyhma.CalculateWithPercentColumn) Then
+                    Return 0
+                End If
+                Return CType(Me(Me.tableYleNimikkeistoRyhma.CalculateWithPercentColumn),Short)
+            End Get
+            Set
+                Me(Me.tableYleNimikkeistoRyhma.CalculateWithPercentColumn) = value
+            End Set
+        End Property
+
+        Public Function IsCalculateWithPercentNull() As Boolean
+            Return Me.IsNull(Me.tableYleNimikkeistoRyhma.CalculateWithPercentColumn)
+        End Function
+
+        Public Sub SetCalculateWithPercentNull()
+            Me(Me.tableYleNimikkeistoRyhma.CalculateWithPercentColumn) = Global.System.Convert.DBNull
+        End Sub
+
+        Public Property IncludeVAT() As Short
+            Get
+                If Me.IsNull(Me.tableYleNimikkeistoRyhma.IncludeVATColumn) Then
+                    Return 0
+                End If
+                Return CType(Me(Me.tableYleNimikkeistoRyhma.IncludeVATColumn),Short)
+            End Get
+            Set
+                Me(Me.tableYleNimikkeistoRyhma.IncludeVATColumn) = value
+            End Set
+        End Property
+
+        Public Function IsIncludeVATNull() As Boolean
+            Return Me.IsNull(Me.tableYleNimikkeistoRyhma.IncludeVATColumn)
+        End Function
+
+        Public Sub SetIncludeVATNull()
+            Me(Me.tableYleNimikkeistoRyhma.IncludeVATColumn) = Global.System.Convert.DBNull
+        End Sub
+
     End Class
 
     Partial Public Class YleNimikkeistoRyhmaCalculationRuleDataTable
         Inherits Global.System.Data.TypedTableBase(Of YleNimikkeistoRyhmaCalculationRuleRow)
 
+        Private columnYleNimikkeistoRyhmaCalculationRule_ID As Global.System.Data.DataColumn
         Private columnYleNimikkeistoRyhma_ID As Global.System.Data.DataColumn
+        Private columnYleNimikkeistoRyhma_Rule_ID As Global.System.Data.DataColumn
+        Private columnRuleCode As Global.System.Data.DataColumn
 
         Public Sub New()
             MyBase.New
@@ -265,9 +335,27 @@ Partial Public Class dsECE
             Me.EndInit
         End Sub
 
+        Public ReadOnly Property YleNimikkeistoRyhmaCalculationRule_IDColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnYleNimikkeistoRyhmaCalculationRule_ID
+            End Get
+        End Property
+
         Public ReadOnly Property YleNimikkeistoRyhma_IDColumn() As Global.System.Data.DataColumn
             Get
                 Return Me.columnYleNimikkeistoRyhma_ID
+            End Get
+        End Property
+
+        Public ReadOnly Property YleNimikkeistoRyhma_Rule_IDColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnYleNimikkeistoRyhma_Rule_ID
+            End Get
+        End Property
+
+        Public ReadOnly Property RuleCodeColumn() As Global.System.Data.DataColumn
+            Get
+                Return Me.columnRuleCode
             End Get
         End Property
 
@@ -303,12 +391,21 @@ Partial Public Class dsECE
         End Function
 
         Friend Sub InitVars()
+            Me.columnYleNimikkeistoRyhmaCalculationRule_ID = MyBase.Columns("YleNimikkeistoRyhmaCalculationRule_ID")
             Me.columnYleNimikkeistoRyhma_ID = MyBase.Columns("YleNimikkeistoRyhma_ID")
+            Me.columnYleNimikkeistoRyhma_Rule_ID = MyBase.Columns("YleNimikkeistoRyhma_Rule_ID")
+            Me.columnRuleCode = MyBase.Columns("RuleCode")
         End Sub
 
         Private Sub InitClass()
+            Me.columnYleNimikkeistoRyhmaCalculationRule_ID = New Global.System.Data.DataColumn("YleNimikkeistoRyhmaCalculationRule_ID", GetType(Integer), Nothing, Global.System.Data.MappingType.Element)
+            MyBase.Columns.Add(Me.columnYleNimikkeistoRyhmaCalculationRule_ID)
             Me.columnYleNimikkeistoRyhma_ID = New Global.System.Data.DataColumn("YleNimikkeistoRyhma_ID", GetType(Integer), Nothing, Global.System.Data.MappingType.Element)
             MyBase.Columns.Add(Me.columnYleNimikkeistoRyhma_ID)
+            Me.columnYleNimikkeistoRyhma_Rule_ID = New Global.System.Data.DataColumn("YleNimikkeistoRyhma_Rule_ID", GetType(Integer), Nothing, Global.System.Data.MappingType.Element)
+            MyBase.Columns.Add(Me.columnYleNimikkeistoRyhma_Rule_ID)
+            Me.columnRuleCode = New Global.System.Data.DataColumn("RuleCode", GetType(String), Nothing, Global.System.Data.MappingType.Element)
+            MyBase.Columns.Add(Me.columnRuleCode)
         End Sub
 
         Protected Overrides Function NewRowFromBuilder(ByVal builder As Global.System.Data.DataRowBuilder) As Global.System.Data.DataRow
@@ -364,6 +461,50 @@ Partial Public Class dsECE
 
         Public Sub SetYleNimikkeistoRyhma_IDNull()
             Me(Me.tableYleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_IDColumn) = Global.System.Convert.DBNull
+        End Sub
+
+        Public Property YleNimikkeistoRyhma_Rule_ID() As Integer
+            Get
+                If Me.IsNull(Me.tableYleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_Rule_IDColumn) Then
+                    Return 0
+                End If
+                Return CType(Me(Me.tableYleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_Rule_IDColumn),Integer)
+            End Get
+            Set
+                Me(Me.tableYleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_Rule_IDColumn) = value
+            End Set
+        End Property
+
+        Public Function IsYleNimikkeistoRyhma_Rule_IDNull() As Boolean
+            Return Me.IsNull(Me.tableYleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_Rule_IDColumn)
+        End Function
+
+        Public Sub SetYleNimikkeistoRyhma_Rule_IDNull()
+            Me(Me.tableYleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_Rule_IDColumn) = Global.System.Convert.DBNull
+        End Sub
+
+        Public Property RuleCode() As String
+            Get
+                If Me.IsNull(Me.tableYleNimikkeistoRyhmaCalculationRule.RuleCodeColumn) Then
+                    Return Nothing
+                End If
+                Return CType(Me(Me.tableYleNimikkeistoRyhmaCalculationRule.RuleCodeColumn),String)
+            End Get
+            Set
+                If value Is Nothing Then
+                    Me(Me.tableYleNimikkeistoRyhmaCalculationRule.RuleCodeColumn) = Global.System.Convert.DBNull
+                Else
+                    Me(Me.tableYleNimikkeistoRyhmaCalculationRule.RuleCodeColumn) = value
+                End If
+            End Set
+        End Property
+
+        Public Function IsRuleCodeNull() As Boolean
+            Return Me.IsNull(Me.tableYleNimikkeistoRyhmaCalculationRule.RuleCodeColumn)
+        End Function
+
+        Public Sub SetRuleCodeNull()
+            Me(Me.tableYleNimikkeistoRyhmaCalculationRule.RuleCodeColumn) = Global.System.Convert.DBNull
         End Sub
 
     End Class
@@ -464,12 +605,22 @@ Namespace dsECETableAdapters
         End Sub
 
         Private Sub InitCommandCollection()
-            Me._commandCollection = New Global.System.Data.SqlClient.SqlCommand(0) {}
+            Me._commandCollection = New Global.System.Data.SqlClient.SqlCommand(2) {}
             Me._commandCollection(0) = New Global.System.Data.SqlClient.SqlCommand()
             Me._commandCollection(0).Connection = Me.Connection
             Me._commandCollection(0).CommandText = "SELECT * FROM YleNimikkeistoRyhma WHERE (YleNimikkeisto_ID = @YleNimikkeisto_ID) ORDER BY Tunnus"
             Me._commandCollection(0).CommandType = Global.System.Data.CommandType.Text
             Me._commandCollection(0).Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@YleNimikkeisto_ID", Global.System.Data.SqlDbType.NVarChar))
+            Me._commandCollection(1) = New Global.System.Data.SqlClient.SqlCommand()
+            Me._commandCollection(1).Connection = Me.Connection
+            Me._commandCollection(1).CommandText = "SELECT * FROM YleNimikkeistoRyhma WHERE (YleNimikkeisto_ID = @YleNimikkeisto_ID) AND (IncludeVAT = 0 OR IncludeVAT IS NULL) ORDER BY Tunnus"
+            Me._commandCollection(1).CommandType = Global.System.Data.CommandType.Text
+            Me._commandCollection(1).Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@YleNimikkeisto_ID", Global.System.Data.SqlDbType.NVarChar))
+            Me._commandCollection(2) = New Global.System.Data.SqlClient.SqlCommand()
+            Me._commandCollection(2).Connection = Me.Connection
+            Me._commandCollection(2).CommandText = "SELECT * FROM YleNimikkeistoRyhma WHERE (YleNimikkeisto_ID = @YleNimikkeisto_ID) AND (CalculateWithPercent <> 0) ORDER BY Tunnus"
+            Me._commandCollection(2).CommandType = Global.System.Data.CommandType.Text
+            Me._commandCollection(2).Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@YleNimikkeisto_ID", Global.System.Data.SqlDbType.NVarChar))
         End Sub
 
         Public Overloads Overridable Function Fill(ByVal dataTable As dsECE.YleNimikkeistoRyhmaDataTable, ByVal YleNimikkeisto_ID As String) As Integer
@@ -496,6 +647,34 @@ Namespace dsECETableAdapters
             Dim dataTable As dsECE.YleNimikkeistoRyhmaDataTable = New dsECE.YleNimikkeistoRyhmaDataTable()
             Me.Adapter.Fill(dataTable)
             Return dataTable
+        End Function
+
+        Public Overloads Overridable Function FillWithoutVAT(ByVal dataTable As dsECE.YleNimikkeistoRyhmaDataTable, ByVal YleNimikkeisto_ID As String) As Integer
+            Me.Adapter.SelectCommand = Me.CommandCollection(1)
+            If (YleNimikkeisto_ID Is Nothing) Then
+                Me.Adapter.SelectCommand.Parameters(0).Value = Global.System.DBNull.Value
+            Else
+                Me.Adapter.SelectCommand.Parameters(0).Value = CType(YleNimikkeisto_ID,String)
+            End If
+            If (Me.ClearBeforeFill = true) Then
+                dataTable.Clear
+            End If
+            Dim returnValue As Integer = Me.Adapter.Fill(dataTable)
+            Return returnValue
+        End Function
+
+        Public Overloads Overridable Function FillCalculatedWithPercent(ByVal dataTable As dsECE.YleNimikkeistoRyhmaDataTable, ByVal YleNimikkeisto_ID As String) As Integer
+            Me.Adapter.SelectCommand = Me.CommandCollection(2)
+            If (YleNimikkeisto_ID Is Nothing) Then
+                Me.Adapter.SelectCommand.Parameters(0).Value = Global.System.DBNull.Value
+            Else
+                Me.Adapter.SelectCommand.Parameters(0).Value = CType(YleNimikkeisto_ID,String)
+            End If
+            If (Me.ClearBeforeFill = true) Then
+                dataTable.Clear
+            End If
+            Dim returnValue As Integer = Me.Adapter.Fill(dataTable)
+            Return returnValue
         End Function
 
     End Class
@@ -595,12 +774,12 @@ Namespace dsECETableAdapters
             Me._commandCollection = New Global.System.Data.SqlClient.SqlCommand(1) {}
             Me._commandCollection(0) = New Global.System.Data.SqlClient.SqlCommand()
             Me._commandCollection(0).Connection = Me.Connection
-            Me._commandCollection(0).CommandText = "SELECT YleNimikkeistoRyhmaCalculationRule.* FROM YleNimikkeistoRyhmaCalculationRule INNER JOIN YleNimikkeistoRyhma ON YleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_ID = YleNimikkeistoRyhma.ID WHERE (YleNimikkeistoRyhma.YleNimikkeisto_ID = @YleNimikkeisto_ID)"
+            Me._commandCollection(0).CommandText = "SELECT YleNimikkeistoRyhmaCalculationRule.*, RuleGroup.Tunnus AS RuleCode FROM YleNimikkeistoRyhmaCalculationRule INNER JOIN YleNimikkeistoRyhma ON YleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_ID = YleNimikkeistoRyhma.ID LEFT OUTER JOIN YleNimikkeistoRyhma AS RuleGroup ON YleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_Rule_ID = RuleGroup.ID WHERE (YleNimikkeistoRyhma.YleNimikkeisto_ID = @YleNimikkeisto_ID) ORDER BY RuleGroup.Tunnus"
             Me._commandCollection(0).CommandType = Global.System.Data.CommandType.Text
             Me._commandCollection(0).Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@YleNimikkeisto_ID", Global.System.Data.SqlDbType.NVarChar))
             Me._commandCollection(1) = New Global.System.Data.SqlClient.SqlCommand()
             Me._commandCollection(1).Connection = Me.Connection
-            Me._commandCollection(1).CommandText = "SELECT * FROM YleNimikkeistoRyhmaCalculationRule WHERE (YleNimikkeistoRyhma_ID = @YleNimikkeistoRyhma_ID)"
+            Me._commandCollection(1).CommandText = "SELECT YleNimikkeistoRyhmaCalculationRule.*, RuleGroup.Tunnus AS RuleCode FROM YleNimikkeistoRyhmaCalculationRule LEFT OUTER JOIN YleNimikkeistoRyhma AS RuleGroup ON YleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_Rule_ID = RuleGroup.ID WHERE (YleNimikkeistoRyhmaCalculationRule.YleNimikkeistoRyhma_ID = @YleNimikkeistoRyhma_ID) ORDER BY RuleGroup.Tunnus"
             Me._commandCollection(1).CommandType = Global.System.Data.CommandType.Text
             Me._commandCollection(1).Parameters.Add(New Global.System.Data.SqlClient.SqlParameter("@YleNimikkeistoRyhma_ID", Global.System.Data.SqlDbType.Int))
         End Sub

@@ -429,11 +429,11 @@ Namespace Admin
             End If
         End Function
 
-        Public Shared Function ReturnECEWithoutVATBatchDataset(ByVal vYleNimikkeisto_ID As String, ByVal vConnectionString As String) As SBFunctionResult(Of GalteDor.dsECE)
-            Dim oRetVal As New SBFunctionResult(Of GalteDor.dsECE)
+        Public Shared Function ReturnECEWithoutVATBatchDataset(ByVal vYleNimikkeisto_ID As String, ByVal vConnectionString As String) As SBFunctionResult(Of selranix.common.dsECE)
+            Dim oRetVal As New SBFunctionResult(Of selranix.common.dsECE)
 
-            Dim oAdapter As New GalteDor.dsECETableAdapters.YleNimikkeistoRyhmaTableAdapter
-            Dim oDS As New GalteDor.dsECE
+            Dim oAdapter As New selranix.common.dsECETableAdapters.YleNimikkeistoRyhmaTableAdapter
+            Dim oDS As New selranix.common.dsECE
 
             Try
                 oAdapter.Connection.ConnectionString = vConnectionString
@@ -452,12 +452,12 @@ Namespace Admin
             Return oRetVal
         End Function
 
-        Public Shared Function ReturnECEBatchDataset(ByVal vYleNimikkeisto_ID As String, ByVal vReturnRules As Boolean, ByVal vReturnRulesForYleNimikkeistoRyhma_ID As Integer, ByVal vConnectionString As String) As SBFunctionResult(Of GalteDor.dsECE)
-            Dim oRetVal As New SBFunctionResult(Of GalteDor.dsECE)
+        Public Shared Function ReturnECEBatchDataset(ByVal vYleNimikkeisto_ID As String, ByVal vReturnRules As Boolean, ByVal vReturnRulesForYleNimikkeistoRyhma_ID As Integer, ByVal vConnectionString As String) As SBFunctionResult(Of selranix.common.dsECE)
+            Dim oRetVal As New SBFunctionResult(Of selranix.common.dsECE)
 
-            Dim oAdapter As New GalteDor.dsECETableAdapters.YleNimikkeistoRyhmaTableAdapter
-            Dim oDS As New GalteDor.dsECE
-            Dim oCalculationRuleAdapter As New GalteDor.dsECETableAdapters.YleNimikkeistoRyhmaCalculationRuleTableAdapter
+            Dim oAdapter As New selranix.common.dsECETableAdapters.YleNimikkeistoRyhmaTableAdapter
+            Dim oDS As New selranix.common.dsECE
+            Dim oCalculationRuleAdapter As New selranix.common.dsECETableAdapters.YleNimikkeistoRyhmaCalculationRuleTableAdapter
 
             Try
                 oAdapter.Connection.ConnectionString = vConnectionString
@@ -486,12 +486,12 @@ Namespace Admin
             Return oRetVal
         End Function
 
-        Public Shared Function ReturnECECalculatedWithPercentBatchDataset(ByVal vYleNimikkeisto_ID As String, ByVal vConnectionString As String) As SBFunctionResult(Of GalteDor.dsECE)
-            Dim oRetVal As New SBFunctionResult(Of GalteDor.dsECE)
+        Public Shared Function ReturnECECalculatedWithPercentBatchDataset(ByVal vYleNimikkeisto_ID As String, ByVal vConnectionString As String) As SBFunctionResult(Of selranix.common.dsECE)
+            Dim oRetVal As New SBFunctionResult(Of selranix.common.dsECE)
 
-            Dim oAdapter As New GalteDor.dsECETableAdapters.YleNimikkeistoRyhmaTableAdapter
-            Dim oCalculationRuleAdapter As New GalteDor.dsECETableAdapters.YleNimikkeistoRyhmaCalculationRuleTableAdapter
-            Dim oDS As New GalteDor.dsECE
+            Dim oAdapter As New selranix.common.dsECETableAdapters.YleNimikkeistoRyhmaTableAdapter
+            Dim oCalculationRuleAdapter As New selranix.common.dsECETableAdapters.YleNimikkeistoRyhmaCalculationRuleTableAdapter
+            Dim oDS As New selranix.common.dsECE
 
             Try
                 oAdapter.Connection.ConnectionString = vConnectionString
