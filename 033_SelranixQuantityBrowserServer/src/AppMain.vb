@@ -55,12 +55,12 @@ Public Class AppMain
         Dim vHasRights As Boolean = True
 
         'Jos vain pääkäyttäjällä on pääsy ohjelman käyttöliittymään niin ei kaivella tämän lisää
-        If voApp.BRights.UserRole = Bus.QBWebAppRights.UserRoleEnum.GalteDor Then
+        If voApp.BRights.UserRole = Bus.QBWebAppRights.UserRoleEnum.Administrator Then
             vHasRights = True
-        ElseIf voApp.BRights.UserRole = Bus.QBWebAppRights.UserRoleEnum.NotRegistered Then
+        ElseIf voApp.BRights.UserRole = Bus.QBWebAppRights.UserRoleEnum.TemporaryUser Then
             If vUserNeedsToBeOwner = False Then
                 Select Case vRightLevel
-                    Case Bus.Common.TCMCommonType.Rights.TCMProjectRights.Read, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Write
+                    Case Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE
                         If ProjectID = voApp.BRights.TemporaryUserProjectID Then
                             vHasRights = True
                         Else
@@ -220,22 +220,22 @@ Public Class AppMain
         Dim vItemType As Altalin.Enumerations.EventLogItemType = e.ItemType
         Dim vDebugLogDir As String = ProgramSettings.DebugLogDir
 
-        If e.ItemType = Altalin.Enumerations.EventLogItemType.SeveralItemsEvent Or Source.GetInsideBlock = False Then
+        If e.ItemType = Altalin.Enumerations.EventLogItemType.BlockEndItem Or Source.GetInsideBlock = False Then
             Try
-                If e.ItemType = Altalin.Enumerations.EventLogItemType.SeveralItemsEvent Then
+                If e.ItemType = Altalin.Enumerations.EventLogItemType.BlockEndItem Then
                     Dim vItems As List(Of Altalin.Utilities.BaseItem) = (From bi As Object In Source.GetItems.Values Where TypeOf bi Is Altalin.Utilities.BaseItem Select DirectCast(bi, Altalin.Utilities.BaseItem)).ToList
                     vText = String.Join(vbNewLine, vItems.Select(Function(bi As Altalin.Utilities.BaseItem) bi.Text).AsEnumerable())
                     vItemType = vItems.Select(Function(bi As Altalin.Utilities.BaseItem) bi.ItemType).Min
                 End If
-                If ProgramSettings.WriteLog = False AndAlso vItemType <> Altalin.Enumerations.EventLogItemType.ErrorEvent Then
+                If ProgramSettings.WriteLog = False AndAlso vItemType <> Altalin.Enumerations.EventLogItemType.ErrorItem Then
                     Exit Sub
                 End If
 
                 Select Case vItemType
-                    Case Altalin.Enumerations.EventLogItemType.ErrorEvent
+                    Case Altalin.Enumerations.EventLogItemType.ErrorItem
                         Call AppMain.HandleError(vText, vSender, False)
                     Case Else
-                        Bus.Common.Helper.WriteToDebugLog(vText, vSender, vDebugLogDir, Talnotec.LogWriter.SBLogWriterBase.LogTextLevel.DebugInfo)
+                        Bus.Common.Helper.WriteToDebugLog(vText, vSender, vDebugLogDir, Talnotec.LogWriter.SBLogWriterBase.LogTextLevel.Info)
                 End Select
             Finally
                 Source.ClearItems()

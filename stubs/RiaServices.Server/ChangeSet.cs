@@ -10,11 +10,6 @@ namespace System.ServiceModel.DomainServices.Server
 
     public sealed class ChangeSetEntry
     {
-        public ChangeSetEntry() { }
-        public ChangeSetEntry(int id, object entity, object originalEntity, DomainOperation operation)
-        {
-            Id = id; Entity = entity; OriginalEntity = originalEntity; Operation = operation;
-        }
         public int Id { get; set; }
         public object Entity { get; set; }
         public object OriginalEntity { get; set; }
@@ -26,12 +21,5 @@ namespace System.ServiceModel.DomainServices.Server
         private readonly List<ChangeSetEntry> _entries;
         public ChangeSet(IEnumerable<ChangeSetEntry> changeSetEntries) { _entries = changeSetEntries.ToList(); }
         public IEnumerable<ChangeSetEntry> ChangeSetEntries { get { return _entries; } }
-
-        /// <summary>The entity as the client had it before its changes, or null.</summary>
-        public object GetOriginal(object clientEntity)
-        {
-            var e = _entries.FirstOrDefault(x => ReferenceEquals(x.Entity, clientEntity));
-            return e == null ? null : e.OriginalEntity;
-        }
     }
 }

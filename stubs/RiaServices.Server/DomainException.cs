@@ -9,8 +9,6 @@ namespace System.ServiceModel.DomainServices.Server
         public DomainException() { }
         public DomainException(string message) : base(message) { }
         public DomainException(string message, int errorCode) : base(message) { ErrorCode = errorCode; }
-        public DomainException(string message, Exception innerException) : base(message, innerException) { }
-        public DomainException(string message, int errorCode, Exception innerException) : base(message, innerException) { ErrorCode = errorCode; }
 
         public int ErrorCode { get; set; }
     }

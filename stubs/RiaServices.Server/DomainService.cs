@@ -19,8 +19,6 @@ namespace System.ServiceModel.DomainServices.Server
         private static readonly string[] UpdatePrefixes = { "Update", "Change", "Modify" };
         private static readonly string[] DeletePrefixes = { "Delete", "Remove" };
 
-        public ChangeSet ChangeSet { get; private set; }
-
         /// <summary>The public operation of this service with the given name (queries and invokes), or null.</summary>
         public MethodInfo GetOperation(string operationName)
         {
@@ -79,7 +77,6 @@ namespace System.ServiceModel.DomainServices.Server
         public virtual bool Submit(ChangeSet changeSet)
         {
             if (changeSet == null) throw new ArgumentNullException("changeSet");
-            ChangeSet = changeSet;
             foreach (var entry in changeSet.ChangeSetEntries)
             {
                 if (entry.Entity == null) throw new DomainException("A change set entry has no entity.");

@@ -5,19 +5,10 @@ using System;
 namespace System.ServiceModel.DomainServices.Server
 {
     [AttributeUsage(AttributeTargets.Method, AllowMultiple = false, Inherited = true)]
-    public sealed class QueryAttribute : Attribute
-    {
-        public bool IsComposable { get; set; }
-        public bool HasSideEffects { get; set; }
-        public bool IsDefault { get; set; }
-        public int ResultLimit { get; set; }
-    }
+    public sealed class QueryAttribute : Attribute { }
 
     [AttributeUsage(AttributeTargets.Method, AllowMultiple = false, Inherited = true)]
-    public sealed class InvokeAttribute : Attribute
-    {
-        public bool HasSideEffects { get; set; }
-    }
+    public sealed class InvokeAttribute : Attribute { }
 
     [AttributeUsage(AttributeTargets.Method, AllowMultiple = false, Inherited = true)]
     public sealed class InsertAttribute : Attribute { }

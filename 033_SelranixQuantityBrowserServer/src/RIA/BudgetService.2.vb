@@ -23,7 +23,7 @@ Partial Public Class BudgetService
 
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
@@ -31,7 +31,7 @@ Partial Public Class BudgetService
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Member, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using qry As New BudgetQuery(bapp.DataDB)
                         qry.UpdateAllQuantitySumSelections(ProjectLetterLibraryID, 0)
@@ -58,7 +58,7 @@ Partial Public Class BudgetService
 
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
@@ -66,7 +66,7 @@ Partial Public Class BudgetService
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Reader, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTREAD, bapp, False) Then
 
                     Using qry As New BudgetQuery(bapp.DataDB)
                         Return qry.GetCalculateLetterValues(projectLetterLibraryID)
@@ -89,7 +89,7 @@ Partial Public Class BudgetService
 
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
@@ -97,7 +97,7 @@ Partial Public Class BudgetService
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Member, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using qry As New BudgetQuery(bapp.DataDB)
                         qry.CalculateLetterValues(projectID, projectLetterLibraryID, bapp.DataDB.SourceProperties.UserID)
@@ -124,14 +124,14 @@ Partial Public Class BudgetService
         Dim rval As IQueryable(Of Model.ScheduleLetter) = Nothing
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
                 Dim bapp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Reader, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTREAD, bapp, False) Then
 
                     Using bq As New BudgetQuery(bapp.DataDB)
                         rval = bq.ReturnScheduleLetters(ProjectLetterLibraryID)
@@ -157,7 +157,7 @@ Partial Public Class BudgetService
 
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
@@ -165,7 +165,7 @@ Partial Public Class BudgetService
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Member, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using bq As New BudgetQuery(bapp.DataDB)
                         bq.InsertScheduleLetter(scheduleLetter, bapp.DataDB.SourceProperties.UserID)
@@ -203,14 +203,14 @@ Partial Public Class BudgetService
 
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
                 Dim bapp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Member, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using bq As New BudgetQuery(bapp.DataDB)
                         bq.UpdateScheduleLetter(currentScheduleLetter)
@@ -248,14 +248,14 @@ Partial Public Class BudgetService
 
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
                 Dim bapp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Member, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using bq As New BudgetQuery(bapp.DataDB)
                         If bq.DoesLetterHaveLetterConnections(scheduleLetter.ProjectLetterLibraryID, scheduleLetter.Code) Then
@@ -289,13 +289,13 @@ Partial Public Class BudgetService
         Dim projectID As Integer
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
                 Dim bapp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Member, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using qry As New BudgetQuery(bapp.DataDB)
                         qry.DeletePlannerData(projectID, ProjectLetterLibraryID, bapp.DataDB.SourceProperties.UserID)
@@ -319,13 +319,13 @@ Partial Public Class BudgetService
         Dim plannerScheduleDocument As String = ""
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
                 Dim bapp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Reader, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTREAD, bapp, False) Then
 
                     Using qry As New BudgetQuery(bapp.DataDB)
                         plannerScheduleDocument = qry.ReturnPlannerScheduleDocument(projectID)
@@ -349,13 +349,13 @@ Partial Public Class BudgetService
         Dim snapshotChanged As Boolean
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
                 Dim bapp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Reader, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTREAD, bapp, False) Then
 
                     Using qry As New BudgetQuery(bapp.DataDB)
                         snapshotChanged = qry.ReturnLocationSnapshotChanged(projectID)
@@ -384,14 +384,14 @@ Partial Public Class BudgetService
         Dim rval As IQueryable(Of Model.ScheduleComponentLocation) = Nothing
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
                 Dim bapp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Reader, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTREAD, bapp, False) Then
 
                     Using bq As New BudgetQuery(bapp.DataDB)
                         rval = bq.ReturnScheduleCostItems(ProjectLetterLibraryID, LetterCode)
@@ -417,7 +417,7 @@ Partial Public Class BudgetService
 
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
@@ -425,7 +425,7 @@ Partial Public Class BudgetService
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Member, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using bq As New BudgetQuery(bapp.DataDB)
                         bq.UpdateLetterConnectCostItem(currentScheduleComponentLocation.LetterConnectID, CType(currentScheduleComponentLocation.Sum, Short), currentScheduleComponentLocation.User)
@@ -450,7 +450,7 @@ Partial Public Class BudgetService
         Dim cost_item_code As String = ""
         Dim projectLetterLibraryID As Integer = 0
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
@@ -458,13 +458,13 @@ Partial Public Class BudgetService
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Member, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using qry As New BudgetQuery(bapp.DataDB)
                         projectLetterLibraryID = qry.ReturnProjectLetterLibraryIDForLetterConnectID(scheduleComponentLocation.LetterConnectID)
                         cost_item_code = qry.ReturnLetterCodeForLetterConnectID(scheduleComponentLocation.LetterConnectID)
                         qry.DeleteLetterConnectCostItem(scheduleComponentLocation.LetterConnectID)
-                        If Not qry.DoesLetterHaveLetterConnectionsWithConnectType(projectLetterLibraryID, cost_item_code, CommonType.CostItemType.CostItem) Then
+                        If Not qry.DoesLetterHaveLetterConnectionsWithConnectType(projectLetterLibraryID, cost_item_code, CommonType.CostItemType.ComponentQuantity) Then
                             If qry.DoesLetterHaveLetterConnections(projectLetterLibraryID, cost_item_code) Then
                                 qry.DeleteLetterConnections(projectLetterLibraryID, cost_item_code)
                             End If
@@ -490,14 +490,14 @@ Partial Public Class BudgetService
         Dim rVal As IEnumerable(Of Model.PrecursivePlanBasic) = Nothing
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
                 Dim bapp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Reader, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTREAD, bapp, False) Then
 
                     Using bq As New BudgetQuery(bapp.DataDB)
                         rVal = bq.ReturnLetterPrecursivePlanRows(LetterID)
@@ -523,7 +523,7 @@ Partial Public Class BudgetService
 
         Dim sessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Project_Reader_Or_Higher), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodInfo.GetCurrentMethod().Name) Then
 
             Try
 
@@ -531,7 +531,7 @@ Partial Public Class BudgetService
 
                 Dim projectID As Integer
 
-                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.Member, bapp, False) Then
+                If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using bq As New BudgetQuery(bapp.DataDB)
                         bq.InsertLetterPrecursivePlan(precursivePlanBasic, bapp.DataDB.SourceProperties.UserID)

@@ -22,7 +22,7 @@ Partial Public Class BudgetService
 
         ' The session check sits outside the Try, so anything it raises is not handled here. When
         ' it fails, the method returns without changing anything.
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -32,7 +32,7 @@ Partial Public Class BudgetService
 
             ' ProjectID is assigned nowhere in this method. Any value it holds comes from
             ' HasRightsToProjectInHeader.
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     BQ.UpdateLetterPrecursivePlan(currentPrecursivePlanBasic)
                 End Using
@@ -54,7 +54,7 @@ Partial Public Class BudgetService
     Public Sub DeleteLetterPrecursivePlan(ByVal precursivePlanBasic As PrecursivePlanBasic)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -62,7 +62,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     BQ.DeleteLetterPrecursivePlan(precursivePlanBasic.PrecursivePlanID)
                 End Using
@@ -89,7 +89,7 @@ Partial Public Class BudgetService
     Public Function GetLetterWorkingGroupResources(ByVal LetterID As Integer, ByVal ProjectLetterLibraryID As Integer) As IEnumerable(Of WorkingGroupResource)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Function
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Function
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -100,7 +100,7 @@ Partial Public Class BudgetService
 
             ' Reads need only View rights. Every insert, update and delete in this class needs
             ' Edit.
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.View, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     CurrentLetterWorkingGroupResources = BQ.ReturnLetterWorkingGroupResources(LetterID, ProjectLetterLibraryID)
                 End Using
@@ -124,7 +124,7 @@ Partial Public Class BudgetService
     Public Sub InsertLetterWorkingGroupResource(ByVal workingGroupResource As WorkingGroupResource)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -132,7 +132,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     ' Inserts pass the session user's ID to the query layer. Updates and deletes
                     ' do not.
@@ -154,7 +154,7 @@ Partial Public Class BudgetService
     Public Sub UpdateLetterWorkingGroupResource(ByVal currentWorkingGroupResource As WorkingGroupResource)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -162,7 +162,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     BQ.UpdateLetterWorkingGroupResource(currentWorkingGroupResource)
                 End Using
@@ -182,7 +182,7 @@ Partial Public Class BudgetService
     Public Sub DeleteLetterWorkingGroupResource(ByVal workingGroupResource As WorkingGroupResource)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -190,7 +190,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     BQ.DeleteLetterWorkingGroupResource(workingGroupResource)
                 End Using
@@ -214,7 +214,7 @@ Partial Public Class BudgetService
     Public Function GetProcurementLetters(ByVal ProjectLetterLibraryID As Integer) As IQueryable(Of ProcurementLetter)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Function
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Function
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -223,7 +223,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.View, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     ' This ProjectID is whatever HasRightsToProjectInHeader left in the variable.
                     ' It is not a caller parameter.
@@ -251,7 +251,7 @@ Partial Public Class BudgetService
 
         ' A failed session check returns an empty LetterSchedule here, not Nothing as the query
         ' methods do.
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Return currentLetterSchedule
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Return currentLetterSchedule
 
         Dim BApp As Bus.QBWebAppBus
         Dim projectID As Integer
@@ -259,7 +259,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(projectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.View, BApp, False) Then
+            If HasRightsToProjectInHeader(projectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     currentLetterSchedule = BQ.ReturnLetterPlannerSchedule(projectID, projectLetterLibraryID, letterCode)
                 End Using
@@ -283,7 +283,7 @@ Partial Public Class BudgetService
     Public Sub InsertProcurementLetter(ByVal procurementLetter As ProcurementLetter)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -291,7 +291,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     BQ.InsertProcurementLetter(procurementLetter, BApp.DataDB.SourceProperties.UserID)
                 End Using
@@ -332,7 +332,7 @@ Partial Public Class BudgetService
     Public Sub UpdateProcurementLetter(ByVal currentProcurementLetter As ProcurementLetter)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -340,7 +340,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     BQ.UpdateProcurementLetter(currentProcurementLetter)
                 End Using
@@ -375,7 +375,7 @@ Partial Public Class BudgetService
     Public Sub DeleteProcurementLetter(ByVal procurementLetter As ProcurementLetter)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -383,7 +383,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     ' Connections are found by library ID and code, but the letter is deleted by
                     ' LetterID, so the entity passed in must carry all three. Connections are
@@ -414,13 +414,13 @@ Partial Public Class BudgetService
         Dim SessionID As String = ""
         Dim procurementTypeInUse As Boolean
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Function
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Function
 
         Dim BApp As Bus.QBWebAppBus
 
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
-            If HasRightsToProject(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.View, BApp, False) Then
+            If HasRightsToProject(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     procurementTypeInUse = BQ.ReturnProcurementTypeInUse(ProjectLetterLibraryID, ProcurementTypeID)
                 End Using
@@ -449,7 +449,7 @@ Partial Public Class BudgetService
         Dim SessionID As String = ""
         Dim ProcurementTypes As IQueryable(Of ProcurementTypeBasic) = Nothing
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Function
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Function
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -457,7 +457,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.View, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     ProcurementTypes = BQ.ReturnProcurementTypes(ProjectLetterLibraryID)
                 End Using
@@ -483,7 +483,7 @@ Partial Public Class BudgetService
     Public Sub InsertProcurementType(ByVal procurementTypeBasic As ProcurementTypeBasic)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -491,7 +491,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     BQ.InsertProcurementType(procurementTypeBasic)
                 End Using
@@ -515,7 +515,7 @@ Partial Public Class BudgetService
     Public Sub UpdateProcurementType(ByVal procurementTypeBasic As ProcurementTypeBasic)
         Dim SessionID As String = ""
 
-        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.TCMUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
+        If Not IsSession(Bus.QBWebAppRights.GetRolesByMinimumRequired(Bus.QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodInfo.GetCurrentMethod.Name) Then Exit Sub
 
         Dim BApp As Bus.QBWebAppBus
         Dim ProjectID As Integer
@@ -523,7 +523,7 @@ Partial Public Class BudgetService
         Try
             BApp = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
-            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.Edit, BApp, False) Then
+            If HasRightsToProjectInHeader(ProjectID, Bus.Common.TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     BQ.UpdateProcurementType(procurementTypeBasic)
                 End Using

@@ -43,7 +43,7 @@ Namespace RIA
             ' If the session or role check fails, the method returns without inserting and without
             ' throwing here. ReadSaveData is the minimum role for every method in this class, even
             ' the read-only lists.
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 Return
             End If
             Try
@@ -52,8 +52,8 @@ Namespace RIA
 
                 ' The project checked is the one taken from the request header, not one carried by
                 ' the letter.
-                If HasRightsToProjectInHeader(Projectusage, QBBusServerCommon_Rights.TCMProjectRights.modify, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProjectInHeader(Projectusage, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTWRITE, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
                         ' The letter is stored with the user ID of the session's data database.
@@ -102,14 +102,14 @@ Namespace RIA
         Public Sub UpdateBudgetLetter(ByVal currentBudgetLetter As BudgetLetter)
             Dim ProjectUsage As Integer
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 Return
             End If
             Try
                 Dim mBApp = SessionList.GetBAppBySessionID(SessionID)
 
-                If HasRightsToProjectInHeader(ProjectUsage, QBBusServerCommon_Rights.TCMProjectRights.modify, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProjectInHeader(ProjectUsage, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTWRITE, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
 
@@ -149,7 +149,7 @@ Namespace RIA
         Public Sub DeleteBudgetLetter(ByVal budgetLetter As BudgetLetter)
             Dim ProjectUsage As Integer
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 Return
             End If
 
@@ -157,8 +157,8 @@ Namespace RIA
 
                 Dim mBApp = SessionList.GetBAppBySessionID(SessionID)
 
-                If HasRightsToProjectInHeader(ProjectUsage, QBBusServerCommon_Rights.TCMProjectRights.modify, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProjectInHeader(ProjectUsage, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTWRITE, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
 
@@ -193,7 +193,7 @@ Namespace RIA
 
             Dim ProjectUsage As Integer
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 ' Return Nothing in a Boolean function yields False, so a failed session check
                 ' reads as "no connections".
                 Return Nothing
@@ -203,8 +203,8 @@ Namespace RIA
 
                 Dim mBApp = SessionList.GetBAppBySessionID(SessionID)
 
-                If HasRightsToProjectInHeader(ProjectUsage, QBBusServerCommon_Rights.TCMProjectRights.view, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProjectInHeader(ProjectUsage, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTREAD, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
                         HasConnections = mQuery.DoesLetterHaveLetterConnections(ProjectLetterLibraryID, LetterCode)
@@ -230,7 +230,7 @@ Namespace RIA
             Dim ProjectUsageRights As Integer
             Dim returnedQuery As IQueryable(Of LetterBasic) = Nothing
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 ' On a failed session check the caller gets Nothing, not an empty query.
                 Return returnedQuery
             End If
@@ -239,8 +239,8 @@ Namespace RIA
 
                 Dim mBApp = SessionList.GetBAppBySessionID(SessionID)
 
-                If HasRightsToProjectInHeader(ProjectUsageRights, QBBusServerCommon_Rights.TCMProjectRights.view, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProjectInHeader(ProjectUsageRights, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTREAD, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
                         returnedQuery = mQuery.ReturnProjectLettersBasic(ProjectLetterLibraryID)
@@ -283,7 +283,7 @@ Namespace RIA
 
             Dim returnedQuery As IQueryable(Of CostItemBasic) = Nothing
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 Return returnedQuery
             End If
             Try
@@ -292,14 +292,14 @@ Namespace RIA
 
                 ' Rights are checked against the ProjectID argument, not the header, because the
                 ' project is given explicitly.
-                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.view, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTREAD, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
                         ' SelectedCostItemType comes from the client, but the last argument is
                         ' fixed for each entry point: CostRow here, CostItem in
                         ' GetCostItemsAndLetterConnections.
-                        returnedQuery = mQuery.ReturnCostItemsAndLetterConnections(ProjectID, ProjectLetterLibraryID, ReturnOnlyItemsWithNoLetterLink, SelectedCostItemType, QBServer.Bus.Misc.CommonType.CostItemType.CostRow)
+                        returnedQuery = mQuery.ReturnCostItemsAndLetterConnections(ProjectID, ProjectLetterLibraryID, ReturnOnlyItemsWithNoLetterLink, SelectedCostItemType, QBServer.Bus.Misc.CommonType.CostItemType.ComponentQuantity)
 
                     End Using
                 End If
@@ -331,7 +331,7 @@ Namespace RIA
 
             Dim returnedQuery As IQueryable(Of QBServer.Model.ScheduleCostItemLocationBasic) = Nothing
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 Return returnedQuery
             End If
             Try
@@ -339,8 +339,8 @@ Namespace RIA
                 Dim mBApp = SessionList.GetBAppBySessionID(SessionID)
 
                 ' Like the other list methods, this needs view rights on the ProjectID argument.
-                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.view, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTREAD, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
                         returnedQuery = mQuery.ReturnComponentLocationsAndScheduleConnections(ProjectID, ProjectLetterLibraryID, ReturnOnlyItemsWithNoLetterLink)
@@ -366,15 +366,15 @@ Namespace RIA
 
             Dim returnedQuery As IQueryable(Of QBServer.Model.CostItemLocationBasic) = Nothing
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 Return returnedQuery
             End If
             Try
 
                 Dim mBApp = SessionList.GetBAppBySessionID(SessionID)
 
-                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.view, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTREAD, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
                         returnedQuery = mQuery.ReturnComponentLocationsAndLetterConnections(ProjectID, ProjectLetterLibraryID, ReturnOnlyItemsWithNoLetterLink, ReturnTotalSum)
@@ -405,19 +405,19 @@ Namespace RIA
 
             Dim returnedQuery As IQueryable(Of CostItemBasic) = Nothing
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 Return returnedQuery
             End If
             Try
 
                 Dim mBApp = SessionList.GetBAppBySessionID(SessionID)
 
-                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.view, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTREAD, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
                         ' CostItem is fixed here, where the schedule variant passes CostRow.
-                        returnedQuery = mQuery.ReturnCostItemsAndLetterConnections(ProjectID, ProjectLetterLibraryID, ReturnOnlyItemsWithNoLetterLink, SelectedCostItemType, QBServer.Bus.Misc.CommonType.CostItemType.CostItem)
+                        returnedQuery = mQuery.ReturnCostItemsAndLetterConnections(ProjectID, ProjectLetterLibraryID, ReturnOnlyItemsWithNoLetterLink, SelectedCostItemType, QBServer.Bus.Misc.CommonType.CostItemType.ResourceComponentQuantity)
 
                     End Using
                 End If
@@ -442,15 +442,15 @@ Namespace RIA
 
             Dim returnedQuery As IQueryable(Of QBServer.Model.ResourceCostItemBasic) = Nothing
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 Return returnedQuery
             End If
             Try
 
                 Dim mBApp = SessionList.GetBAppBySessionID(SessionID)
 
-                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.view, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTREAD, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
                         returnedQuery = mQuery.ReturnResourcesAndLetterConnections(ProjectID, ProjectLetterLibraryID, ReturnOnlyItemsWithNoLetterLink)
@@ -478,15 +478,15 @@ Namespace RIA
 
             Dim returnedQuery As IQueryable(Of QBServer.Model.ResourceCostItemLocationBasic) = Nothing
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.ReadSaveData), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) = False Then
                 Return returnedQuery
             End If
             Try
 
                 Dim mBApp = SessionList.GetBAppBySessionID(SessionID)
 
-                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.view, mBApp, False) = False Then
-                    Talnotec.AppFramework.SBDomainException.ThrowServerError()
+                If HasRightsToProject(ProjectID, QBBusServerCommon_Rights.TCMProjectRights.pniPROJECTREAD, mBApp, False) = False Then
+                    SBDomainException.ThrowServerError()
                 Else
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
                         returnedQuery = mQuery.ReturnResourceLocationsAndLetterConnections(ProjectID, ProjectLetterLibraryID, ReturnOnlyItemsWithNoLetterLink, ReturnTotalSum)

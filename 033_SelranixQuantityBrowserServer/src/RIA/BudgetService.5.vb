@@ -25,30 +25,30 @@ Namespace RIA
             Dim SBSessionID As String = ""
             Dim ProjectID As Integer
 
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.WebApplicationUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
                     Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
-                    If AppMain.HasRightsToProjectInHeader(ProjectID, TCMCommonType.Rights.TCMProjectRights.WriteApp, QBWebAppBus, False) Then
+                    If AppMain.HasRightsToProjectInHeader(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, QBWebAppBus, False) Then
                         Using BudgetQuery As BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
-                            Dim LetterLibraryType As CommonType.LetterLibraryType = CType(BudgetQuery.ReturnProjectLetterLibraryType(ProjectLetterLibraryID), CommonType.LetterLibraryType)
+                            Dim LetterLibraryType As Misc.CommonType.LetterLibraryType = CType(BudgetQuery.ReturnProjectLetterLibraryType(ProjectLetterLibraryID), Misc.CommonType.LetterLibraryType)
 
                             Select Case SelectedCostItemType
                                 Case CostItemType.BuildingElement
-                                    If LetterLibraryType = CommonType.LetterLibraryType.Scheduling Then
+                                    If LetterLibraryType = Misc.CommonType.LetterLibraryType.Scheduling Then
                                         Success = BudgetQuery.UpdateBuildingElementScheduleLetterConnection(BuildingElementID.Value, NewLetterCode, ProjectID, ProjectLetterLibraryID, QBWebAppBus.DataDB.SourceProperties.UserID)
                                     Else
                                         Success = BudgetQuery.UpdateBuildingElementLetterConnection(BuildingElementID.Value, NewLetterCode, ProjectLetterLibraryID, QBWebAppBus.DataDB.SourceProperties.UserID)
                                     End If
 
                                 Case CostItemType.Component
-                                    If LetterLibraryType = CommonType.LetterLibraryType.Scheduling Then
+                                    If LetterLibraryType = Misc.CommonType.LetterLibraryType.Scheduling Then
                                         Success = BudgetQuery.UpdateComponentScheduleLetterConnection(ComponentID.Value, NewLetterCode, ProjectLetterLibraryID, ProjectID, QBWebAppBus.DataDB.SourceProperties.UserID)
                                     Else
                                         Success = BudgetQuery.UpdateComponentLetterConnection(ComponentID.Value, NewLetterCode, ProjectLetterLibraryID, QBWebAppBus.DataDB.SourceProperties.UserID)
                                     End If
 
                                 Case CostItemType.ComponentQuantity
-                                    If LetterLibraryType = CommonType.LetterLibraryType.Scheduling Then
+                                    If LetterLibraryType = Misc.CommonType.LetterLibraryType.Scheduling Then
                                         Success = BudgetQuery.UpdateComponentQuantityScheduleLetterConnection(ComponentID.Value, BuildingElementID, SpaceID, Location, PreviousLetterCode, NewLetterCode, ProjectID, ProjectLetterLibraryID, QBWebAppBus.DataDB.SourceProperties.UserID)
                                     Else
                                         Success = BudgetQuery.UpdateComponentQuantityLetterConnection(ComponentID.Value, BuildingElementID, SpaceID, Location, PreviousLetterCode, NewLetterCode, ProjectLetterLibraryID, QBWebAppBus.DataDB.SourceProperties.UserID)
@@ -135,7 +135,7 @@ Namespace RIA
             Dim YList As IEnumerable(Of YleRuleLibraryBasic) = Nothing
             Dim SBSessionID As String = ""
 
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.WebApplicationUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
                     Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
                     Using BudgetQuery As BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
@@ -154,7 +154,7 @@ Namespace RIA
             Dim YList As IEnumerable(Of RuleBasic) = Nothing
             Dim SBSessionID As String = ""
 
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.WebApplicationUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
                     Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
                     Using BudgetQuery As BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
@@ -173,10 +173,10 @@ Namespace RIA
         Public Sub ApplyLetterConnectRulesToProject(ProjectID As Integer, ProjectLetterLibraryID As Integer, ReplaceLitteraConnect As Boolean, RuleList As String)
             Dim SBSessionID As String = ""
 
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.WebApplicationUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
                     Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
-                    If AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.WriteApp, QBWebAppBus, False) Then
+                    If AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, QBWebAppBus, False) Then
                         Using BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
                             BudgetQuery.ApplyLetterConnectRulesToProject(ProjectID, ProjectLetterLibraryID, ReplaceLitteraConnect, RuleList, QBWebAppBus.DataDB.SourceProperties.UserID)
                         End Using
@@ -197,11 +197,11 @@ Namespace RIA
             Dim vProjects As IEnumerable(Of ProjectBasicData) = Nothing
             Dim SBSessionID As String = ""
 
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.WebApplicationUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
                     Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
                     Using ProjectQuery = New ProjectQuery(QBWebAppBus.DataDB)
-                        vProjects = ProjectQuery.ReturnProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.ReadApp, QBWebAppBus.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString(), QBWebAppBus.TCMDBRoles.IsGalteDoristrator, 4, ProjectID, CommonType.LetterLibraryType.Scheduling)
+                        vProjects = ProjectQuery.ReturnProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, QBWebAppBus.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString(), QBWebAppBus.TCMDBRoles.IsGalteDoristrator, 4, ProjectID, Misc.CommonType.LetterLibraryType.Scheduling)
                     End Using
                     QBWebAppBus = Nothing
                 Catch ex As Exception
@@ -217,11 +217,11 @@ Namespace RIA
             Dim vProjects As IEnumerable(Of ProjectBasicData) = Nothing
             Dim SBSessionID As String = ""
 
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.WebApplicationUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
                     Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
                     Using ProjectQuery = New ProjectQuery(QBWebAppBus.DataDB)
-                        vProjects = ProjectQuery.ReturnProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.ReadApp, QBWebAppBus.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString(), QBWebAppBus.TCMDBRoles.IsGalteDoristrator, 4, ProjectID, CommonType.LetterLibraryType.Procurement)
+                        vProjects = ProjectQuery.ReturnProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, QBWebAppBus.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString(), QBWebAppBus.TCMDBRoles.IsGalteDoristrator, 4, ProjectID, Misc.CommonType.LetterLibraryType.Procurement)
                     End Using
                     QBWebAppBus = Nothing
                 Catch ex As Exception
@@ -237,11 +237,11 @@ Namespace RIA
             Dim vProjects As IEnumerable(Of ProjectBasicData) = Nothing
             Dim SBSessionID As String = ""
 
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.WebApplicationUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
                     Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
                     Using ProjectQuery = New ProjectQuery(QBWebAppBus.DataDB)
-                        vProjects = ProjectQuery.ReturnProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.ReadApp, QBWebAppBus.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString(), QBWebAppBus.TCMDBRoles.IsGalteDoristrator, 4, ProjectID, CommonType.LetterLibraryType.Budget)
+                        vProjects = ProjectQuery.ReturnProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, QBWebAppBus.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString(), QBWebAppBus.TCMDBRoles.IsGalteDoristrator, 4, ProjectID, Misc.CommonType.LetterLibraryType.Budget)
                     End Using
                     QBWebAppBus = Nothing
                 Catch ex As Exception
@@ -259,13 +259,13 @@ Namespace RIA
         Public Sub CopyLetterConnectionsFromProject(SourceProjectID As Integer, SourceProjectLetterLibraryID As Integer, DestProjectID As Integer, DestProjectLetterLibraryID As Integer, ReplaceLitteraConnect As Boolean, UseSourceLocations As Boolean)
             Dim SBSessionID As String = ""
 
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.WebApplicationUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
                     Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
-                    If AppMain.HasRightsToProject(DestProjectID, TCMCommonType.Rights.TCMProjectRights.WriteApp, QBWebAppBus, False) AndAlso AppMain.HasRightsToProject(SourceProjectID, TCMCommonType.Rights.TCMProjectRights.ReadApp, QBWebAppBus, False) Then
+                    If AppMain.HasRightsToProject(DestProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, QBWebAppBus, False) AndAlso AppMain.HasRightsToProject(SourceProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, QBWebAppBus, False) Then
                         Using BudgetQuery As BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
                             Dim SourceLetterLibraryType As Short = BudgetQuery.ReturnProjectLetterLibraryType(SourceProjectLetterLibraryID)
-                            BudgetQuery.CopyLetterConnectionsFromProject(SourceProjectID, SourceProjectLetterLibraryID, DestProjectID, DestProjectLetterLibraryID, ReplaceLitteraConnect, CType(SourceLetterLibraryType, CommonType.LetterLibraryType), QBWebAppBus.DataDB.SourceProperties.UserID, UseSourceLocations)
+                            BudgetQuery.CopyLetterConnectionsFromProject(SourceProjectID, SourceProjectLetterLibraryID, DestProjectID, DestProjectLetterLibraryID, ReplaceLitteraConnect, CType(SourceLetterLibraryType, Misc.CommonType.LetterLibraryType), QBWebAppBus.DataDB.SourceProperties.UserID, UseSourceLocations)
                         End Using
                     Else
                         SBDomainException.ThrowServerError()

@@ -22,13 +22,13 @@ Partial Public Class BudgetService
         Dim theBAppSessionID As String = ""
         ' Without a session holding at least the Overview role, the body is skipped: nothing is
         ' deleted and no error is raised here. The same gate opens every call in this service.
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
                 ' Project rights are checked through HasRightsToProjectInHeader, not against a
                 ' method parameter. Deletes, inserts and updates need write rights, while queries
                 ' need only read rights.
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.WriteProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTWRITE, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         theQuery.DeleteProcurementType(procurementTypeBasic.ProcurementTypeID)
                     End Using
@@ -56,11 +56,11 @@ Partial Public Class BudgetService
         Dim retval As Boolean
         Dim theBAppSessionID As String = ""
 
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
 
-                If AppMain.HasRightsToProject(ProjectID, TCMProjectRights.ReadProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         retval = theQuery.ReturnResponsibilityTitleInUse(ProjectLetterLibraryID, ResponsibilityTitleID)
                     End Using
@@ -83,10 +83,10 @@ Partial Public Class BudgetService
         ' check fails, or when the rights check fails and HandleError returns.
         Dim retval As IQueryable(Of ResponsibilityTitleBasic) = Nothing
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.ReadProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTREAD, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         retval = theQuery.ReturnResponsibilityTitles(ProjectLetterLibraryID)
                     End Using
@@ -109,10 +109,10 @@ Partial Public Class BudgetService
     Public Sub UpdateResponsibilityTitle(responsibilityTitleBasic As ResponsibilityTitleBasic)
         Dim theProjectID As Integer
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.WriteProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTWRITE, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         theQuery.UpdateResponsibilityTitle(responsibilityTitleBasic)
                     End Using
@@ -130,10 +130,10 @@ Partial Public Class BudgetService
     Public Sub InsertResponsibilityTitle(responsibilityTitleBasic As ResponsibilityTitleBasic)
         Dim theProjectID As Integer
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.WriteProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTWRITE, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         theQuery.InsertResponsibilityTitle(responsibilityTitleBasic)
                     End Using
@@ -155,10 +155,10 @@ Partial Public Class BudgetService
     Public Sub DeleteResponsibilityTitle(responsibilityTitleBasic As ResponsibilityTitleBasic)
         Dim theProjectID As Integer
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.WriteProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTWRITE, theBApp, False) Then
 
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         theQuery.DeleteResponsibilityTitle(responsibilityTitleBasic.ResponsibilityTitleID)
@@ -180,10 +180,10 @@ Partial Public Class BudgetService
         Dim theProjectID As Integer
         Dim retval As IQueryable(Of LetterConnectComponentLocation) = Nothing
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.ReadProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTREAD, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         retval = theQuery.ReturnComponentCostItems(ProjectLetterLibraryID, LetterCode)
                     End Using
@@ -207,10 +207,10 @@ Partial Public Class BudgetService
     Public Sub UpdateComponentCostItem(currentLetterConnectComponentLocation As LetterConnectComponentLocation)
         Dim theProjectID As Integer
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.WriteProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTWRITE, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         ' CShort rounds halves to even (2.5 gives 2, 3.5 gives 4) and throws
                         ' OverflowException outside -32768 to 32767, for example on a Sum of
@@ -235,10 +235,10 @@ Partial Public Class BudgetService
     Public Sub DeleteComponentCostItem(letterConnectComponentLocation As LetterConnectComponentLocation)
         Dim theProjectID As Integer
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.WriteProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTWRITE, theBApp, False) Then
 
                     Using theBudgetQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         ' These three values are looked up by LetterConnectID, so they are read
@@ -261,7 +261,7 @@ Partial Public Class BudgetService
                         ' that remain. The letter's connections are removed only when no
                         ' ComponentRecipeItem connection is left and at least one connection still
                         ' exists.
-                        If Not theBudgetQuery.DoesLetterHaveLetterConnectionsWithConnectType(projectLetterLibraryID, letterCode, CommonType.CostItemType.ComponentRecipeItem) Then
+                        If Not theBudgetQuery.DoesLetterHaveLetterConnectionsWithConnectType(projectLetterLibraryID, letterCode, Misc.CommonType.CostItemType.ResourceComponentQuantity) Then
                             If theBudgetQuery.DoesLetterHaveLetterConnections(projectLetterLibraryID, letterCode) Then
                                 theBudgetQuery.DeleteLetterConnections(projectLetterLibraryID, letterCode)
                             End If
@@ -284,10 +284,10 @@ Partial Public Class BudgetService
         Dim theProjectID As Integer
         Dim retval As IQueryable(Of LetterConnectResourceLocation) = Nothing
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.ReadProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTREAD, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         retval = theQuery.ReturnResourceCostItems(ProjectLetterLibraryID, LetterCode)
                     End Using
@@ -307,10 +307,10 @@ Partial Public Class BudgetService
     Public Sub UpdateResourceCostItem(currentLetterConnectResourceLocation As LetterConnectResourceLocation)
         Dim theProjectID As Integer
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.WriteProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTWRITE, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         ' As in the component update, only LetterConnectID, Sum and User are
                         ' saved, and Sum passes through CShort with the same rounding and range
@@ -335,10 +335,10 @@ Partial Public Class BudgetService
     Public Sub DeleteResourceCostItem(letterConnectResourceLocation As LetterConnectResourceLocation)
         Dim theProjectID As Integer
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.WriteProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTWRITE, theBApp, False) Then
 
                     Using theBudgetQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         Dim projectLetterLibraryTypeID As LetterLibraryType = theBudgetQuery.ReturnProjectLetterLibraryTypeForLetterConnectID(letterConnectResourceLocation.LetterConnectID)
@@ -360,7 +360,7 @@ Partial Public Class BudgetService
                         End If
                         ' This is the same clean-up as for component cost items, but keyed on
                         ' ResourceRecipeItem connections.
-                        If Not theBudgetQuery.DoesLetterHaveLetterConnectionsWithConnectType(projectLetterLibraryID, letterCode, CommonType.CostItemType.ResourceRecipeItem) Then
+                        If Not theBudgetQuery.DoesLetterHaveLetterConnectionsWithConnectType(projectLetterLibraryID, letterCode, Misc.CommonType.CostItemType.ResourceQuantity) Then
                             If theBudgetQuery.DoesLetterHaveLetterConnections(projectLetterLibraryID, letterCode) Then
                                 theBudgetQuery.DeleteLetterConnections(projectLetterLibraryID, letterCode)
                             End If
@@ -382,10 +382,10 @@ Partial Public Class BudgetService
         Dim theProjectID As Integer
         Dim retval As List(Of BudgetLetter) = Nothing
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
-                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.ReadProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProjectInHeader(theProjectID, TCMProjectRights.pniPROJECTREAD, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         ' theProjectID is passed to ReturnBudgetLetters only after the header
                         ' rights check has received it. ReturnCostClassPricesAndHours is passed
@@ -410,13 +410,13 @@ Partial Public Class BudgetService
         ' than Nothing.
         Dim retval As List(Of ProjectCostClass) = New List(Of ProjectCostClass)
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
                 ' Rights are checked against the ProjectID argument, and the same ProjectID
                 ' selects the cost classes, so the check and the query always refer to one
                 ' project.
-                If AppMain.HasRightsToProject(ProjectID, TCMProjectRights.ReadProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         retval = theQuery.ReturnProjectCostClass(ProjectID)
                     End Using
@@ -442,12 +442,12 @@ Partial Public Class BudgetService
         ' returns an empty list rather than Nothing.
         Dim retval As List(Of ProjectCalculation) = New List(Of ProjectCalculation)
         Dim theBAppSessionID As String = ""
-        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Overview), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
+        If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), theBAppSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then
             Try
                 Dim theBApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(theBAppSessionID)
                 ' The same ProjectID is both checked for read rights and used to select the
                 ' calculations.
-                If AppMain.HasRightsToProject(ProjectID, TCMProjectRights.ReadProjectData, theBApp, False) Then
+                If AppMain.HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, theBApp, False) Then
                     Using theQuery As BudgetQuery = New BudgetQuery(theBApp.DataDB)
                         retval = theQuery.ReturnProjectCalculations(ProjectID)
                     End Using

@@ -38,7 +38,7 @@ Namespace RIA
             Dim sessionID As String = ""
             ' Every method checks the session first and reads the user's bApp by the sessionID
             ' used here. Without a session, work is skipped and the default result is returned.
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim reportPath = talnotec.Common.Bus.SBFormat.RecoToBus_S(ConfigurationManager.AppSettings("ReportDir"))
 
@@ -88,7 +88,7 @@ Namespace RIA
                     selectedReport.CriteriaList.Add(crit)
                 Next
                 Dim sessionID As String = ""
-                If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+                If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
 
                     ' The ActiveReports 12 generator is always used. The report directory comes
@@ -121,7 +121,7 @@ Namespace RIA
                 Dim sessionID As String = ""
                 ' Only a session is required here. No project rights are checked for the report
                 ' being exported.
-                If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+                If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
 
                     Dim exporter As New ReportExporter
                     returnInfo = exporter.Export(report, exportType)
@@ -142,7 +142,7 @@ Namespace RIA
             ' not.
             Common.Helper.WriteToDebugLog("LoadAddons starting", System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, CType(16, talnotec.logwriter.SBLogWriterBase.LogTextLevel))
 
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
 
@@ -197,7 +197,7 @@ Namespace RIA
             Dim sessionID As String = ""
             Dim returnInfo As RemoteFileInfo = Nothing
             Dim writer As Altalin.Interfaces.IFileWriter = Nothing
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim writeDir = ConfigurationManager.AppSettings("WriteToFileTempDir")
                     ' Files in the write directory are removed before a new one is added, so
@@ -205,7 +205,7 @@ Namespace RIA
                     ' through RecoToBus_S.
                     AppMain.DeleteOldFiles(writeDir, "*.*", 1)
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
-                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.Browse
+                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD
                     ' Browse right is enough to write a project's budget to a file.
                     If AppMain.HasRightsToProject(projectID, rights, bApp, False) Then
                         Dim lt As Short
@@ -261,15 +261,15 @@ Namespace RIA
         Public Function GetProjects() As IEnumerable(Of ProjectBasicData)
             Dim retProjectBasicDataList As IEnumerable(Of ProjectBasicData) = Nothing
             Dim sessionID As String = ""
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
-                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.Browse
+                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD
                     Using pq As New ProjectQuery(bApp.DataDB)
                         ' Only projects with letter library type id 4 are listed. Browse right is
                         ' the minimum, and administrators are passed as such to the query. Without
                         ' a session this returns Nothing, not an empty list.
-                        retProjectBasicDataList = pq.ReturnProjectBasicDataQuery(rights, bApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, bApp.TCMDBRoles.IsGalteDoristrator, letterLibraryTypeID:=4)
+                        retProjectBasicDataList = pq.ReturnProjectBasicDataQuery(rights, bApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, bApp.TCMDBRoles.IsGalteDoristrator, vProgramType:=4)
                     End Using
                     bApp = Nothing
                 Catch ex As Exception
@@ -284,14 +284,14 @@ Namespace RIA
         Public Function GetRecentProjects() As IEnumerable(Of ProjectBasicData)
             Dim retProjectBasicDataList As IEnumerable(Of ProjectBasicData) = Nothing
             Dim sessionID As String = ""
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
-                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.Browse
+                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD
                     Using pq As New ProjectQuery(bApp.DataDB)
                         ' The recent list is looked up by list name and the current database user
                         ' ID. Each user sees only their own entries.
-                        retProjectBasicDataList = pq.ReturnRecentProjectBasicDataQuery(rights, bApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, bApp.TCMDBRoles.IsGalteDoristrator, RecentProjectsListName, bApp.DataDB.SourceProperties.UserID, letterLibraryTypeID:=4)
+                        retProjectBasicDataList = pq.ReturnRecentProjectBasicDataQuery(rights, bApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, bApp.TCMDBRoles.IsGalteDoristrator, RecentProjectsListName, bApp.DataDB.SourceProperties.UserID, vProgramType:=4)
                     End Using
                     bApp = Nothing
                 Catch ex As Exception
@@ -312,10 +312,10 @@ Namespace RIA
         Public Function AddToRecentProjects(ProjectID As Integer) As Boolean
             Dim returnAdded As Boolean
             Dim sessionID As String = ""
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
-                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.Browse
+                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD
                     ' The project is added to the recent list only if the user may browse it.
                     If AppMain.HasRightsToProject(ProjectID, rights, bApp, False) Then
                         Using bq As New ProjectQuery(bApp.DataDB)
@@ -337,10 +337,10 @@ Namespace RIA
         Public Function GetProjectInfo(ProjectID As Integer) As BudgetProjectInfo
             Dim returnInfo As BudgetProjectInfo = Nothing
             Dim sessionID As String = ""
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
-                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.Browse
+                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD
                     ' Project info is returned only with Browse right. Otherwise an error is
                     ' raised.
                     If AppMain.HasRightsToProject(ProjectID, rights, bApp, False) Then
@@ -366,12 +366,12 @@ Namespace RIA
         Public Function AddToYleLetterLibraryAndProject(ProjectID As Integer, YleLetterLibraryName As String, YleLibraryID As String, LibraryType As LetterLibraryType, SetAsDefault As Boolean) As Boolean
             Dim returnDataInfo As Boolean
             Dim sessionID As String = ""
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
                     ' Attaching a library changes the project, so Edit rights are checked instead
                     ' of Browse.
-                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.Edit
+                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE
                     If AppMain.HasRightsToProject(ProjectID, rights, bApp, False) Then
                         ' bq is created outside Using, but the Using block below still disposes
                         ' it.
@@ -404,10 +404,10 @@ Namespace RIA
         Public Function SelectYleLetterLibraryToProject(YleLetterLibraryID As Integer, ProjectID As Integer) As Boolean
             Dim returnDataInfo As Boolean
             Dim sessionID As String = ""
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.DBUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
-                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.Edit
+                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE
                     ' Edit rights on the project are needed to change its letter library.
                     If AppMain.HasRightsToProject(ProjectID, rights, bApp, False) Then
                         Using bq As New BudgetQuery(bApp.DataDB)
@@ -432,10 +432,10 @@ Namespace RIA
             Dim sessionID As String = ""
             ' Deleting needs the EditDB role and Edit rights on the project. Every other method
             ' here needs DBUser.
-            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.EditDB), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.NormalUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim bApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(sessionID)
-                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.Edit
+                    Dim rights As TCMCommonType.Rights.TCMProjectRights = TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE
                     If AppMain.HasRightsToProject(ProjectID, rights, bApp, False) Then
                         Using bq As New BudgetQuery(bApp.DataDB)
                             bq.DeleteProject(ProjectID)

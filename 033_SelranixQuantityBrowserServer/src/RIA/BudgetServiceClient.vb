@@ -26,13 +26,13 @@ Partial Public Class BudgetService
 
         Dim Info As String = String.Empty
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
                 Dim ProjectID As Integer
 
-                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.BudgetEdit, BApp, False) Then
+                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
 
                     Using BQuery As New BudgetQuery(BApp.DataDB)
                         BQuery.DeleteUnusedBudgetLetters(projectLetterLibraryId)
@@ -56,13 +56,13 @@ Partial Public Class BudgetService
 
         Dim Info As String = String.Empty
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
                 Dim ProjectID As Integer
 
-                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.BudgetEdit, BApp, False) Then
+                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
 
                     Using budgetQuery As New BudgetQuery(BApp.DataDB)
                         budgetQuery.DeleteProjectLetterLibrary(projectLetterLibraryID)
@@ -85,7 +85,7 @@ Partial Public Class BudgetService
 
         Dim ReturnValue As IEnumerable(Of YleLetterLibraryBasic) = Nothing
         Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
@@ -95,7 +95,7 @@ Partial Public Class BudgetService
 
                 BApp = Nothing
             Catch ex As Exception
-                HandleError(ex, Reflection.MethodBase.GetCurrentMethod.Name)
+                HandleError(ex, Reflection.MethodBase.GetCurrentMethod.Name, True)
             End Try
         End If
 
@@ -107,7 +107,7 @@ Partial Public Class BudgetService
     Public Function GetYleLettersBasic(YleLetterLibraryID As Integer) As IQueryable(Of LetterBasic)
         Dim ReturnValue As IQueryable(Of LetterBasic) = Nothing
         Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
@@ -128,11 +128,11 @@ Partial Public Class BudgetService
     Public Function GetProjectLocations(ProjectID As Integer) As IEnumerable(Of ProjectLocationBasic)
         Dim ReturnValue As IEnumerable(Of ProjectLocationBasic) = Nothing
         Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
-                If HasRightsToProject(ProjectID, TCMProjectRights.BudgetBaseView, BApp, False) Then
+                If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                     Using Query As New BudgetQuery(BApp.DataDB)
                         ReturnValue = Query.ReturProjectLocationBasic(ProjectID)
                     End Using
@@ -153,13 +153,13 @@ Partial Public Class BudgetService
     <Update()>
     Public Sub UpdateProjectLocation(projectLocation As ProjectLocationBasic)
         Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
                 Dim ProjectID As Integer
 
-                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.BudgetEdit, BApp, False) Then
+                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                     Using Query As New BudgetQuery(BApp.DataDB)
                         Query.UpdateProjectLocation(projectLocation)
                     End Using
@@ -179,13 +179,13 @@ Partial Public Class BudgetService
     Public Function PublishToTCMCostControl(ProjectID As Integer, ProjectLetterLibraryID As Integer, Publish As Boolean, ReplaceForecast As Boolean) As Boolean
 
         Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
-                If HasRightsToProject(ProjectID, TCMProjectRights.BudgetEdit, BApp, False) Then
+                If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                     Dim TCMHasEditBudgetRightsInCC As Boolean = BApp.Settings.TCMDBSettings.GetPublishToCCWithAddRights
-                    If HasUserRightsInTavoite(BApp, TCMUserRights.HasEditBudgetRightsInCC) Or TCMHasEditBudgetRightsInCC Then
+                    If HasUserRightsInTavoite(BApp, TCMUserRights.MYSS_TAVOITTEENMUOKKAUS) Or TCMHasEditBudgetRightsInCC Then
 
                         Using budgetQuery As New BudgetQuery(BApp.DataDB)
                             Dim useProjectLevelCCRight = TCMHasEditBudgetRightsInCC OrElse BApp.Settings.TCMDBSettings.GetUseProjectLevelRightInCC
@@ -216,11 +216,11 @@ Partial Public Class BudgetService
     Public Function GetPublishToTCMCostControlState(ProjectID As Integer) As ProjectPublishToTCMCostControlState
 
         Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
-                If HasRightsToProject(ProjectID, TCMProjectRights.BudgetView, BApp) Then
+                If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
 
                     Using budgetQuery As New BudgetQuery(BApp.DataDB)
                         Return budgetQuery.ReturnPublishToTCMCostControlState(ProjectID)
@@ -233,7 +233,7 @@ Partial Public Class BudgetService
 
                 BApp = Nothing
             Catch ex As Exception
-                HandleError(ex, Reflection.MethodBase.GetCurrentMethod.Name)
+                HandleError(ex, Reflection.MethodBase.GetCurrentMethod.Name, True)
             End Try
         End If
 
@@ -243,11 +243,11 @@ Partial Public Class BudgetService
     Public Function PublishToPlanner(ProjectID As Integer, Publish As Boolean) As Boolean
 
         Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
-                If HasRightsToProject(ProjectID, TCMProjectRights.BudgetEdit, BApp, False) Then
+                If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
 
                     Using budgetQuery As New BudgetQuery(BApp.DataDB)
                         budgetQuery.PublishToPlanner(ProjectID, Publish)
@@ -267,11 +267,11 @@ Partial Public Class BudgetService
     <Invoke>
     Public Function GetPublishedToPlanner(projectID As Integer) As Boolean
         Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
-                If HasRightsToProject(projectID, TCMProjectRights.BudgetView, BApp, False) Then
+                If HasRightsToProject(projectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
 
                     Using budgetQuery As New BudgetQuery(BApp.DataDB)
                         GetPublishedToPlanner = budgetQuery.ReturnPublishedToPlanner(projectID)
@@ -291,11 +291,11 @@ Partial Public Class BudgetService
     <Invoke>
     Public Function GetPlannerDataDate(ProjectID As Integer, ProjectLetterLibraryID As Integer) As Date?
         Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
-                If HasRightsToProject(ProjectID, TCMProjectRights.BudgetView, BApp, False) Then
+                If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
 
                     Using budgetQuery As New BudgetQuery(BApp.DataDB)
                         GetPlannerDataDate = budgetQuery.ReturnPlannerDataDate(ProjectLetterLibraryID)
@@ -317,11 +317,11 @@ Partial Public Class BudgetService
     Public Function GetProjectTotalSum(ProjectID As Integer) As Double
         Dim Info As String = ""
         Dim ReturnValue As Double = 0
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
-                If HasRightsToProject(ProjectID, TCMProjectRights.BudgetBaseView, BApp, False) Then
+                If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                     Using Query As New BudgetQuery(BApp.DataDB)
                         ReturnValue = Query.ReturnProjectTotalSum(ProjectID)
                     End Using
@@ -342,11 +342,11 @@ Partial Public Class BudgetService
     Public Function GetProjectLetterLibraryNotLinkedTotalSum(ProjectID As Integer, ProjectLetterLibraryID As Integer) As Double
         Dim Info As String = ""
         Dim ReturnValue As Double = 0
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
-                If HasRightsToProject(ProjectID, TCMProjectRights.BudgetBaseView, BApp, False) Then
+                If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                     Using Query As New BudgetQuery(BApp.DataDB)
                         ReturnValue = Query.ReturnProjectLetterLibraryNotLinkedTotalSum(ProjectID, ProjectLetterLibraryID)
                     End Using
@@ -368,13 +368,13 @@ Partial Public Class BudgetService
         Dim Info As String = ""
         Dim ReturnValue As ProjectLetterLibraryBasic = Nothing
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
                 Dim ProjectID As Integer
 
-                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.ProjectLetterView, BApp, False) Then
+                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
 
                     Using BQuery As New BudgetQuery(BApp.DataDB)
                         ReturnValue = BQuery.ReturnProjectLetterLibrary(ProjectLetterLibraryID)
@@ -400,13 +400,13 @@ Partial Public Class BudgetService
         Dim Info As String = ""
         Dim ReturnValue As LetterQuantitySumLevel
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
                 Dim ProjectID As Integer
 
-                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.ProjectLetterView, BApp, False) Then
+                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
 
                     Using BQuery As New BudgetQuery(BApp.DataDB)
                         ReturnValue = BQuery.ReturnProjectLetterLibraryQuantitySumLevel(ProjectLetterLibraryID)
@@ -431,13 +431,13 @@ Partial Public Class BudgetService
 
         Dim Info As String = ""
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TCMUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
                 Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
 
                 Dim ProjectID As Integer
 
-                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.BudgetEdit, BApp, False) Then
+                If HasRightsToProjectInHeader(ProjectID, TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
 
                     Using BQuery As New BudgetQuery(BApp.DataDB)
                         BQuery.UpdateProjectLetterLibraryQuantitySumLevel(ProjectLetterLibraryID, QuantitySumLevel)

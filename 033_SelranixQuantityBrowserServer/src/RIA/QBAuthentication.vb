@@ -173,9 +173,9 @@ Namespace RIA
             Dim lvType As TCMCommonType.AccessLogUserType
             Select Case voApp.DataDB.SourceProperties.AuthMode
                 Case SBAppDataDBAuthProperties.SBDBAuthMode.TEMPORARY
-                    lvType = TCMCommonType.AccessLogUserType.TemporaryUser
+                    lvType = TCMCommonType.AccessLogUserType.TempUser
                 Case SBAppDataDBAuthProperties.SBDBAuthMode.USER
-                    lvType = TCMCommonType.AccessLogUserType.NormalUser
+                    lvType = TCMCommonType.AccessLogUserType.SQLUser
                 Case SBAppDataDBAuthProperties.SBDBAuthMode.WINDOWS
                     lvType = TCMCommonType.AccessLogUserType.WindowsUser
             End Select
@@ -184,9 +184,9 @@ Namespace RIA
             Dim Product As TCMLicense.pnuLicenseRowType
             Select Case (UCase(voApp.ProgramCode))
                 Case UCase("QBrowser")
-                    Product = TCMLicense.pnuLicenseRowType.QBrowser
+                    Product = TCMLicense.pnuLicenseRowType.enuTCMBrowser
                 Case UCase("Production")
-                    Product = TCMLicense.pnuLicenseRowType.QProduction
+                    Product = TCMLicense.pnuLicenseRowType.enuTCMProduction
             End Select
 
             ' A read error denies access. A missing licence value counts as zero seats.

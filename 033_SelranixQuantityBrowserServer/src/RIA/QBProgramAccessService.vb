@@ -79,13 +79,13 @@ Namespace RIA
             ' Check session
             Dim lvSessionID As String = ""
             ' Check allowed roles
-            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Normal), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return lvResult
+            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.NormalUser), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return lvResult
             Try
                 Dim lvBApp As QBWebAppBus
                 lvBApp = AppMain.SessionList.GetBAppBySessionID(lvSessionID)
                 ' A missing display right on the project is reported as a generic server error,
                 ' not as a rights error.
-                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ProjectDisplay, lvBApp, True) Then
+                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, lvBApp, True) Then
                     SBDomainException.ThrowServerError()
                     Return lvResult
                 End If
@@ -108,11 +108,11 @@ Namespace RIA
             ' Check session
             Dim lvSessionID As String = ""
             ' Check allowed roles
-            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Normal), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return lvResult
+            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.NormalUser), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return lvResult
             Try
                 Dim lvBApp As QBWebAppBus
                 lvBApp = AppMain.SessionList.GetBAppBySessionID(lvSessionID)
-                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ProjectDisplay, lvBApp, True) Then
+                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, lvBApp, True) Then
                     SBDomainException.ThrowServerError()
                     Return lvResult
                 End If
@@ -135,12 +135,12 @@ Namespace RIA
             ' Check session
             Dim lvSessionID As String = ""
             ' Check allowed roles
-            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Normal), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return Nothing
+            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.NormalUser), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return Nothing
 
             Try
                 Dim lvBApp As QBWebAppBus
                 lvBApp = AppMain.SessionList.GetBAppBySessionID(lvSessionID)
-                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ProjectDisplay, lvBApp, True) Then
+                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, lvBApp, True) Then
                     SBDomainException.ThrowServerError()
                     Return Nothing
                 End If
@@ -176,7 +176,7 @@ Namespace RIA
             ' Check session
             Dim lvSessionID As String = ""
             ' Check allowed roles
-            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Normal), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return Nothing
+            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.NormalUser), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return Nothing
 
             Try
                 Dim lvBApp = AppMain.SessionList.GetBAppBySessionID(lvSessionID)
@@ -208,12 +208,12 @@ Namespace RIA
             ' Check session
             Dim lvSessionID As String = ""
             ' Check allowed roles
-            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Normal), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return Nothing
+            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.NormalUser), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return Nothing
             Try
                 Dim lvBApp As QBWebAppBus
                 lvBApp = AppMain.SessionList.GetBAppBySessionID(lvSessionID)
                 ' Editing needs the ProjectWrite right, not ProjectDisplay.
-                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ProjectWrite, lvBApp, True) Then
+                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, lvBApp, True) Then
                     SBDomainException.ThrowServerError()
                     Return Nothing
                 End If
@@ -238,12 +238,12 @@ Namespace RIA
             ' Check session
             Dim lvSessionID As String = ""
             ' Check allowed roles
-            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.Normal), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return lvResult
+            If Not AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.NormalUser), lvSessionID, System.Reflection.MethodBase.GetCurrentMethod().Name) Then Return lvResult
             Try
                 Dim lvBApp As QBWebAppBus
                 lvBApp = AppMain.SessionList.GetBAppBySessionID(lvSessionID)
                 ' Adding a user also needs the ProjectWrite right.
-                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ProjectWrite, lvBApp, True) Then
+                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, lvBApp, True) Then
                     SBDomainException.ThrowServerError()
                     Return lvResult
                 End If
@@ -252,7 +252,7 @@ Namespace RIA
                 Dim lvLicenseCount As Integer
                 ' The seat count is always read from the QBrowser licence row, whatever the
                 ' session's program code. A missing value means zero seats.
-                Dim lvLic = TCMLicense.ReturnProgramActivationQuantityFromDB(TCMLicense.pnuLicenseRowType.QBrowser, lvBApp.DataDB.SourceProperties.ConnectionString)
+                Dim lvLic = TCMLicense.ReturnProgramActivationQuantityFromDB(TCMLicense.pnuLicenseRowType.enuTCMBrowser, lvBApp.DataDB.SourceProperties.ConnectionString)
                 If Not lvLic.HasError Then
                     If lvLic.ReturnValue.HasValue Then
                         lvLicenseCount = lvLic.ReturnValue

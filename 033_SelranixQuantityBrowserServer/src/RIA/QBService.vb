@@ -24,12 +24,12 @@ Namespace RIA
             Dim Results As IEnumerable(Of ProjectBasicData) = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     Using PQuery As New ProjectQuery(BApp.DataDB)
-                        Results = PQuery.ReturnQBrowserProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, BApp.TCMDBRoles.IsGalteDoristrator, BApp.DataDB.SourceProperties.UserID, False)
+                        Results = PQuery.ReturnQBrowserProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, BApp.TCMDBRoles.IsGalteDoristrator, BApp.DataDB.SourceProperties.UserID, False)
                     End Using
                     BApp = Nothing
                 Catch ex As Exception
@@ -43,12 +43,12 @@ Namespace RIA
             Dim Results As IEnumerable(Of ProjectBasicData) = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     Using PQuery As New ProjectQuery(BApp.DataDB)
-                        Results = PQuery.ReturnQBrowserProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, BApp.TCMDBRoles.IsGalteDoristrator, BApp.DataDB.SourceProperties.UserID, True)
+                        Results = PQuery.ReturnQBrowserProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, BApp.TCMDBRoles.IsGalteDoristrator, BApp.DataDB.SourceProperties.UserID, True)
                     End Using
                     BApp = Nothing
                 Catch ex As Exception
@@ -63,11 +63,11 @@ Namespace RIA
             Dim Result As QBProjectInfo = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Result = PQuery.ReturnProjectInfo(ProjectID, BApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, BApp.TCMDBRoles.IsGalteDoristrator)
                         End Using
@@ -85,12 +85,12 @@ Namespace RIA
             Dim Results As IEnumerable(Of ProjectBasicData) = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     Using PQuery As New ProjectQuery(BApp.DataDB)
-                        Results = PQuery.ReturnQBrowserRecentProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, BApp.TCMDBRoles.IsGalteDoristrator, "QBrowser_RecentProject", BApp.DataDB.SourceProperties.UserID)
+                        Results = PQuery.ReturnQBrowserRecentProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString, BApp.TCMDBRoles.IsGalteDoristrator, "QBrowser_RecentProject", BApp.DataDB.SourceProperties.UserID)
                     End Using
                     BApp = Nothing
                 Catch ex As Exception
@@ -106,11 +106,11 @@ Namespace RIA
             Dim Result As Boolean
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             PQuery.AddToRecentProjects(ProjectID, "QBrowser_RecentProject")
                             Result = True
@@ -130,11 +130,11 @@ Namespace RIA
             Dim Results As New List(Of ProjectCostClass)
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBPlanner), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectLaborCostClass(ProjectID)
                         End Using
@@ -152,11 +152,11 @@ Namespace RIA
             Dim Results As New List(Of ProjectCostClass)
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBPlanner), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectCostClasses(ProjectID)
                         End Using
@@ -177,12 +177,12 @@ Namespace RIA
             Dim Results As List(Of BuildingElementBasic) = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.QBUser)
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
+                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectBuildingElementBasicData(
                                 ProjectID,
@@ -206,12 +206,12 @@ Namespace RIA
             Dim Results As IEnumerable(Of BuildingElementDetailed) = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.QBUser)
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
+                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectBuildingElementDetailedData(
                                 ProjectID,
@@ -234,12 +234,12 @@ Namespace RIA
             Dim Results As List(Of ComponentBasic) = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.QBUser)
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
+                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectComponentBasicData(ProjectID, ReadOnly1, vReturnCostClassLabor, returnCostClassAll)
                         End Using
@@ -258,12 +258,12 @@ Namespace RIA
             Dim Results As List(Of ComponentDetailed) = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.QBUser)
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
+                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectComponentDetailedData(ProjectID, ReadOnly1, vReturnCostClassLabor, returnCostClassAll, vReturnSpace, vReturnProductionLetter)
                         End Using
@@ -281,11 +281,11 @@ Namespace RIA
             Dim Result As BuildingElementAndChildData = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Result = PQuery.ReturnBuildingElementInfo(BuildingElementID)
                         End Using
@@ -305,12 +305,12 @@ Namespace RIA
             Dim Results As List(Of ResourceBasic) = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.QBUser)
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
+                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectResourceBasicData(ProjectID, ReadOnly1)
                         End Using
@@ -329,12 +329,12 @@ Namespace RIA
             Dim Results As List(Of ResourceDetailed) = Nothing
 
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.TemporaryUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.QBUser)
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
+                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectResourceDetailedData(ProjectID, ReadOnly1, vReturnSpace, vReturnProductionLetter)
                         End Using
@@ -354,10 +354,10 @@ Namespace RIA
         Public Function SetProjectFinished(ProjectID As Integer, vFinished As Boolean) As Boolean
             Dim Changes As Boolean
             Dim SessionID As String = ""
-            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.QBPlanner), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
+            If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
-                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.ReadProject, BApp, False) Then
+                    If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             PQuery.SetQBrowserProjectFinished(ProjectID, vFinished)
                             Changes = True

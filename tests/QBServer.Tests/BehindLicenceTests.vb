@@ -1,0 +1,134 @@
+''' <summary>
+''' The domain services' jobs for a session made behind the licence check (in the in-process copy of the
+''' web application, through its pipeline and module).
+''' </summary>
+Public Class BehindLicenceTests
+
+    Private Shared ReadOnly T As XNamespace = "http://tempuri.org/"
+    Private Shared ReadOnly Ria As XNamespace = "DomainServices"
+    Private Shared ReadOnly ModelNs As XNamespace = "http://schemas.datacontract.org/2004/07/Selranix.QuantityBrowser.Server.Model"
+
+    Private Shared _SessionID As String
+
+    Private Shared Function Headers(Optional projectID As Integer? = Nothing, Optional letterLibraryID As Integer? = Nothing) As Dictionary(Of String, String)
+        If _SessionID Is Nothing Then
+            QBServerHost.EnsureStarted()
+            _SessionID = QBServerHost.InProcess.CreateSessionBehindLicence(QBServerHost.Login, QBServerHost.Password, QBServerHost.CustomerCode)
+        End If
+        Dim h As New Dictionary(Of String, String) From {{"SessionID", _SessionID}}
+        If projectID.HasValue Then h("ProjectID") = projectID.Value.ToString()
+        If letterLibraryID.HasValue Then h("LetterLibraryID") = letterLibraryID.Value.ToString()
+        Return h
+    End Function
+
+    Private Shared Function RootResults(reply As XElement) As IEnumerable(Of XElement)
+        Return reply.Elements().First().Element(Ria + "RootResults").Elements()
+    End Function
+
+    <Fact>
+    Public Sub GetProjectsListsTheProjectsTheLoginHasRightsTo()
+        Dim h = Headers()
+        Dim number = "QBSRV-" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim open = CInt(QBServerHost.Execute("INSERT INTO Projekti (Projektitunnus, Versio, Nimi, OhjelmaTyyppi, YleNimikkeisto_ID) VALUES (@p0, '1', @p0, 8, 'Y'); SELECT CAST(SCOPE_IDENTITY() AS int)", number))
+        Dim group = "G-" & number
+        QBServerHost.Execute("INSERT INTO YleProjektiRyhma (ID) VALUES (@p0)", group)
+        Dim closed = CInt(QBServerHost.Execute("INSERT INTO Projekti (Projektitunnus, Versio, Nimi, OhjelmaTyyppi, YleProjektiRyhma_ID, YleNimikkeisto_ID) VALUES (@p0, '1', @p0, 8, @p1, 'Y'); SELECT CAST(SCOPE_IDENTITY() AS int)", number & "-closed", group))
+
+        ' The model reads every listed project's library (YleNimikkeisto_ID) as set, as the programs that create projects set it;
+        ' projects that other test suites insert without one get one here.
+        QBServerHost.Execute("UPDATE Projekti SET YleNimikkeisto_ID = 'Y' WHERE YleNimikkeisto_ID IS NULL")
+        Dim ids = RootResults(QBServerHost.CallInProcess("QBService", "GetProjects", {}, h)).Select(Function(p) CInt(p.Element(ModelNs + "ProjectID").Value)).ToList()
+        Assert.Contains(open, ids)
+        Assert.DoesNotContain(closed, ids)
+    End Sub
+
+    ''' <summary>A project (open to every login) with one calculation; returns the project ID and the calculation ID.</summary>
+    Private Shared Function InsertProject(ByRef calculationID As Integer) As Integer
+        Dim number = "QBSRV-" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim projectID = CInt(QBServerHost.Execute("INSERT INTO Projekti (Projektitunnus, Versio, Nimi, OhjelmaTyyppi, YleNimikkeisto_ID) VALUES (@p0, '1', @p0, 12, 'Y'); SELECT CAST(SCOPE_IDENTITY() AS int)", number))
+        calculationID = CInt(QBServerHost.Execute("INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'Calculation A1', @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        Return projectID
+    End Function
+
+    <Fact>
+    Public Sub GetBuildingElementBasicDataReturnsTheProjectsElements()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        For Each e In {({"W-01", "Outer wall"}), ({"W-02", "Inner wall"})}
+            Dim id = CInt(QBServerHost.Execute("INSERT INTO Rakenne (Alakohde_ID, Koodi, ClassName, RTKoodi, RTSelite, Yks) VALUES (@p0, '1', 'Walls', @p1, @p2, 'm2'); SELECT CAST(SCOPE_IDENTITY() AS int)", calculationID, e(0), e(1)))
+            QBServerHost.Execute("INSERT INTO RASijainti (Rakenne_ID, Sijainti_Tunnus, Maara) VALUES (@p0, '', 12)", id)
+        Next
+
+        Dim reply = QBServerHost.CallInProcess("QBService", "GetBuildingElementBasicData",
+            {New XElement(T + "ProjectID", projectID), New XElement(T + "vReturnCostClassLabor", False), New XElement(T + "returnCostClassAll", False)}, Headers())
+        ' With prices (a normal user's call) a total row with no code closes the list.
+        Dim elements = RootResults(reply).Where(Function(e) e.Element(ModelNs + "Code").Value <> "").ToList()
+        Assert.Equal({"W-01", "W-02"}, elements.Select(Function(e) e.Element(ModelNs + "Code").Value).OrderBy(Function(c) c).ToArray())
+        Assert.Contains("Inner wall", elements.Select(Function(e) e.Element(ModelNs + "Name").Value))
+    End Sub
+
+    <Fact>
+    Public Sub AnInsertedBudgetLetterRoundTripsThroughASubmit()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        Dim library = CInt(QBServerHost.Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Budget', 3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite) VALUES (@p0, @p1, '1000', 'Earthworks')", projectID, library)
+        Dim h = Headers(projectID, library)
+        Dim getLetters = Function() RootResults(QBServerHost.CallInProcess("BudgetService", "GetBudgetLetters",
+            {New XElement(T + "ProjectLetterLibraryID", library), New XElement(T + "ReturnCostClassPricesAndHours", False)}, h)).ToList()
+        Assert.Equal({"1000"}, getLetters().Select(Function(l) l.Element(ModelNs + "Code").Value).ToArray())
+
+        Dim xsi As XNamespace = "http://www.w3.org/2001/XMLSchema-instance"
+        ' The entity's members in the data contract's (alphabetical) order, as the client's serializer writes them.
+        Dim entity = New XElement(Ria + "Entity", New XAttribute(XNamespace.Xmlns + "b", ModelNs.NamespaceName), New XAttribute(xsi + "type", "b:BudgetLetter"),
+                                  New XElement(ModelNs + "Code", "2000"), New XElement(ModelNs + "Name", "Frame"),
+                                  New XElement(ModelNs + "ProjectID", projectID), New XElement(ModelNs + "ProjectLetterLibraryID", library),
+                                  New XElement(ModelNs + "Quantity", 3.5), New XElement(ModelNs + "Unit", "m3"))
+        Dim changeSet = New XElement(T + "changeSet", New XElement(Ria + "ChangeSetEntry", entity, New XElement(Ria + "Id", 0), New XElement(Ria + "Operation", "Insert")))
+        Dim submitted = QBServerHost.CallInProcess("BudgetService", "SubmitChanges", {changeSet}, h)
+        Dim newID = CInt(submitted.Descendants(ModelNs + "LetterID").Single().Value)
+        Assert.True(newID > 0)
+
+        Dim letters = getLetters()
+        Dim inserted = letters.Single(Function(l) l.Element(ModelNs + "Code").Value = "2000")
+        Assert.Equal(newID, CInt(inserted.Element(ModelNs + "LetterID").Value))
+        Assert.Equal("Frame", inserted.Element(ModelNs + "Name").Value)
+        Assert.Equal(3.5, CDbl(inserted.Element(ModelNs + "Quantity").Value))
+    End Sub
+
+    <Fact>
+    Public Sub LoadAddonsAnswersWithNoAddOnsWithoutALicence()
+        Dim reply = QBServerHost.CallInProcess("BudgetService", "LoadAddons", {New XElement(T + "letterLibraryType", "Budget"), New XElement(T + "language", "en")}, Headers())
+        Assert.Empty(RootResults(reply))
+    End Sub
+
+    <Fact>
+    Public Sub GetReportsAndPrintReportReturnABudgetReport()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        Dim projectName = CStr(QBServerHost.Execute("SELECT Nimi FROM Projekti WHERE ID = @p0", projectID))
+        Dim library = CInt(QBServerHost.Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Budget', 3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite, Yksikko) VALUES (@p0, @p1, '100', 'Letter 100', 'kpl')", projectID, library)
+        Dim h = Headers(projectID, library)
+        Dim reportNs As XNamespace = "http://schemas.datacontract.org/2004/07/Selranix.QuantityBrowser.Server.Report"
+
+        Dim reports = QBServerHost.CallInProcess("BudgetService", "GetReports", {New XElement(T + "letterLibraryType", "Budget"), New XElement(T + "language", "fi")}, h)
+        Dim t100 = RootResults(reports).Single(Function(r) r.Element(reportNs + "ReportID").Value = "T100")
+        ' The report's criteria come along as included entities, each with its report's ID.
+        Dim criteria = reports.Elements().First().Element(Ria + "IncludedResults").Elements().
+            Where(Function(c) c.Element(reportNs + "ReportID").Value = "T100").Select(Function(c) New XElement(reportNs + "ReportCriteria", c.Elements())).ToList()
+        Assert.Contains("cidProjectID", criteria.Select(Function(c) c.Element(reportNs + "ReportCriteriaID").Value))
+        For Each c In criteria
+            Dim id = c.Element(reportNs + "ReportCriteriaID").Value
+            Dim value = If(id = "cidProjectID", projectID.ToString(), If(id = "cidLetterLibraryID", library.ToString(), c.Element(reportNs + "DefaultValue").Value))
+            c.Element(reportNs + "UserValue").ReplaceWith(New XElement(reportNs + "UserValue", value))
+        Next
+
+        Dim printed = QBServerHost.CallInProcess("BudgetService", "PrintReport",
+            {New XElement(T + "selectedReport", t100.Elements()), New XElement(T + "criteriaList", criteria)}, h)
+        Dim document = Text.Encoding.UTF8.GetString(Convert.FromBase64String(printed.Descendants(reportNs + "ReportContent").Single().Value))
+        Assert.StartsWith("%PDF-", document)
+        Assert.Contains(projectName, document)
+    End Sub
+
+End Class
