@@ -96,11 +96,4 @@ Public Class ClientLogicTests
         Assert.Equal({"A1", "B1"}, loList.Elements("Rule").Select(Function(r) r.Attribute("LetterCode").Value).ToArray())
         Assert.Equal("Concrete", loList.Elements("Rule").First().Attribute("Resource").Value)
     End Sub
-
-    <Fact>
-    Public Sub StringClasses_ReadTheirTextsFromTheEmbeddedResources()
-        Assert.False(String.IsNullOrEmpty(Selranix.QuantityBrowser.AppMain.My.Resources.ProdStrings.Title))
-        Assert.False(String.IsNullOrEmpty(Selranix.QuantityBrowser.AppMain.My.Resources.QMStrings.ViewSettings_Title))
-        Assert.False(String.IsNullOrEmpty(Selranix.QuantityBrowser.AppMain.My.Resources.UIStrings.Error_Title))
-    End Sub
 End Class

@@ -16,7 +16,7 @@ Partial Public Class ctfMaintenanceBackUp
     ''' <summary>Tables copied for each option: name, and the condition that limits the rows (Nothing = all rows).</summary>
     Private Function KopioitavatTaulut(ByVal vVaihtoehdot As Integer) As List(Of KeyValuePair(Of String, String))
         Dim lTaulut As New List(Of KeyValuePair(Of String, String))
-        Dim lNimikkeistot As String = InLista(priParametrisivu.ValitutNimikkeistot, True)
+        Dim lNimikkeistot As String = InLista(priParametrisivu.ValitutNimikkeistot, "@n")
         If (vVaihtoehdot And clsBtyypit.knuTiedostonKuljetusKuaVKmuut.CopyItemLibrary) <> 0 AndAlso lNimikkeistot.Length > 0 Then
             lTaulut.Add(New KeyValuePair(Of String, String)("YleNimikkeisto", "ID IN (" & lNimikkeistot & ")"))
             lTaulut.Add(New KeyValuePair(Of String, String)("YleNimikkeistoRyhma", "YleNimikkeisto_ID IN (" & lNimikkeistot & ")"))
@@ -30,7 +30,7 @@ Partial Public Class ctfMaintenanceBackUp
         If (vVaihtoehdot And clsBtyypit.knuTiedostonKuljetusKuaVKmuut.CopyConstructionType) <> 0 Then
             lTaulut.Add(New KeyValuePair(Of String, String)("YleRakennustyyppi", Nothing))
         End If
-        Dim lMallit As String = InLista(priParametrisivu.ValitutYhteenvetoMallit, False)
+        Dim lMallit As String = InLista(priParametrisivu.ValitutYhteenvetoMallit, "@m")
         If (vVaihtoehdot And clsBtyypit.knuTiedostonKuljetusKuaVKmuut.CopyLayoutModels) <> 0 AndAlso lMallit.Length > 0 Then
             lTaulut.Add(New KeyValuePair(Of String, String)("YleMalli", "ID IN (" & lMallit & ")"))
         End If
@@ -40,15 +40,23 @@ Partial Public Class ctfMaintenanceBackUp
         Return lTaulut
     End Function
 
-    Private Shared Function InLista(Of T)(ByVal voArvot As List(Of T), ByVal vTeksti As Boolean) As String
+    ''' <summary>The parameter names (vNimi0, vNimi1, ...) of the chosen values as an SQL list; LisaaParametrit gives their values.</summary>
+    Private Shared Function InLista(Of T)(ByVal voArvot As List(Of T), ByVal vNimi As String) As String
         Dim lSB As New System.Text.StringBuilder
         If voArvot IsNot Nothing Then
-            For Each lArvo As T In voArvot
-                SBWebYle.YLEAppendToSB(lSB, If(vTeksti, SBWebYle.YLEFormatSQLS(CStr(CObj(lArvo)), True), SBWebYle.YLEFormatSQLN(lArvo)), ", ")
+            For i As Integer = 0 To voArvot.Count - 1
+                SBWebYle.YLEAppendToSB(lSB, vNimi & i, ", ")
             Next
         End If
         Return lSB.ToString
     End Function
+
+    Private Shared Sub LisaaParametrit(Of T)(ByVal voKomento As SqlCommand, ByVal voArvot As List(Of T), ByVal vNimi As String)
+        If voArvot Is Nothing OrElse Not voKomento.CommandText.Contains(vNimi) Then Return
+        For i As Integer = 0 To voArvot.Count - 1
+            voKomento.Parameters.AddWithValue(vNimi & i, voArvot(i))
+        Next
+    End Sub
 
     ''' <summary>Runs the backup or the restore that the form was opened for.</summary>
     Private Sub SuoritaValinnat()
@@ -90,6 +98,8 @@ Partial Public Class ctfMaintenanceBackUp
             For Each lTaulu In KopioitavatTaulut(priParametrisivu.ValitutKopiointiVaihtoehdot)
                 Dim lSQL As String = SBWebYle.YLEYhdistaMJ("SELECT * FROM " & lTaulu.Key, lTaulu.Value)
                 Using lAdapter As New SqlDataAdapter(lSQL, lConnection)
+                    LisaaParametrit(lAdapter.SelectCommand, priParametrisivu.ValitutNimikkeistot, "@n")
+                    LisaaParametrit(lAdapter.SelectCommand, priParametrisivu.ValitutYhteenvetoMallit, "@m")
                     lAdapter.Fill(lDS, lTaulu.Key)
                 End Using
             Next

@@ -9,12 +9,19 @@ Public Class clsBFormula
     ''' <summary>Sets every measure of the building element as a variable of the formula.</summary>
     Public Shared Sub RakennemittaAsetaMuuttujat(ByVal viSession As ciSession, ByVal voDBPort As SBWebDBPort, ByVal vRakenneID As Object, ByVal voExpr As SBExpression)
         Dim loDS As New DataSet
-        Dim lcSQL As String = "SELECT Tunnus, Arvo FROM RakenneMitta WHERE Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vRakenneID)
-        If voDBPort.FillDataset(loDS, lcSQL, "RakenneMitta", voDBPort.Connection, voDBPort.Transaction) Then
-            For Each loRow As DataRow In loDS.Tables("RakenneMitta").Rows
-                KaavaAsetaMuuttuja(voExpr, SBWebYle.YLEFormatS(loRow("Tunnus")), SBWebYle.YLEFormatN(loRow("Arvo"), 5))
-            Next
-        End If
+        Using loCommand As New SqlClient.SqlCommand("SELECT Tunnus, Arvo FROM RakenneMitta WHERE Rakenne_ID = @Rakenne_ID", voDBPort.Connection, voDBPort.Transaction)
+            loCommand.Parameters.AddWithValue("@Rakenne_ID", SBWebYle.YLEFormatN(vRakenneID))
+            Using loAdapter As New SqlClient.SqlDataAdapter(loCommand)
+                Try
+                    loAdapter.Fill(loDS, "RakenneMitta")
+                Catch ex As SqlClient.SqlException
+                    Return
+                End Try
+            End Using
+        End Using
+        For Each loRow As DataRow In loDS.Tables("RakenneMitta").Rows
+            KaavaAsetaMuuttuja(voExpr, SBWebYle.YLEFormatS(loRow("Tunnus")), SBWebYle.YLEFormatN(loRow("Arvo"), 5))
+        Next
     End Sub
 
     Public Shared Sub KaavaAsetaMuuttuja(ByVal voExpr As SBExpression, ByVal vName As String, ByVal vValue As Object)
