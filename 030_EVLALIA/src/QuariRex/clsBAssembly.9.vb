@@ -69,15 +69,15 @@ Partial Public Class clsBAssembly
                 CheckAssemblyLocationCodesFromProject(viSession, loInstance, vProjectID, lcDefaultLocation, voLogiWriter)
                 If proDBPort.BeginTransaction Then
                     lbOK = True
-                    Dim lcSource As String = SBWebYle.YLEFormatSQLS(SourceName, True)
                     If ClearQuantities Then
+                        Dim loValues As New List(Of Object)
                         Dim lcWhere As String
                         If leAssemblyType = AssemblyTypeEnum.BUILDINGELEMENT Then
-                            lcWhere = "Rakenne_ID = " & SBWebYle.YLEFormatSQLN(lnTemplateID) & " AND SourceApplication = " & lcSource
-                            lbOK = DeleteBuildingElementQuantityWithWhere(viSession, lcWhere, voLogiWriter)
+                            lcWhere = "Rakenne_ID = " & AddValue(loValues, lnTemplateID) & " AND SourceApplication = " & AddValue(loValues, SBWebYle.YLEFormatS(SourceName))
+                            lbOK = DeleteBuildingElementQuantityRows(lcWhere, loValues, voLogiWriter)
                         Else
-                            lcWhere = "Maararivi_ID = " & SBWebYle.YLEFormatSQLN(lnTemplateID) & " AND COALESCE(RaErittely_ID, 0) = 0 AND SourceApplication = " & lcSource
-                            lbOK = proDBPort.SQLExecute("DELETE FROM MRSijainti WHERE " & lcWhere, proDBPort.Connection, proDBPort.Transaction) > -1
+                            lcWhere = "Maararivi_ID = " & AddValue(loValues, lnTemplateID) & " AND COALESCE(RaErittely_ID, 0) = 0 AND SourceApplication = " & AddValue(loValues, SBWebYle.YLEFormatS(SourceName))
+                            lbOK = ExecuteWithValues("DELETE FROM MRSijainti WHERE " & lcWhere, loValues, proDBPort.Connection, proDBPort.Transaction) > -1
                         End If
                     End If
                     If lbOK AndAlso SBWebYle.YLEIsObjValid(loInstance.Locations) Then
@@ -133,40 +133,41 @@ Partial Public Class clsBAssembly
                                      ByVal LocationCode As String, ByVal StartTime As Date?, ByVal EndTime As Date?,
                                      ByVal voLogiWriter As clsBWriteLog) As Boolean
         Dim loFilter As New StringBuilder
+        Dim loValues As New List(Of Object)
         Dim lbOK As Boolean = False
 
         SBErr.ClearError()
         If SourceNameOperator = SourceNameOperatorEnum.STARTSWITH Then
-            loFilter.Append("SourceApplication LIKE " & SBWebYle.YLEFormatSQLS(SBWebYle.YLEFormatS(SourceName) & "%", True))
+            loFilter.Append("SourceApplication LIKE " & AddValue(loValues, SBWebYle.YLEFormatS(SourceName) & "%"))
         Else
-            loFilter.Append("SourceApplication = " & SBWebYle.YLEFormatSQLS(SourceName, True))
+            loFilter.Append("SourceApplication = " & AddValue(loValues, SBWebYle.YLEFormatS(SourceName)))
         End If
         If Len(Trim(LocationCode)) > 0 Then
-            loFilter.Append(" AND Sijainti_Tunnus = " & SBWebYle.YLEFormatSQLS(LocationCode, True))
+            loFilter.Append(" AND Sijainti_Tunnus = " & AddValue(loValues, LocationCode))
         End If
         If StartTime.HasValue Then
-            loFilter.Append(" AND CreateTime >= " & SBFormat.BusToSQL_Date(StartTime, True, enuFormatDatabasetype.eniSQLServer))
+            loFilter.Append(" AND CreateTime >= " & AddValue(loValues, StartTime.Value))
         End If
         If EndTime.HasValue Then
-            loFilter.Append(" AND CreateTime <= " & SBFormat.BusToSQL_Date(EndTime, True, enuFormatDatabasetype.eniSQLServer))
+            loFilter.Append(" AND CreateTime <= " & AddValue(loValues, EndTime.Value))
         End If
-        Dim lcCalculation As String = SBWebYle.YLEFormatSQLN(vCalculationID)
+        Dim lcCalculation As String = AddValue(loValues, vCalculationID)
 
         If proDBPort.OpenConnection Then
             If proDBPort.BeginTransaction Then
-                lbOK = proDBPort.SQLExecute("DELETE FROM RaSijainti WHERE " & loFilter.ToString &
-                                            " AND Rakenne_ID IN (SELECT Rakenne_ID FROM Rakenne WHERE Alakohde_ID = " & lcCalculation & ")",
-                                            proDBPort.Connection, proDBPort.Transaction) > -1
+                lbOK = ExecuteWithValues("DELETE FROM RaSijainti WHERE " & loFilter.ToString &
+                                         " AND Rakenne_ID IN (SELECT Rakenne_ID FROM Rakenne WHERE Alakohde_ID = " & lcCalculation & ")",
+                                         loValues, proDBPort.Connection, proDBPort.Transaction) > -1
                 If lbOK Then
-                    lbOK = proDBPort.SQLExecute("DELETE FROM MRSijainti WHERE " & loFilter.ToString &
-                                                " AND Maararivi_ID IN (SELECT ID FROM Maararivi WHERE Alakohde_ID = " & lcCalculation & ")",
-                                                proDBPort.Connection, proDBPort.Transaction) > -1
+                    lbOK = ExecuteWithValues("DELETE FROM MRSijainti WHERE " & loFilter.ToString &
+                                             " AND Maararivi_ID IN (SELECT ID FROM Maararivi WHERE Alakohde_ID = " & lcCalculation & ")",
+                                             loValues, proDBPort.Connection, proDBPort.Transaction) > -1
                 End If
                 If lbOK Then
-                    lbOK = proDBPort.SQLExecute("DELETE FROM RaEDigitointi WHERE " & loFilter.ToString &
-                                                " AND RaErittely_ID IN (SELECT RaErittely_ID FROM RaErittely INNER JOIN Rakenne ON RaErittely.Rakenne_ID = Rakenne.Rakenne_ID" &
-                                                " WHERE Rakenne.Alakohde_ID = " & lcCalculation & ")",
-                                                proDBPort.Connection, proDBPort.Transaction) > -1
+                    lbOK = ExecuteWithValues("DELETE FROM RaEDigitointi WHERE " & loFilter.ToString &
+                                             " AND RaErittely_ID IN (SELECT RaErittely_ID FROM RaErittely INNER JOIN Rakenne ON RaErittely.Rakenne_ID = Rakenne.Rakenne_ID" &
+                                             " WHERE Rakenne.Alakohde_ID = " & lcCalculation & ")",
+                                             loValues, proDBPort.Connection, proDBPort.Transaction) > -1
                 End If
                 If lbOK Then
                     proDBPort.CommitTransaction()
@@ -213,17 +214,12 @@ Partial Public Class clsBAssembly
             Dim lcUnit As String = ""
             If SBWebYle.YLEIsObjValid(loTemplate.QuantityTemplate) Then lcUnit = Left(SBWebYle.YLEFormatS(loTemplate.QuantityTemplate.UnitCode), 10)
 
-            Dim loSQL As New StringBuilder
-            loSQL.Append("INSERT INTO Maararivi SELECT ")
-            loSQL.Append("<INSERTID> As ID, ")
-            loSQL.Append(SBWebYle.YLEFormatSQLN(vCalculationID) & " As Alakohde_ID, ")
-            loSQL.Append(SBWebYle.YLEFormatSQLS(lcCode, True) & " As Koodi, ")
-            loSQL.Append(SBWebYle.YLEFormatSQLS(lcDescription, True) & " As Selite, ")
-            loSQL.Append(SBWebYle.YLEFormatSQLS(lcReference, True) & " As Osakoodi, ")
-            loSQL.Append(SBWebYle.YLEFormatSQLS(lcUnit, True) & " As Yksikko, ")
-            loSQL.Append(SBWebYle.YLEFormatSQLS(SBWebYle.YLEFormatS(loTemplate.Description), True) & " As Muistio")
+            ' @p0 is the new ID.
+            Dim loValues As New List(Of Object) From {0, vCalculationID, SBWebYle.YLEFormatS(lcCode), lcDescription, lcReference, lcUnit,
+                                                      SBWebYle.YLEFormatS(loTemplate.Description)}
+            Dim lcSQL As String = "INSERT INTO Maararivi (ID, Alakohde_ID, Koodi, Selite, Osakoodi, Yksikko, Muistio) VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6)"
             Dim lnNewID As Integer
-            If proDBPort.SQLExecuteInsertID(loSQL.ToString, "Maararivi", "ID", lnNewID) > -1 Then
+            If InsertWithNewID(lcSQL, loValues, "Maararivi", "ID", lnNewID, Nothing, Nothing) > -1 Then
                 If vSaveTags Then SaveComponentTags(lnNewID, loTemplate.AssemblyIdentification, voLogiWriter)
                 loTemplate.ID = lnNewID
                 loTemplate.AssemblyIdentification.Code = lcCode
@@ -243,9 +239,8 @@ Partial Public Class clsBAssembly
                                   voIdentification.Tag6, voIdentification.Tag7, voIdentification.Tag8, voIdentification.Tag9, voIdentification.Tag10}
         For lnOrder As Integer = 1 To 10
             If Len(Trim(laTags(lnOrder - 1))) = 0 Then Continue For
-            Dim lcSQL As String = "INSERT INTO ComponentTag SELECT " & SBWebYle.YLEFormatSQLN(vComponentID) & " As Component_ID, " &
-                                  SBWebYle.YLEFormatSQLN(lnOrder) & " As OrderNumber, " & SBWebYle.YLEFormatSQLS(Left(laTags(lnOrder - 1), 40), True) & " As TagValue"
-            If proDBPort.SQLExecute(lcSQL) <= 0 Then
+            Dim loValues As New List(Of Object) From {vComponentID, lnOrder, SBWebYle.YLEFormatS(Left(laTags(lnOrder - 1), 40))}
+            If ExecuteWithValues("INSERT INTO ComponentTag (Component_ID, OrderNumber, TagValue) VALUES (@p0, @p1, @p2)", loValues, Nothing, Nothing) <= 0 Then
                 voLogiWriter.WriteLog("SaveComponentTags", "Error in saving component tag", proDBPort.SBErr.VirheNro.ToString, proDBPort.SBErr.Virheteksti)
             End If
         Next
@@ -338,15 +333,10 @@ Partial Public Class clsBAssembly
     Private Function GetBuildingElementComponentIDDataset(ByVal viSession As ciSession, ByVal vRakenneID As Integer, ByVal vWhere As String,
                                                           ByVal voLogiWriter As clsBWriteLog) As DataSet
         Dim loDS As New DataSet
-        Dim lcSQL As String = "SELECT RaErittely_ID, Maararivi_ID, Rakenne_ID FROM RaErittely WHERE Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vRakenneID)
+        Dim loValues As New List(Of Object) From {vRakenneID}
+        Dim lcSQL As String = "SELECT RaErittely_ID, Maararivi_ID, Rakenne_ID FROM RaErittely WHERE Rakenne_ID = @p0"
         lcSQL = SBWebYle.YLEYhdistaMJ(lcSQL, vWhere, " AND ")
-        Dim lbOK As Boolean
-        If IsNothing(proDBPort.Transaction) Then
-            lbOK = proDBPort.FillDataset(loDS, lcSQL, "RaErittely")
-        Else
-            lbOK = proDBPort.FillDataset(loDS, lcSQL, "RaErittely", proDBPort.Connection, proDBPort.Transaction)
-        End If
-        If Not lbOK Then
+        If Not FillWithValues(loDS, lcSQL, loValues, "RaErittely") Then
             SBErr.AsetaVirheO(proDBPort.SBErr)
             voLogiWriter.WriteLog("GetBuildingElementComponentIDDataset", proDBPort.SBErr.VirheNro.ToString, proDBPort.SBErr.Virheteksti, "")
             Return Nothing
@@ -354,43 +344,57 @@ Partial Public Class clsBAssembly
         Return loDS
     End Function
 
-    ''' <summary>The location codes given in the list, as an SQL list, or "" when there are none.</summary>
-    Private Shared Function LocationCodeList(ByVal vaLocations() As Location, ByVal vLocationCode As String) As String
+    ''' <summary>The location codes given in the list, as a list of parameters added to voValues, or "" when there are none.</summary>
+    Private Shared Function LocationCodeList(ByVal vaLocations() As Location, ByVal vLocationCode As String, ByVal voValues As List(Of Object)) As String
         Dim lcList As String = ""
         If SBWebYle.YLEIsObjValid(vaLocations) Then
             For Each loLocation As Location In vaLocations
-                If Len(Trim(loLocation.Code)) > 0 Then lcList = SBWebYle.YLEYhdistaMJ(lcList, SBWebYle.YLEFormatSQLS(loLocation.Code, True), ",")
+                If Len(Trim(loLocation.Code)) > 0 Then lcList = SBWebYle.YLEYhdistaMJ(lcList, AddValue(voValues, loLocation.Code), ",")
             Next
         End If
-        If Len(lcList) = 0 AndAlso Len(Trim(vLocationCode)) > 0 Then lcList = SBWebYle.YLEFormatSQLS(vLocationCode, True)
+        If Len(lcList) = 0 AndAlso Len(Trim(vLocationCode)) > 0 Then lcList = AddValue(voValues, vLocationCode)
         Return lcList
     End Function
 
     ''' <summary>Removes the building element's earlier quantity rows of this source in the given locations.</summary>
     Private Function DeleteBuildingElementQuantity(ByVal viSession As ciSession, ByVal vRakenneID As Integer, ByVal SourceName As String,
                                                    ByVal vLocationCode As String, ByVal vaLocations() As Location, ByVal voLogiWriter As clsBWriteLog) As Boolean
-        Dim lcWhere As String = "Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vRakenneID) & " AND Maaralahde = " & SBWebYle.YLEFormatSQLN(pnuQuantitySource.QS_ILINK)
-        If viSession.puoDBSettings.DatabaseVersion >= 301000 Then lcWhere &= " AND SourceApplication = " & SBWebYle.YLEFormatSQLS(SourceName, True)
-        Dim lcLocations As String = LocationCodeList(vaLocations, vLocationCode)
+        Dim loValues As New List(Of Object) From {vRakenneID, CInt(pnuQuantitySource.QS_ILINK)}
+        Dim lcWhere As String = "Rakenne_ID = @p0 AND Maaralahde = @p1"
+        If viSession.puoDBSettings.DatabaseVersion >= 301000 Then lcWhere &= " AND SourceApplication = " & AddValue(loValues, SBWebYle.YLEFormatS(SourceName))
+        Dim lcLocations As String = LocationCodeList(vaLocations, vLocationCode, loValues)
         If Len(lcLocations) > 0 Then lcWhere &= " AND Sijainti_Tunnus IN (" & lcLocations & ")"
-        Return DeleteBuildingElementQuantityWithWhere(viSession, lcWhere, voLogiWriter)
+        Return DeleteBuildingElementQuantityRows(lcWhere, loValues, voLogiWriter)
+    End Function
+
+    ''' <summary>
+    ''' DeleteBuildingElementQuantityWithWhere with the condition's values as parameters: removes the
+    ''' RaSijainti rows that match; deleting zero rows counts as success.
+    ''' </summary>
+    Private Function DeleteBuildingElementQuantityRows(ByVal vWhere As String, ByVal voValues As List(Of Object), ByVal voLogiWriter As clsBWriteLog) As Boolean
+        Try
+            If ExecuteWithValues("DELETE FROM RaSijainti WITH (ROWLOCK) WHERE " & vWhere, voValues, proDBPort.Connection, proDBPort.Transaction) > -1 Then Return True
+            SBErr.AsetaVirheO(proDBPort.SBErr)
+            voLogiWriter.WriteLog("DeleteBuildingElementQuantityWithWhere", "Error in deleting buildingelement quantity", proDBPort.SBErr.VirheNro.ToString(), proDBPort.SBErr.Virheteksti.ToString())
+        Catch ex As Exception
+            SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            voLogiWriter.WriteLog("DeleteBuildingElementQuantityWithWhere", "Error in deleting buildingelement quantity", ex.Message.ToString(), ex.GetBaseException().ToString())
+        End Try
+        Return False
     End Function
 
     Private Function InsertBuildingElementQuantity(ByVal viSession As ciSession, ByVal vRakenneID As Integer, ByVal vLocationCode As String,
                                                    ByVal vQuantity As Double, ByVal SourceName As String, ByRef vNewID As Integer,
                                                    ByVal voLogiWriter As clsBWriteLog) As Boolean
-        Dim loSQL As New StringBuilder
-        loSQL.Append("INSERT INTO RaSijainti SELECT ")
-        loSQL.Append("<INSERTID> AS RaSijainti_ID, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(vRakenneID) & " AS Rakenne_ID, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLS(vLocationCode, True) & " AS Sijainti_Tunnus, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(pnuQuantitySource.QS_ILINK) & " AS Maaralahde, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(vQuantity, 5) & " AS Maara")
+        ' @p0 is the new ID.
+        Dim loValues As New List(Of Object) From {0, vRakenneID, SBWebYle.YLEFormatS(vLocationCode), CInt(pnuQuantitySource.QS_ILINK), vQuantity}
+        Dim lcSQL As String = "INSERT INTO RaSijainti (RaSijainti_ID, Rakenne_ID, Sijainti_Tunnus, Maaralahde, Maara) VALUES (@p0, @p1, @p2, @p3, @p4)"
         If viSession.puoDBSettings.DatabaseVersion >= 301000 Then
-            loSQL.Append(", " & SBWebYle.YLEFormatSQLS(viSession.UserName, True) & " AS UserName, GetUTCDate() AS CreateTime, ")
-            loSQL.Append(SBWebYle.YLEFormatSQLS(SourceName, True) & " AS SourceApplication")
+            loValues.AddRange({SBWebYle.YLEFormatS(viSession.UserName), SBWebYle.YLEFormatS(SourceName)})
+            lcSQL = "INSERT INTO RaSijainti (RaSijainti_ID, Rakenne_ID, Sijainti_Tunnus, Maaralahde, Maara, UserName, CreateTime, SourceApplication)" &
+                    " VALUES (@p0, @p1, @p2, @p3, @p4, @p5, GetUTCDate(), @p6)"
         End If
-        If proDBPort.SQLExecuteInsertID(proDBPort.Connection, proDBPort.Transaction, loSQL.ToString, "RaSijainti", "RaSijainti_ID", vNewID) = -1 Then
+        If InsertWithNewID(lcSQL, loValues, "RaSijainti", "RaSijainti_ID", vNewID, proDBPort.Connection, proDBPort.Transaction) = -1 Then
             SBErr.AsetaVirheO(proDBPort.SBErr)
             voLogiWriter.WriteLog("InsertBuildingElementQuantity", proDBPort.SBErr.VirheNro.ToString, proDBPort.SBErr.Virheteksti, "")
             Return False
@@ -401,12 +405,12 @@ Partial Public Class clsBAssembly
     ''' <summary>Removes the component's own earlier quantity rows (not those under a building element) of this source in the given locations.</summary>
     Private Function DeleteComponentQuantity(ByVal viSession As ciSession, ByVal vMaarariviID As Integer, ByVal vLocationCode As String,
                                              ByVal vaLocations() As Location, ByVal SourceName As String, ByVal voLogiWriter As clsBWriteLog) As Boolean
-        Dim lcWhere As String = "Maararivi_ID = " & SBWebYle.YLEFormatSQLN(vMaarariviID) & " AND COALESCE(RaErittely_ID, 0) = 0 AND MaaraLahde = " &
-                                SBWebYle.YLEFormatSQLN(pnuComponentQuantitySource.CQS_ILINK)
-        If viSession.puoDBSettings.DatabaseVersion >= 301000 Then lcWhere &= " AND SourceApplication = " & SBWebYle.YLEFormatSQLS(SourceName, True)
-        Dim lcLocations As String = LocationCodeList(vaLocations, vLocationCode)
+        Dim loValues As New List(Of Object) From {vMaarariviID, CInt(pnuComponentQuantitySource.CQS_ILINK)}
+        Dim lcWhere As String = "Maararivi_ID = @p0 AND COALESCE(RaErittely_ID, 0) = 0 AND MaaraLahde = @p1"
+        If viSession.puoDBSettings.DatabaseVersion >= 301000 Then lcWhere &= " AND SourceApplication = " & AddValue(loValues, SBWebYle.YLEFormatS(SourceName))
+        Dim lcLocations As String = LocationCodeList(vaLocations, vLocationCode, loValues)
         If Len(lcLocations) > 0 Then lcWhere &= " AND Sijainti_Tunnus IN (" & lcLocations & ")"
-        If proDBPort.SQLExecute("DELETE FROM MRSijainti WHERE " & lcWhere, proDBPort.Connection, proDBPort.Transaction) = -1 Then
+        If ExecuteWithValues("DELETE FROM MRSijainti WHERE " & lcWhere, loValues, proDBPort.Connection, proDBPort.Transaction) = -1 Then
             SBErr.AsetaVirheO(proDBPort.SBErr)
             voLogiWriter.WriteLog("DeleteComponentQuantity", proDBPort.SBErr.VirheNro.ToString, proDBPort.SBErr.Virheteksti, "")
             Return False
@@ -417,19 +421,15 @@ Partial Public Class clsBAssembly
     Private Function InsertComponentQuantity(ByVal viSession As ciSession, ByVal vMaarariviID As Integer, ByVal vLocationCode As String,
                                              ByVal vQuantity As Double, ByVal SourceName As String, ByRef vNewID As Integer,
                                              ByVal voLogiWriter As clsBWriteLog) As Boolean
-        Dim loSQL As New StringBuilder
-        loSQL.Append("INSERT INTO MRSijainti SELECT ")
-        loSQL.Append("<INSERTID> AS MRSijainti_ID, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(vMaarariviID) & " AS Maararivi_ID, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLS(vLocationCode, True) & " AS Sijainti_Tunnus, ")
-        loSQL.Append("'' AS Selite, '' AS Ryhma, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(pnuComponentQuantitySource.CQS_ILINK) & " AS MaaraLahde, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(vQuantity, 5) & " AS Maara")
+        ' @p0 is the new ID.
+        Dim loValues As New List(Of Object) From {0, vMaarariviID, SBWebYle.YLEFormatS(vLocationCode), CInt(pnuComponentQuantitySource.CQS_ILINK), vQuantity}
+        Dim lcSQL As String = "INSERT INTO MRSijainti (MRSijainti_ID, Maararivi_ID, Sijainti_Tunnus, Selite, Ryhma, MaaraLahde, Maara) VALUES (@p0, @p1, @p2, '', '', @p3, @p4)"
         If viSession.puoDBSettings.DatabaseVersion >= 301000 Then
-            loSQL.Append(", " & SBWebYle.YLEFormatSQLS(viSession.UserName, True) & " AS UserName, GetUTCDate() AS CreateTime, ")
-            loSQL.Append(SBWebYle.YLEFormatSQLS(SourceName, True) & " AS SourceApplication")
+            loValues.AddRange({SBWebYle.YLEFormatS(viSession.UserName), SBWebYle.YLEFormatS(SourceName)})
+            lcSQL = "INSERT INTO MRSijainti (MRSijainti_ID, Maararivi_ID, Sijainti_Tunnus, Selite, Ryhma, MaaraLahde, Maara, UserName, CreateTime, SourceApplication)" &
+                    " VALUES (@p0, @p1, @p2, '', '', @p3, @p4, @p5, GetUTCDate(), @p6)"
         End If
-        If proDBPort.SQLExecuteInsertID(proDBPort.Connection, proDBPort.Transaction, loSQL.ToString, "MRSijainti", "MRSijainti_ID", vNewID) = -1 Then
+        If InsertWithNewID(lcSQL, loValues, "MRSijainti", "MRSijainti_ID", vNewID, proDBPort.Connection, proDBPort.Transaction) = -1 Then
             SBErr.AsetaVirheO(proDBPort.SBErr)
             voLogiWriter.WriteLog("InsertComponentQuantity", proDBPort.SBErr.VirheNro.ToString, proDBPort.SBErr.Virheteksti, "")
             Return False
@@ -460,11 +460,11 @@ Partial Public Class clsBAssembly
     Private Function DeleteBuildingElementComponentQuantity(ByVal viSession As ciSession, ByVal vRaErittelyID As Integer, ByVal SourceName As String,
                                                             ByVal vLocationCode As String, ByVal vaLocations() As Location,
                                                             ByVal voLogiWriter As clsBWriteLog) As Boolean
-        Dim lcWhere As String = "RaErittely_ID = " & SBWebYle.YLEFormatSQLN(vRaErittelyID) & " AND SourceApplication = " & SBWebYle.YLEFormatSQLS(SourceName, True) &
-                                " AND Maaralahde = " & SBWebYle.YLEFormatSQLN(pnuQuantitySource.QS_ILINK)
-        Dim lcLocations As String = LocationCodeList(vaLocations, vLocationCode)
+        Dim loValues As New List(Of Object) From {vRaErittelyID, SBWebYle.YLEFormatS(SourceName), CInt(pnuQuantitySource.QS_ILINK)}
+        Dim lcWhere As String = "RaErittely_ID = @p0 AND SourceApplication = @p1 AND Maaralahde = @p2"
+        Dim lcLocations As String = LocationCodeList(vaLocations, vLocationCode, loValues)
         If Len(lcLocations) > 0 Then lcWhere &= " AND Sijainti_Tunnus IN (" & lcLocations & ")"
-        If proDBPort.SQLExecute("DELETE FROM RaEDigitointi WHERE " & lcWhere, proDBPort.Connection, proDBPort.Transaction) = -1 Then
+        If ExecuteWithValues("DELETE FROM RaEDigitointi WHERE " & lcWhere, loValues, proDBPort.Connection, proDBPort.Transaction) = -1 Then
             SBErr.AsetaVirheO(proDBPort.SBErr)
             voLogiWriter.WriteLog("DeleteBuildingElementComponentQuantity", proDBPort.SBErr.VirheNro.ToString, proDBPort.SBErr.Virheteksti, "")
             Return False
@@ -477,9 +477,9 @@ Partial Public Class clsBAssembly
                                                               ByVal voLogiWriter As clsBWriteLog) As Boolean
         If Not SBWebYle.YLEIsObjValid(voRaEDS) OrElse Not voRaEDS.Tables.Contains("RaErittely") Then Return True
         For Each loRow As DataRow In voRaEDS.Tables("RaErittely").Rows
-            Dim lcWhere As String = "RaErittely_ID = " & SBWebYle.YLEFormatSQLN(loRow("RaErittely_ID"))
-            lcWhere = SBWebYle.YLEYhdistaMJ(lcWhere, vWhere, " AND ")
-            If proDBPort.SQLExecute("DELETE FROM RaEDigitointi WHERE " & lcWhere, proDBPort.Connection, proDBPort.Transaction) = -1 Then
+            Dim loValues As New List(Of Object) From {CInt(SBWebYle.YLEFormatN(loRow("RaErittely_ID")))}
+            Dim lcWhere As String = SBWebYle.YLEYhdistaMJ("RaErittely_ID = @p0", vWhere, " AND ")
+            If ExecuteWithValues("DELETE FROM RaEDigitointi WHERE " & lcWhere, loValues, proDBPort.Connection, proDBPort.Transaction) = -1 Then
                 SBErr.AsetaVirheO(proDBPort.SBErr)
                 voLogiWriter.WriteLog("DeleteBuildingElementComponentQuantities", proDBPort.SBErr.VirheNro.ToString, proDBPort.SBErr.Virheteksti, "")
                 Return False
@@ -493,17 +493,12 @@ Partial Public Class clsBAssembly
                                                                       ByVal voLogiWriter As clsBWriteLog) As Boolean
         Dim ldQuantity As Double = 0
         If SBWebYle.YLEIsObjValid(voLocation.Quantity) Then ldQuantity = voLocation.Quantity.Value
-        Dim loSQL As New StringBuilder
-        loSQL.Append("INSERT INTO RaEDigitointi SELECT ")
-        loSQL.Append("<INSERTID> AS ID, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(vRaErittelyID) & " AS RaErittely_ID, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLS(voLocation.Code, True) & " AS Sijainti_Tunnus, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(vOrderNo) & " AS JarjestysNro, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(pnuQuantitySource.QS_ILINK) & " AS Maaralahde, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLN(ldQuantity, 5) & " AS Maara, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLS(viSession.UserName, True) & " AS UserName, GetUTCDate() AS CreateTime, ")
-        loSQL.Append(SBWebYle.YLEFormatSQLS(SourceName, True) & " AS SourceApplication")
-        If proDBPort.SQLExecuteInsertID(proDBPort.Connection, proDBPort.Transaction, loSQL.ToString, "RaEDigitointi", "ID", vNewID) = -1 Then
+        ' @p0 is the new ID.
+        Dim loValues As New List(Of Object) From {0, vRaErittelyID, SBWebYle.YLEFormatS(voLocation.Code), vOrderNo, CInt(pnuQuantitySource.QS_ILINK), ldQuantity,
+                                                  SBWebYle.YLEFormatS(viSession.UserName), SBWebYle.YLEFormatS(SourceName)}
+        Dim lcSQL As String = "INSERT INTO RaEDigitointi (ID, RaErittely_ID, Sijainti_Tunnus, JarjestysNro, Maaralahde, Maara, UserName, CreateTime, SourceApplication)" &
+                              " VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, GetUTCDate(), @p7)"
+        If InsertWithNewID(lcSQL, loValues, "RaEDigitointi", "ID", vNewID, proDBPort.Connection, proDBPort.Transaction) = -1 Then
             SBErr.AsetaVirheO(proDBPort.SBErr)
             voLogiWriter.WriteLog("InsertBuildingElementComponentQuantityByLocation", proDBPort.SBErr.VirheNro.ToString, proDBPort.SBErr.Virheteksti, "")
             Return False
@@ -513,28 +508,142 @@ Partial Public Class clsBAssembly
 
     ''' <summary>The next order number (JarjestysNro) after the building element component's quantity rows.</summary>
     Private Function GetNextOrderNoForBuildingElementComponentQuantity(ByVal vRaErittelyID As Integer, ByVal vSetError As Boolean) As Integer
-        Return NextOrderNo("SELECT MAX(JarjestysNro) AS MaxNo FROM RaEDigitointi WHERE RaErittely_ID = " & SBWebYle.YLEFormatSQLN(vRaErittelyID), vSetError)
+        Return NextOrderNo("SELECT MAX(JarjestysNro) AS MaxNo FROM RaEDigitointi WHERE RaErittely_ID = @p0", vRaErittelyID, vSetError)
     End Function
 
     ''' <summary>The next order number (JarjestysNro) after the building element's components.</summary>
     Private Function GetNextOrderNoForBuildingElementComponent(ByVal vRakenneID As Integer, ByVal vSetError As Boolean) As Double
-        Return NextOrderNo("SELECT MAX(JarjestysNro) AS MaxNo FROM RaErittely WHERE Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vRakenneID), vSetError)
+        Return NextOrderNo("SELECT MAX(JarjestysNro) AS MaxNo FROM RaErittely WHERE Rakenne_ID = @p0", vRakenneID, vSetError)
     End Function
 
-    Private Function NextOrderNo(ByVal vSQL As String, ByVal vSetError As Boolean) As Integer
+    Private Function NextOrderNo(ByVal vSQL As String, ByVal vID As Integer, ByVal vSetError As Boolean) As Integer
         Dim loDS As New DataSet
-        Dim lbOK As Boolean
-        If IsNothing(proDBPort.Transaction) Then
-            lbOK = proDBPort.FillDataset(loDS, vSQL, "MaxNo")
-        Else
-            lbOK = proDBPort.FillDataset(loDS, vSQL, "MaxNo", proDBPort.Connection, proDBPort.Transaction)
-        End If
-        If Not lbOK Then
+        If Not FillWithValues(loDS, vSQL, New List(Of Object) From {vID}, "MaxNo") Then
             If vSetError Then SBErr.AsetaVirheO(proDBPort.SBErr)
             Return 1
         End If
         If loDS.Tables("MaxNo").Rows.Count = 0 Then Return 1
         Return CInt(SBWebYle.YLEFormatN(loDS.Tables("MaxNo").Rows(0)("MaxNo"), 5)) + 1
+    End Function
+
+#End Region
+
+#Region "Commands with parameters"
+
+    ' The duplicate key error numbers on which SBWebDBPort.SQLExecuteInsertID tries the next ID.
+    Private Const DUPLICATE_KEY_ERROR As Integer = -2147217873
+    Private Const DUPLICATE_KEY_ERROR2 As Integer = -2146232060
+    Private Const DEADLOCK_VICTIM_ERROR As Integer = 1205
+
+    ''' <summary>Adds the value to the list and returns its parameter name (@p0, @p1 ...).</summary>
+    Private Shared Function AddValue(ByVal voValues As List(Of Object), ByVal vValue As Object) As String
+        voValues.Add(vValue)
+        Return "@p" & (voValues.Count - 1)
+    End Function
+
+    ''' <summary>A command whose parameters @p0, @p1 ... take the values in list order.</summary>
+    Private Shared Function NewCommand(ByVal vSQL As String, ByVal voValues As List(Of Object), ByVal voConnection As SqlClient.SqlConnection,
+                                       ByVal voTransaction As SqlClient.SqlTransaction) As SqlClient.SqlCommand
+        Dim loCommand As New SqlClient.SqlCommand(vSQL, voConnection, voTransaction)
+        For lnIndex As Integer = 0 To voValues.Count - 1
+            loCommand.Parameters.AddWithValue("@p" & lnIndex, voValues(lnIndex))
+        Next
+        Return loCommand
+    End Function
+
+    ''' <summary>
+    ''' SBWebDBPort.SQLExecute with the values as parameters: on the given connection and transaction,
+    ''' or without a connection on a connection of its own. Returns the row count, -1 on an error
+    ''' (which the port's SBErr holds).
+    ''' </summary>
+    Private Function ExecuteWithValues(ByVal vSQL As String, ByVal voValues As List(Of Object), ByVal voConnection As SqlClient.SqlConnection,
+                                       ByVal voTransaction As SqlClient.SqlTransaction) As Integer
+        Dim loOwnConnection As SqlClient.SqlConnection = Nothing
+        If IsNothing(voConnection) Then
+            loOwnConnection = New SqlClient.SqlConnection(proDBPort.ConnectionString)
+            loOwnConnection.Open()
+            voConnection = loOwnConnection
+        End If
+        Try
+            Using loCommand As SqlClient.SqlCommand = NewCommand(vSQL, voValues, voConnection, voTransaction)
+                Return loCommand.ExecuteNonQuery()
+            End Using
+        Catch ex As SqlClient.SqlException
+            proDBPort.SBErr.AsetaVirhe(ex.ErrorCode, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            Return -1
+        Finally
+            If Not IsNothing(loOwnConnection) Then loOwnConnection.Close()
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' SBWebDBPort.SQLExecuteInsertID with the values as parameters: @p0 takes the new ID, the one
+    ''' after vIDArvo on the first try when that is known, else MAX + 1 of the ID column; a duplicate
+    ''' key tries again with MAX + 1, at most 100 times. vIDArvo gets the ID written.
+    ''' </summary>
+    Private Function InsertWithNewID(ByVal vSQL As String, ByVal voValues As List(Of Object), ByVal vIDTable As String, ByVal vIDField As String,
+                                     ByRef vIDArvo As Integer, ByVal voConnection As SqlClient.SqlConnection,
+                                     ByVal voTransaction As SqlClient.SqlTransaction) As Integer
+        Dim lnResult As Integer
+        Dim lnTries As Integer = 0
+        Dim lbRetry As Boolean
+        Do
+            Dim lnID As Integer
+            If lnTries = 0 And vIDArvo > 0 Then
+                lnID = vIDArvo + 1
+            ElseIf IsNothing(voConnection) Then
+                lnID = proDBPort.GetMaxID(vIDTable, vIDField)
+            Else
+                lnID = proDBPort.GetMaxID(vIDTable, vIDField, voConnection, voTransaction)
+            End If
+            voValues(0) = lnID
+            lnResult = ExecuteWithValues(vSQL, voValues, voConnection, voTransaction)
+            If lnResult = -1 Then
+                lnTries += 1
+                lbRetry = proDBPort.SBErr.VirheNro = DUPLICATE_KEY_ERROR Or proDBPort.SBErr.VirheNro = DUPLICATE_KEY_ERROR2
+            Else
+                vIDArvo = lnID
+                lbRetry = False
+            End If
+        Loop Until Not lbRetry Or lnTries > 100
+        Return lnResult
+    End Function
+
+    ''' <summary>
+    ''' SBWebDBPort.FillDataset with the values as parameters: in the port's transaction when it has
+    ''' one, else on a connection of its own. A deadlock is tried again, at most 100 times.
+    ''' </summary>
+    Private Function FillWithValues(ByVal voDS As DataSet, ByVal vSQL As String, ByVal voValues As List(Of Object), ByVal vTable As String) As Boolean
+        Dim loOwnConnection As SqlClient.SqlConnection = Nothing
+        Dim loConnection As SqlClient.SqlConnection = proDBPort.Connection
+        If IsNothing(proDBPort.Transaction) Then
+            loOwnConnection = New SqlClient.SqlConnection(proDBPort.ConnectionString)
+            loOwnConnection.Open()
+            loConnection = loOwnConnection
+        End If
+        Try
+            Dim lnDeadlocks As Integer = 0
+            Do
+                Try
+                    Using loCommand As SqlClient.SqlCommand = NewCommand(vSQL, voValues, loConnection, proDBPort.Transaction),
+                          loAdapter As New SqlClient.SqlDataAdapter(loCommand)
+                        loAdapter.Fill(voDS, vTable)
+                    End Using
+                    Return True
+                Catch ex As SqlClient.SqlException
+                    lnDeadlocks += 1
+                    If ex.Number <> DEADLOCK_VICTIM_ERROR OrElse lnDeadlocks > 100 Then
+                        proDBPort.SBErr.AsetaVirhe(ex.ErrorCode, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+                        Return False
+                    End If
+                Catch ex As Exception
+                    proDBPort.SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+                    Return False
+                End Try
+            Loop
+        Finally
+            If Not IsNothing(loOwnConnection) Then loOwnConnection.Close()
+        End Try
     End Function
 
 #End Region
