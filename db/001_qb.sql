@@ -134,10 +134,10 @@ IF OBJECT_ID(N'dbo.Rakenne', N'U') IS NULL
 CREATE TABLE [dbo].[Rakenne] (
     [Rakenne_ID] int IDENTITY(1,1) NOT NULL,
     [Alakohde_ID] int NOT NULL DEFAULT 0,
-    [ClassCode] nvarchar(255) NOT NULL DEFAULT N'',
+    [Koodi] nvarchar(255) NOT NULL DEFAULT N'',
     [ClassName] nvarchar(255) NOT NULL DEFAULT N'',
-    [Code] nvarchar(255) NOT NULL DEFAULT N'',
-    [Name] nvarchar(255) NOT NULL DEFAULT N'',
+    [RTKoodi] nvarchar(255) NOT NULL DEFAULT N'',
+    [RTSelite] nvarchar(255) NOT NULL DEFAULT N'',
     [Yks] nvarchar(255) NOT NULL DEFAULT N'',
     [Kommentti] nvarchar(255) NULL,
     [Muistio] nvarchar(max) NULL,
@@ -406,7 +406,7 @@ GO
 
 IF OBJECT_ID(N'dbo.LitteraConnect', N'U') IS NULL
 CREATE TABLE [dbo].[LitteraConnect] (
-    [ID] uniqueidentifier NOT NULL DEFAULT NEWID(),
+    [LitteraConnect_ID] uniqueidentifier NOT NULL DEFAULT NEWID(),
     [Littera] nvarchar(255) NOT NULL DEFAULT N'',
     [Rakenne_ID] int NULL,
     [MaaraRivi_ID] int NULL,
@@ -421,7 +421,7 @@ CREATE TABLE [dbo].[LitteraConnect] (
     [ConnectType] int NOT NULL DEFAULT 0,
     [Sijainti_Tunnus] nvarchar(255) NOT NULL DEFAULT N'',
     [Tila_ID] int NULL,
-    CONSTRAINT [PK_LitteraConnect] PRIMARY KEY ([ID])
+    CONSTRAINT [PK_LitteraConnect] PRIMARY KEY ([LitteraConnect_ID])
 )
 GO
 
@@ -534,8 +534,8 @@ CREATE TABLE [dbo].[YleSaannosto] (
 )
 GO
 
-IF OBJECT_ID(N'dbo.YleSaanto', N'U') IS NULL
-CREATE TABLE [dbo].[YleSaanto] (
+IF OBJECT_ID(N'dbo.YleSaannostoRivi', N'U') IS NULL
+CREATE TABLE [dbo].[YleSaannostoRivi] (
     [ID] int IDENTITY(1,1) NOT NULL,
     [YleSaannosto_ID] int NOT NULL DEFAULT 0,
     [Panoslaji] nvarchar(255) NULL,
@@ -547,22 +547,22 @@ CREATE TABLE [dbo].[YleSaanto] (
     [Yksikko] nvarchar(255) NULL,
     [Summaus] smallint NOT NULL DEFAULT 0,
     [JarjestysNro] float NULL,
-    [upsize_ts] timestamp,
     [Luokka] nvarchar(255) NOT NULL DEFAULT N'',
     [RakenneLuokka] nvarchar(255) NOT NULL DEFAULT N'',
     [RakenneKoodi] nvarchar(255) NOT NULL DEFAULT N'',
-    CONSTRAINT [PK_YleSaanto] PRIMARY KEY ([ID])
+    [upsize_ts] timestamp,
+    CONSTRAINT [PK_YleSaannostoRivi] PRIMARY KEY ([ID])
 )
 GO
 
 IF OBJECT_ID(N'dbo.Sijainti', N'U') IS NULL
 CREATE TABLE [dbo].[Sijainti] (
     [ID] int IDENTITY(1,1) NOT NULL,
-    [Code] nvarchar(255) NOT NULL DEFAULT N'',
-    [Name] nvarchar(255) NULL,
+    [Tunnus] nvarchar(255) NOT NULL DEFAULT N'',
+    [Selite] nvarchar(255) NULL,
     [Projekti_ID] int NOT NULL DEFAULT 0,
     [upsize_ts] timestamp,
-    [OrderNo] float NOT NULL DEFAULT 0,
+    [JarjestysNro] float NOT NULL DEFAULT 0,
     [Unit] nvarchar(255) NOT NULL DEFAULT N'',
     [Scale] int NOT NULL DEFAULT 0,
     CONSTRAINT [PK_Sijainti] PRIMARY KEY ([ID])
@@ -653,19 +653,19 @@ GO
 
 IF OBJECT_ID(N'dbo.Huoneisto', N'U') IS NULL
 CREATE TABLE [dbo].[Huoneisto] (
-    [ID] int IDENTITY(1,1) NOT NULL,
+    [Huoneisto_ID] int IDENTITY(1,1) NOT NULL,
     [Huoneisto] nvarchar(255) NOT NULL DEFAULT N'',
     [Selite] nvarchar(255) NULL,
     [Projekti_ID] int NOT NULL DEFAULT 0,
     [Lukumaara] int NULL,
     [TunnusUlkopuolisessaJarjestelmassa] nvarchar(255) NOT NULL DEFAULT N'',
-    CONSTRAINT [PK_Huoneisto] PRIMARY KEY ([ID])
+    CONSTRAINT [PK_Huoneisto] PRIMARY KEY ([Huoneisto_ID])
 )
 GO
 
 IF OBJECT_ID(N'dbo.Tila', N'U') IS NULL
 CREATE TABLE [dbo].[Tila] (
-    [ID] int IDENTITY(1,1) NOT NULL,
+    [Tila_ID] int IDENTITY(1,1) NOT NULL,
     [pohjaala] float NULL,
     [Tunnus] nvarchar(255) NULL,
     [piiri] float NULL,
@@ -693,7 +693,7 @@ CREATE TABLE [dbo].[Tila] (
     [Huoneistokerroin] int NULL,
     [ArchiCAD] smallint NOT NULL DEFAULT 0,
     [ArchiCAD_ID] nvarchar(255) NULL,
-    CONSTRAINT [PK_Tila] PRIMARY KEY ([ID])
+    CONSTRAINT [PK_Tila] PRIMARY KEY ([Tila_ID])
 )
 GO
 
@@ -703,9 +703,9 @@ CREATE TABLE [dbo].[ProjektiPropertySet] (
     [Projekti_ID] int NOT NULL DEFAULT 0,
     [SourceApplication] nvarchar(255) NOT NULL DEFAULT N'',
     [UserName] nvarchar(255) NOT NULL DEFAULT N'',
-    [CreateTime] datetime NULL,
     [PropertyName] nvarchar(255) NOT NULL DEFAULT N'',
-    [PropertyValue] nvarchar(255) NULL,
+    [PropertyValue] nvarchar(max) NULL,
+    [CreateTime] datetime NULL DEFAULT GETUTCDATE(),
     CONSTRAINT [PK_ProjektiPropertySet] PRIMARY KEY ([ProjektiPropertySet_ID])
 )
 GO
@@ -713,7 +713,7 @@ GO
 IF OBJECT_ID(N'dbo.LocationSnapshot', N'U') IS NULL
 CREATE TABLE [dbo].[LocationSnapshot] (
     [LocationSnapshot_ID] int IDENTITY(1,1) NOT NULL,
-    [Code] nvarchar(255) NOT NULL DEFAULT N'',
+    [Tunnus] nvarchar(255) NOT NULL DEFAULT N'',
     [Projekti_ID] int NOT NULL DEFAULT 0,
     CONSTRAINT [PK_LocationSnapshot] PRIMARY KEY ([LocationSnapshot_ID])
 )
@@ -921,7 +921,7 @@ FROM Projekti P
     INNER JOIN MRSijainti S ON S.MaaraRivi_ID = M.ID
     LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID
     LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = S.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = S.Sijainti_Tunnus
     LEFT JOIN (SELECT R.MaaraRivi_ID, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1)) AS UnitPrice, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
       FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
         LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
@@ -936,14 +936,14 @@ CREATE VIEW [dbo].[QComponentDetailedSummary]
 AS
 SELECT
     CAST(COALESCE(P.ID, 0) AS int) AS [Project_ID],
-    CAST(B.ClassCode AS nvarchar(255)) AS [BEClassCode],
-    CAST(B.Code AS nvarchar(255)) AS [BECode],
-    CAST(B.Name AS nvarchar(255)) AS [BEName],
+    CAST(B.Koodi AS nvarchar(255)) AS [BEClassCode],
+    CAST(B.RTKoodi AS nvarchar(255)) AS [BECode],
+    CAST(B.RTSelite AS nvarchar(255)) AS [BEName],
     CAST(COALESCE(M.ClassCode, N'') AS nvarchar(255)) AS [ClassCode],
     CAST(M.Koodi AS nvarchar(255)) AS [Code],
     CAST(M.Selite AS nvarchar(255)) AS [Name],
     CAST(S.Sijainti_Tunnus AS nvarchar(255)) AS [LocationCode],
-    CAST(L.Name AS nvarchar(255)) AS [LocationName],
+    CAST(L.Selite AS nvarchar(255)) AS [LocationName],
     CAST(SUM(S.Maara) AS float) AS [Quantity],
     CAST(M.Yksikko AS nvarchar(255)) AS [Unit],
     CAST(U.UnitPrice AS float) AS [PricePerUnit],
@@ -962,13 +962,13 @@ FROM Projekti P
     INNER JOIN MRSijainti S ON S.MaaraRivi_ID = M.ID
     LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID
     LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = S.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = S.Sijainti_Tunnus
     LEFT JOIN (SELECT R.MaaraRivi_ID, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1)) AS UnitPrice, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
       FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
         LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
       GROUP BY R.MaaraRivi_ID) U ON U.MaaraRivi_ID = M.ID
     LEFT JOIN NimikkeistoRyhma G ON G.Projekti_ID = P.ID AND G.Tunnus = LEFT(M.ClassCode, 1)
-GROUP BY P.ID, A.ID, A.Tunnus, A.Selite, B.Rakenne_ID, B.ClassCode, B.ClassName, B.Code, B.Name, M.ID, M.ClassCode, M.Koodi, M.Selite, M.Yksikko, S.Sijainti_Tunnus, L.Name, U.UnitPrice, U.UnitHours, G.Tunnus, G.Selite
+GROUP BY P.ID, A.ID, A.Tunnus, A.Selite, B.Rakenne_ID, B.Koodi, B.ClassName, B.RTKoodi, B.RTSelite, M.ID, M.ClassCode, M.Koodi, M.Selite, M.Yksikko, S.Sijainti_Tunnus, L.Selite, U.UnitPrice, U.UnitHours, G.Tunnus, G.Selite
 GO
 
 -- Resources of a project summed by cost class, name and unit.
@@ -990,7 +990,7 @@ FROM Projekti P
     INNER JOIN MRSijainti S ON S.MaaraRivi_ID = M.ID
     LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID
     LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = S.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = S.Sijainti_Tunnus
     INNER JOIN MaaraRivinPanokset R ON R.MaaraRivi_ID = M.ID
     LEFT JOIN KustannusLaji K ON K.Projekti_ID = P.ID AND K.Tunnus = R.KustannusLaji_Tunnus
 GROUP BY P.ID, R.KustannusLaji_Tunnus, R.Nimi1, R.MyyntiYksikko, K.TyoKasittely
@@ -1003,16 +1003,16 @@ CREATE VIEW [dbo].[QResourceDetailedSummary]
 AS
 SELECT
     CAST(COALESCE(P.ID, 0) AS int) AS [Project_ID],
-    CAST(COALESCE(B.ClassCode, N'') AS nvarchar(255)) AS [BEClassCode],
-    CAST(COALESCE(B.Code, N'') AS nvarchar(255)) AS [BECode],
-    CAST(COALESCE(B.Name, N'') AS nvarchar(255)) AS [BEName],
+    CAST(COALESCE(B.Koodi, N'') AS nvarchar(255)) AS [BEClassCode],
+    CAST(COALESCE(B.RTKoodi, N'') AS nvarchar(255)) AS [BECode],
+    CAST(COALESCE(B.RTSelite, N'') AS nvarchar(255)) AS [BEName],
     CAST(COALESCE(M.ClassCode, N'') AS nvarchar(255)) AS [COClassCode],
     CAST(COALESCE(M.Koodi, N'') AS nvarchar(255)) AS [COCode],
     CAST(COALESCE(M.Selite, N'') AS nvarchar(255)) AS [COName],
     CAST(COALESCE(R.KustannusLaji_Tunnus, N'') AS nvarchar(255)) AS [ClassCode],
     CAST(COALESCE(R.Nimi1, N'') AS nvarchar(255)) AS [Name],
     CAST(COALESCE(S.Sijainti_Tunnus, N'') AS nvarchar(255)) AS [LocationCode],
-    CAST(COALESCE(L.Name, N'') AS nvarchar(255)) AS [LocationName],
+    CAST(COALESCE(L.Selite, N'') AS nvarchar(255)) AS [LocationName],
     CAST(S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) AS float) AS [Quantity],
     CAST(COALESCE(R.MyyntiYksikko, N'') AS nvarchar(255)) AS [Unit],
     CAST(COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) AS float) AS [PricePerUnit],
@@ -1033,7 +1033,7 @@ FROM Projekti P
     INNER JOIN MRSijainti S ON S.MaaraRivi_ID = M.ID
     LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID
     LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = S.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = S.Sijainti_Tunnus
     INNER JOIN MaaraRivinPanokset R ON R.MaaraRivi_ID = M.ID
     LEFT JOIN KustannusLaji K ON K.Projekti_ID = P.ID AND K.Tunnus = R.KustannusLaji_Tunnus
     LEFT JOIN NimikkeistoRyhma G ON G.Projekti_ID = P.ID AND G.Tunnus = LEFT(R.KustannusLaji_Tunnus, 1)
@@ -1046,10 +1046,10 @@ CREATE VIEW [dbo].[QBuildingElementBasicSummary]
 AS
 SELECT
     CAST(COALESCE(P.ID, 0) AS int) AS [Project_ID],
-    CAST(COALESCE(B.ClassCode, N'') AS nvarchar(255)) AS [ClassCode],
+    CAST(COALESCE(B.Koodi, N'') AS nvarchar(255)) AS [ClassCode],
     CAST(COALESCE(B.ClassName, N'') AS nvarchar(255)) AS [ClassDescription],
-    CAST(COALESCE(B.Code, N'') AS nvarchar(255)) AS [Code],
-    CAST(COALESCE(B.Name, N'') AS nvarchar(255)) AS [Name],
+    CAST(COALESCE(B.RTKoodi, N'') AS nvarchar(255)) AS [Code],
+    CAST(COALESCE(B.RTSelite, N'') AS nvarchar(255)) AS [Name],
     CAST(SUM(Q.Maara) AS float) AS [Quantity],
     CAST(COALESCE(B.Yks, N'') AS nvarchar(255)) AS [Unit],
     CAST(SUM(Q.Maara * BU.UnitPrice) AS float) AS [TotalPrice],
@@ -1058,14 +1058,14 @@ FROM Projekti P
     INNER JOIN Alakohde A ON A.Projekti_ID = P.ID
     INNER JOIN Rakenne B ON B.Alakohde_ID = A.ID
     INNER JOIN RASijainti Q ON Q.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = Q.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = Q.Sijainti_Tunnus
     LEFT JOIN (SELECT E.Rakenne_ID, SUM(COALESCE(E.Menekki, 0) * U.UnitPrice) AS UnitPrice, SUM(COALESCE(E.Menekki, 0) * U.UnitHours) AS UnitHours
       FROM RaErittely E INNER JOIN (SELECT R.MaaraRivi_ID, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1)) AS UnitPrice, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
       FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
         LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
       GROUP BY R.MaaraRivi_ID) U ON U.MaaraRivi_ID = E.MaaraRivi_ID
       GROUP BY E.Rakenne_ID) BU ON BU.Rakenne_ID = B.Rakenne_ID
-GROUP BY P.ID, B.ClassCode, B.ClassName, B.Code, B.Name, B.Yks
+GROUP BY P.ID, B.Koodi, B.ClassName, B.RTKoodi, B.RTSelite, B.Yks
 GO
 
 -- Building elements of a project by calculation and location.
@@ -1079,21 +1079,21 @@ SELECT
     CAST(COALESCE(A.Tunnus, N'') AS nvarchar(255)) AS [CalcCode],
     CAST(COALESCE(A.Selite, N'') AS nvarchar(255)) AS [CalcDescription],
     CAST(COALESCE(B.Rakenne_ID, 0) AS int) AS [BuildingElement_ID],
-    CAST(COALESCE(B.ClassCode, N'') AS nvarchar(255)) AS [ClassCode],
+    CAST(COALESCE(B.Koodi, N'') AS nvarchar(255)) AS [ClassCode],
     CAST(COALESCE(B.ClassName, N'') AS nvarchar(255)) AS [ClassDescription],
-    CAST(COALESCE(B.Code, N'') AS nvarchar(255)) AS [Code],
-    CAST(COALESCE(B.Name, N'') AS nvarchar(255)) AS [Name],
+    CAST(COALESCE(B.RTKoodi, N'') AS nvarchar(255)) AS [Code],
+    CAST(COALESCE(B.RTSelite, N'') AS nvarchar(255)) AS [Name],
     CAST(Q.Maara AS float) AS [Quantity],
     CAST(COALESCE(B.Yks, N'') AS nvarchar(255)) AS [Unit],
     CAST(Q.Sijainti_Tunnus AS nvarchar(255)) AS [LocationCode],
-    CAST(L.Name AS nvarchar(255)) AS [LocationName],
+    CAST(L.Selite AS nvarchar(255)) AS [LocationName],
     CAST(BU.UnitPrice AS float) AS [PricePerUnit],
     CAST(BU.UnitHours AS float) AS [HoursPerUnit]
 FROM Projekti P
     INNER JOIN Alakohde A ON A.Projekti_ID = P.ID
     INNER JOIN Rakenne B ON B.Alakohde_ID = A.ID
     INNER JOIN RASijainti Q ON Q.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = Q.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = Q.Sijainti_Tunnus
     LEFT JOIN (SELECT E.Rakenne_ID, SUM(COALESCE(E.Menekki, 0) * U.UnitPrice) AS UnitPrice, SUM(COALESCE(E.Menekki, 0) * U.UnitHours) AS UnitHours
       FROM RaErittely E INNER JOIN (SELECT R.MaaraRivi_ID, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1)) AS UnitPrice, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
       FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
@@ -1109,9 +1109,9 @@ CREATE VIEW [dbo].[QBuildingElementBasicSummaryByCostClass]
 AS
 SELECT
     CAST(COALESCE(P.ID, 0) AS int) AS [Project_ID],
-    CAST(COALESCE(B.ClassCode, N'') AS nvarchar(255)) AS [ClassCode],
-    CAST(COALESCE(B.Code, N'') AS nvarchar(255)) AS [Code],
-    CAST(COALESCE(B.Name, N'') AS nvarchar(255)) AS [Name],
+    CAST(COALESCE(B.Koodi, N'') AS nvarchar(255)) AS [ClassCode],
+    CAST(COALESCE(B.RTKoodi, N'') AS nvarchar(255)) AS [Code],
+    CAST(COALESCE(B.RTSelite, N'') AS nvarchar(255)) AS [Name],
     CAST(COALESCE(B.Yks, N'') AS nvarchar(255)) AS [Unit],
     CAST(COALESCE(BU.CostClassCode, N'') AS nvarchar(255)) AS [CostClassCode],
     CAST(MAX(BU.CostClassLabor) AS smallint) AS [CostClassLabor],
@@ -1120,7 +1120,7 @@ FROM Projekti P
     INNER JOIN Alakohde A ON A.Projekti_ID = P.ID
     INNER JOIN Rakenne B ON B.Alakohde_ID = A.ID
     INNER JOIN RASijainti Q ON Q.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = Q.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = Q.Sijainti_Tunnus
     INNER JOIN (SELECT E.Rakenne_ID, U.CostClassCode, MAX(U.CostClassLabor) AS CostClassLabor, SUM(COALESCE(E.Menekki, 0) * U.UnitPriceIncSoc) AS UnitPriceIncSoc
       FROM RaErittely E INNER JOIN (SELECT R.MaaraRivi_ID, COALESCE(R.KustannusLaji_Tunnus, N'') AS CostClassCode, MAX(K.TyoKasittely) AS CostClassLabor,
              SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
@@ -1128,7 +1128,7 @@ FROM Projekti P
         LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
       GROUP BY R.MaaraRivi_ID, COALESCE(R.KustannusLaji_Tunnus, N'')) U ON U.MaaraRivi_ID = E.MaaraRivi_ID
       GROUP BY E.Rakenne_ID, U.CostClassCode) BU ON BU.Rakenne_ID = B.Rakenne_ID
-GROUP BY P.ID, B.ClassCode, B.Code, B.Name, B.Yks, BU.CostClassCode
+GROUP BY P.ID, B.Koodi, B.RTKoodi, B.RTSelite, B.Yks, BU.CostClassCode
 GO
 
 -- Building elements of a project by location and cost class.
@@ -1147,7 +1147,7 @@ FROM Projekti P
     INNER JOIN Alakohde A ON A.Projekti_ID = P.ID
     INNER JOIN Rakenne B ON B.Alakohde_ID = A.ID
     INNER JOIN RASijainti Q ON Q.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = Q.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = Q.Sijainti_Tunnus
     INNER JOIN (SELECT E.Rakenne_ID, U.CostClassCode, MAX(U.CostClassLabor) AS CostClassLabor, SUM(COALESCE(E.Menekki, 0) * U.UnitPriceIncSoc) AS UnitPriceIncSoc
       FROM RaErittely E INNER JOIN (SELECT R.MaaraRivi_ID, COALESCE(R.KustannusLaji_Tunnus, N'') AS CostClassCode, MAX(K.TyoKasittely) AS CostClassLabor,
              SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
@@ -1178,7 +1178,7 @@ FROM Projekti P
     INNER JOIN MRSijainti S ON S.MaaraRivi_ID = M.ID
     LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID
     LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = S.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = S.Sijainti_Tunnus
     INNER JOIN (SELECT R.MaaraRivi_ID, COALESCE(R.KustannusLaji_Tunnus, N'') AS CostClassCode, MAX(K.TyoKasittely) AS CostClassLabor,
              SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
       FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
@@ -1206,7 +1206,7 @@ FROM Projekti P
     INNER JOIN MRSijainti S ON S.MaaraRivi_ID = M.ID
     LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID
     LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = S.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = S.Sijainti_Tunnus
     INNER JOIN (SELECT R.MaaraRivi_ID, COALESCE(R.KustannusLaji_Tunnus, N'') AS CostClassCode, MAX(K.TyoKasittely) AS CostClassLabor,
              SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
       FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
@@ -1221,7 +1221,7 @@ GO
 CREATE VIEW [dbo].[QComponentCostItems]
 AS
 SELECT
-    CAST(C.ID AS uniqueidentifier) AS [LetterConnect_ID],
+    CAST(C.LitteraConnect_ID AS uniqueidentifier) AS [LetterConnect_ID],
     CAST(COALESCE(M.ID, 0) AS int) AS [Component_ID],
     CAST(COALESCE(A.Tunnus, N'') AS nvarchar(255)) AS [CalculationCode],
     CAST(M.Koodi AS nvarchar(255)) AS [Code],
@@ -1229,7 +1229,7 @@ SELECT
     CAST(SQ.Maara AS float) AS [Quantity],
     CAST(M.Yksikko AS nvarchar(255)) AS [Unit],
     CAST(COALESCE(C.Summa, 0) AS smallint) AS [SumQuantity],
-    CAST(B.Code AS nvarchar(255)) AS [BuildingElement],
+    CAST(B.RTKoodi AS nvarchar(255)) AS [BuildingElement],
     CAST(T.Tunnus AS nvarchar(255)) AS [SpaceCode],
     CAST(C.Sijainti_Tunnus AS nvarchar(255)) AS [LocationCode],
     CAST(COALESCE(C.UserName, N'') AS nvarchar(255)) AS [UserName],
@@ -1247,7 +1247,7 @@ FROM LitteraConnect C
         LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
       GROUP BY R.MaaraRivi_ID) U ON U.MaaraRivi_ID = M.ID
     LEFT JOIN Rakenne B ON C.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Tila T ON C.Tila_ID = T.ID
+    LEFT JOIN Tila T ON C.Tila_ID = T.Tila_ID
 WHERE C.MRPanos_ID IS NULL
 GO
 
@@ -1257,7 +1257,7 @@ GO
 CREATE VIEW [dbo].[QComponentCostItemsByLocation]
 AS
 SELECT
-    CAST(C.ID AS uniqueidentifier) AS [LetterConnect_ID],
+    CAST(C.LitteraConnect_ID AS uniqueidentifier) AS [LetterConnect_ID],
     CAST(COALESCE(M.ID, 0) AS int) AS [Component_ID],
     CAST(COALESCE(A.Tunnus, N'') AS nvarchar(255)) AS [CalculationCode],
     CAST(M.Koodi AS nvarchar(255)) AS [Code],
@@ -1265,7 +1265,7 @@ SELECT
     CAST(SQ.Maara AS float) AS [Quantity],
     CAST(M.Yksikko AS nvarchar(255)) AS [Unit],
     CAST(COALESCE(C.Summa, 0) AS smallint) AS [SumQuantity],
-    CAST(B.Code AS nvarchar(255)) AS [BuildingElement],
+    CAST(B.RTKoodi AS nvarchar(255)) AS [BuildingElement],
     CAST(T.Tunnus AS nvarchar(255)) AS [SpaceCode],
     CAST(C.Sijainti_Tunnus AS nvarchar(255)) AS [LocationCode],
     CAST(COALESCE(C.UserName, N'') AS nvarchar(255)) AS [UserName],
@@ -1283,7 +1283,7 @@ FROM LitteraConnect C
         LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
       GROUP BY R.MaaraRivi_ID) U ON U.MaaraRivi_ID = M.ID
     LEFT JOIN Rakenne B ON C.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Tila T ON C.Tila_ID = T.ID
+    LEFT JOIN Tila T ON C.Tila_ID = T.Tila_ID
 WHERE C.MRPanos_ID IS NULL
 GO
 
@@ -1293,7 +1293,7 @@ GO
 CREATE VIEW [dbo].[QResourceCostItems]
 AS
 SELECT
-    CAST(C.ID AS uniqueidentifier) AS [LetterConnect_ID],
+    CAST(C.LitteraConnect_ID AS uniqueidentifier) AS [LetterConnect_ID],
     CAST(R.ID AS int) AS [Resource_ID],
     CAST(COALESCE(A.Tunnus, N'') AS nvarchar(255)) AS [CalculationCode],
     CAST(R.KustannusLaji_Tunnus AS nvarchar(255)) AS [ResourceClass],
@@ -1305,7 +1305,7 @@ SELECT
     CAST(COALESCE(C.Summa, 0) AS smallint) AS [SumQuantity],
     CAST(COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1) AS float) AS [PricePerUnit],
     CAST(M.Koodi AS nvarchar(255)) AS [Component],
-    CAST(B.Code AS nvarchar(255)) AS [BuildingElement],
+    CAST(B.RTKoodi AS nvarchar(255)) AS [BuildingElement],
     CAST(T.Tunnus AS nvarchar(255)) AS [SpaceCode],
     CAST(C.Sijainti_Tunnus AS nvarchar(255)) AS [LocationCode],
     CAST(COALESCE(C.UserName, N'') AS nvarchar(255)) AS [UserName],
@@ -1320,7 +1320,7 @@ FROM LitteraConnect C
     LEFT JOIN KustannusLaji K ON K.Projekti_ID = A.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
     LEFT JOIN (SELECT MaaraRivi_ID, Sijainti_Tunnus, SUM(Maara) AS Maara FROM MRSijainti GROUP BY MaaraRivi_ID, Sijainti_Tunnus) SQ ON SQ.MaaraRivi_ID = M.ID AND SQ.Sijainti_Tunnus = C.Sijainti_Tunnus
     LEFT JOIN Rakenne B ON C.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Tila T ON C.Tila_ID = T.ID
+    LEFT JOIN Tila T ON C.Tila_ID = T.Tila_ID
 GO
 
 -- Component location rows of a project with the letter connection of that location, if any.
@@ -1342,7 +1342,7 @@ SELECT
     CAST(C.Littera AS nvarchar(255)) AS [LetterCode],
     CAST(COALESCE(S.Sijainti_Tunnus, N'') AS nvarchar(255)) AS [LocationCode],
     CAST(T.Tunnus AS nvarchar(255)) AS [SpaceCode],
-    CAST(B.Code AS nvarchar(255)) AS [BuildingElement],
+    CAST(B.RTKoodi AS nvarchar(255)) AS [BuildingElement],
     CAST(COALESCE(M.ID, 0) AS int) AS [ComponentID],
     CAST(S.Tila_ID AS int) AS [Space_ID],
     CAST(E.Rakenne_ID AS int) AS [BuildingElementID]
@@ -1352,9 +1352,9 @@ FROM Projekti P
     INNER JOIN MRSijainti S ON S.MaaraRivi_ID = M.ID
     LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID
     LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = S.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = S.Sijainti_Tunnus
     LEFT JOIN LitteraConnect C ON C.MaaraRivi_ID = M.ID AND C.MRPanos_ID IS NULL AND C.Sijainti_Tunnus = S.Sijainti_Tunnus
-    LEFT JOIN Tila T ON S.Tila_ID = T.ID
+    LEFT JOIN Tila T ON S.Tila_ID = T.Tila_ID
 GO
 
 -- Resource rows of a project's component locations with the letter connection of that location, if any.
@@ -1374,7 +1374,7 @@ SELECT
     CAST(COALESCE(M.ID, 0) AS int) AS [ComponentID],
     CAST(M.Koodi AS nvarchar(255)) AS [Component],
     CAST(E.Rakenne_ID AS int) AS [BuildingElementID],
-    CAST(B.Code AS nvarchar(255)) AS [BuildingElement],
+    CAST(B.RTKoodi AS nvarchar(255)) AS [BuildingElement],
     CAST(T.Tunnus AS nvarchar(255)) AS [SpaceCode],
     CAST(COALESCE(S.Sijainti_Tunnus, N'') AS nvarchar(255)) AS [LocationCode],
     CAST(C.Littera AS nvarchar(255)) AS [LetterCode],
@@ -1389,10 +1389,10 @@ FROM Projekti P
     INNER JOIN MRSijainti S ON S.MaaraRivi_ID = M.ID
     LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID
     LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Code = S.Sijainti_Tunnus
+    LEFT JOIN Sijainti L ON L.Projekti_ID = P.ID AND L.Tunnus = S.Sijainti_Tunnus
     INNER JOIN MaaraRivinPanokset R ON R.MaaraRivi_ID = M.ID
     LEFT JOIN LitteraConnect C ON C.MRPanos_ID = R.ID AND C.Sijainti_Tunnus = S.Sijainti_Tunnus
-    LEFT JOIN Tila T ON S.Tila_ID = T.ID
+    LEFT JOIN Tila T ON S.Tila_ID = T.Tila_ID
 GO
 
 -- Letters with the quantities and costs of their counted connections.
@@ -1532,7 +1532,7 @@ SELECT
     CAST(COALESCE(SQ.Maara, 0) AS float) AS [Quantity],
     CAST(COALESCE(C.Sijainti_Tunnus, N'') AS nvarchar(255)) AS [LocationCode],
     CAST(T.Tunnus AS nvarchar(255)) AS [SpaceCode],
-    CAST(B.Code AS nvarchar(255)) AS [BuildingElement],
+    CAST(B.RTKoodi AS nvarchar(255)) AS [BuildingElement],
     CAST(COALESCE(A.Tunnus, N'') AS nvarchar(255)) AS [CalculationCode],
     CAST(COALESCE(M.ID, 0) AS int) AS [Component_ID],
     CAST(M.Koodi AS nvarchar(255)) AS [ComponentCode],
@@ -1547,7 +1547,7 @@ SELECT
     CAST(COALESCE(C.Littera, N'') AS nvarchar(255)) AS [LetterCode],
     CAST(COALESCE(C.ProjektiLitteraNimikkeisto_ID, 0) AS int) AS [ProjektiLitteraNimikkeisto_ID],
     CAST(U.UnitHours AS float) AS [HoursPerUnit],
-    CAST(C.ID AS uniqueidentifier) AS [LetterConnect_ID]
+    CAST(C.LitteraConnect_ID AS uniqueidentifier) AS [LetterConnect_ID]
 FROM LitteraConnect C
     INNER JOIN MaaraRivi M ON C.MaaraRivi_ID = M.ID
     INNER JOIN Alakohde A ON M.Alakohde_ID = A.ID
@@ -1557,7 +1557,7 @@ FROM LitteraConnect C
         LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
       GROUP BY R.MaaraRivi_ID) U ON U.MaaraRivi_ID = M.ID
     LEFT JOIN Rakenne B ON C.Rakenne_ID = B.Rakenne_ID
-    LEFT JOIN Tila T ON C.Tila_ID = T.ID
+    LEFT JOIN Tila T ON C.Tila_ID = T.Tila_ID
 WHERE C.MRPanos_ID IS NULL
 GO
 

@@ -66,12 +66,12 @@ Partial Public Class BudgetQuery
 
     Private Const ComponentLocationSql As String =
         "SELECT M.ID AS ComponentID, COALESCE(A.Tunnus, N'') AS CalculationCode, COALESCE(M.ClassCode, N'') AS ClassCode, M.Koodi AS Code, M.Selite AS Name, M.Yksikko AS Unit, " &
-        "S.Sijainti_Tunnus AS LocationCode, S.Tila_ID AS SpaceID, T.Tunnus AS SpaceCode, E.Rakenne_ID AS BuildingElementID, B.Code AS BuildingElementCode, " &
-        "B.ClassCode AS BuildingElementClassCode, M.ErittelyTunnukset AS GroupCode, SUM(S.Maara) AS Quantity " &
+        "S.Sijainti_Tunnus AS LocationCode, S.Tila_ID AS SpaceID, T.Tunnus AS SpaceCode, E.Rakenne_ID AS BuildingElementID, B.RTKoodi AS BuildingElementCode, " &
+        "B.Koodi AS BuildingElementClassCode, M.ErittelyTunnukset AS GroupCode, SUM(S.Maara) AS Quantity " &
         "FROM MRSijainti S INNER JOIN MaaraRivi M ON S.MaaraRivi_ID = M.ID INNER JOIN Alakohde A ON M.Alakohde_ID = A.ID LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID " &
-        "LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID LEFT JOIN Tila T ON S.Tila_ID = T.ID WHERE A.Projekti_ID = {0} "
+        "LEFT JOIN Rakenne B ON E.Rakenne_ID = B.Rakenne_ID LEFT JOIN Tila T ON S.Tila_ID = T.Tila_ID WHERE A.Projekti_ID = {0} "
     Private Const ComponentLocationGroupSql As String =
-        " GROUP BY M.ID, A.Tunnus, M.ClassCode, M.Koodi, M.Selite, M.Yksikko, S.Sijainti_Tunnus, S.Tila_ID, T.Tunnus, E.Rakenne_ID, B.Code, B.ClassCode, M.ErittelyTunnukset ORDER BY A.Tunnus, M.Koodi, S.Sijainti_Tunnus"
+        " GROUP BY M.ID, A.Tunnus, M.ClassCode, M.Koodi, M.Selite, M.Yksikko, S.Sijainti_Tunnus, S.Tila_ID, T.Tunnus, E.Rakenne_ID, B.RTKoodi, B.Koodi, M.ErittelyTunnukset ORDER BY A.Tunnus, M.Koodi, S.Sijainti_Tunnus"
 
     Private Function ReadComponentLocations(ByVal vProjectID As Integer, Optional ByVal vWhere As String = "", Optional ByVal voValue As Object = Nothing) As List(Of ComponentLocationRow)
         Return QuerySql(Of ComponentLocationRow)(ComponentLocationSql & vWhere & ComponentLocationGroupSql, vProjectID, voValue)
@@ -82,11 +82,11 @@ Partial Public Class BudgetQuery
             "SELECT QKL.MRPanoksetID AS ResourceID, QKL.MRID AS ComponentID, QKL.MRKoodi AS Component, QKL.AlakohdeTunnus AS CalculationCode, QKL.MRPKustannusLaji_Tunnus AS ResourceClass, " &
             "QKL.MRPYlePanosAlaRyhma_Tunnus AS ResourceGroup, QKL.MRPRowCode AS ResourceNumber, QKL.MRPNimi AS Name, QKL.MRPMyyntiYksikko AS Unit, " &
             "CAST(COALESCE(QKL.MRPHinnoiteltuPanoksilla, 0) AS smallint) AS PricingWithResources, QKL.MRSSijainti_Tunnus AS LocationCode, QKL.TilaID AS SpaceID, T.Tunnus AS SpaceCode, " &
-            "RAE.Rakenne_ID AS BuildingElementID, B.Code AS BuildingElementCode, SUM(QKL.PanoksenMaara) AS Quantity, SUM(" & CostRowPriceSql & ") AS TotalSum " &
-            CostRowFromSql & "LEFT JOIN Tila T ON QKL.TilaID = T.ID LEFT JOIN Rakenne B ON RAE.Rakenne_ID = B.Rakenne_ID " &
+            "RAE.Rakenne_ID AS BuildingElementID, B.RTKoodi AS BuildingElementCode, SUM(QKL.PanoksenMaara) AS Quantity, SUM(" & CostRowPriceSql & ") AS TotalSum " &
+            CostRowFromSql & "LEFT JOIN Tila T ON QKL.TilaID = T.Tila_ID LEFT JOIN Rakenne B ON RAE.Rakenne_ID = B.Rakenne_ID " &
             "WHERE QKL.ProjektiID = {0} AND QKL.MRPanoksetID IS NOT NULL " & vWhere &
             " GROUP BY QKL.MRPanoksetID, QKL.MRID, QKL.MRKoodi, QKL.AlakohdeTunnus, QKL.MRPKustannusLaji_Tunnus, QKL.MRPYlePanosAlaRyhma_Tunnus, QKL.MRPRowCode, QKL.MRPNimi, " &
-            "QKL.MRPMyyntiYksikko, QKL.MRPHinnoiteltuPanoksilla, QKL.MRSSijainti_Tunnus, QKL.TilaID, T.Tunnus, RAE.Rakenne_ID, B.Code ORDER BY QKL.AlakohdeTunnus, QKL.MRPRowCode, QKL.MRKoodi",
+            "QKL.MRPMyyntiYksikko, QKL.MRPHinnoiteltuPanoksilla, QKL.MRSSijainti_Tunnus, QKL.TilaID, T.Tunnus, RAE.Rakenne_ID, B.RTKoodi ORDER BY QKL.AlakohdeTunnus, QKL.MRPRowCode, QKL.MRKoodi",
             vProjectID, voValue)
     End Function
 
@@ -304,7 +304,7 @@ Partial Public Class BudgetQuery
                 ldEnd = loLetter.EndDate
             End If
         End If
-        ExecuteSql("INSERT INTO LitteraConnect (ID, Littera, Rakenne_ID, MaaraRivi_ID, MRPanos_ID, CreateTime, UserName, ScheduleQuantity, StartDate, EndDate, Summa, ProjektiLitteraNimikkeisto_ID, ConnectType, Sijainti_Tunnus, Tila_ID) " &
+        ExecuteSql("INSERT INTO LitteraConnect (LitteraConnect_ID, Littera, Rakenne_ID, MaaraRivi_ID, MRPanos_ID, CreateTime, UserName, ScheduleQuantity, StartDate, EndDate, Summa, ProjektiLitteraNimikkeisto_ID, ConnectType, Sijainti_Tunnus, Tila_ID) " &
                    "VALUES ({0}, {1}, {2}, {3}, NULL, {4}, {5}, {6}, {7}, {8}, -1, {9}, {10}, {11}, {12})",
                    Guid.NewGuid, vNewLetterCode, Typed(voRow.BuildingElementID), voRow.ComponentID, Date.Now, NZ(vUserID), If(lbSchedule, If(voRow.Quantity, 0), 0),
                    Typed(ldStart), Typed(ldEnd), vProjectLetterLibraryID, CInt(vConnectType), NZ(voRow.LocationCode), Typed(voRow.SpaceID))
@@ -480,7 +480,7 @@ Partial Public Class BudgetQuery
 
     Public Sub DeleteLetterConnectCostItem(ByVal vLetterConnectID As Guid)
         Dim liLibraryID = ReturnProjectLetterLibraryIDForLetterConnectID(vLetterConnectID)
-        ExecuteSql("DELETE FROM LitteraConnect WHERE ID = {0}", vLetterConnectID)
+        ExecuteSql("DELETE FROM LitteraConnect WHERE LitteraConnect_ID = {0}", vLetterConnectID)
         MarkLetterValuesToCalculate(liLibraryID)
     End Sub
 

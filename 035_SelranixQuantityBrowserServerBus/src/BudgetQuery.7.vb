@@ -83,7 +83,7 @@ Partial Public Class BudgetQuery
         ExecuteSql("DELETE FROM LocationSnapshot WHERE Projekti_ID = {0}", vProjectID)
         If vPublish Then
             loProject.OhjelmaTyyppi = loProject.OhjelmaTyyppi Or PlannerProgramType
-            ExecuteSql("INSERT INTO LocationSnapshot (Code, Projekti_ID) SELECT Code, Projekti_ID FROM Sijainti WHERE Projekti_ID = {0}", vProjectID)
+            ExecuteSql("INSERT INTO LocationSnapshot (Tunnus, Projekti_ID) SELECT Tunnus, Projekti_ID FROM Sijainti WHERE Projekti_ID = {0}", vProjectID)
         Else
             loProject.OhjelmaTyyppi = loProject.OhjelmaTyyppi And Not PlannerProgramType
         End If

@@ -509,6 +509,8 @@ sealed partial class Session
         }
         using (var cmd = new NpgsqlCommand($"CREATE DATABASE {Q(db)} TEMPLATE template1", conn)) cmd.ExecuteNonQuery();
         using (var cmd = new NpgsqlCommand($"COMMENT ON DATABASE {Q(db)} IS {Lit(Translator.Unbracket(name))}", conn)) cmd.ExecuteNonQuery();
+        // A database's settings are not copied from its template: dbo first, as setup.sql sets it.
+        using (var cmd = new NpgsqlCommand($"ALTER DATABASE {Q(db)} SET search_path = dbo, sys, public", conn)) cmd.ExecuteNonQuery();
     }
 
     void DropDatabase(string name)

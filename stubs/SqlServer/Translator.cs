@@ -296,7 +296,7 @@ sealed class Translator : TSqlFragmentVisitor
 
     static readonly Dictionary<string, string> FunctionNames = new(StringComparer.OrdinalIgnoreCase)
     {
-        ["NEWID"] = "gen_random_uuid", ["COUNT_BIG"] = "count", ["LOG"] = "ln", ["LOG10"] = "log",
+        ["NEWID"] = "gen_random_uuid", ["SUM"] = "standin_sum", ["COUNT_BIG"] = "count", ["LOG"] = "ln", ["LOG10"] = "log",
         ["SCOPE_IDENTITY"] = "standin_identity", ["CEILING"] = "ceiling", ["ISNULL"] = "isnull", ["LEN"] = "len",
         ["SUSER_NAME"] = "suser_sname", ["USER_NAME"] = "user_name", ["NEWSEQUENTIALID"] = "gen_random_uuid",
     };

@@ -180,6 +180,78 @@ BEGIN RETURN lastval(); EXCEPTION WHEN object_not_in_prerequisite_state THEN RET
 -- COALESCE/ISNULL of a text and a number gives the number, as SQL Server's type precedence does.
 CREATE OR REPLACE FUNCTION public.isnull(a citext, b integer) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a::text::integer, b) $$;
 CREATE OR REPLACE FUNCTION public.isnull(a text, b integer) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a::integer, b) $$;
-CREATE OR REPLACE FUNCTION public.isnull(a integer, b citext) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, b::text::integer) $$;
+-- A blank text converts to the number 0, as in SQL Server (COALESCE(int_column, '')).
+CREATE OR REPLACE FUNCTION public.isnull(a integer, b citext) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT coalesce(a, CASE WHEN trim(b::text) = '' THEN 0 ELSE b::text::integer END) $$;
 CREATE OR REPLACE FUNCTION public.schema_name() RETURNS text LANGUAGE sql STABLE AS $$ SELECT 'dbo'::text $$;
 CREATE OR REPLACE FUNCTION public.schema_name(id int) RETURNS text LANGUAGE sql STABLE AS $$ SELECT nspname::text FROM pg_namespace WHERE oid = id $$;
+-- An explicit value in an IDENTITY column (MAX(ID)+1 inserts) moves the identity past it, as SQL Server's
+-- identity does after an explicit insert; later generated values then do not collide.
+CREATE OR REPLACE FUNCTION standin.sync_identity_of(tbl regclass, col name) RETURNS void LANGUAGE plpgsql AS $$
+DECLARE seq text; m bigint; last bigint;
+BEGIN
+  seq := pg_get_serial_sequence(tbl::text, col);
+  EXECUTE format('SELECT max(%I) FROM %s', col, tbl) INTO m;
+  EXECUTE format('SELECT CASE WHEN is_called THEN last_value ELSE last_value - 1 END FROM %s', seq) INTO last;
+  IF m > last THEN PERFORM setval(seq, m); END IF;
+END $$;
+CREATE OR REPLACE FUNCTION standin.sync_identity() RETURNS trigger LANGUAGE plpgsql AS $$
+BEGIN PERFORM standin.sync_identity_of(TG_RELID, TG_ARGV[0]); RETURN NULL; END $$;
+CREATE OR REPLACE FUNCTION standin.add_identity_triggers() RETURNS void LANGUAGE plpgsql AS $$
+DECLARE r record;
+BEGIN
+  FOR r IN SELECT c.oid, a.attname FROM pg_attribute a JOIN pg_class c ON c.oid = a.attrelid JOIN pg_namespace s ON s.oid = c.relnamespace
+           WHERE s.nspname = 'dbo' AND c.relkind = 'r' AND a.attidentity <> '' AND NOT a.attisdropped
+             AND NOT EXISTS (SELECT 1 FROM pg_trigger t WHERE t.tgrelid = c.oid AND t.tgname = 'standin_identity')
+  LOOP
+    EXECUTE format('CREATE TRIGGER standin_identity AFTER INSERT ON %s FOR EACH STATEMENT EXECUTE FUNCTION standin.sync_identity(%L)', r.oid::regclass, r.attname);
+    PERFORM standin.sync_identity_of(r.oid, r.attname);
+  END LOOP;
+END $$;
+CREATE OR REPLACE FUNCTION standin.identity_ddl() RETURNS event_trigger LANGUAGE plpgsql AS $$
+BEGIN PERFORM standin.add_identity_triggers(); END $$;
+DROP EVENT TRIGGER IF EXISTS standin_identity_ddl;
+CREATE EVENT TRIGGER standin_identity_ddl ON ddl_command_end WHEN TAG IN ('CREATE TABLE', 'ALTER TABLE', 'SELECT INTO', 'CREATE TABLE AS')
+  EXECUTE FUNCTION standin.identity_ddl();
+SELECT standin.add_identity_triggers();
+-- SUM as SQL Server types it: int for int, smallint and tinyint, bigint for bigint (PostgreSQL gives bigint and numeric).
+CREATE OR REPLACE FUNCTION standin.sum_int(s integer, v integer) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT CASE WHEN v IS NULL THEN s ELSE coalesce(s, 0) + v END $$;
+CREATE OR REPLACE FUNCTION standin.sum_smallint(s integer, v smallint) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT CASE WHEN v IS NULL THEN s ELSE coalesce(s, 0) + v END $$;
+CREATE OR REPLACE FUNCTION standin.sum_bigint(s bigint, v bigint) RETURNS bigint LANGUAGE sql IMMUTABLE AS $$ SELECT CASE WHEN v IS NULL THEN s ELSE coalesce(s, 0) + v END $$;
+DO $$ BEGIN
+  IF NOT EXISTS (SELECT 1 FROM pg_proc WHERE proname = 'standin_sum') THEN
+    CREATE AGGREGATE public.standin_sum(integer) (SFUNC = standin.sum_int, STYPE = integer);
+    CREATE AGGREGATE public.standin_sum(smallint) (SFUNC = standin.sum_smallint, STYPE = integer);
+    CREATE AGGREGATE public.standin_sum(bigint) (SFUNC = standin.sum_bigint, STYPE = bigint);
+    CREATE AGGREGATE public.standin_sum(numeric) (SFUNC = numeric_add, STYPE = numeric);
+    CREATE AGGREGATE public.standin_sum(double precision) (SFUNC = float8pl, STYPE = double precision);
+  END IF;
+END $$;
+-- bit (boolean) in arithmetic counts as 0 or 1, as in SQL Server (bit + 1).
+CREATE OR REPLACE FUNCTION standin.bit_plus(a boolean, b integer) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT a::integer + b $$;
+CREATE OR REPLACE FUNCTION standin.plus_bit(a integer, b boolean) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT a + b::integer $$;
+CREATE OR REPLACE FUNCTION standin.bit_minus(a boolean, b integer) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT a::integer - b $$;
+CREATE OR REPLACE FUNCTION standin.bit_times(a boolean, b integer) RETURNS integer LANGUAGE sql IMMUTABLE AS $$ SELECT a::integer * b $$;
+DO $$ BEGIN
+  IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = '+' AND oprleft = 'boolean'::regtype) THEN
+    CREATE OPERATOR public.+ (LEFTARG = boolean, RIGHTARG = integer, FUNCTION = standin.bit_plus);
+    CREATE OPERATOR public.+ (LEFTARG = integer, RIGHTARG = boolean, FUNCTION = standin.plus_bit);
+    CREATE OPERATOR public.- (LEFTARG = boolean, RIGHTARG = integer, FUNCTION = standin.bit_minus);
+    CREATE OPERATOR public.* (LEFTARG = boolean, RIGHTARG = integer, FUNCTION = standin.bit_times);
+  END IF;
+END $$;
+-- A bit value (boolean) goes into smallint and int columns as 0 or 1, and compares with them, as SQL Server converts it.
+CREATE OR REPLACE FUNCTION standin.bit_smallint(a boolean) RETURNS smallint LANGUAGE sql IMMUTABLE AS $$ SELECT a::integer::smallint $$;
+CREATE OR REPLACE FUNCTION standin.smallint_eq_bit(a smallint, b boolean) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT a = b::integer $$;
+CREATE OR REPLACE FUNCTION standin.bit_eq_smallint(a boolean, b smallint) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT a::integer = b $$;
+CREATE OR REPLACE FUNCTION standin.smallint_ne_bit(a smallint, b boolean) RETURNS boolean LANGUAGE sql IMMUTABLE AS $$ SELECT a <> b::integer $$;
+UPDATE pg_cast SET castcontext = 'a' WHERE castsource = 'bool'::regtype AND casttarget = 'int4'::regtype;
+DO $$ BEGIN
+  IF NOT EXISTS (SELECT 1 FROM pg_cast WHERE castsource = 'bool'::regtype AND casttarget = 'int2'::regtype) THEN
+    CREATE CAST (boolean AS smallint) WITH FUNCTION standin.bit_smallint(boolean) AS ASSIGNMENT;
+  END IF;
+  IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = '=' AND oprleft = 'int2'::regtype AND oprright = 'bool'::regtype) THEN
+    CREATE OPERATOR public.= (LEFTARG = smallint, RIGHTARG = boolean, FUNCTION = standin.smallint_eq_bit);
+    CREATE OPERATOR public.= (LEFTARG = boolean, RIGHTARG = smallint, FUNCTION = standin.bit_eq_smallint);
+    CREATE OPERATOR public.<> (LEFTARG = smallint, RIGHTARG = boolean, FUNCTION = standin.smallint_ne_bit);
+  END IF;
+END $$;

@@ -48,7 +48,8 @@ for db in template1 $(as_pg "${PSQL[@]}" -d postgres -tAc "SELECT datname FROM p
 done
 # master is the database a login lands in without Initial Catalog.
 if [ "$(as_pg "${PSQL[@]}" -d postgres -tAc "SELECT count(*) FROM pg_database WHERE datname = 'master'")" = 0 ]; then
-  as_pg "${PSQL[@]}" -d postgres -c "CREATE DATABASE master" -c "COMMENT ON DATABASE master IS 'master'"
+  as_pg "${PSQL[@]}" -d postgres -c "CREATE DATABASE master" -c "COMMENT ON DATABASE master IS 'master'" \
+    -c "ALTER DATABASE master SET search_path = dbo, sys, public"
 fi
 if [ "$(as_pg "${PSQL[@]}" -d postgres -tAc "SELECT count(*) FROM pg_roles WHERE rolname = 'sa'")" = 0 ]; then
   as_pg "${PSQL[@]}" -d postgres -c "CREATE ROLE sa LOGIN SUPERUSER PASSWORD '$SA_PASSWORD'"

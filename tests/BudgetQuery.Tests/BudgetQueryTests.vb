@@ -64,7 +64,7 @@ Public Class BudgetQueryTests
         Dim calculation = Insert("INSERT INTO Alakohde (Tunnus, Projekti_ID) VALUES ('A1', @p0)", p.ProjectID)
         Insert("INSERT INTO KustannusLaji (Tunnus, Selite, Projekti_ID, TyoKasittely, SosiaaliKuluPros, Kerroin) VALUES ('L', 'Labour', @p0, -1, 0, 1)", p.ProjectID)
         Insert("INSERT INTO KustannusLaji (Tunnus, Selite, Projekti_ID, TyoKasittely, SosiaaliKuluPros, Kerroin) VALUES ('M', 'Material', @p0, 0, 0, 1)", p.ProjectID)
-        Insert("INSERT INTO Sijainti (Code, Name, Projekti_ID) VALUES ('S1', 'Floor 1', @p0)", p.ProjectID)
+        Insert("INSERT INTO Sijainti (Tunnus, Selite, Projekti_ID) VALUES ('S1', 'Floor 1', @p0)", p.ProjectID)
         p.Component1 = Insert("INSERT INTO MaaraRivi (Alakohde_ID, Koodi, Selite, Yksikko, ClassCode) VALUES (@p0, 'K1', 'Slab', 'm2', 'C')", calculation)
         p.Component2 = Insert("INSERT INTO MaaraRivi (Alakohde_ID, Koodi, Selite, Yksikko, ClassCode) VALUES (@p0, 'K2', 'Edge', 'm', 'C')", calculation)
         Insert("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'S1', 10)", p.Component1)
@@ -238,7 +238,7 @@ Public Class BudgetQueryTests
             Assert.True(bq.ReturnPublishedToPlanner(p.ProjectID))
             Assert.False(bq.ReturnLocationSnapshotChanged(p.ProjectID))
 
-            Insert("INSERT INTO Sijainti (Code, Name, Projekti_ID) VALUES ('S2', 'Floor 2', @p0)", p.ProjectID)
+            Insert("INSERT INTO Sijainti (Tunnus, Selite, Projekti_ID) VALUES ('S2', 'Floor 2', @p0)", p.ProjectID)
             Assert.True(bq.ReturnLocationSnapshotChanged(p.ProjectID))
 
             bq.PublishToPlanner(p.ProjectID, False)

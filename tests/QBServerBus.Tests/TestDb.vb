@@ -144,7 +144,7 @@ Public Class TestDb
     End Function
 
     Public Shared Function InsertBuildingElement(subProjectID As Integer, code As String, name As String, unit As String, quantity As Double) As Integer
-        Dim id = CInt(Execute("INSERT INTO Rakenne (Alakohde_ID, ClassCode, ClassName, Code, Name, Yks) VALUES (@p0, '1', 'Walls', @p1, @p2, @p3); SELECT CAST(SCOPE_IDENTITY() AS int)", subProjectID, code, name, unit))
+        Dim id = CInt(Execute("INSERT INTO Rakenne (Alakohde_ID, Koodi, ClassName, RTKoodi, RTSelite, Yks) VALUES (@p0, '1', 'Walls', @p1, @p2, @p3); SELECT CAST(SCOPE_IDENTITY() AS int)", subProjectID, code, name, unit))
         Execute("INSERT INTO RASijainti (Rakenne_ID, Sijainti_Tunnus, Maara) VALUES (@p0, '', @p1)", id, quantity)
         Return id
     End Function
