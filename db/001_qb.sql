@@ -97,7 +97,7 @@ GO
 
 IF OBJECT_ID(N'dbo.MRSijainti', N'U') IS NULL
 CREATE TABLE [dbo].[MRSijainti] (
-    [ID] int IDENTITY(1,1) NOT NULL,
+    [MRSijainti_ID] int IDENTITY(1,1) NOT NULL,
     [MaaraRivi_ID] int NOT NULL DEFAULT 0,
     [Sijainti_Tunnus] nvarchar(255) NOT NULL DEFAULT N'',
     [Maara] float NOT NULL DEFAULT 0,
@@ -112,7 +112,7 @@ CREATE TABLE [dbo].[MRSijainti] (
     [UserName] nvarchar(255) NOT NULL DEFAULT N'',
     [CreateTime] datetime NULL,
     [SourceApplication] nvarchar(255) NOT NULL DEFAULT N'',
-    CONSTRAINT [PK_MRSijainti] PRIMARY KEY ([ID])
+    CONSTRAINT [PK_MRSijainti] PRIMARY KEY ([MRSijainti_ID])
 )
 GO
 
@@ -870,7 +870,7 @@ SELECT
     CAST(R.ValuuttaTunnus AS nvarchar(255)) AS [RivinValuuttaTunnus],
     CAST(S.RaErittely_ID AS int) AS [RAEID],
     CAST(S.Tila_ID AS int) AS [TilaID],
-    CAST(S.ID AS int) AS [MRSID],
+    CAST(S.MRSijainti_ID AS int) AS [MRSID],
     CAST(R.TSPercent AS float) AS [MRPTSPercent]
 FROM Projekti P
     INNER JOIN Alakohde A ON A.Projekti_ID = P.ID
@@ -1395,7 +1395,9 @@ FROM Projekti P
     LEFT JOIN Tila T ON S.Tila_ID = T.Tila_ID
 GO
 
--- Letters with the quantities and costs of their counted connections.
+-- Letters with the quantities and costs of their connections, counted as BudgetQuery counts them: the cost and hours from the
+-- resource connections (ConnectType 4, each priced as its cost rows QKustannusLaskelmaSijaintiKurssilla), the quantity from the counted component location connections (ConnectType 5) or,
+-- on the resource sum level (MaaraSummausTaso 2), from the counted resource connections; such a letter's quantity is locked.
 IF OBJECT_ID(N'dbo.QBudgetLetter', N'V') IS NOT NULL DROP VIEW [dbo].[QBudgetLetter]
 GO
 CREATE VIEW [dbo].[QBudgetLetter]
@@ -1407,30 +1409,33 @@ SELECT
     CAST(COALESCE(L.Tunnus, N'') AS nvarchar(255)) AS [Code],
     CAST(L.Selite AS nvarchar(255)) AS [Name],
     CAST(L.Yksikko AS nvarchar(255)) AS [Unit],
-    CAST(LS.ComponentQuantity AS float) AS [ComponentQuantity],
+    CAST(CS.ComponentQuantity AS float) AS [ComponentQuantity],
     CAST(LS.ResourceQuantity AS float) AS [ResourceQuantity],
     CAST(L.Maara AS float) AS [LetterQuantity],
-    CAST(COALESCE(0, 0) AS int) AS [QuantityLocked],
+    CAST(CASE WHEN (COALESCE(PL.MaaraSummausTaso, 0) = 2 AND LS.ResourceQuantity IS NOT NULL) OR (COALESCE(PL.MaaraSummausTaso, 0) <> 2 AND CS.ComponentQuantity IS NOT NULL) THEN -1 ELSE 0 END AS int) AS [QuantityLocked],
     CAST(LS.TotalPrice AS float) AS [KuaTotalPrice],
     CAST(COALESCE(L.UserName, N'') AS nvarchar(255)) AS [UserName],
     CAST(L.CreateTime AS datetime) AS [CreateTime],
     CAST(L.Muistio AS nvarchar(255)) AS [Muistio]
 FROM LitteraRivi L
+    LEFT JOIN ProjektiLitteraNimikkeisto PL ON PL.ProjektiLitteraNimikkeisto_ID = L.ProjektiLitteraNimikkeisto_ID
     LEFT JOIN (SELECT C.ProjektiLitteraNimikkeisto_ID, C.Littera,
-             SUM(CASE WHEN C.MRPanos_ID IS NULL THEN COALESCE(SQ.Maara, 0) ELSE 0 END) AS ComponentQuantity,
-             SUM(CASE WHEN C.MRPanos_ID IS NOT NULL THEN COALESCE(SQ.Maara, 0) * RU.ResUnit ELSE 0 END) AS ResourceQuantity,
-             SUM(CASE WHEN C.MRPanos_ID IS NULL THEN COALESCE(SQ.Maara, 0) * COALESCE(U.UnitPriceIncSoc, 0) ELSE COALESCE(SQ.Maara, 0) * RU.ResUnit * RU.ResPriceIncSoc END) AS TotalPrice,
-             SUM(CASE WHEN C.MRPanos_ID IS NULL THEN COALESCE(SQ.Maara, 0) * COALESCE(U.UnitHours, 0) ELSE COALESCE(SQ.Maara, 0) * RU.ResUnit * RU.ResLabor END) AS TotalHours
+             SUM(S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS TotalPrice,
+             SUM(CASE WHEN K.TyoKasittely <> 0 THEN S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) ELSE 0 END) AS TotalHours,
+             SUM(CASE WHEN C.Summa <> 0 THEN S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) ELSE 0 END) AS ResourceQuantity
       FROM LitteraConnect C
-           LEFT JOIN (SELECT MaaraRivi_ID, Sijainti_Tunnus, SUM(Maara) AS Maara FROM MRSijainti GROUP BY MaaraRivi_ID, Sijainti_Tunnus) SQ ON SQ.MaaraRivi_ID = C.MaaraRivi_ID AND SQ.Sijainti_Tunnus = C.Sijainti_Tunnus
-           LEFT JOIN (SELECT R.MaaraRivi_ID, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1)) AS UnitPrice, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
-      FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
-        LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
-      GROUP BY R.MaaraRivi_ID) U ON U.MaaraRivi_ID = C.MaaraRivi_ID
-           LEFT JOIN (SELECT R.ID, COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) AS ResUnit, COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1) AS ResPriceIncSoc, (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END) AS ResLabor FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
-        LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus) RU ON RU.ID = C.MRPanos_ID
-      WHERE C.Summa <> 0 AND C.MaaraRivi_ID IS NOT NULL
+           INNER JOIN MaaraRivinPanokset R ON R.ID = C.MRPanos_ID AND R.MaaraRivi_ID = C.MaaraRivi_ID
+           INNER JOIN (MRSijainti S LEFT JOIN RaErittely RAE ON S.RaErittely_ID = RAE.RaErittely_ID) ON S.MaaraRivi_ID = C.MaaraRivi_ID AND S.Sijainti_Tunnus = C.Sijainti_Tunnus
+                AND COALESCE(S.Tila_ID, 0) = COALESCE(C.Tila_ID, 0) AND COALESCE(RAE.Rakenne_ID, 0) = COALESCE(C.Rakenne_ID, 0)
+           INNER JOIN MaaraRivi M ON M.ID = C.MaaraRivi_ID INNER JOIN Alakohde A ON A.ID = M.Alakohde_ID
+           LEFT JOIN KustannusLaji K ON K.Projekti_ID = A.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
+      WHERE C.ConnectType = 4
       GROUP BY C.ProjektiLitteraNimikkeisto_ID, C.Littera) LS ON LS.ProjektiLitteraNimikkeisto_ID = L.ProjektiLitteraNimikkeisto_ID AND LS.Littera = L.Tunnus
+    LEFT JOIN (SELECT C.ProjektiLitteraNimikkeisto_ID, C.Littera, SUM(S.Maara) AS ComponentQuantity
+      FROM LitteraConnect C INNER JOIN (MRSijainti S LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID)
+           ON S.MaaraRivi_ID = C.MaaraRivi_ID AND S.Sijainti_Tunnus = C.Sijainti_Tunnus AND COALESCE(S.Tila_ID, 0) = COALESCE(C.Tila_ID, 0) AND COALESCE(E.Rakenne_ID, 0) = COALESCE(C.Rakenne_ID, 0)
+      WHERE C.ConnectType = 5 AND C.Summa <> 0
+      GROUP BY C.ProjektiLitteraNimikkeisto_ID, C.Littera) CS ON CS.ProjektiLitteraNimikkeisto_ID = L.ProjektiLitteraNimikkeisto_ID AND CS.Littera = L.Tunnus
 GO
 
 -- Procurement letters with the quantities, costs and precursive plans of their connections.
@@ -1445,10 +1450,10 @@ SELECT
     CAST(COALESCE(L.Tunnus, N'') AS nvarchar(255)) AS [Code],
     CAST(L.Selite AS nvarchar(255)) AS [Name],
     CAST(L.Yksikko AS nvarchar(255)) AS [Unit],
-    CAST(LS.ComponentQuantity AS float) AS [ComponentQuantity],
+    CAST(CS.ComponentQuantity AS float) AS [ComponentQuantity],
     CAST(LS.ResourceQuantity AS float) AS [ResourceQuantity],
     CAST(L.Maara AS float) AS [LetterQuantity],
-    CAST(COALESCE(0, 0) AS int) AS [QuantityLocked],
+    CAST(CASE WHEN (COALESCE(PL.MaaraSummausTaso, 0) = 2 AND LS.ResourceQuantity IS NOT NULL) OR (COALESCE(PL.MaaraSummausTaso, 0) <> 2 AND CS.ComponentQuantity IS NOT NULL) THEN -1 ELSE 0 END AS int) AS [QuantityLocked],
     CAST(LS.TotalHours AS float) AS [KuaTotalHours],
     CAST((SELECT SUM(COALESCE(PP.Quantity, 0) * COALESCE(PP.Price, 0)) FROM PrecursivePlan PP WHERE PP.Litterarivi_ID = L.ID) AS float) AS [PrecursivePlanTotalSum],
     CAST(L.ProcurementType_ID AS uniqueidentifier) AS [ProcurementType_ID],
@@ -1462,21 +1467,24 @@ SELECT
     CAST(L.EndDate AS datetime) AS [EndDate],
     CAST(COALESCE(L.State, 0) AS smallint) AS [State]
 FROM LitteraRivi L
+    LEFT JOIN ProjektiLitteraNimikkeisto PL ON PL.ProjektiLitteraNimikkeisto_ID = L.ProjektiLitteraNimikkeisto_ID
     LEFT JOIN (SELECT C.ProjektiLitteraNimikkeisto_ID, C.Littera,
-             SUM(CASE WHEN C.MRPanos_ID IS NULL THEN COALESCE(SQ.Maara, 0) ELSE 0 END) AS ComponentQuantity,
-             SUM(CASE WHEN C.MRPanos_ID IS NOT NULL THEN COALESCE(SQ.Maara, 0) * RU.ResUnit ELSE 0 END) AS ResourceQuantity,
-             SUM(CASE WHEN C.MRPanos_ID IS NULL THEN COALESCE(SQ.Maara, 0) * COALESCE(U.UnitPriceIncSoc, 0) ELSE COALESCE(SQ.Maara, 0) * RU.ResUnit * RU.ResPriceIncSoc END) AS TotalPrice,
-             SUM(CASE WHEN C.MRPanos_ID IS NULL THEN COALESCE(SQ.Maara, 0) * COALESCE(U.UnitHours, 0) ELSE COALESCE(SQ.Maara, 0) * RU.ResUnit * RU.ResLabor END) AS TotalHours
+             SUM(S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS TotalPrice,
+             SUM(CASE WHEN K.TyoKasittely <> 0 THEN S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) ELSE 0 END) AS TotalHours,
+             SUM(CASE WHEN C.Summa <> 0 THEN S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) ELSE 0 END) AS ResourceQuantity
       FROM LitteraConnect C
-           LEFT JOIN (SELECT MaaraRivi_ID, Sijainti_Tunnus, SUM(Maara) AS Maara FROM MRSijainti GROUP BY MaaraRivi_ID, Sijainti_Tunnus) SQ ON SQ.MaaraRivi_ID = C.MaaraRivi_ID AND SQ.Sijainti_Tunnus = C.Sijainti_Tunnus
-           LEFT JOIN (SELECT R.MaaraRivi_ID, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1)) AS UnitPrice, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
-      FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
-        LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
-      GROUP BY R.MaaraRivi_ID) U ON U.MaaraRivi_ID = C.MaaraRivi_ID
-           LEFT JOIN (SELECT R.ID, COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) AS ResUnit, COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1) AS ResPriceIncSoc, (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END) AS ResLabor FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
-        LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus) RU ON RU.ID = C.MRPanos_ID
-      WHERE C.Summa <> 0 AND C.MaaraRivi_ID IS NOT NULL
+           INNER JOIN MaaraRivinPanokset R ON R.ID = C.MRPanos_ID AND R.MaaraRivi_ID = C.MaaraRivi_ID
+           INNER JOIN (MRSijainti S LEFT JOIN RaErittely RAE ON S.RaErittely_ID = RAE.RaErittely_ID) ON S.MaaraRivi_ID = C.MaaraRivi_ID AND S.Sijainti_Tunnus = C.Sijainti_Tunnus
+                AND COALESCE(S.Tila_ID, 0) = COALESCE(C.Tila_ID, 0) AND COALESCE(RAE.Rakenne_ID, 0) = COALESCE(C.Rakenne_ID, 0)
+           INNER JOIN MaaraRivi M ON M.ID = C.MaaraRivi_ID INNER JOIN Alakohde A ON A.ID = M.Alakohde_ID
+           LEFT JOIN KustannusLaji K ON K.Projekti_ID = A.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
+      WHERE C.ConnectType = 4
       GROUP BY C.ProjektiLitteraNimikkeisto_ID, C.Littera) LS ON LS.ProjektiLitteraNimikkeisto_ID = L.ProjektiLitteraNimikkeisto_ID AND LS.Littera = L.Tunnus
+    LEFT JOIN (SELECT C.ProjektiLitteraNimikkeisto_ID, C.Littera, SUM(S.Maara) AS ComponentQuantity
+      FROM LitteraConnect C INNER JOIN (MRSijainti S LEFT JOIN RaErittely E ON S.RaErittely_ID = E.RaErittely_ID)
+           ON S.MaaraRivi_ID = C.MaaraRivi_ID AND S.Sijainti_Tunnus = C.Sijainti_Tunnus AND COALESCE(S.Tila_ID, 0) = COALESCE(C.Tila_ID, 0) AND COALESCE(E.Rakenne_ID, 0) = COALESCE(C.Rakenne_ID, 0)
+      WHERE C.ConnectType = 5 AND C.Summa <> 0
+      GROUP BY C.ProjektiLitteraNimikkeisto_ID, C.Littera) CS ON CS.ProjektiLitteraNimikkeisto_ID = L.ProjektiLitteraNimikkeisto_ID AND CS.Littera = L.Tunnus
 GO
 
 -- Schedule letters with the hours of their counted connections.
@@ -1547,7 +1555,8 @@ SELECT
     CAST(COALESCE(C.Littera, N'') AS nvarchar(255)) AS [LetterCode],
     CAST(COALESCE(C.ProjektiLitteraNimikkeisto_ID, 0) AS int) AS [ProjektiLitteraNimikkeisto_ID],
     CAST(U.UnitHours AS float) AS [HoursPerUnit],
-    CAST(C.LitteraConnect_ID AS uniqueidentifier) AS [LetterConnect_ID]
+    CAST(C.LitteraConnect_ID AS uniqueidentifier) AS [LetterConnect_ID],
+    CAST(U.UnitPrice AS float) AS [CostPerUnit]
 FROM LitteraConnect C
     INNER JOIN MaaraRivi M ON C.MaaraRivi_ID = M.ID
     INNER JOIN Alakohde A ON M.Alakohde_ID = A.ID
@@ -1561,7 +1570,7 @@ FROM LitteraConnect C
 WHERE C.MRPanos_ID IS NULL
 GO
 
--- Costs and hours of a letter's counted component connections by cost class.
+-- Costs and hours of a letter's resource connections (ConnectType 4) by cost class, as BudgetQuery counts them.
 IF OBJECT_ID(N'dbo.QBudgetLetterByCostClass', N'V') IS NOT NULL DROP VIEW [dbo].[QBudgetLetterByCostClass]
 GO
 CREATE VIEW [dbo].[QBudgetLetterByCostClass]
@@ -1569,18 +1578,17 @@ AS
 SELECT
     CAST(COALESCE(C.ProjektiLitteraNimikkeisto_ID, 0) AS int) AS [ProjektiLitteraNimikkeisto_ID],
     CAST(COALESCE(C.Littera, N'') AS nvarchar(255)) AS [Code],
-    CAST(COALESCE(U.CostClassCode, N'') AS nvarchar(255)) AS [CostClassCode],
-    CAST(SUM(SQ.Maara * U.UnitPriceIncSoc) AS float) AS [KuaTotalPrice],
-    CAST(SUM(SQ.Maara * U.UnitHours) AS float) AS [KuaTotalHours]
+    CAST(COALESCE(R.KustannusLaji_Tunnus, N'') AS nvarchar(255)) AS [CostClassCode],
+    CAST(SUM(S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS float) AS [KuaTotalPrice],
+    CAST(SUM(CASE WHEN K.TyoKasittely <> 0 THEN S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) ELSE 0 END) AS float) AS [KuaTotalHours]
 FROM LitteraConnect C
-    INNER JOIN (SELECT MaaraRivi_ID, Sijainti_Tunnus, SUM(Maara) AS Maara FROM MRSijainti GROUP BY MaaraRivi_ID, Sijainti_Tunnus) SQ ON SQ.MaaraRivi_ID = C.MaaraRivi_ID AND SQ.Sijainti_Tunnus = C.Sijainti_Tunnus
-    INNER JOIN (SELECT R.MaaraRivi_ID, COALESCE(R.KustannusLaji_Tunnus, N'') AS CostClassCode, MAX(K.TyoKasittely) AS CostClassLabor,
-             SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) * COALESCE(R.Kerroin, 1) * (CASE WHEN K.TyoKasittely = -1 THEN 1 + COALESCE(K.SosiaaliKuluPros, 0) / 100 ELSE 1 END) * COALESCE(K.Kerroin, 1)) AS UnitPriceIncSoc, SUM(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END)) AS UnitHours
-      FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M2 ON R.MaaraRivi_ID = M2.ID INNER JOIN Alakohde A2 ON M2.Alakohde_ID = A2.ID
-        LEFT JOIN KustannusLaji K ON K.Projekti_ID = A2.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
-      GROUP BY R.MaaraRivi_ID, COALESCE(R.KustannusLaji_Tunnus, N'')) U ON U.MaaraRivi_ID = C.MaaraRivi_ID
-WHERE C.Summa <> 0 AND C.MRPanos_ID IS NULL
-GROUP BY C.ProjektiLitteraNimikkeisto_ID, C.Littera, U.CostClassCode
+     INNER JOIN MaaraRivinPanokset R ON R.ID = C.MRPanos_ID AND R.MaaraRivi_ID = C.MaaraRivi_ID
+     INNER JOIN (MRSijainti S LEFT JOIN RaErittely RAE ON S.RaErittely_ID = RAE.RaErittely_ID) ON S.MaaraRivi_ID = C.MaaraRivi_ID AND S.Sijainti_Tunnus = C.Sijainti_Tunnus
+          AND COALESCE(S.Tila_ID, 0) = COALESCE(C.Tila_ID, 0) AND COALESCE(RAE.Rakenne_ID, 0) = COALESCE(C.Rakenne_ID, 0)
+     INNER JOIN MaaraRivi M ON M.ID = C.MaaraRivi_ID INNER JOIN Alakohde A ON A.ID = M.Alakohde_ID
+     LEFT JOIN KustannusLaji K ON K.Projekti_ID = A.Projekti_ID AND K.Tunnus = R.KustannusLaji_Tunnus
+WHERE C.ConnectType = 4
+GROUP BY C.ProjektiLitteraNimikkeisto_ID, C.Littera, COALESCE(R.KustannusLaji_Tunnus, N'')
 GO
 
 -- ---------------------------------------------------------------------------------------------

@@ -153,4 +153,92 @@ Public Class JobTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub BuildingElementComponentQuantities_ByLocation_BecomeComponentQuantities()
+        Const PROJECT As Integer = 930009
+        Dim lnCalculation As Integer = NewProject(PROJECT)
+        Try
+            Dim lnComponent As Integer = CInt(Execute("INSERT INTO MaaraRivi (Alakohde_ID, Koodi, Selite, Yksikko) VALUES (@p0, 'K3', 'Tile', 'm2'); SELECT SCOPE_IDENTITY()", lnCalculation))
+            Dim lnElement As Integer = CInt(Execute("INSERT INTO Rakenne (Alakohde_ID, RTKoodi, RTSelite, Koodi, Yks) VALUES (@p0, 'R1', 'Floor', 'F', 'm2'); SELECT SCOPE_IDENTITY()", lnCalculation))
+            Dim lnElementComponent As Integer = CInt(Execute("INSERT INTO RaErittely (Rakenne_ID, MaaraRivi_ID, Menekki) VALUES (@p0, @p1, 1); SELECT SCOPE_IDENTITY()", lnElement, lnComponent))
+            Dim loSession As ciSession = NewSession()
+            Dim loDBPort As New SBWebDBPort(loSession.puoDBSettings.ConnectionString)
+            Dim loAssembly As New clsBAssembly(loDBPort, New clsBYle(loDBPort))
+
+            ' setAssemblyQuantityListByLocation: the element in location A, its component digitized in A and B.
+            Dim loChild As New AssemblyInstance With {.TemplateID = lnComponent.ToString,
+                                                      .Locations = {New Location With {.Code = "A", .Quantity = New Quantity With {.Value = 4}},
+                                                                    New Location With {.Code = "B", .Quantity = New Quantity With {.Value = 2}}}}
+            Dim loElement As New AssemblyInstance With {.TemplateID = lnElement.ToString, .AssemblyInstanceList = {loChild},
+                                                        .Locations = {New Location With {.Code = "A", .Quantity = New Quantity With {.Value = 6}}}}
+            Dim loResponse = loAssembly.SetAssemblyQuantityListByLocation("TestCAD", loSession, AssemblyTypeEnum.BUILDINGELEMENT, {loElement}, False,
+                                                                        lnCalculation, PROJECT, New clsBWriteLog)
+
+            Assert.Null(loResponse.RejectedAssemblyInstanceList)
+            ' The digitized rows become the component's quantity rows of the building element component.
+            Assert.Equal(6.0, CDbl(Execute("SELECT SUM(Digitoitumaara * Kerroin1 * Kerroin2 * Kerroin3 * Kerroin1b * Kerroin2b * Kerroin3b) FROM RaEDigitointi WHERE RaErittely_ID = @p0", lnElementComponent)))
+            Assert.Equal(4.0, CDbl(Execute("SELECT Maara FROM MRSijainti WHERE RaErittely_ID = @p0 AND Sijainti_Tunnus = 'A'", lnElementComponent)))
+            Assert.Equal(2.0, CDbl(Execute("SELECT Maara FROM MRSijainti WHERE RaErittely_ID = @p0 AND Sijainti_Tunnus = 'B'", lnElementComponent)))
+        Finally
+            Execute("DELETE FROM RaEDigitointi WHERE RaErittely_ID IN (SELECT RaErittely_ID FROM RaErittely WHERE Rakenne_ID IN (SELECT Rakenne_ID FROM Rakenne WHERE Alakohde_ID = @p0))", PROJECT * 10)
+            Execute("DELETE FROM RaSijainti WHERE Rakenne_ID IN (SELECT Rakenne_ID FROM Rakenne WHERE Alakohde_ID = @p0)", PROJECT * 10)
+            Execute("DELETE FROM RaErittely WHERE Rakenne_ID IN (SELECT Rakenne_ID FROM Rakenne WHERE Alakohde_ID = @p0)", PROJECT * 10)
+            Execute("DELETE FROM Rakenne WHERE Alakohde_ID = @p0", PROJECT * 10)
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ScheduleTasks_ByLocation_CarryTheLocationQuantityHoursAndCost()
+        Const PROJECT As Integer = 930010
+        Dim lnCalculation As Integer = NewProject(PROJECT)
+        Try
+            Execute("SET IDENTITY_INSERT Asiakaskentta ON; INSERT INTO Asiakaskentta (Asiakaskentta_ID, Tunnus, Projekti_ID, ArvoN) SELECT COALESCE(MAX(Asiakaskentta_ID), 0) + 1, 'enuAKPROJPublishedToPlanner', @p0, -1 FROM Asiakaskentta; SET IDENTITY_INSERT Asiakaskentta OFF", PROJECT)
+            Execute("INSERT INTO Sijainti (Tunnus, Selite, Projekti_ID) VALUES ('A', 'Floor 1', @p0)", PROJECT)
+            Execute("INSERT INTO KustannusLaji (Projekti_ID, Tunnus, Selite, TyoKasittely, SosiaaliKuluPros, Kerroin) VALUES (@p0, 'L', 'Labour', -1, 0, 1)", PROJECT)
+            ' Component K4: 8 m2 in location A, 0.5 h/m2 of labour at 40 (20 per m2).
+            Dim lnComponent As Integer = CInt(Execute("INSERT INTO MaaraRivi (Alakohde_ID, Koodi, Selite, Yksikko, Osakoodi) VALUES (@p0, 'K4', 'Screed', 'm2', 'C1'); SELECT SCOPE_IDENTITY()", lnCalculation))
+            Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'A', 8)", lnComponent)
+            Execute("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, RowCode, Nimi1, MyyntiYksikko, KustannusLaji_Tunnus, Menekki, Hinta, Kerroin) VALUES (@p0, 'W', 'Work', 'h', 'L', 0.5, 40, 1)", lnComponent)
+            Dim lnElement As Integer = CInt(Execute("INSERT INTO Rakenne (Alakohde_ID, RTKoodi, RTSelite, Koodi, Yks) VALUES (@p0, 'R5', 'Floor', 'F', 'm2'); SELECT SCOPE_IDENTITY()", lnCalculation))
+            Dim lnLibrary As Integer = CInt(Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi) VALUES (@p0, 'AIK', 1); SELECT SCOPE_IDENTITY()", PROJECT))
+            Dim lnLetter As Integer = CInt(Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite, Yksikko, Maara, Kapasiteetti, CreateTime) VALUES (@p0, @p1, '300', 'Screeding', 'm2', 8, 40, GETDATE()); SELECT SCOPE_IDENTITY()", PROJECT, lnLibrary))
+            Execute("INSERT INTO ResourceTitle (Code, ProjektiLitteraNimikkeisto_ID) VALUES ('Mason', @p0)", lnLibrary)
+            Execute("INSERT INTO LitteraWorkingGroup (Litterarivi_ID, ResourceTitle_ID, Amount, ParticipantPercent, WorkingConsumption) SELECT @p0, ResourceTitle_ID, 2, 100, 0.5 FROM ResourceTitle WHERE ProjektiLitteraNimikkeisto_ID = @p1", lnLetter, lnLibrary)
+            ' Connected when the component had 5 m2: the planner got 5 then.
+            Execute("INSERT INTO LitteraConnect (Littera, Rakenne_ID, MaaraRivi_ID, UserName, ScheduleQuantity, Summa, ProjektiLitteraNimikkeisto_ID, ConnectType, Sijainti_Tunnus) VALUES ('300', @p0, @p1, 'sa', 5, -1, @p2, 3, 'A')",
+                    lnElement, lnComponent, lnLibrary)
+            Dim loSession As ciSession = NewSession()
+            Dim loError As New SBWebErr
+
+            Dim loList As TaskCompositeList = clsBTask.getScheduleTaskListByLocation(loSession, PROJECT, New clsBWriteLog, loError).TaskCompositeList
+            Assert.False(loError.HasError, loError.Virheteksti)
+            Dim loTask As TaskComposite = Assert.Single(loList.TaskComposites)
+            Assert.Equal("Mason", Assert.Single(loTask.TaskTemplate.DefaultResources).Code)
+            Dim loLocation As TaskLocation = Assert.Single(loTask.TaskInstance.TaskLocations)
+            Assert.Equal("A", loLocation.Code)
+            Assert.Equal(8.0, loLocation.Quantity.Value)
+            Dim loAssembly As TaskAssemblyComposite = Assert.Single(loLocation.TaskAssemblyComposites)
+            Assert.Equal(8.0, loAssembly.TaskAssemblyInstance.Quantity.Value)
+            Assert.Equal(0.5, loAssembly.TaskAssemblyTemplate.LaborTemplate.TimePerUnit)
+            Assert.Equal(20.0, loAssembly.TaskAssemblyTemplate.SimpleCostTemplate.CostPerUnit)
+            Assert.Equal("C1", loAssembly.TaskAssemblyTemplate.Identification.ClassCode)
+            Assert.Equal("F", loAssembly.TaskAssemblyTemplate.ParentAssemblyIdentification.ClassCode)
+            ' The quantity handed to the planner is recorded on the connection.
+            Assert.Equal(8.0, CDbl(Execute("SELECT ScheduleQuantity FROM LitteraConnect WHERE ProjektiLitteraNimikkeisto_ID = @p0", lnLibrary)))
+        Finally
+            For Each lcSQL As String In {"DELETE FROM LitteraConnect WHERE ProjektiLitteraNimikkeisto_ID IN (SELECT ProjektiLitteraNimikkeisto_ID FROM ProjektiLitteraNimikkeisto WHERE Projekti_ID = @p0)",
+                                         "DELETE FROM LitteraWorkingGroup WHERE Litterarivi_ID IN (SELECT ID FROM LitteraRivi WHERE Projekti_ID = @p0)",
+                                         "DELETE FROM LitteraRivi WHERE Projekti_ID = @p0",
+                                         "DELETE FROM ResourceTitle WHERE ProjektiLitteraNimikkeisto_ID IN (SELECT ProjektiLitteraNimikkeisto_ID FROM ProjektiLitteraNimikkeisto WHERE Projekti_ID = @p0)",
+                                         "DELETE FROM ProjektiLitteraNimikkeisto WHERE Projekti_ID = @p0", "DELETE FROM Asiakaskentta WHERE Projekti_ID = @p0",
+                                         "DELETE FROM LocationSnapshot WHERE Projekti_ID = @p0",
+                                         "DELETE FROM MaaraRivinPanokset WHERE MaaraRivi_ID IN (SELECT ID FROM MaaraRivi WHERE Alakohde_ID = @p1)",
+                                         "DELETE FROM Rakenne WHERE Alakohde_ID = @p1"}
+                Execute(lcSQL, PROJECT, PROJECT * 10)
+            Next
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
 End Class

@@ -188,8 +188,8 @@ Public Class ReportTests
                           PrintReport(p, RIA.LetterLibraryType.Procurement, reportID, "cidShowDetails", showDetails.ToString, "cidShowPlan", showDetails.ToString),
                           PrintReport(p, RIA.LetterLibraryType.Procurement, reportID))
         Assert.Contains(p.Name & " ver 1 " & p.Name, document)
-        Dim letterSum = CDbl(Scalar("SELECT KuaTotalPrice FROM QProcurementLetter WHERE ProjektiLitteraNimikkeisto_ID = @p0 AND Code = '100'", p.Library))
-        Assert.Contains("(" & letterSum.ToString("#,##0.00") & ")", document)
+        ' Letter 100 costs 95 (K1 20 + K2 75), each cost row counted once.
+        Assert.Contains("(" & 95.0.ToString("#,##0.00") & ")", document)
         If reportID = "H200" Then
             ' H200 adds a column per cost class: L (labour) holds 75 of letter 100.
             Assert.Contains("(Labour)", document)

@@ -496,7 +496,7 @@ Partial Public Class clsBAssembly
         ' @p0 is the new ID.
         Dim loValues As New List(Of Object) From {0, vRaErittelyID, SBWebYle.YLEFormatS(voLocation.Code), vOrderNo, CInt(pnuQuantitySource.QS_ILINK), ldQuantity,
                                                   SBWebYle.YLEFormatS(viSession.UserName), SBWebYle.YLEFormatS(SourceName)}
-        Dim lcSQL As String = "INSERT INTO RaEDigitointi (ID, RaErittely_ID, Sijainti_Tunnus, JarjestysNro, Maaralahde, Maara, UserName, CreateTime, SourceApplication)" &
+        Dim lcSQL As String = "INSERT INTO RaEDigitointi (ID, RaErittely_ID, Sijainti_Tunnus, JarjestysNro, Maaralahde, Digitoitumaara, UserName, CreateTime, SourceApplication)" &
                               " VALUES (@p0, @p1, @p2, @p3, @p4, @p5, @p6, GetUTCDate(), @p7)"
         If InsertWithNewID(lcSQL, loValues, "RaEDigitointi", "ID", vNewID, proDBPort.Connection, proDBPort.Transaction) = -1 Then
             SBErr.AsetaVirheO(proDBPort.SBErr)

@@ -1552,10 +1552,10 @@ Namespace QuariRex
                     loDS = Nothing
                     loDS = New DataSet
                     lcSQL = "SELECT * FROM YleSettings WHERE "
-                    lcSQL = lcSQL & " DRAROVOSection IN (" & YLEFormatSQLS("DRAROVO Construction Configurator", True)
+                    lcSQL = lcSQL & " TCMSection IN (" & YLEFormatSQLS("DRAROVO Construction Configurator", True)
                     lcSQL = lcSQL & ", " & YLEFormatSQLS("DRAROVO Tender estimate", True)
                     lcSQL = lcSQL & ", " & YLEFormatSQLS("DRAROVO Design estimate", True) & ") "
-                    lcSQL = lcSQL & " AND DRAROVOKey = " & YLEFormatSQLS("OletusRASijaintiTunnus", True)
+                    lcSQL = lcSQL & " AND TCMKey = " & YLEFormatSQLS("OletusRASijaintiTunnus", True)
                     If proDBPort.FillDataset(loDS, lcSQL, "SijaintiTunnus") Then
                         If loDS.Tables("SijaintiTunnus").Rows.Count > 0 Then
                             lcTmp = YLEFormatS(loDS.Tables("SijaintiTunnus").Rows(0).Item("StringValue"))
@@ -1584,9 +1584,9 @@ Namespace QuariRex
 
             Dim loSql As New StringBuilder
             loSql.Append("SELECT StringValue FROM YleSettings WHERE ")
-            loSql.Append(" DRAROVOSection IN (" & YLEFormatSQLS("DRAROVO Construction Configurator", True))
+            loSql.Append(" TCMSection IN (" & YLEFormatSQLS("DRAROVO Construction Configurator", True))
             loSql.Append(", " & YLEFormatSQLS("DRAROVO Tender estimate", True) & ", " & YLEFormatSQLS("DRAROVO Design estimate", True) & ") ")
-            loSql.Append(" AND DRAROVOKey = " & YLEFormatSQLS("OletusRASijaintiTunnus", True))
+            loSql.Append(" AND TCMKey = " & YLEFormatSQLS("OletusRASijaintiTunnus", True))
             lcTmp = SBFormat.RecoToBus_S(SBDB.ReadOneValueFromDBWithQueryExc(loSql.ToString, voConnection))
             If Len(Trim(lcTmp)) = 0 Then lcTmp = "*"
 
