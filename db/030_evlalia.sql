@@ -166,3 +166,94 @@ SELECT R.Rakenne_ID, R.Alakohde_ID, R.RTKoodi, R.RTSelite, R.Koodi, R.Yks, R.Mui
        COALESCE((SELECT SUM(S.Maara) FROM RASijainti S WHERE S.Rakenne_ID = R.Rakenne_ID), 0) AS RakenteenMaara
 FROM Rakenne R
 GO
+
+-- The cost calculation without location: one row per component and resource, the component's
+-- quantity (MRMaara) the sum of its location rows; the columns as QKustannusLaskelmaSijaintiKurssilla
+-- names them (clsBAssembly's component cost and cost templates, clsBItemTemplate's item lists).
+-- QKustannusLaskelma is the same rows (the rate factor is 1 in this schema, as in its sibling);
+-- QKustannusLaskelmaSijainti the rows by location, as getItemList reads them.
+IF OBJECT_ID(N'dbo.QKustannusLaskelma', N'V') IS NOT NULL DROP VIEW [dbo].[QKustannusLaskelma]
+GO
+IF OBJECT_ID(N'dbo.QKustannusLaskelmaKurssilla', N'V') IS NOT NULL DROP VIEW [dbo].[QKustannusLaskelmaKurssilla]
+GO
+CREATE VIEW [dbo].[QKustannusLaskelmaKurssilla]
+AS
+SELECT
+    CAST(1 AS float) AS [ValuuttaKurssiKerroin],
+    CAST(COALESCE(P.ID, 0) AS int) AS [ProjektiID],
+    CAST(COALESCE(A.ID, 0) AS int) AS [AlakohdeID],
+    CAST(COALESCE(M.ID, 0) AS int) AS [MRID],
+    CAST(COALESCE(Q.Maara, 0) AS float) AS [MRMaara],
+    CAST(M.ErittelyTunnukset AS nvarchar(255)) AS [MRErittelyTunnukset],
+    CAST(R.KustannusLaji_Tunnus AS nvarchar(255)) AS [MRPKustannusLaji_Tunnus],
+    CAST(R.Nimi1 AS nvarchar(255)) AS [MRPNimi],
+    CAST(R.MyyntiYksikko AS nvarchar(255)) AS [MRPMyyntiYksikko],
+    CAST(R.ValuuttaTunnus AS nvarchar(255)) AS [MRPValuuttaTunnus],
+    CAST(R.Hinta AS float) AS [MRPHinta],
+    CAST(R.JarjestysNro AS nvarchar(255)) AS [MRPJarjestysNro],
+    CAST(R.YlePanosAlaRyhma_Tunnus AS nvarchar(255)) AS [MRPYlePanosAlaRyhma_Tunnus],
+    CAST(R.AlePros AS float) AS [MRPAlePros],
+    CAST(R.HinnoiteltuPanoksilla AS smallint) AS [MRPHinnoiteltuPanoksilla],
+    CAST(R.AlvPros AS float) AS [MRPAlvPros],
+    CAST(R.Indeksi AS float) AS [MRPIndeksi],
+    CAST(R.Ryhma AS nvarchar(255)) AS [MRPRyhma],
+    CAST(R.YlePanosAlennusRyhma_ID AS nvarchar(255)) AS [MRPYlePanosAlennusRyhma_ID],
+    CAST(R.Sopimus AS nvarchar(255)) AS [MRPSopimus],
+    CAST(R.Voimassa AS datetime) AS [MRPVoimassa],
+    CAST(R.MuutosPvm AS datetime) AS [MRPMuutosPvm],
+    CAST(R.EANKoodi AS nvarchar(255)) AS [MRPEANKoodi],
+    CAST(R.YleToimittaja_ID AS nvarchar(255)) AS [MRPYleToimittaja_ID],
+    CAST(R.ToimittajaTunnus AS nvarchar(255)) AS [MRPToimittajaTunnus],
+    CAST(R.MyyntiEranYksikko AS nvarchar(255)) AS [MRPMyyntiEranYksikko],
+    CAST(R.MyyntiEranNettoSisalto AS float) AS [MRPMyyntiEranNettoSisalto],
+    CAST(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * COALESCE(R.Hinta, 0) * (1 - COALESCE(R.AlePros, 0) / 100) AS float) AS [HintaOmallaValuutalla],
+    CAST(COALESCE(Q.Maara, 0) * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) AS float) AS [PanoksenMaara],
+    CAST(COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) * (CASE WHEN K.TyoKasittely = -1 THEN 1 ELSE 0 END) AS float) AS [HYks]
+FROM Projekti P
+    INNER JOIN Alakohde A ON A.Projekti_ID = P.ID
+    INNER JOIN MaaraRivi M ON M.Alakohde_ID = A.ID
+    LEFT JOIN (SELECT MaaraRivi_ID, SUM(Maara) AS Maara FROM MRSijainti GROUP BY MaaraRivi_ID) Q ON Q.MaaraRivi_ID = M.ID
+    LEFT JOIN MaaraRivinPanokset R ON R.MaaraRivi_ID = M.ID
+    LEFT JOIN KustannusLaji K ON K.Projekti_ID = P.ID AND K.Tunnus = R.KustannusLaji_Tunnus
+GO
+CREATE VIEW [dbo].[QKustannusLaskelma]
+AS
+SELECT * FROM QKustannusLaskelmaKurssilla
+GO
+
+IF OBJECT_ID(N'dbo.QKustannusLaskelmaSijainti', N'V') IS NOT NULL DROP VIEW [dbo].[QKustannusLaskelmaSijainti]
+GO
+CREATE VIEW [dbo].[QKustannusLaskelmaSijainti]
+AS
+SELECT
+    CAST(COALESCE(P.ID, 0) AS int) AS [ProjektiID],
+    CAST(COALESCE(A.ID, 0) AS int) AS [AlakohdeID],
+    CAST(COALESCE(M.ID, 0) AS int) AS [MRID],
+    CAST(S.Sijainti_Tunnus AS nvarchar(255)) AS [MRSSijainti_Tunnus],
+    CAST(R.KustannusLaji_Tunnus AS nvarchar(255)) AS [MRPKustannusLaji_Tunnus],
+    CAST(R.Nimi1 AS nvarchar(255)) AS [MRPNimi],
+    CAST(R.MyyntiYksikko AS nvarchar(255)) AS [MRPMyyntiYksikko],
+    CAST(R.ValuuttaTunnus AS nvarchar(255)) AS [MRPValuuttaTunnus],
+    CAST(R.Hinta AS float) AS [MRPHinta],
+    CAST(R.JarjestysNro AS nvarchar(255)) AS [MRPJarjestysNro],
+    CAST(R.YlePanosAlaRyhma_Tunnus AS nvarchar(255)) AS [MRPYlePanosAlaRyhma_Tunnus],
+    CAST(R.AlePros AS float) AS [MRPAlePros],
+    CAST(R.HinnoiteltuPanoksilla AS smallint) AS [MRPHinnoiteltuPanoksilla],
+    CAST(R.AlvPros AS float) AS [MRPAlvPros],
+    CAST(R.Indeksi AS float) AS [MRPIndeksi],
+    CAST(R.YlePanosAlennusRyhma_ID AS nvarchar(255)) AS [MRPYlePanosAlennusRyhma_ID],
+    CAST(R.Sopimus AS nvarchar(255)) AS [MRPSopimus],
+    CAST(R.Voimassa AS datetime) AS [MRPVoimassa],
+    CAST(R.MuutosPvm AS datetime) AS [MRPMuutosPvm],
+    CAST(R.EANKoodi AS nvarchar(255)) AS [MRPEANKoodi],
+    CAST(R.YleToimittaja_ID AS nvarchar(255)) AS [MRPYleToimittaja_ID],
+    CAST(R.ToimittajaTunnus AS nvarchar(255)) AS [MRPToimittajaTunnus],
+    CAST(R.MyyntiEranYksikko AS nvarchar(255)) AS [MRPMyyntiEranYksikko],
+    CAST(R.MyyntiEranNettoSisalto AS float) AS [MRPMyyntiEranNettoSisalto],
+    CAST(S.Maara * COALESCE(R.Menekki, 0) * (1 + COALESCE(R.HukkaPros, 0) / 100) AS float) AS [PanoksenMaara]
+FROM Projekti P
+    INNER JOIN Alakohde A ON A.Projekti_ID = P.ID
+    INNER JOIN MaaraRivi M ON M.Alakohde_ID = A.ID
+    INNER JOIN MRSijainti S ON S.MaaraRivi_ID = M.ID
+    LEFT JOIN MaaraRivinPanokset R ON R.MaaraRivi_ID = M.ID
+GO

@@ -108,6 +108,9 @@ sealed class Translator : TSqlFragmentVisitor
             }
             if (_before.TryGetValue(i, out var pre)) sb.Append(pre);
             sb.Append(_repl[i] ?? Default(_t[i]));
+            // T-SQL reads "5GROUP BY" as 5 GROUP BY; PostgreSQL wants a space after a number.
+            if (_repl[i] == null && _t[i].TokenType is TSqlTokenType.Integer or TSqlTokenType.Numeric or TSqlTokenType.Real
+                && i + 1 < _t.Count && _t[i + 1].Text is { Length: > 0 } next && (char.IsLetter(next[0]) || next[0] == '_')) sb.Append(' ');
             if (_after.TryGetValue(i, out var post)) sb.Append(post);
         }
         return sb.ToString();

@@ -241,4 +241,63 @@ Public Class JobTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Items_OfCalculation_AreListedWithTheirQuantity_WholeAndByLocation()
+        Const PROJECT As Integer = 930011
+        Dim lnCalculation As Integer = NewProject(PROJECT)
+        Try
+            NewPricedComponent(lnCalculation, PROJECT)
+            Dim loSession As ciSession = NewSession()
+            Dim loItems As New clsBItemTemplate(New SBWebDBPort(loSession.puoDBSettings.ConnectionString))
+            Dim loXML As New clsBXML()
+
+            ' getItemList: without a location the calculation's whole quantity, with one the location's.
+            Dim loWhole As ItemComposite() = loXML.FillChildItemQuantityListResponse(loItems.GetItemList(loSession, lnCalculation, "", "0", "1", False, False), 1, 1, False, False, False)
+            Dim loInA As ItemComposite() = loXML.FillChildItemQuantityListResponse(loItems.GetItemList(loSession, lnCalculation, "A", "0", "1", False, False), 1, 1, False, False, False)
+
+            Assert.Equal({50.0, 2.5}, loWhole.Select(Function(i) i.ItemInstance.Quantity.Value).ToArray)
+            Assert.Equal({20.0, 1.0}, loInA.Select(Function(i) i.ItemInstance.Quantity.Value).ToArray)
+            Assert.Equal({"pcs", "h"}, loInA.Select(Function(i) i.ItemInstance.Quantity.UnitCode).ToArray)
+        Finally
+            Execute("DELETE FROM MaaraRivinPanokset WHERE MaaraRivi_ID IN (SELECT ID FROM MaaraRivi WHERE Alakohde_ID = @p0)", PROJECT * 10)
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ComponentCostTemplate_IsTheCostAndLabourPerUnitOfItsItems()
+        Const PROJECT As Integer = 930012
+        Dim lnCalculation As Integer = NewProject(PROJECT)
+        Try
+            NewPricedComponent(lnCalculation, PROJECT)
+            Dim loSession As ciSession = NewSession()
+            Dim loDBPort As New SBWebDBPort(loSession.puoDBSettings.ConnectionString)
+            Dim loAssembly As New clsBAssembly(loDBPort, New clsBYle(loDBPort))
+
+            ' getAssemblyQuantityTemplateList with simple cost and labour.
+            Dim loDS As DataSet = loAssembly.GetAssemblyTemplateList(loSession, PROJECT, lnCalculation, AssemblyTemplateTypeEnum.COMPONENT,
+                                                                     True, False, True, False, True, False, True, False, False)
+            Dim loTemplate As AssemblyTemplate = Assert.Single(New clsBXML().FillAssemblyQuantityTemplateListResponse(loDS, AssemblyQuantityTemplateTypeEnum.COMPONENT, 1 Or 4, True, False, True).AssemblyTemplates)
+
+            ' Per m2: 10 pcs at 0.5 and 0.5 h at 40; the labour cost class gives 0.5 h.
+            Assert.Equal(25.0, loTemplate.SimpleCostTemplate.CostPerUnit)
+            Assert.Equal("EUR", loTemplate.SimpleCostTemplate.CostCurrency)
+            Assert.Equal(0.5, loTemplate.LaborTemplate.TimePerUnit)
+        Finally
+            Execute("DELETE FROM MaaraRivinPanokset WHERE MaaraRivi_ID IN (SELECT ID FROM MaaraRivi WHERE Alakohde_ID = @p0)", PROJECT * 10)
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+    ''' <summary>Component K5, 2 m2 in location A and 3 m2 in B, priced by its items: 10 pcs of brick at 0.5 and 0.5 h of work at 40 per m2.</summary>
+    Private Sub NewPricedComponent(ByVal vCalculationID As Integer, ByVal vProjectID As Integer)
+        Execute("INSERT INTO KustannusLaji (Projekti_ID, Tunnus, Selite, TyoKasittely, SosiaaliKuluPros, Kerroin) VALUES (@p0, 'L', 'Labour', -1, 0, 1)", vProjectID)
+        Execute("INSERT INTO KustannusLaji (Projekti_ID, Tunnus, Selite, TyoKasittely, SosiaaliKuluPros, Kerroin) VALUES (@p0, 'M', 'Materials', 0, 0, 1)", vProjectID)
+        Dim lnComponent As Integer = CInt(Execute("INSERT INTO MaaraRivi (Alakohde_ID, Koodi, Selite, Yksikko) VALUES (@p0, 'K5', 'Wall', 'm2'); SELECT SCOPE_IDENTITY()", vCalculationID))
+        Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'A', 2)", lnComponent)
+        Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'B', 3)", lnComponent)
+        Execute("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, Nimi1, MyyntiYksikko, KustannusLaji_Tunnus, Menekki, Hinta, HinnoiteltuPanoksilla, Kerroin) VALUES (@p0, 'Brick', 'pcs', 'M', 10, 0.5, -1, 1)", lnComponent)
+        Execute("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, Nimi1, MyyntiYksikko, KustannusLaji_Tunnus, Menekki, Hinta, HinnoiteltuPanoksilla, Kerroin) VALUES (@p0, 'Work', 'h', 'L', 0.5, 40, -1, 1)", lnComponent)
+    End Sub
+
 End Class
