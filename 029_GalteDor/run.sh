@@ -38,8 +38,10 @@ cp "$SITE"/bin/Debug/*.dll "$SITE/bin/"
 # The host runs from the site root, so the relative folders in web.config are under it.
 export MONO_IOMAP=all
 export MONO_GAC_PREFIX="$ROOT/.run/efgac"
-(cd "$SITE" && nohup fastcgi-mono-server4 /applications=/:"$SITE" /socket=tcp:127.0.0.1:$FCGI \
-  /logfile="$RUN/fastcgi.log" > "$RUN/fastcgi.out" 2>&1 & echo $! > "$RUN/fastcgi.pid")
+(cd "$SITE"
+ nohup fastcgi-mono-server4 /applications=/:"$SITE" /socket=tcp:127.0.0.1:$FCGI /logfile="$RUN/fastcgi.log" \
+   > "$RUN/fastcgi.out" 2>&1 &
+ echo $! > "$RUN/fastcgi.pid")
 
 cat > "$RUN/nginx/nginx.conf" <<CONF
 worker_processes 1;
@@ -63,17 +65,20 @@ http {
       fastcgi_param PATH_INFO "";
       fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
       fastcgi_pass 127.0.0.1:$FCGI;
+      # The first request compiles the resources and pages.
+      fastcgi_read_timeout 600s;
     }
   }
 }
 CONF
 nginx -c "$RUN/nginx/nginx.conf"
 
-for i in $(seq 1 90); do
-  if curl -s -o /dev/null -w '%{http_code}' "http://127.0.0.1:$PORT/frmLogin.aspx" | grep -q 200; then
+# One request at a time: the first one compiles the site.
+for i in $(seq 1 30); do
+  if curl -s -m 600 -o /dev/null -w '%{http_code}' "http://127.0.0.1:$PORT/frmLogin.aspx" | grep -q 200; then
     echo "Admin site: http://127.0.0.1:$PORT/frmLogin.aspx"; exit 0
   fi
-  sleep 1
+  sleep 2
 done
 echo "The admin site did not answer; see $RUN/fastcgi.log and $RUN/nginx/error.log" >&2
 exit 1

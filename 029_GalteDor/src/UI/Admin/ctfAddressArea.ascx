@@ -2,15 +2,17 @@
 <%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
-  <div><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="Address Area" /></div>
   <div><asp:Label ID="Label1" runat="server" Text="" /></div>
   <div><asp:LinkButton ID="lnbAddAddressArea" runat="server" Text="Add Address Area" /></div>
   <div><asp:Label ID="Label2" runat="server" Text="" /></div>
-  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
-  <div><asp:DataGrid ID="dgAddressArea" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
+  <div><asp:Label ID="lblHelp" runat="server" Text="" /></div>
+  <div><asp:DataGrid ID="dgAddressArea" runat="server" AutoGenerateColumns="false" DataKeyField="YleAddressArea_ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <asp:BoundColumn DataField="YleAddressArea_ID" HeaderText="Yle Address Area ID" />
+        <asp:BoundColumn DataField="YleAddressArea_ID" HeaderText="Address area" />
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridHaeImageURL("DATAGRIDEDIT") %>' /></ItemTemplate></asp:TemplateColumn>
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridHaeImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>
 </div>

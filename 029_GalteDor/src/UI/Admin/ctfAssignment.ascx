@@ -2,18 +2,18 @@
 <%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
-  <div><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="Assignment" /></div>
   <div><asp:Label ID="Label1" runat="server" Text="" /></div>
   <div><asp:LinkButton ID="lnbAddAssingment" runat="server" Text="Add Assingment" /></div>
   <div><asp:Label ID="Label2" runat="server" Text="" /></div>
-  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="" /></div>
   <div><asp:Image ID="imgOletus" runat="server" /></div>
-  <div><asp:Label ID="lblHelp2" runat="server" Text="Help2" /></div>
+  <div><asp:Label ID="lblHelp2" runat="server" Text="" /></div>
   <div><asp:DataGrid ID="dgAssignment" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <asp:BoundColumn DataField="YleTehtava_ID" HeaderText="Yle Tehtava ID" />
-        <asp:BoundColumn DataField="Oletus" HeaderText="Oletus" />
+        <asp:BoundColumn DataField="ID" HeaderText="Role" />
+        <asp:TemplateColumn HeaderText="Default"><ItemTemplate><asp:Image ID="imgDefault" runat="server" ImageUrl='<%# GridilleAsetaKuva(Eval("Oletus")) %>' Visible='<%# OnkoVisible(Eval("Oletus")) %>' /></ItemTemplate></asp:TemplateColumn>
         <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridHaeImageURL("DATAGRIDEDIT") %>' /> <asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridHaeImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>

@@ -3,8 +3,8 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
-    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></td></tr>
-    <tr><td><asp:Label ID="lblHelp" runat="server" Text="Help" /></td></tr>
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Backup Security Key" /></td></tr>
+    <tr><td><asp:Label ID="lblHelp" runat="server" Text="" /></td></tr>
     <tr><td><asp:Label ID="lblOldBackupSecurityKey" runat="server" Text="Old Backup Security Key" /></td></tr>
     <tr><td><asp:TextBox ID="txtOld" runat="server" /></td></tr>
     <tr><td><asp:Label ID="lblBackupSecurityKey" runat="server" Text="Backup Security Key" /></td></tr>

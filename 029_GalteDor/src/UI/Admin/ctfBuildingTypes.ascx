@@ -4,7 +4,7 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
-    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></td></tr>
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Building Types" /></td></tr>
     <tr><td><asp:UpdatePanel ID="udpLinks" runat="server"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
     <tr><td><asp:Label ID="Label1" runat="server" Text="" /></td></tr>
     <tr><td><asp:LinkButton ID="cmdAddGroup" runat="server" Text="Add Group" /></td></tr>
@@ -18,7 +18,7 @@
     <tr><td><asp:Label ID="Label4" runat="server" Text="" /></td></tr>
     <tr><td><asp:LinkButton ID="cmdDelete" runat="server" Text="Delete" /></td></tr>
     <tr><td><asp:Label ID="Label2" runat="server" Text="" /></td></tr>
-    <tr><td><asp:Label ID="lblHelp" runat="server" Text="Help" /></td></tr>
+    <tr><td><asp:Label ID="lblHelp" runat="server" Text="" /></td></tr>
     <tr><td><asp:UpdatePanel ID="UpdatePanel1" runat="server"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
     <tr><td><uc:ctlLibrarySection ID="ctlBuildingType" runat="server" /></td></tr>
   </table>

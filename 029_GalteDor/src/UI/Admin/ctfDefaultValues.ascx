@@ -3,8 +3,8 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
-    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></td></tr>
-    <tr><td><asp:Label ID="lblHelp" runat="server" Text="Help" /></td></tr>
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Default Values" /></td></tr>
+    <tr><td><asp:Label ID="lblHelp" runat="server" Text="" /></td></tr>
     <tr><td><asp:Label ID="lblLibraryType" runat="server" Text="Library Type" /></td></tr>
     <tr><td><asp:DropDownList ID="ddlNimikkeisto" runat="server" /></td></tr>
     <tr><td><asp:Label ID="lblCurrency" runat="server" Text="Currency" /></td></tr>

@@ -3,7 +3,7 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
-    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></td></tr>
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Edit Login" /></td></tr>
   </table>
   <table id="tblInfo" runat="server">
     <tr><td><asp:Label ID="lblLogin" runat="server" Text="Login" /></td></tr>

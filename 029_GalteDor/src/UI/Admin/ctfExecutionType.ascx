@@ -2,16 +2,16 @@
 <%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
-  <div><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="Execution Type" /></div>
   <div><asp:Label ID="Label1" runat="server" Text="" /></div>
   <div><asp:LinkButton ID="lnbAddExecutionType" runat="server" Text="Add Execution Type" /></div>
   <div><asp:Label ID="Label2" runat="server" Text="" /></div>
-  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="" /></div>
   <div><asp:DataGrid ID="dgExecutionType" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <asp:BoundColumn DataField="Tunnus" HeaderText="Tunnus" />
-        <asp:BoundColumn DataField="YleToteutusmuoto_ID" HeaderText="Yle Toteutusmuoto ID" />
+        <asp:BoundColumn DataField="Tunnus" HeaderText="Code" />
+        <asp:BoundColumn DataField="ID" HeaderText="Execution type" />
         <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridHaeImageURL("DATAGRIDEDIT") %>' /> <asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridHaeImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>

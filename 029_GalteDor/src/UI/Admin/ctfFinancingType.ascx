@@ -10,9 +10,9 @@
   <div><asp:DataGrid ID="dgFinancingType" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <asp:BoundColumn DataField="Tunnus" HeaderText="Tunnus" />
-        <asp:BoundColumn DataField="YleRahoitusmuoto_ID" HeaderText="Yle Rahoitusmuoto ID" />
-        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" /> <asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" /></ItemTemplate></asp:TemplateColumn>
+        <asp:BoundColumn DataField="Tunnus" HeaderText="Code" />
+        <asp:BoundColumn DataField="ID" HeaderText="Financing type" />
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl="~/images/grid/edit01.gif" /> <asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl="~/images/grid/delete01.gif" /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>
 </div>

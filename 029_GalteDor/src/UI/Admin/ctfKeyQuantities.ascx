@@ -13,9 +13,9 @@
   <div><asp:DataGrid ID="dgKeyQuantity" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <asp:BoundColumn DataField="ID" HeaderText="ID" />
-        <asp:BoundColumn DataField="Tunnus" HeaderText="Tunnus" />
-        <asp:BoundColumn DataField="Selite" HeaderText="Selite" />
+        <asp:BoundColumn DataField="ID" HeaderText="ID" Visible="false" />
+        <asp:BoundColumn DataField="Tunnus" HeaderText="Code" />
+        <asp:BoundColumn DataField="Selite" HeaderText="Description" />
         <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridHaeImageURL("DATAGRIDEDIT") %>' /> <asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridHaeImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>

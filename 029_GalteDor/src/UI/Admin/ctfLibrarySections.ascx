@@ -4,7 +4,7 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
-    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></td></tr>
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Library Sections" /></td></tr>
     <tr><td><asp:UpdatePanel ID="udpLinks" runat="server"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
     <tr><td><asp:Label ID="Label1" runat="server" Text="" /></td></tr>
     <tr><td><asp:LinkButton ID="cmdAdd" runat="server" Text="Add" /></td></tr>
@@ -15,14 +15,14 @@
     <tr><td><asp:Label ID="Label4" runat="server" Text="" /></td></tr>
     <tr><td><asp:LinkButton ID="cmdDelete" runat="server" Text="Delete" /></td></tr>
     <tr><td><asp:Label ID="Label2" runat="server" Text="" /></td></tr>
-    <tr><td><asp:Label ID="lblHelp" runat="server" Text="Help" /></td></tr>
+    <tr><td><asp:Label ID="lblHelp" runat="server" Text="" /></td></tr>
     <tr><td><asp:Label ID="lblNimikkeisto" runat="server" Text="Nimikkeisto" /></td></tr>
     <tr><td><asp:DropDownList ID="ddlNimikkeisto" runat="server" AutoPostBack="true" /></td></tr>
     <tr><td><asp:Label ID="lblPuuOtsikko" runat="server" Text="Puu Otsikko" /></td></tr>
   </table>
   <table id="tblROL" runat="server">
     <tr><td><asp:Image ID="imgRol" runat="server" /></td></tr>
-    <tr><td><asp:Label ID="lblHelp2" runat="server" Text="Help2" /></td></tr>
+    <tr><td><asp:Label ID="lblHelp2" runat="server" Text="" /></td></tr>
     <tr><td><asp:UpdatePanel ID="UpdatePanel1" runat="server"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
     <tr><td><uc:ctlLibrarySection ID="CtlLibrarySection" runat="server" /></td></tr>
   </table>

@@ -2,8 +2,8 @@
 <%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
-  <div><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></div>
-  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="Man Soc Expences" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="" /></div>
   <div><asp:Label ID="lblNimikkeisto" runat="server" Text="Nimikkeisto" /></div>
   <div><asp:DropDownList ID="ddlNimikkeisto" runat="server" AutoPostBack="true" /></div>
   <div><asp:Label ID="lblValiOtsikko" runat="server" Text="Vali Otsikko" /></div>

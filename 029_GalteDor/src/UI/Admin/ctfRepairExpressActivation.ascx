@@ -1,4 +1,4 @@
-<%@ Control AutoEventWireup="false" Inherits="GalteDor.Admin.ctfRepairExpressActivation" %>
+<%@ Control AutoEventWireup="false" Inherits="GalteDor.ctfRepairExpressActivation" %>
 <%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>

@@ -4,7 +4,7 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
-    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></td></tr>
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Select Login" /></td></tr>
     <tr><td><asp:DataGrid ID="dgLogin" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>

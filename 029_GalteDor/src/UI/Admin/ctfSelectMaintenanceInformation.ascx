@@ -3,7 +3,7 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <div><asp:Label ID="lblHeading2" runat="server" Text="" /></div>
-  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="" /></div>
   <div><asp:DataGrid ID="dgSelect" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>

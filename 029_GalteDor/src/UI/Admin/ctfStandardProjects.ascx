@@ -10,7 +10,12 @@
   <div><asp:DataGrid ID="dgStandardProjects" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <!-- TODO columns -->
+        <asp:TemplateColumn><HeaderTemplate><asp:LinkButton ID="lnbSORTNIMIKKEISTO" runat="server" CommandName="SORTNIMIKKEISTO" Text="Classification system" /></HeaderTemplate><ItemTemplate><%# Eval("YleNimikkeisto_ID") %></ItemTemplate></asp:TemplateColumn>
+        <asp:BoundColumn DataField="YleRakennusTyyppi_ID" HeaderText="Building type" />
+        <asp:BoundColumn DataField="YleHankeTyyppi_ID" HeaderText="Project type" />
+        <asp:TemplateColumn><HeaderTemplate><asp:LinkButton ID="lnbSORTHANKE" runat="server" CommandName="SORTHANKE" Text="Project" /></HeaderTemplate><ItemTemplate><%# Eval("HankeNimi") %></ItemTemplate></asp:TemplateColumn>
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridHaeImageURL("DATAGRIDEDIT") %>' /></ItemTemplate></asp:TemplateColumn>
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridHaeImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>
 </div>

@@ -3,8 +3,8 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
-    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></td></tr>
-    <tr><td><asp:Label ID="lblHelp1" runat="server" Text="Help1" /></td></tr>
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="TCMSettings" /></td></tr>
+    <tr><td><asp:Label ID="lblHelp1" runat="server" Text="" /></td></tr>
     <tr><td><asp:Label ID="lblLogin" runat="server" Text="Login" /></td></tr>
     <tr><td><asp:DropDownList ID="ddlLogin" runat="server" AutoPostBack="true" /></td></tr>
     <tr><td><asp:Label ID="lblMasterUser" runat="server" Text="Master User" /></td></tr>

@@ -3,7 +3,7 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
-    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></td></tr>
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="System Information" /></td></tr>
     <tr><td><asp:Label ID="lblCommon" runat="server" Text="Common" /></td></tr>
     <tr><td><asp:Label ID="lblVersion" runat="server" Text="Version" /></td></tr>
     <tr><td><asp:Label ID="lblVersionInfo" runat="server" Text="" /></td></tr>

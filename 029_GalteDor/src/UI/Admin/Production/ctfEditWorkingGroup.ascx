@@ -14,7 +14,19 @@
     <tr><td><igedit:WebNumericEditor ID="wneCapacity" runat="server" /></td></tr>
     <tr><td><asp:Label ID="lblCapacityUnit" runat="server" Text="Capacity Unit" /></td></tr>
     <tr><td><asp:UpdatePanel ID="udpGrid" runat="server"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
-    <tr><td><iggrid:WebDataGrid ID="WebDataGrid1" runat="server" /></td></tr>
+    <tr><td><iggrid:WebDataGrid ID="WebDataGrid1" runat="server" DataKeyFields="YleWorkingGroup_ID">
+      <Columns>
+        <iggrid:BoundDataField Key="YleResourceTitle_ID" DataFieldName="YleResourceTitle_ID" EditorID="editResourceTitleDropDown">
+          <Header Text="Resource" />
+        </iggrid:BoundDataField>
+        <iggrid:BoundDataField Key="Amount" DataFieldName="Amount" EditorID="editDouble">
+          <Header Text="Amount" />
+        </iggrid:BoundDataField>
+        <iggrid:BoundDataField Key="ParticipantPercent" DataFieldName="ParticipantPercent" EditorID="editInt">
+          <Header Text="Participation %" />
+        </iggrid:BoundDataField>
+      </Columns>
+    </iggrid:WebDataGrid></td></tr>
     <tr><td><iggrid:DropDownProvider ID="editResourceTitleDropDown" runat="server" /></td></tr>
     <tr><td><iggrid:NumericEditorProvider ID="editDouble" runat="server" /></td></tr>
     <tr><td><iggrid:NumericEditorProvider ID="editInt" runat="server" /></td></tr>

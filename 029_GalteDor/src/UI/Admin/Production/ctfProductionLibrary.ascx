@@ -1,4 +1,4 @@
-<%@ Control AutoEventWireup="false" Inherits="GalteDor.Admin.ctfProductionLibrary" %>
+<%@ Control AutoEventWireup="false" Inherits="GalteDor.ctfProductionLibrary" %>
 <%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
@@ -12,7 +12,11 @@
   <div><asp:DataGrid ID="dgLibrary" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <!-- TODO columns -->
+        <asp:TemplateColumn><ItemTemplate><asp:Image ID="imgDefault" runat="server" ImageUrl="~/images/grid/check.gif" AlternateText="*" Visible='<%# GridShowPicture(Convert.ToInt32(Eval("Oletus"))) %>' /></ItemTemplate></asp:TemplateColumn>
+        <asp:BoundColumn DataField="YleNimikkeisto_ID" HeaderText="Library" />
+        <asp:BoundColumn DataField="Selite" HeaderText="Description" />
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridGetImageURL("DATAGRIDEDIT") %>' /></ItemTemplate></asp:TemplateColumn>
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridGetImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>
 </div>

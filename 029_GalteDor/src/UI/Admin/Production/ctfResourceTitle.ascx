@@ -2,11 +2,11 @@
 <%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
-  <div><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="Resource Title" /></div>
   <div><asp:Label ID="Label1" runat="server" Text="" /></div>
   <div><asp:LinkButton ID="lnbAdd" runat="server" Text="Add" /></div>
   <div><asp:Label ID="Label2" runat="server" Text="" /></div>
-  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="" /></div>
   <div><asp:Label ID="lblLibrary" runat="server" Text="Library" /></div>
   <div><asp:DropDownList ID="ddlLibrary" runat="server" AutoPostBack="true" /></div>
   <div><asp:Label ID="lblValiOtsikko" runat="server" Text="Vali Otsikko" /></div>

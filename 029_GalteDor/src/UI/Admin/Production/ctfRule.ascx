@@ -6,7 +6,7 @@
   <div><asp:Label ID="Label3" runat="server" Text="" /></div>
   <div><asp:LinkButton ID="lnbAddRule" runat="server" Text="Add Rule" /></div>
   <div><asp:Label ID="Label4" runat="server" Text="" /></div>
-  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="" /></div>
   <div><asp:DataGrid ID="dgRule" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>

@@ -3,7 +3,7 @@
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
-    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></td></tr>
+    <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Shift Hours" /></td></tr>
     <tr><td><asp:Label ID="lblLength" runat="server" Text="Length" /></td></tr>
     <tr><td><asp:TextBox ID="txtLength" runat="server" /></td></tr>
     <tr><td><asp:Button ID="cmdSave" runat="server" Text="Save" /></td></tr>

@@ -2,15 +2,21 @@
 <%@ Register TagPrefix="uc" TagName="ctlFormHeader" Src="~/UI/Admin/ctlFormHeader.ascx" %>
 <div class="ctf">
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
-  <div><asp:Label ID="lblHeading2" runat="server" Text="Heading2" /></div>
-  <div><asp:Label ID="lblHelp" runat="server" Text="Help" /></div>
+  <div><asp:Label ID="lblHeading2" runat="server" Text="Working Group" /></div>
+  <div><asp:Label ID="lblHelp" runat="server" Text="" /></div>
   <div><asp:Label ID="lblLibrary" runat="server" Text="Library" /></div>
   <div><asp:DropDownList ID="ddlLibrary" runat="server" AutoPostBack="true" /></div>
   <div><asp:Label ID="lblValiOtsikko" runat="server" Text="Vali Otsikko" /></div>
   <div><asp:DataGrid ID="dgMain" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <!-- TODO columns -->
+        <asp:BoundColumn DataField="Tunnus" HeaderText="Code" />
+        <asp:BoundColumn DataField="Selite" HeaderText="Description" />
+        <asp:BoundColumn DataField="Yksikko" HeaderText="Unit" />
+        <asp:BoundColumn DataField="Kapasiteetti" HeaderText="Capacity" />
+        <asp:BoundColumn DataField="WorkingGroupsAsString" HeaderText="Resources" />
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridGetImageURL("DATAGRIDEDIT") %>' /></ItemTemplate></asp:TemplateColumn>
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridGetImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>
 </div>

@@ -9,7 +9,11 @@
     <tr><td><asp:DataGrid ID="dgProjectCalculations" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <!-- TODO columns -->
+        <asp:BoundColumn DataField="ID" HeaderText="ID" Visible="false" />
+        <asp:BoundColumn DataField="Tunnus" HeaderText="Code" />
+        <asp:BoundColumn DataField="Nimi" HeaderText="Name" />
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridHaeImageURL("DATAGRIDEDIT") %>' /></ItemTemplate></asp:TemplateColumn>
+        <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridHaeImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></td></tr>
     <tr><td><asp:Button ID="cmdClose" runat="server" Text="Close" /></td></tr>
