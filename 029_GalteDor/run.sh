@@ -3,7 +3,8 @@
 # fastcgi-mono-server4 hosting 029_GalteDor/src (the site root) and nginx in front of it.
 #   bash 029_GalteDor/run.sh          start (idempotent); log in at http://127.0.0.1:${GALTEDOR_PORT:-8029}/frmLogin.aspx
 #   bash 029_GalteDor/run.sh stop     stop the site (fastcgi-mono-server4 and nginx); the stand-in keeps running
-# Environment: GALTEDOR_PORT (HTTP port, 8029), GALTEDOR_FCGI_PORT (9029). The site reaches the stand-in through
+# Environment: GALTEDOR_PORT (HTTP port, 8029), GALTEDOR_FCGI_PORT (9029),
+# GALTEDOR_PREBUILT=1 (set by tests/GalteDor.Tests: 029 is built and the stand-in runs, as tests/run.sh starts it). The site reaches the stand-in through
 # the Server setting in src/web.config (127.0.0.1, port 1433).
 set -euo pipefail
 cd "$(dirname "$0")/.."
@@ -24,10 +25,15 @@ stop() {
 }
 if [ "${1:-}" = "stop" ]; then stop; exit 0; fi
 
-bash stubs/SqlServer/start.sh
-# Mono's System.Data.Entity lacks its schema resources: the patched copy goes to a private GAC.
-dotnet build stubs/EntityFrameworkResources/EntityFrameworkResources.csproj -v q -nologo >/dev/null
-dotnet build 029_GalteDor/src/GalteDor.vbproj -v q -nologo >/dev/null
+if [ "${GALTEDOR_PREBUILT:-}" != 1 ]; then
+  bash stubs/SqlServer/start.sh
+  # Mono's System.Data.Entity lacks its schema resources: the patched copy goes to a private GAC.
+  dotnet build stubs/EntityFrameworkResources/EntityFrameworkResources.csproj -v q -nologo >/dev/null
+  dotnet build 029_GalteDor/src/GalteDor.vbproj -v q -nologo >/dev/null
+fi
+
+# The licence activation stand-in (it always refuses), at the address src/TCMSoap.ini gives the site.
+bash stubs/LicenseActivation/start.sh
 
 stop
 # The site loads its code from bin/ under the site root.

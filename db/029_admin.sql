@@ -26,6 +26,11 @@ IF NOT EXISTS (SELECT 1 FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_SCHEMA = 'db
     ALTER TABLE [dbo].[YleRakennusTyyppi] ADD [AlaTunnus] nvarchar(255) NULL
 GO
 
+-- The database role that user creation gives every login (ctfUser, SBWebUser.VMY_DB_TCMAPPUSER).
+IF NOT EXISTS (SELECT * FROM sys.database_principals WHERE name = N'db_TCMAppUser' AND type = 'R')
+    CREATE ROLE [db_TCMAppUser]
+GO
+
 -- Tables of 029.
 IF OBJECT_ID(N'dbo.YleSAKayttajat', N'U') IS NULL
 CREATE TABLE [dbo].[YleSAKayttajat] (
@@ -120,6 +125,11 @@ CREATE TABLE [dbo].[YleAlue] (
     [AreaIndexDescription] nvarchar(255) NULL,
     CONSTRAINT [PK_YleAlue] PRIMARY KEY ([ID])
 )
+GO
+
+-- The areas list (clsBOther.ReturnYleAlueDataReader) selects Pros.
+IF NOT EXISTS (SELECT 1 FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_SCHEMA = 'dbo' AND LOWER(TABLE_NAME) = 'ylealue' AND LOWER(COLUMN_NAME) = 'pros')
+    ALTER TABLE [dbo].[YleAlue] ADD [Pros] float NULL
 GO
 
 IF OBJECT_ID(N'dbo.YleYritys', N'U') IS NULL

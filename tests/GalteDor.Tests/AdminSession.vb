@@ -17,8 +17,10 @@ Friend Module AdminSession
         Return If(String.IsNullOrEmpty(port), Server, Server & "," & port)
     End Function
 
+    Friend Const SaPassword As String = "StandIn#Dev1"
+
     Friend Function ConnectionString() As String
-        Return "Data Source=" & DataSource() & ";Initial Catalog=" & Database & ";User ID=sa;Password=StandIn#Dev1"
+        Return "Data Source=" & DataSource() & ";Initial Catalog=" & Database & ";User ID=sa;Password=" & SaPassword
     End Function
 
     Friend Function OpenConnection() As SqlConnection

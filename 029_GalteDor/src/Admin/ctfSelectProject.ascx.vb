@@ -25,7 +25,7 @@ Partial Public Class ctfSelectProject
         ' from the shared parameter store. On postbacks they are read back from ViewState, because
         ' priParametrisivu is created empty on every request.
         If IsNothing(ViewState("VMY_VS_PARAM_ASETETTU")) Then
-            priParametrisivu = DirectCast(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliPaneeliTyyppi.eniSelectProject, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditStandardCandidate), clsUIParameters.clsUISelectProject)
+            priParametrisivu = DirectCast(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliPaneeliTyyppi.eniSelectProject, 1), clsUIParameters.clsUISelectProject)
             ' When the store has nothing for this panel, start from empty parameters so later
             ' reads do not fail.
             If IsNothing(priParametrisivu) Then
@@ -40,9 +40,9 @@ Partial Public Class ctfSelectProject
         ' these two calling forms set it, and BindGrid, Tallenna and Takaisin all depend on it.
         Select Case priParametrisivu.KutsuvaLomake
             Case clsBtyypit.enuKontrolliLomakeTyyppi.eniEditStandardProject
-                priApuParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliPaneeliTyyppi.eniEditStandardProject, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditStandardProject)
+                priApuParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliPaneeliTyyppi.eniEditStandardProject, 0)
             Case clsBtyypit.enuKontrolliLomakeTyyppi.eniEditStandardCandidate
-                priApuParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliPaneeliTyyppi.eniEditStandardCandidate, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditStandardProject)
+                priApuParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliPaneeliTyyppi.eniEditStandardCandidate, 0)
         End Select
 
         If Not IsPostBack Then

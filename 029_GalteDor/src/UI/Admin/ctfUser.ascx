@@ -81,6 +81,7 @@
                           <iggrid:BoundDataField Key="OikeusTaso" DataFieldName="OikeusTaso" EditorID="editRightsDropDown">
                             <Header Text="Rights" />
                           </iggrid:BoundDataField>
+                          <iggrid:BoundDataField Key="YleSAKayttajatProjektiRyhma_ID" DataFieldName="YleSAKayttajatProjektiRyhma_ID" Hidden="true" />
                         </Columns>
                       </iggrid:WebDataGrid>
                       <iggrid:DropDownProvider ID="editRightsDropDown" runat="server" />

@@ -20,9 +20,9 @@
   <div><asp:DataGrid ID="dgLetter" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <asp:BoundColumn DataField="Code" HeaderText="Code" />
-        <asp:BoundColumn DataField="Definition" HeaderText="Definition" />
-        <asp:BoundColumn DataField="Unit" HeaderText="Unit" />
+        <asp:BoundColumn DataField="Tunnus" HeaderText="Code" />
+        <asp:BoundColumn DataField="Selite" HeaderText="Definition" />
+        <asp:BoundColumn DataField="Yksikko" HeaderText="Unit" />
         <asp:TemplateColumn><ItemTemplate><asp:ImageButton ID="imbEdit" runat="server" CommandName="Edit" ToolTip="Edit" ImageUrl='<%# GridGetImageURL("DATAGRIDEDIT") %>' /> <asp:ImageButton ID="imgDelete" runat="server" CommandName="Delete" ToolTip="Delete" ImageUrl='<%# GridGetImageURL("DATAGRIDDELETE") %>' /></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>

@@ -1,0 +1,194 @@
+Imports Xunit
+Imports System.Net
+Imports System.Text.RegularExpressions
+Imports System.Web
+
+''' <summary>
+''' The admin site as a browser reaches it: started once by 029's run.sh (nginx + fastcgi-mono-server4 on
+''' 127.0.0.1; the tests' build has built 029 and tests/run.sh has started the SQL Server stand-in), then driven by
+''' GETs and WebForms postbacks that send back the fields the page rendered (__VIEWSTATE, __EVENTVALIDATION, ...).
+''' </summary>
+Public Class AdminSite
+
+    Private Shared ReadOnly _Lock As New Object
+    Private Shared _Started As Boolean
+    Private Shared _MasterUserSet As Boolean
+    Private ReadOnly _Cookies As New CookieContainer
+
+    ''' <summary>The address of the last page this browser got.</summary>
+    Public Property Url As Uri
+    ''' <summary>The HTML of the last page.</summary>
+    Public Property Page As String = ""
+
+    Public Shared ReadOnly Property BaseUrl As String
+        Get
+            Dim p = Environment.GetEnvironmentVariable("GALTEDOR_PORT")
+            Return "http://127.0.0.1:" & If(String.IsNullOrEmpty(p), "8029", p) & "/"
+        End Get
+    End Property
+
+    Private Shared Function RepoRoot() As String
+        Dim dir = New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory)
+        Do Until IO.File.Exists(IO.Path.Combine(dir.FullName, "QuantitySuite.sln"))
+            dir = dir.Parent
+        Loop
+        Return dir.FullName
+    End Function
+
+    Public Shared Sub EnsureStarted()
+        SyncLock _Lock
+            If _Started Then Return
+            Dim start As New ProcessStartInfo("bash", "029_GalteDor/run.sh") With {
+                .WorkingDirectory = RepoRoot(), .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+            start.EnvironmentVariables("GALTEDOR_PREBUILT") = "1"
+            Using p = Process.Start(start)
+                Dim output = p.StandardOutput.ReadToEnd() & p.StandardError.ReadToEnd()
+                p.WaitForExit()
+                Assert.True(p.ExitCode = 0, "run.sh failed: " & output)
+            End Using
+            _Started = True
+        End SyncLock
+    End Sub
+
+    ''' <summary>A new browser on the login page (the query string picks e.g. AppMode=1) that logs in as sa.</summary>
+    Public Shared Function LogIn(password As String, Optional query As String = "") As AdminSite
+        EnsureStarted()
+        EnsureMasterUser()
+        Dim site As New AdminSite
+        site.Get("frmLogin.aspx" & query)
+        site.Post(New Dictionary(Of String, String) From {{"txtTunnus", "sa"}, {"txtSalasana", password}, {"cmdLogin", "Log in"}})
+        Return site
+    End Function
+
+    ''' <summary>
+    ''' The admin account the site checks a login with (ctfTCMSettings): the DB master user, a sysadmin login whose
+    ''' password the settings hold encrypted. Other tests clear the settings, so it is set again where missing.
+    ''' </summary>
+    Private Shared Sub EnsureMasterUser()
+        Using connection = AdminSession.OpenConnection()
+            Dim user = GalteDor.Admin.ciSettings.GetDBMasterUser(connection).ReturnValue
+            If CInt(AdminSession.Scalar(connection, "SELECT COUNT(*) FROM sys.syslogins WHERE name = '" & user & "'")) = 0 Then
+                AdminSession.Execute(connection, "EXEC sp_addlogin '" & user & "', '" & AdminSession.SaPassword & "'")
+                AdminSession.Execute(connection, "EXEC sp_addsrvrolemember '" & user & "', 'sysadmin'")
+            End If
+            If AdminSession.Scalar(connection, "SELECT StringValue FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'") Is Nothing Then
+                Dim saved = GalteDor.Admin.ciSettings.SetDBMasterUserPW(AdminSession.SaPassword, connection)
+                Assert.False(saved.HasError, saved.SBErr.ErrorText)
+                _MasterUserSet = True
+            End If
+        End Using
+    End Sub
+
+    ''' <summary>Removes the master user's password setting again where EnsureMasterUser wrote it (other test projects write their own).</summary>
+    Public Shared Sub RemoveMasterUserSetting()
+        If Not _MasterUserSet Then Return
+        Using connection = AdminSession.OpenConnection()
+            AdminSession.Execute(connection, "DELETE FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'")
+        End Using
+        _MasterUserSet = False
+    End Sub
+
+    Public Sub [Get](path As String)
+        Send(New Uri(New Uri(BaseUrl), path), Nothing)
+    End Sub
+
+    ''' <summary>Posts the last page back to its address with the fields it rendered, changed by fields.</summary>
+    Public Sub Post(fields As IDictionary(Of String, String))
+        Dim form = FormFields(Page)
+        For Each f In fields
+            form(f.Key) = f.Value
+        Next
+        Send(Url, String.Join("&", form.Select(Function(kv) HttpUtility.UrlEncode(kv.Key) & "=" & HttpUtility.UrlEncode(kv.Value))))
+    End Sub
+
+    ''' <summary>A postback raised by a link or an auto-postback control (__doPostBack).</summary>
+    Public Sub PostBack(target As String, Optional fields As IDictionary(Of String, String) = Nothing)
+        Dim all As New Dictionary(Of String, String) From {{"__EVENTTARGET", target}}
+        If fields IsNot Nothing Then
+            For Each f In fields
+                all(f.Key) = f.Value
+            Next
+        End If
+        Post(all)
+    End Sub
+
+    ''' <summary>A click on an image button (a grid's edit or delete).</summary>
+    Public Sub ClickImage(name As String)
+        Post(New Dictionary(Of String, String) From {{name & ".x", "3"}, {name & ".y", "3"}})
+    End Sub
+
+    Private Sub Send(address As Uri, body As String)
+        Dim request = CType(WebRequest.Create(address), HttpWebRequest)
+        request.CookieContainer = _Cookies
+        request.Timeout = 600000
+        If body IsNot Nothing Then
+            request.Method = "POST"
+            request.ContentType = "application/x-www-form-urlencoded"
+            Dim bytes = System.Text.Encoding.UTF8.GetBytes(body)
+            Using s = request.GetRequestStream()
+                s.Write(bytes, 0, bytes.Length)
+            End Using
+        End If
+        Using response = CType(request.GetResponse(), HttpWebResponse), reader As New IO.StreamReader(response.GetResponseStream())
+            Url = response.ResponseUri
+            Page = reader.ReadToEnd()
+        End Using
+    End Sub
+
+    ''' <summary>The page's text without tags and scripts, spaces collapsed.</summary>
+    Public ReadOnly Property Text As String
+        Get
+            Dim t = Regex.Replace(Page, "<script.*?</script>", "", RegexOptions.Singleline)
+            t = HttpUtility.HtmlDecode(Regex.Replace(t, "<[^>]+>", " "))
+            Return Regex.Replace(t, "\s+", " ")
+        End Get
+    End Property
+
+    ''' <summary>The value of the option whose text starts with text in the page's drop-down lists.</summary>
+    Public Function OptionValue(text As String) As String
+        Dim m = Regex.Matches(Page, "<option[^>]*value=""([^""]*)""[^>]*>([^<]*)").Cast(Of Match)().
+            Last(Function(o) HttpUtility.HtmlDecode(o.Groups(2).Value).StartsWith(text))
+        Return HttpUtility.HtmlDecode(m.Groups(1).Value)
+    End Function
+
+    ''' <summary>The grid row (ctlNN) whose label with the given ID suffix reads text.</summary>
+    Public Function GridRow(labelID As String, text As String) As String
+        For Each m As Match In Regex.Matches(Page, "id=""[^""]*_(ctl\d+)_" & labelID & "(?:_\d+)?""[^>]*>([^<]*)<")
+            If m.Groups(2).Value = text Then Return m.Groups(1).Value
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>The full name of the page's field whose name ends with suffix (e.g. "$txtCode").</summary>
+    Public Function FieldName(suffix As String) As String
+        Return Regex.Matches(Page, "name=""([^""]*)""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).First(Function(n) n.EndsWith(suffix))
+    End Function
+
+    ''' <summary>The fields a browser sends with the form: inputs, checked boxes, the selected options.</summary>
+    Private Shared Function FormFields(page As String) As Dictionary(Of String, String)
+        Dim form As New Dictionary(Of String, String)
+        For Each tag As Match In Regex.Matches(page, "<input[^>]*>")
+            Dim name = Attribute(tag.Value, "name")
+            Dim type = If(Attribute(tag.Value, "type"), "text").ToLowerInvariant()
+            If name Is Nothing OrElse type = "submit" OrElse type = "image" OrElse type = "button" Then Continue For
+            If type = "checkbox" OrElse type = "radio" Then
+                If tag.Value.Contains("checked") Then form(name) = If(Attribute(tag.Value, "value"), "on")
+            Else
+                form(name) = If(Attribute(tag.Value, "value"), "")
+            End If
+        Next
+        For Each sel As Match In Regex.Matches(page, "<select[^>]*name=""([^""]+)""[^>]*>(.*?)</select>", RegexOptions.Singleline)
+            Dim options = Regex.Matches(sel.Groups(2).Value, "<option([^>]*)>").Cast(Of Match)().Select(Function(o) o.Groups(1).Value).ToList()
+            Dim chosen = options.FirstOrDefault(Function(o) o.Contains("selected"))
+            If chosen Is Nothing Then chosen = options.FirstOrDefault()
+            If chosen IsNot Nothing Then form(HttpUtility.HtmlDecode(sel.Groups(1).Value)) = If(Attribute(" " & chosen, "value"), "")
+        Next
+        Return form
+    End Function
+
+    Private Shared Function Attribute(tag As String, name As String) As String
+        Dim m = Regex.Match(tag, "\s" & name & "=""([^""]*)""")
+        Return If(m.Success, HttpUtility.HtmlDecode(m.Groups(1).Value), Nothing)
+    End Function
+
+End Class
