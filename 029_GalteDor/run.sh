@@ -15,7 +15,7 @@ PORT=${GALTEDOR_PORT:-8029}
 FCGI=${GALTEDOR_FCGI_PORT:-9029}
 
 stop() {
-  for f in nginx fastcgi; do
+  for f in nginx fastcgi xvfb; do
     if [ -f "$RUN/$f.pid" ]; then
       pid=$(cat "$RUN/$f.pid"); kill "$pid" 2>/dev/null || true
       for i in $(seq 1 20); do kill -0 "$pid" 2>/dev/null || break; sleep 0.5; done
@@ -44,6 +44,12 @@ cp "$SITE"/bin/Debug/*.dll "$SITE/bin/"
 # The host runs from the site root, so the relative folders in web.config are under it.
 export MONO_IOMAP=all
 export MONO_GAC_PREFIX="$ROOT/.run/efgac"
+# The project memo reads RTF through a WinForms RichTextBox, which Mono opens on an X display: a virtual one here.
+if [ -z "${DISPLAY:-}" ]; then
+  export DISPLAY=":${GALTEDOR_DISPLAY:-29}"
+  nohup Xvfb "$DISPLAY" -nolisten tcp > "$RUN/xvfb.out" 2>&1 &
+  echo $! > "$RUN/xvfb.pid"
+fi
 (cd "$SITE"
  nohup fastcgi-mono-server4 /applications=/:"$SITE" /socket=tcp:127.0.0.1:$FCGI /logfile="$RUN/fastcgi.log" \
    > "$RUN/fastcgi.out" 2>&1 &

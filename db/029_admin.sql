@@ -249,7 +249,7 @@ GO
 
 IF OBJECT_ID(N'dbo.YleMuutErat', N'U') IS NULL
 CREATE TABLE [dbo].[YleMuutErat] (
-    [ID] int NOT NULL,
+    [ID] int IDENTITY(1,1) NOT NULL,
     [Nimi] nvarchar(255) NULL,
     [Kaava] nvarchar(max) NULL,
     [KerrointyyppiA] int NULL,

@@ -1,5 +1,6 @@
 Imports System.Data.SqlClient
 Imports Xunit
+Imports System.Text.RegularExpressions
 
 ' The site's run.sh (re)starts the site and the licence server stand-in, and the tests share the stand-in's database:
 ' one test at a time.
@@ -23,14 +24,25 @@ Public Class SiteJobTests
         Return d
     End Function
 
-    ''' <summary>Adds a letter library of the given type (1 schedule, 2 procurement) through its page; returns its list text.</summary>
-    Private Shared Function AddLetterLibrary(site As AdminSite, type As Integer) As String
+    ''' <summary>The value the page's text box of the given name shows.</summary>
+    Private Shared Function FieldValue(site As AdminSite, name As String) As String
+        Dim input = Regex.Match(site.Page, "<input[^>]*name=""" & Regex.Escape(name) & """[^>]*>").Value
+        Return Regex.Match(input, "value=""([^""]*)""").Groups(1).Value
+    End Function
+
+    ''' <summary>Adds the classification system of these tests where it is missing.</summary>
+    Private Shared Sub AddLibrary()
         Using connection = AdminSession.OpenConnection()
             AdminSession.Execute(connection, "IF NOT EXISTS (SELECT * FROM YleNimikkeisto WHERE ID = '" & Library & "') " &
                 "INSERT INTO YleNimikkeisto (ID, MuutosvarausHuomioidaanTarkkailussa, MuutosvarausLaskunSummiin, PerustaUudetLitterat, " &
                 "LitteraJarjestelmaNumero, SosiaaliKulunNayttoKL, SosiaaliKuluLitteraTunnus, KeskiTuntiAnsio, Tyyppi, KayttoLiittymaAsetus) " &
                 "VALUES ('" & Library & "', 0, 0, 0, '', '', '', 0, 0, 0)")
         End Using
+    End Sub
+
+    ''' <summary>Adds a letter library of the given type (1 schedule, 2 procurement) through its page; returns its list text.</summary>
+    Private Shared Function AddLetterLibrary(site As AdminSite, type As Integer) As String
+        AddLibrary()
         Dim definition = AdminSession.UniqueCode("Lib")
         site.Get("frmMain.aspx?FORM=61&CODE=1&TYPE=" & type)
         site.PostBack("prlProdLib$lnbAddLibrary")
@@ -163,6 +175,258 @@ Public Class SiteJobTests
             Assert.Contains("FORM=" & page, site.Url.Query)
             Assert.Contains(code, site.Text)
         Next
+    End Sub
+
+    <Fact>
+    Public Sub BuildingTypeIsAddedUnderAGroup()
+        Dim site = AdminSite.LogIn(Password)
+        Dim group = AdminSession.UniqueCode("GDBG"), type = AdminSession.UniqueCode("GDBT")
+        Try
+            site.Get("frmMain.aspx?FORM=27&CODE=1")
+            site.PostBack("prlBuildingTypesPage$cmdAddGroup")
+            site.Post(Fields("prlEditBuildingTypePage$txtCode", group, "prlEditBuildingTypePage$txtDescription", "Site test",
+                             "prlEditBuildingTypePage$cmdSave", "Save"))
+            site.PostBack("prlBuildingTypesPage$cmdAdd")
+            site.Post(Fields("prlEditBuildingTypePage$ddlGroup", site.OptionValue(group), "prlEditBuildingTypePage$txtCode", type,
+                             "prlEditBuildingTypePage$txtDescription", "Site test", "prlEditBuildingTypePage$cmdSave", "Save"))
+            ' The tree lists the group and, below it, its type.
+            Assert.Contains(group & ", Site test " & type & ", Site test", site.Text)
+            ' The type chosen in the tree is deleted.
+            site.PostBack(Regex.Match(site.Page, "__doPostBack\(&#39;([^&]*)&#39;[^>]*>" & type).Groups(1).Value)
+            site.PostBack("prlBuildingTypesPage$cmdDelete")
+            Assert.Contains("FORM=27", site.Url.Query)
+            Assert.DoesNotContain(type, site.Text)
+        Finally
+            Using connection = AdminSession.OpenConnection()
+                AdminSession.Execute(connection, "DELETE FROM YleRakennustyyppi WHERE ID IN ('" & group & ", Site test', '" & type & ", Site test')")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub LibraryTypeGetsASection()
+        Dim site = AdminSite.LogIn(Password)
+        Dim libraryType = AdminSession.UniqueCode("GDLT")
+        Try
+            site.Get("frmMain.aspx?FORM=13&CODE=1")
+            site.PostBack("prlLibraryType$lnbAddLibraryType")
+            site.Post(Fields("prlLibraryTypePage$txtLibraryType", libraryType, "prlLibraryTypePage$cmdSave", "Save"))
+            Assert.Contains(libraryType, site.Text)
+            site.Get("frmMain.aspx?FORM=19&CODE=1")
+            site.PostBack("prlLibrarySectionsPage$ddlNimikkeisto", Fields("prlLibrarySectionsPage$ddlNimikkeisto", libraryType))
+            site.PostBack("prlLibrarySectionsPage$cmdAdd")
+            site.Post(Fields("prlEditLibrarySectionPage$txtTunnus", "7", "prlEditLibrarySectionPage$txtSelite", "Site section",
+                             "prlEditLibrarySectionPage$cmdSave", "Save"))
+            Assert.Contains("FORM=19", site.Url.Query)
+            Assert.Contains("7, Site section", site.Text)
+        Finally
+            Using connection = AdminSession.OpenConnection()
+                AdminSession.Execute(connection, "DELETE FROM YleNimikkeistoRyhma WHERE YleNimikkeisto_ID = '" & libraryType & "'")
+                AdminSession.Execute(connection, "DELETE FROM YleNimikkeisto WHERE ID = '" & libraryType & "'")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CostTypeIsAddedToALibrary()
+        Dim site = AdminSite.LogIn(Password)
+        AddLibrary()
+        Dim code = AdminSession.UniqueCode("K")
+        site.Get("frmMain.aspx?FORM=16&CODE=1")
+        site.PostBack("prlCostTypePage$ddlNimikkeisto", Fields("prlCostTypePage$ddlNimikkeisto", Library))
+        site.PostBack("prlCostTypePage$lnbAddCostType")
+        site.Post(Fields("prlCostTypePage$txtTunnus", code, "prlCostTypePage$txtSelite", "Cost " & code, "prlCostTypePage$txtSosiaalikulupros", "12",
+                         "prlCostTypePage$cmdSave", "Save"))
+        Assert.Contains("FORM=16", site.Url.Query)
+        Assert.Contains(code & " Cost " & code & " 12", site.Text)
+    End Sub
+
+    <Fact>
+    Public Sub KeyQuantityIsAddedToALibrary()
+        Dim site = AdminSite.LogIn(Password)
+        AddLibrary()
+        Dim code = AdminSession.UniqueCode("Q")
+        site.Get("frmMain.aspx?FORM=15&CODE=1")
+        site.PostBack("prlKeyQuantitiesPage$ddlNimikkeisto", Fields("prlKeyQuantitiesPage$ddlNimikkeisto", Library))
+        site.PostBack("prlKeyQuantitiesPage$lnbAddKeyQuantity")
+        site.Post(Fields("prlUpdateOtherPage$txtTieto1", code, "prlUpdateOtherPage$txtTieto2", "Quantity " & code, "prlUpdateOtherPage$cmdSave", "Save"))
+        Assert.Contains("FORM=15", site.Url.Query)
+        Assert.Contains(code & " Quantity " & code, site.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AreaIsAddedWithItsIndex()
+        Dim site = AdminSite.LogIn(Password)
+        Dim area = AdminSession.UniqueCode("GDA")
+        Try
+            site.Get("frmMain.aspx?FORM=10&CODE=1")
+            site.PostBack("prlAreaPage$lnbAddArea")
+            site.Post(Fields("prlEditAreaPage$txtID", area, "prlEditAreaPage$txtAreaIndex", "104", "prlEditAreaPage$txtIndexDescription", "Site index",
+                             "prlEditAreaPage$cmdSave", "Save"))
+            Assert.Contains("FORM=10", site.Url.Query)
+            Assert.Contains(area & " 0 104 Site index", site.Text)
+        Finally
+            Using connection = AdminSession.OpenConnection()
+                AdminSession.Execute(connection, "DELETE FROM YleAlue WHERE ID = '" & area & "'")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub OtherBatchIsAddedWithItsFormula()
+        Dim site = AdminSite.LogIn(Password)
+        Dim batch = AdminSession.UniqueCode("GDB")
+        Try
+            site.Get("frmMain.aspx?FORM=43&CODE=1")
+            site.PostBack("prlTenderOtherBatchPage$lnbAddBatch")
+            site.Post(Fields("prlEditTenderOtherBatchPage$txtName", batch, "prlEditTenderOtherBatchPage$ddlTypeA", "1",
+                             "prlEditTenderOtherBatchPage$txtFormula", "A*2", "prlEditTenderOtherBatchPage$cmdSave", "Save"))
+            Assert.Contains("FORM=43", site.Url.Query)
+            Assert.Contains(batch & " A*2 Luku", site.Text)
+        Finally
+            Using connection = AdminSession.OpenConnection()
+                AdminSession.Execute(connection, "DELETE FROM YleMuutErat WHERE Nimi = '" & batch & "'")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub StandardProjectIsChosenThroughTheProjectList()
+        AddLibrary()
+        Dim project = AdminSession.UniqueCode("GDS"), buildingType = AdminSession.UniqueCode("GDT") & ", Site test"
+        Using connection = AdminSession.OpenConnection()
+            AdminSession.Execute(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta, YleNimikkeisto_ID) VALUES ('" & project & "', '1', 'Standard', -1, '" & Library & "')")
+            Dim id = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Projekti WHERE Projektitunnus = '" & project & "'"))
+            AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'Part', " & id & ")")
+            AdminSession.Execute(connection, "INSERT INTO YleRakennustyyppi (ID, Tunnus, Otsikko, AlaTunnus) VALUES ('" & buildingType & "', NULL, 0, 'T')")
+            Try
+                Dim site = AdminSite.LogIn(Password)
+                site.Get("frmMain.aspx?FORM=24&CODE=1")
+                site.PostBack("prlStandardProjectsPage$lnbAddStandardProject")
+                site.Post(Fields("prlEditStandardProjectPage$ddlLibraryType", Library))
+                site.ClickImage("prlEditStandardProjectPage$cmdKysyProjekti")
+                site.ClickImage(site.FieldName("$imbPallo"))
+                site.Post(Fields("prlSelectProjectPage$cmdSave", "Save"))
+                site.Post(Fields("prlEditStandardProjectPage$ddlBuildingType", buildingType, "prlEditStandardProjectPage$cmdSave", "Save"))
+                Assert.Contains("FORM=24", site.Url.Query)
+                Assert.Contains(Library & " " & buildingType & " " & project & "_1_Standard", site.Text)
+            Finally
+                AdminSession.Execute(connection, "DELETE FROM YleRakennusTyypinStandardiKohteet WHERE Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & id & ")")
+                AdminSession.Execute(connection, "DELETE FROM Alakohde WHERE Projekti_ID = " & id)
+                AdminSession.Execute(connection, "DELETE FROM Projekti WHERE ID = " & id)
+                AdminSession.Execute(connection, "DELETE FROM YleRakennustyyppi WHERE ID = '" & buildingType & "'")
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DefaultValuesAreSavedAndShownAgain()
+        Dim site = AdminSite.LogIn(Password)
+        For Each page In {New With {.Form = "21", .Field = "prlProjectDefaultValuesPage$txtIndex"}, New With {.Form = "22", .Field = "prlResourceDefaultValuesPage$txtAlvVahennys"}}
+            site.Get("frmMain.aspx?FORM=" & page.Form & "&CODE=1")
+            Dim before = FieldValue(site, page.Field)
+            Try
+                site.Post(Fields(page.Field, "17", page.Field.Split("$"c)(0) & "$cmdSave", "Save"))
+                Assert.Contains("Default values saved.", site.Text)
+                site.Get("frmMain.aspx?FORM=" & page.Form & "&CODE=1")
+                Assert.Equal("17", FieldValue(site, page.Field))
+            Finally
+                site.Post(Fields(page.Field, before, page.Field.Split("$"c)(0) & "$cmdSave", "Save"))
+            End Try
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub ResourceTitleIsAddedToAScheduleLibrary()
+        Dim site = AdminSite.LogIn(Password)
+        Dim lib1 = AddLetterLibrary(site, 1)
+        Dim code = AdminSession.UniqueCode("R")
+        site.Get("frmMain.aspx?FORM=64&CODE=1")
+        site.PostBack("prlResTitle$ddlLibrary", Fields("prlResTitle$ddlLibrary", site.OptionValue(lib1)))
+        site.PostBack("prlResTitle$lnbAdd")
+        site.Post(Fields("prlEditRTitle$txtCode", code, "prlEditRTitle$cmdSave", "Save"))
+        Assert.Contains("FORM=64", site.Url.Query)
+        Assert.Contains("Code " & code, site.Text)
+    End Sub
+
+    <Fact>
+    Public Sub ShiftHoursAreSavedAndShownAgain()
+        Dim site = AdminSite.LogIn(Password)
+        site.Get("frmMain.aspx?FORM=66&CODE=1")
+        Dim before = FieldValue(site, "prlShift$txtLength")
+        Try
+            site.Post(Fields("prlShift$txtLength", "9", "prlShift$cmdSave", "Save"))
+            site.Get("frmMain.aspx?FORM=66&CODE=1")
+            Assert.Matches("^9[.,]00$", FieldValue(site, "prlShift$txtLength"))
+        Finally
+            If before = "" Then
+                Using connection = AdminSession.OpenConnection()
+                    AdminSession.Execute(connection, "DELETE FROM YleSettings WHERE TCMSection = 'TCMTuotanto' AND TCMKey = 'ShiftHours'")
+                End Using
+            Else
+                site.Post(Fields("prlShift$txtLength", before, "prlShift$cmdSave", "Save"))
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs a QM job on a new project (dated, as projects are), opened from the browser's edit button and the job's link
+    ''' on the project page; the project and its rows go again afterwards.
+    ''' </summary>
+    Private Shared Sub OnQMProject(link As String, job As Action(Of AdminSite, String))
+        Dim project = AdminSession.UniqueCode("GDQ")
+        Using connection = AdminSession.OpenConnection()
+            AdminSession.Execute(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta, PerustamisPaiva, TarjousPaiva, RakennusAikaAlkaa, RakennusAikaPaattyy) " &
+                "VALUES ('" & project & "', '1', 'Site test', -1, '2026-01-01', '2026-01-01', '2026-01-01', '2026-12-31')")
+            Dim id = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Projekti WHERE Projektitunnus = '" & project & "'"))
+            Try
+                Dim site = AdminSite.LogIn(Password, "?AppMode=1")
+                site.Get("frmMain.aspx?FORM=52&CODE=1&AppMode=1")
+                Dim row = Regex.Match(site.Page.Substring(site.Page.IndexOf(">" & project & "<")), "dgProjects\$(ctl\d+)\$imbEdit").Groups(1).Value
+                site.ClickImage("prlQMPB$dgProjects$" & row & "$imbEdit")
+                site.PostBack("prlQMUP$" & link)
+                job(site, project)
+            Finally
+                AdminSession.Execute(connection, "DELETE FROM Sijainti WHERE Projekti_ID = " & id)
+                AdminSession.Execute(connection, "DELETE FROM Alakohde WHERE Projekti_ID = " & id)
+                AdminSession.Execute(connection, "DELETE FROM Projekti WHERE ID = " & id)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub QMProjectPropertiesAreSaved()
+        AddLibrary()
+        OnQMProject("lbEditProperties",
+            Sub(site, project)
+                Assert.Equal(project, FieldValue(site, "prlQMUPP$txtNumber"))
+                site.Post(Fields("prlQMUPP$txtName", "Renamed by site", "prlQMUPP$ddlClassificationSystem", Library, "prlQMUPP$cmdSave", "Save"))
+                ' Saved, the project page shows the new name.
+                Assert.Contains("FORM=53", site.Url.Query)
+                Assert.Equal("Renamed by site", FieldValue(site, "prlQMUP$txtName"))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub QMProjectGetsACalculation()
+        OnQMProject("lbEditCalculations",
+            Sub(site, project)
+                site.PostBack("prlQMUPC$lnbAddProject")
+                site.Post(Fields("prlQMMPC$txtCode", "C1", "prlQMMPC$txtName", "Calculation one", "prlQMMPC$cmdSave", "Save"))
+                Assert.Contains("FORM=55", site.Url.Query)
+                Assert.Contains("C1 Calculation one", site.Text)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub QMProjectGetsALocation()
+        OnQMProject("lbEditLocations",
+            Sub(site, project)
+                site.PostBack("prlQMUPL$lnbAddProject")
+                site.Post(Fields("prlQMMPL$txtCode", "L1", "prlQMMPL$txtDesc", "Location one", "prlQMMPL$cmdSave", "Save"))
+                Assert.Contains("FORM=56", site.Url.Query)
+                Assert.Contains("L1 Location one", site.Text)
+            End Sub)
     End Sub
 
     <Fact>

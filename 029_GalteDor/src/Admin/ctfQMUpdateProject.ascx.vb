@@ -15,7 +15,7 @@ Public Class ctfQMUpdateProject
         ' The parameters are fetched only on the first load. Later postbacks read them back from
         ' ViewState, so the flag must be set only after AsetaViewStateen has stored them.
         If IsNothing(ViewState.Item("VMY_VS_PARAM_ASETETTU")) Then 'Jos tätä ei ole vielä ViewStaten tallennettu, palautetaan parametrisivu ja tallennetaan ne.
-            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniQMUpdateProjectPropertiesPage, 0), clsUIParameters.clsUIParamQMProjectBrowser) 'Hae parametrit
+            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniQMUpdateProjectBrowser, 0), clsUIParameters.clsUIParamQMProjectBrowser) 'Hae parametrit
             If IsNothing(priParametrisivu) Then 'Jos parametreja ei saatu niin luodaan uusi jolla edit=tyhjä. ja sitten tallennetaan parametrisivu ViewStateen
                 priParametrisivu = New clsUIParameters.clsUIParamQMProjectBrowser
             End If

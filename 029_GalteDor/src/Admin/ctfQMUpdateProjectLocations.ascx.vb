@@ -33,7 +33,7 @@ Public Class ctfQMUpdateProjectLocations
     Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If IsPostBack = False Then
             'htmlin parametrisivu
-            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(CType(clsBtyypit.enuKontrolliLomakeTyyppi.eniQMProjectBrowser, Short), 0), clsUIParameters.clsUIParamQMProjectBrowserBase)
+            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(CType(clsBtyypit.enuKontrolliLomakeTyyppi.eniQMUpdateProjectLocations, Short), 0), clsUIParameters.clsUIParamQMProjectBrowserBase)
             ' Saving to ViewState lets postback handlers such as Delete and the close button still
             ' know the project after the first request.
             clsUIParameters.clsUIParamQMProjectBrowserBase.SaveParam(ViewState, priParametrisivu)

@@ -84,7 +84,7 @@ Public Class ctfQMUpdateProjectProperties
         ' written to ViewState, and postbacks read it back from there. The flag only needs to be
         ' non-Nothing; -1 is just a marker.
         If IsNothing(Me.ViewState("VMY_VS_PARAM_ASETETTU")) Then
-            priParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniQMProjectBrowser, 0)
+            priParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniQMUpdateProjectProperties, 0)
             If IsNothing(priParametrisivu) Then
                 priParametrisivu = New clsUIParameters.clsUIParamQMProjectBrowser
             End If

@@ -5,7 +5,7 @@
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
     <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Building Types" /></td></tr>
-    <tr><td><asp:UpdatePanel ID="udpLinks" runat="server"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
+    <tr><td><asp:UpdatePanel ID="udpLinks" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
     <tr><td><asp:Label ID="Label1" runat="server" Text="" /></td></tr>
     <tr><td><asp:LinkButton ID="cmdAddGroup" runat="server" Text="Add Group" /></td></tr>
     <tr><td><asp:Label ID="Label6" runat="server" Text="" /></td></tr>

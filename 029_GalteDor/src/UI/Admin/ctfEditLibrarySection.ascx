@@ -25,7 +25,6 @@
     <tr><td><asp:CheckBox ID="chkIndex" runat="server" /></td></tr>
     <tr><td><asp:CheckBox ID="chkArea" runat="server" /></td></tr>
     <tr><td><asp:CheckBox ID="chkOtherExpenses" runat="server" /></td></tr>
-    <tr><td><asp:Button ID="cmdSave" runat="server" Text="Save" /></td></tr>
-    <tr><td><asp:Button ID="cmdCancel" runat="server" Text="Cancel" /></td></tr>
   </table>
+  <div><asp:Button ID="cmdSave" runat="server" Text="Save" /> <asp:Button ID="cmdCancel" runat="server" Text="Cancel" /></div>
 </div>

@@ -5,7 +5,7 @@
   <div><uc:ctlFormHeader ID="CtlFormHeader1" runat="server" /></div>
   <table id="tblHeader" runat="server">
     <tr><td><asp:Label ID="lblHeading2" runat="server" Text="Library Sections" /></td></tr>
-    <tr><td><asp:UpdatePanel ID="udpLinks" runat="server"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
+    <tr><td><asp:UpdatePanel ID="udpLinks" runat="server" UpdateMode="Conditional"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
     <tr><td><asp:Label ID="Label1" runat="server" Text="" /></td></tr>
     <tr><td><asp:LinkButton ID="cmdAdd" runat="server" Text="Add" /></td></tr>
     <tr><td><asp:Label ID="Label6" runat="server" Text="" /></td></tr>
@@ -23,7 +23,7 @@
   <table id="tblROL" runat="server">
     <tr><td><asp:Image ID="imgRol" runat="server" /></td></tr>
     <tr><td><asp:Label ID="lblHelp2" runat="server" Text="" /></td></tr>
-    <tr><td><asp:UpdatePanel ID="UpdatePanel1" runat="server"><ContentTemplate></ContentTemplate></asp:UpdatePanel></td></tr>
-    <tr><td><uc:ctlLibrarySection ID="CtlLibrarySection" runat="server" /></td></tr>
   </table>
+  <div><asp:UpdatePanel ID="UpdatePanel1" runat="server"><ContentTemplate></ContentTemplate></asp:UpdatePanel></div>
+  <div><uc:ctlLibrarySection ID="CtlLibrarySection" runat="server" /></div>
 </div>

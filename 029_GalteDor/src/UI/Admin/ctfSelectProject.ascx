@@ -8,10 +8,10 @@
     <tr><td><asp:DataGrid ID="dgProjects" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <asp:BoundColumn DataField="Option" HeaderText="Option" />
-        <asp:BoundColumn DataField="ID" HeaderText="ID" />
-        <asp:BoundColumn DataField="Valitse" HeaderText="Valitse" />
-        <asp:BoundColumn DataField="Tunnus" HeaderText="Tunnus" />
+        <asp:TemplateColumn HeaderText="Option"><ItemTemplate><asp:ImageButton ID="imbPallo" runat="server" CommandName="PALLO" /></ItemTemplate></asp:TemplateColumn>
+        <asp:BoundColumn DataField="ID" HeaderText="ID" Visible="false" />
+        <asp:TemplateColumn HeaderText="Valitse" Visible="false" />
+        <asp:BoundColumn DataField="ProjektiTunnus" HeaderText="Tunnus" />
         <asp:BoundColumn DataField="Versio" HeaderText="Versio" />
         <asp:BoundColumn DataField="Nimi" HeaderText="Nimi" />
       </Columns>
