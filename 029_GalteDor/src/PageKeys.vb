@@ -37,9 +37,9 @@ Public Enum pnuParametriSivuIdt
     pniLibrarySections = Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniLibrarySections
 End Enum
 
-''' <summary>Slot index 0 of clsUIParameters.</summary>
+''' <summary>The clsUIParameters slot of a page opened over another (the password page: clsUILoadPage stores it in slot 1).</summary>
 Public Enum enuKtlLmk
-    eniNone = 0
+    eniNone = 1
 End Enum
 
 ''' <summary>Project right needed to delete a project (clsBtyypit.pnuProjectRights).</summary>

@@ -139,6 +139,18 @@ Public Class SiteJobTests
     End Sub
 
     <Fact>
+    Public Sub LetterLibraryIsExportedToExcel()
+        Dim site = AdminSite.LogIn(Password)
+        Dim lib1 = AddLetterLibrary(site, 1)
+        Dim code = AdminSession.UniqueCode("X")
+        AddLetter(site, 1, lib1, code)
+        site.PostBack("prlLetter$lnbExport")
+        ' The download is the workbook, not the page: its cells hold the letter.
+        Assert.DoesNotContain("__VIEWSTATE", site.Page)
+        Assert.Contains(code, site.Page)
+    End Sub
+
+    <Fact>
     Public Sub RuleIsAddedToALetterLibrary()
         Dim site = AdminSite.LogIn(Password)
         Dim lib1 = AddLetterLibrary(site, 1)
@@ -427,6 +439,29 @@ Public Class SiteJobTests
                 Assert.Contains("FORM=56", site.Url.Query)
                 Assert.Contains("L1 Location one", site.Text)
             End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ProtectedQMProjectIsDeletedAfterItsPassword()
+        Dim project = AdminSession.UniqueCode("GDQ")
+        Using connection = AdminSession.OpenConnection()
+            AdminSession.Execute(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta, salasana) VALUES ('" & project & "', '1', 'Site test', -1, '" &
+                selranix.common.clsBProject.CryptPW("Secret1", "QS") & "')")
+            Try
+                Dim site = AdminSite.LogIn(Password, "?AppMode=1")
+                site.Get("frmMain.aspx?FORM=52&CODE=1&AppMode=1")
+                Dim row = Regex.Match(site.Page.Substring(site.Page.IndexOf(">" & project & "<")), "dgProjects\$(ctl\d+)\$imgDelete").Groups(1).Value
+                site.ClickImage("prlQMPB$dgProjects$" & row & "$imgDelete")
+                ' The password page first: a wrong password keeps it, the right one deletes the project.
+                site.Post(Fields("prlQMMPC$txtPassword", "Wrong1", "prlQMMPC$cmdSave", "Save"))
+                Assert.Equal(1, CInt(AdminSession.Scalar(connection, "SELECT COUNT(*) FROM Projekti WHERE Projektitunnus = '" & project & "'")))
+                site.Post(Fields("prlQMMPC$txtPassword", "Secret1", "prlQMMPC$cmdSave", "Save"))
+                Assert.Contains("FORM=52", site.Url.Query)
+                Assert.Equal(0, CInt(AdminSession.Scalar(connection, "SELECT COUNT(*) FROM Projekti WHERE Projektitunnus = '" & project & "'")))
+            Finally
+                AdminSession.Execute(connection, "DELETE FROM Projekti WHERE Projektitunnus = '" & project & "'")
+            End Try
+        End Using
     End Sub
 
     <Fact>
