@@ -479,4 +479,18 @@ Public Class SiteJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BackUpWritesTheTransferFileFromTheSelectFilePage()
+        Dim site = AdminSite.LogIn(Password)
+        ' The menu's Back up goes to the select-file step (FORM=33), which hands the password on to the backup page (FORM=31).
+        site.Get("frmMain.aspx?FORM=33&CODE=1&BACKUP=True")
+        site.Post(Fields("prlSelectBackUpFilePage$txtPassword", "Pw1", "prlSelectBackUpFilePage$txtPasswordAgain", "Pw1",
+                         "prlSelectBackUpFilePage$cmdNext", "Next"))
+        Assert.Contains("FORM=31", site.Url.Query)
+        site.Post(Fields("prlMaintenanceBackUpPage$cmdBackUp", "Backup"))
+        ' Done: the button goes, the selections stay (a failure hides both).
+        Assert.DoesNotContain("prlMaintenanceBackUpPage$cmdBackUp", site.Page)
+        Assert.Contains("prlMaintenanceBackUpPage_tblTiedot", site.Page)
+    End Sub
+
 End Class
