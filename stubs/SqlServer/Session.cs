@@ -854,6 +854,7 @@ sealed partial class Session
                     return new SqlError(2601, $"Cannot insert duplicate key row in object '{obj}' with unique index '{ix}'. The duplicate key value is ({key}).", 14);
                 }
             case "23503": return new SqlError(547, $"The statement conflicted with the FOREIGN KEY constraint \"{e.ConstraintName}\". The conflict occurred in database \"{_dbName}\", table \"{obj}\".");
+            case "23514" when e.ConstraintName?.EndsWith("$length") == true: return new SqlError(8152, "String or binary data would be truncated.");
             case "23514": return new SqlError(547, $"The statement conflicted with the CHECK constraint \"{e.ConstraintName}\". The conflict occurred in database \"{_dbName}\", table \"{obj}\".");
             case "23502": return new SqlError(515, $"Cannot insert the value NULL into column '{e.ColumnName}', table '{_dbName}.{obj}'; column does not allow nulls. INSERT fails.");
             case "42P01": return new SqlError(208, $"Invalid object name '{Regex.Match(e.MessageText, "\"(.*?)\"").Groups[1].Value}'.");
