@@ -572,7 +572,7 @@ GO
 IF OBJECT_ID(N'dbo.ResourceTitle', N'U') IS NULL
 CREATE TABLE [dbo].[ResourceTitle] (
     [ResourceTitle_ID] uniqueidentifier NOT NULL DEFAULT NEWID(),
-    [Code] nvarchar(255) NOT NULL DEFAULT N'',
+    [Code] nvarchar(10) NOT NULL DEFAULT N'',
     [ProjektiLitteraNimikkeisto_ID] int NOT NULL DEFAULT 0,
     CONSTRAINT [PK_ResourceTitle] PRIMARY KEY ([ResourceTitle_ID])
 )
@@ -1813,7 +1813,7 @@ CREATE PROCEDURE [dbo].[SPGetProjectUnits] @PID int
 AS
 BEGIN
     SET NOCOUNT ON
-    SELECT U.Unit FROM (
+    SELECT U.Unit AS UnitCode FROM (
         SELECT M.Yksikko AS Unit FROM MaaraRivi M INNER JOIN Alakohde A ON M.Alakohde_ID = A.ID WHERE A.Projekti_ID = @PID
         UNION
         SELECT R.MyyntiYksikko FROM MaaraRivinPanokset R INNER JOIN MaaraRivi M ON R.MaaraRivi_ID = M.ID INNER JOIN Alakohde A ON M.Alakohde_ID = A.ID WHERE A.Projekti_ID = @PID

@@ -125,6 +125,8 @@ CREATE TABLE [dbo].[TilaSijainti] (
     [ID] int NOT NULL,
     [Alakohde_ID] int NULL,
     [Sijainti_Tunnus] nvarchar(255) NULL,
+    [Tila_ID] int NULL,
+    [Sijainti] nvarchar(255) NULL,
     CONSTRAINT [PK_TilaSijainti] PRIMARY KEY ([ID])
 )
 GO
