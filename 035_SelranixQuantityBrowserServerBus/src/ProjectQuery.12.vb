@@ -92,7 +92,46 @@ Partial Public Class ProjectQuery
 
         Dim oDeadline As New List(Of Integer)
 
-        Return Nothing
+        ' The element's rows as the detailed element list reads them, one per location.
+        Dim oRows = (From be In _ObjectContext.QBuildingElementDetailedSummaries Where be.BuildingElement_ID = BuildingElementID
+                     Order By be.LocationCode
+                     Select New With {be.ClassCode, be.Code, be.Name, be.Unit, be.Quantity, be.LocationCode, be.PricePerUnit, be.HoursPerUnit}).ToList
+        If oRows.Count = 0 Then Return Nothing
+
+        ' Quantity is the sum over the locations, and the totals are the unit figures times it.
+        ReturnBuildingElementInfo = New BuildingElementAndChildData With {
+            .BuildingElementID = BuildingElementID,
+            .ClassCode = oRows(0).ClassCode,
+            .Code = oRows(0).Code,
+            .Name = oRows(0).Name,
+            .Unit = oRows(0).Unit,
+            .Location = String.Join(";", oRows.Select(Function(r) r.LocationCode).Distinct),
+            .Quantity = oRows.Sum(Function(r) r.Quantity),
+            .CostPerUnit = oRows(0).PricePerUnit,
+            .HoursPerUnit = oRows(0).HoursPerUnit,
+            .Description = _ObjectContext.BuildingElements.Where(Function(b) b.BuildingElementID = BuildingElementID).Select(Function(b) b.Muistio).FirstOrDefault}
+        ReturnBuildingElementInfo.TotalCost = ReturnBuildingElementInfo.CostPerUnit * ReturnBuildingElementInfo.Quantity
+        ReturnBuildingElementInfo.TotalHours = ReturnBuildingElementInfo.HoursPerUnit * ReturnBuildingElementInfo.Quantity
+
+        ' Components and resources as the detailed lists read them, one row per location; the factor is the
+        ' component's consumption in the element and the resource's in the component.
+        For Each co In (From c In _ObjectContext.QComponentDetailedSummaries Where c.BuildingElement_ID = BuildingElementID
+                        Join bc In _ObjectContext.BuildingElementComponents On bc.BuildingElementID Equals c.BuildingElement_ID And bc.ComponentID Equals c.Component_ID
+                        Order By c.ClassCode, c.Code, c.Name, c.LocationCode
+                        Select New ChildComponent With {.BuildingElementID = c.BuildingElement_ID, .ComponentID = c.Component_ID, .ClassCode = c.ClassCode,
+                            .Code = c.Code, .Name = c.Name, .Factor = bc.Menekki, .Quantity = If(c.Quantity, 0), .Unit = c.Unit}).ToList
+            co.UniqueID = Guid.NewGuid()
+            ReturnBuildingElementInfo.Components.Add(co)
+        Next
+
+        For Each re In (From r In _ObjectContext.QResourceDetailedSummaries Where r.BuildingElement_ID = BuildingElementID
+                        Join res In _ObjectContext.Resources On res.ResourceID Equals r.Resource_ID
+                        Order By r.COClassCode, r.COCode, r.COName, r.ClassCode, r.Name, r.Unit, r.LocationCode
+                        Select New ChildResource With {.BuildingElementID = r.BuildingElement_ID, .ResourceID = r.Resource_ID, .ClassCode = r.ClassCode,
+                            .Name = r.Name, .Factor = res.Menekki, .Quantity = If(r.Quantity, 0), .Unit = r.Unit}).ToList
+            re.UniqueID = Guid.NewGuid()
+            ReturnBuildingElementInfo.Resources.Add(re)
+        Next
 
 
     End Function

@@ -68,6 +68,34 @@ Public Class BehindLicenceTests
     End Sub
 
     <Fact>
+    Public Sub GetBuildingElementInfoReturnsTheElementWithItsComponentsAndResources()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        Dim ids As New List(Of Integer)
+        For Each e In {"W-01", "W-02"}
+            Dim id = CInt(QBServerHost.Execute("INSERT INTO Rakenne (Alakohde_ID, Koodi, ClassName, RTKoodi, RTSelite, Yks, Muistio) VALUES (@p0, '1', 'Walls', @p1, @p2, 'm2', @p3); SELECT CAST(SCOPE_IDENTITY() AS int)", calculationID, e, "Wall " & e, "Memo " & e))
+            QBServerHost.Execute("INSERT INTO RASijainti (Rakenne_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'L1', 10); INSERT INTO RASijainti (Rakenne_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'L2', 5)", id)
+            ' Each element has one component (2 per element unit) with one resource (0.5 per component unit, 100 each).
+            Dim component = CInt(QBServerHost.Execute("INSERT INTO MaaraRivi (Alakohde_ID, ClassCode, Koodi, Selite, Yksikko) VALUES (@p0, '2', @p1, @p2, 'm3'); SELECT CAST(SCOPE_IDENTITY() AS int)", calculationID, "C" & e, "Concrete " & e))
+            Dim link = CInt(QBServerHost.Execute("INSERT INTO RaErittely (Rakenne_ID, Menekki, MaaraRivi_ID) VALUES (@p0, 2, @p1); SELECT CAST(SCOPE_IDENTITY() AS int)", id, component))
+            QBServerHost.Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara, RaErittely_ID) VALUES (@p0, 'L1', 20, @p1); INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara, RaErittely_ID) VALUES (@p0, 'L2', 10, @p1)", component, link)
+            QBServerHost.Execute("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, Menekki, Hinta, Kerroin, KustannusLaji_Tunnus, Nimi1, MyyntiYksikko) VALUES (@p0, 0.5, 100, 1, 'M', @p1, 't')", component, "Cement " & e)
+            ids.Add(id)
+        Next
+
+        Dim reply = QBServerHost.CallInProcess("QBService", "GetBuildingElementInfo", {New XElement(T + "ProjectID", projectID), New XElement(T + "BuildingElementID", ids(1))}, Headers())
+        Dim element = RootResults(reply).Single()
+        Assert.Equal({"W-02", "Memo W-02", "L1;L2", "15", "100", "1500"},
+                     {"Code", "Description", "Location", "Quantity", "CostPerUnit", "TotalCost"}.Select(Function(n) element.Element(ModelNs + n).Value).ToArray())
+        ' The children go along as included entities, one row per location, with the figures of the detailed lists.
+        Dim children = reply.Elements().First().Element(Ria + "IncludedResults").Elements().ToList()
+        Dim rows = Function(type As String) children.Where(Function(c) c.Attributes().Any(Function(a) a.Value.EndsWith(":" & type))).
+            Select(Function(c) String.Join("|", {"Name", "Factor", "Quantity"}.Select(Function(n) c.Element(ModelNs + n).Value))).ToArray()
+        Assert.Equal({"Concrete W-02|2|20", "Concrete W-02|2|10"}, rows("ChildComponent"))
+        Assert.Equal({"Cement W-02|0.5|10", "Cement W-02|0.5|5"}, rows("ChildResource"))
+    End Sub
+
+    <Fact>
     Public Sub AnInsertedBudgetLetterRoundTripsThroughASubmit()
         Dim calculationID As Integer
         Dim projectID = InsertProject(calculationID)
