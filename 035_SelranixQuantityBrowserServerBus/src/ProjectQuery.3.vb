@@ -56,7 +56,7 @@ Partial Public Class ProjectQuery
 
             With _ObjectContext.Asiakaskenttas
                 ' Only a stored value of -1 marks the project finished.
-                oQBProjectInfo.IsFinished = .Where(Function(ak) (ak.Projekti_ID = ProjectID And ak.Tunnus = "enuAKPROJQBrowserFinished")).Select(Function(ak) ak.ArvoN).FirstOrDefault = -1
+                oQBProjectInfo.IsFinished = .Where(Function(ak) (ak.Projekti_ID = ProjectID And ak.Tunnus = "enuAKPROJQBrowserFinished")).Select(Function(ak) ak.ArvoN).FirstOrDefault.GetValueOrDefault = -1
 
             End With
 

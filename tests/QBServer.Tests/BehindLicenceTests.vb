@@ -96,6 +96,16 @@ Public Class BehindLicenceTests
     End Sub
 
     <Fact>
+    Public Sub GetProjectInfoIsFinishedOnlyAfterSetProjectFinished()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        Dim isFinished = Function() RootResults(QBServerHost.CallInProcess("QBService", "GetProjectInfo", {New XElement(T + "ProjectID", projectID)}, Headers())).Single().Element(ModelNs + "IsFinished").Value
+        Assert.Equal("false", isFinished())
+        QBServerHost.CallInProcess("QBService", "SetProjectFinished", {New XElement(T + "ProjectID", projectID), New XElement(T + "vFinished", True)}, Headers())
+        Assert.Equal("true", isFinished())
+    End Sub
+
+    <Fact>
     Public Sub AnInsertedBudgetLetterRoundTripsThroughASubmit()
         Dim calculationID As Integer
         Dim projectID = InsertProject(calculationID)
