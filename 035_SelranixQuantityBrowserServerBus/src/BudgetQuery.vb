@@ -157,7 +157,7 @@ Partial Public Class BudgetQuery
     Public Function ReturProjectLocationBasic(ByVal vProjectID As Integer) As IEnumerable(Of ProjectLocationBasic)
         Return (From l In _ObjectContext.ProjectLocations Where l.ProjectID = vProjectID Order By l.OrderNo, l.Code
                 Select New ProjectLocationBasic With {.ProjectLocationID = l.ProjectLocationID, .Code = l.Code, .Name = l.Name,
-                                                      .Scale = l.Scale, .Unit = l.Unit}).ToList
+                                                      .Scale = l.Scale, .Unit = l.Unit, .OrderNo = l.OrderNo}).ToList
     End Function
 
     ''' <summary>The name, unit and scale of a location change; its code stays, as the quantity rows refer to it.</summary>

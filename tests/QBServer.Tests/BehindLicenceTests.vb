@@ -106,6 +106,15 @@ Public Class BehindLicenceTests
     End Sub
 
     <Fact>
+    Public Sub GetProjectLocationsGivesTheLocationsWithTheirOrderNumbers()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        QBServerHost.Execute("INSERT INTO Sijainti (Tunnus, Selite, Projekti_ID, JarjestysNro) VALUES ('B', 'Floor 1', @p0, 1); INSERT INTO Sijainti (Tunnus, Selite, Projekti_ID, JarjestysNro) VALUES ('A', 'Floor 2', @p0, 2)", projectID)
+        Dim locations = RootResults(QBServerHost.CallInProcess("BudgetService", "GetProjectLocations", {New XElement(T + "ProjectID", projectID)}, Headers(projectID)))
+        Assert.Equal({"B:1", "A:2"}, locations.Select(Function(l) l.Element(ModelNs + "Code").Value & ":" & l.Element(ModelNs + "OrderNo").Value).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub AnInsertedBudgetLetterRoundTripsThroughASubmit()
         Dim calculationID As Integer
         Dim projectID = InsertProject(calculationID)
