@@ -10,7 +10,10 @@ Public Class QBWebAppMail
     End Sub
 
     Public Sub SendMailMessage(voMessage As MailMessage)
-        Dim smtpClient As New SmtpClient
+        ' Mono's SmtpClient does not read the configured smtp section itself.
+        Dim smtpSection = CType(System.Configuration.ConfigurationManager.GetSection("system.net/mailSettings/smtp"), System.Net.Configuration.SmtpSection)
+        Dim smtpClient As New SmtpClient(smtpSection.Network.Host, smtpSection.Network.Port) With {
+            .DeliveryMethod = smtpSection.DeliveryMethod, .PickupDirectoryLocation = smtpSection.SpecifiedPickupDirectory.PickupDirectoryLocation}
 
         smtpClient.Send(voMessage)
 

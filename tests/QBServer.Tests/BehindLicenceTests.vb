@@ -115,6 +115,18 @@ Public Class BehindLicenceTests
     End Sub
 
     <Fact>
+    Public Sub SendEmailToProjectSpecificUserWritesTheMailIntoTheMailFolder()
+        Dim recipient = "user-" & Guid.NewGuid().ToString("N").Substring(0, 8) & "@example.com"
+        Dim sent = QBServerHost.CallInProcess("QBProgramAccessService", "SendEmailToProjectSpecificUser",
+            {New XElement(T + "Email", recipient), New XElement(T + "UserID", "tmpuser7"), New XElement(T + "Password", "Secret7")}, Headers())
+        Assert.Equal("true", sent.Value)
+        Dim mail = IO.Directory.GetFiles(IO.Path.Combine(QBServerHost.AppDir, "App_Data", "Mail"), "*.eml").Select(Function(f) IO.File.ReadAllText(f)).Single(Function(m) m.Contains(recipient))
+        ' The HTML body goes base64-encoded after the headers.
+        Dim body = Text.Encoding.UTF8.GetString(Convert.FromBase64String(mail.Substring(mail.IndexOf(vbCrLf & vbCrLf)).Trim()))
+        Assert.Contains("tmpuser7<br>Secret7", body)
+    End Sub
+
+    <Fact>
     Public Sub AnInsertedBudgetLetterRoundTripsThroughASubmit()
         Dim calculationID As Integer
         Dim projectID = InsertProject(calculationID)
