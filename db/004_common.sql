@@ -116,6 +116,8 @@ CREATE TABLE [dbo].[HuoneistoSijainti] (
     [ID] int NOT NULL,
     [Alakohde_ID] int NULL,
     [Sijainti_Tunnus] nvarchar(255) NULL,
+    [Huoneisto_ID] int NULL,
+    [Sijainti] nvarchar(255) NULL,
     CONSTRAINT [PK_HuoneistoSijainti] PRIMARY KEY ([ID])
 )
 GO

@@ -442,6 +442,18 @@ Public Class SiteJobTests
     End Sub
 
     <Fact>
+    Public Sub UnusedQMProjectLocationIsDeleted()
+        OnQMProject("lbEditLocations",
+            Sub(site, project)
+                site.PostBack("prlQMUPL$lnbAddProject")
+                site.Post(Fields("prlQMMPL$txtCode", "L1", "prlQMMPL$txtDesc", "Location one", "prlQMMPL$cmdSave", "Save"))
+                ' The code is looked for in the project's spaces, apartments and quantities before the row goes.
+                site.ClickImage(Regex.Match(site.Page, "name=""([^""]*dgProjectLocations\$ctl\d+\$imgDelete)""").Groups(1).Value)
+                Assert.DoesNotContain("L1 Location one", site.Text)
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ProtectedQMProjectIsDeletedAfterItsPassword()
         Dim project = AdminSession.UniqueCode("GDQ")
         Using connection = AdminSession.OpenConnection()
