@@ -4,7 +4,7 @@ Public Class QBWebAppSettings
     ' Store CustomerDB local settings here.
 
     Public Sub New(voDataDB As SBAppDataDB)
-        _TCMDBSettings = New TCMDBSettings(voDataDB, "PTE")
+        _TCMDBSettings = New TCMDBSettings(voDataDB, "<MASTER_USER_CRYPT_KEY>")
     End Sub
 
 

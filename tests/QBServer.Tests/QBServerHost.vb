@@ -70,7 +70,7 @@ Public Class QBServerHost
             End If
             If Execute("SELECT StringValue FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'") Is Nothing Then
                 Execute("INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES ('All_Programs', 'DBMasterUserAccess', @p0, NULL)",
-                        New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt(SaPassword, "PTE"))
+                        New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt(SaPassword, "<MASTER_USER_CRYPT_KEY>"))
             End If
             EnsureLogin(Login, "db_TCMBrowser")
             EnsureLogin(SBDBLogin)

@@ -65,7 +65,7 @@ Public Class TestDb
             If CInt(Execute("SELECT COUNT(*) FROM sys.syslogins WHERE name = @p0 AND sysadmin = 1", MasterUser)) = 0 Then
                 Execute("EXEC sp_addsrvrolemember @p0, 'sysadmin'", MasterUser)
             End If
-            Dim encrypted = New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt(SaPassword, "PTE")
+            Dim encrypted = New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt(SaPassword, "<MASTER_USER_CRYPT_KEY>")
             Execute("DELETE FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'")
             Execute("INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES ('All_Programs', 'DBMasterUserAccess', @p0, NULL)", encrypted)
 

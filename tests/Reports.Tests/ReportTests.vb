@@ -52,7 +52,7 @@ Public Class ReportTests
         End If
         If Scalar("SELECT StringValue FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'") Is Nothing Then
             Scalar("INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES ('All_Programs', 'DBMasterUserAccess', @p0, NULL)",
-                   New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt("StandIn#Dev1", "PTE"))
+                   New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt("StandIn#Dev1", "<MASTER_USER_CRYPT_KEY>"))
         End If
         _MasterUserReady = True
     End Sub

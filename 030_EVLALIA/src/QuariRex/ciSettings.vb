@@ -16,6 +16,7 @@ Public Class ciSettings
     Const VMY_SETTINGS_TAULU As String = "YleSettings"
     Const VMY_SETTINGS_KEY As String = "TCMKey"
     Const VMY_SETTINGS_SECTION As String = "TCMSection"
+    Const VMY_MASTERUSERCRYPTKEY As String = "<MASTER_USER_CRYPT_KEY>"
 
     ''' <summary>
     ''' These strings are stored as TCMKey values and must match existing rows exactly, including
@@ -319,7 +320,7 @@ Public Class ciSettings
             If loResult2.HasError = False Then
                 Dim vsCrypt = loResult2.ReturnValue
                 ' The same key decrypts both the stored value and the fallback.
-                loResult.ReturnValue = loCrypt.DeCrypt(vsCrypt, "<crypt-key>")
+                loResult.ReturnValue = loCrypt.DeCrypt(vsCrypt, VMY_MASTERUSERCRYPTKEY)
             Else
                 loResult.SBErr.SetError(loResult2.SBErr)
             End If
