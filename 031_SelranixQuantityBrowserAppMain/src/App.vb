@@ -1,7 +1,8 @@
 ''' <summary>
 ''' The application: on start-up it shows Main as the root visual, handing it the start-up
 ''' arguments (the host's init params: Program, UserAccount, TempUser, CC, Url, Auth, Lang, each as
-''' key=value), and gives Main's content frame the address-to-page mapping of QBUriMapper.
+''' key=value), gives Main's content frame the address-to-page mapping of QBUriMapper, and opens
+''' the login page through the navigator.
 ''' </summary>
 Public Class App
     Inherits Application
@@ -16,5 +17,6 @@ Public Class App
         loMain.ContentFrame.PageTypeResolver = AddressOf QBUriMapper.ResolvePageType
         Me.SetRootVisual(loMain)
         Me.MainWindow.Show()
+        clsApp.QBApp.EServer.Navigator.OnShowLogin()
     End Sub
 End Class

@@ -188,6 +188,10 @@ namespace System.ServiceModel.DomainServices.Client
                     // Silverlight's HTTP stack gives every request an HttpRequestMessageProperty that
                     // inspectors fill with headers; desktop WCF adds it only on demand, so it is added here first.
                     _factory.Endpoint.Behaviors.Add(new HttpRequestPropertyBehavior());
+                    // Entities travel as their base Entity (change sets, included results): every operation knows the contract's entity types.
+                    var entityTypes = typeof(TContract).Assembly.GetTypes().Where(t => typeof(Entity).IsAssignableFrom(t) && !t.IsAbstract).ToList();
+                    foreach (var operation in _factory.Endpoint.Contract.Operations)
+                        foreach (var t in entityTypes) operation.KnownTypes.Add(t);
                 }
                 return _factory;
             }
@@ -203,7 +207,7 @@ namespace System.ServiceModel.DomainServices.Client
             for (int i = 0; i < ps.Length - 2; i++)
             {
                 object v = null;
-                if (parameters != null && !parameters.TryGetValue(ps[i].Name, out v) && i < extra.Length) v = extra[i];
+                if ((parameters == null || !parameters.TryGetValue(ps[i].Name, out v)) && i < extra.Length) v = extra[i];
                 args[i] = v;
             }
             TContract channel = ChannelFactory.CreateChannel();
@@ -213,8 +217,20 @@ namespace System.ServiceModel.DomainServices.Client
                 if (ar == null) throw new CommunicationException("The channel gave no result for " + name);
                 return end.Invoke(channel, new object[] { ar });
             }
-            catch (TargetInvocationException ex) { System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw(); throw; }
-            finally { var c = channel as ICommunicationObject; if (c != null) c.Abort(); }
+            catch (TargetInvocationException ex)
+            {
+                // A fault of the service: a DomainException there is one here (with its code), any other error a failed operation.
+                var fault = ex.InnerException as FaultException<DomainServiceFault>;
+                if (fault != null && fault.Detail.IsDomainException) throw new DomainException(fault.Detail.ErrorMessage) { ErrorCode = fault.Detail.ErrorCode };
+                if (fault != null) throw new DomainOperationException(fault.Detail.ErrorMessage, fault) { ErrorCode = fault.Detail.ErrorCode };
+                System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw(); throw;
+            }
+            finally
+            {
+                // Closed after its call: under Mono, aborting an open channel disposes the factory that the context's next call needs.
+                var c = channel as ICommunicationObject;
+                if (c != null && c.State == CommunicationState.Opened) c.Close(); else if (c != null) c.Abort();
+            }
         }
 
         public override QueryResult Query(EntityQuery query) { return (QueryResult)Call(query.QueryName, query.Parameters); }

@@ -109,18 +109,25 @@ namespace System.Windows.Controls
     /// <summary>Stand-in for the Silverlight SDK Frame (sdk:Frame) on top of WPF's Frame: a relative
     /// address is mapped by UriMapper to a page ("/pgName.xaml?key=value"), the page class of that name
     /// is created, gets the query as its NavigationContext, and its OnNavigatedTo runs once it is shown.
-    /// CacheSize pages are kept by address (0 keeps none).</summary>
+    /// CacheSize pages are kept by address (0 keeps none). As in Silverlight, Navigating is raised once per
+    /// address, and CurrentSource is the address that was asked for.</summary>
     public class NavigationFrame : Frame
     {
         private readonly Dictionary<string, Page> _cache = new Dictionary<string, Page>();
         private readonly LinkedList<string> _cacheOrder = new LinkedList<string>();
         private int _cacheSize = 10;
+        private Page _showing;
+        private Uri _showingSource, _currentSource;
 
         public NavigationFrame()
         {
-            Navigating += OnFrameNavigating;
+            base.Navigating += OnFrameNavigating;
             Navigated += OnFrameNavigated;
         }
+
+        public new event NavigatingCancelEventHandler Navigating;
+
+        public new Uri CurrentSource { get { return _currentSource; } }
 
         public UriMapper UriMapper { get; set; }
 
@@ -140,7 +147,10 @@ namespace System.Windows.Controls
 
         private void OnFrameNavigating(object sender, NavigatingCancelEventArgs e)
         {
-            if (e.Uri == null || e.Uri.IsAbsoluteUri || UriMapper == null) return;
+            if (e.Content != null && e.Content == _showing) return; // the page of an address is shown: no second Navigating
+            var handler = Navigating;
+            if (handler != null) handler(this, e);
+            if (e.Cancel || e.Uri == null || e.Uri.IsAbsoluteUri || UriMapper == null) return;
             e.Cancel = true;
             var mapped = UriMapper.MapUri(e.Uri);
             string key = e.Uri.OriginalString;
@@ -155,6 +165,8 @@ namespace System.Windows.Controls
                 if (page.KeepAlive && _cacheSize > 0) { _cache[key] = page; _cacheOrder.AddLast(key); CacheSize = _cacheSize; }
             }
             page.SetNavigationContext(new NavigationContext(UriMapper.ParseQueryString(mapped)));
+            _showing = page;
+            _showingSource = e.Uri;
             Dispatcher.BeginInvoke(new Action(() => Navigate(page)));
         }
 
@@ -163,6 +175,7 @@ namespace System.Windows.Controls
         {
             var page = e.Content as Page;
             if (page == null) return;
+            if (page == _showing) _currentSource = _showingSource;
             var m = page.GetType().GetMethod("OnNavigatedTo", BindingFlags.Instance | BindingFlags.NonPublic | BindingFlags.Public,
                                              null, new[] { typeof(NavigationEventArgs) }, null);
             if (m != null) m.Invoke(page, new object[] { e });
