@@ -20,12 +20,12 @@ Public Class ServerJobTests
         Return projectID
     End Function
 
-    ''' <summary>A session's bus with the project and library current, as the production pages set them.</summary>
-    Private Shared Function OpenProject(projectID As Integer, libraryID As Integer) As BudgetContext
+    ''' <summary>A session's bus with the project and library current, as the pages set them.</summary>
+    Private Shared Function OpenProject(projectID As Integer, libraryID As Integer) As Selranix.QuantityBrowser.Bus.QBAppDataWS
         Dim bus = QBClientHost.StartSession()
         bus.DataWS.CurrentProject = New ProjectBasicData With {.ProjectID = projectID}
         bus.DataWS.CurrentLetterLibraryID = libraryID
-        Return bus.DataWS.CreateBudgetConnection()
+        Return bus.DataWS
     End Function
 
     <Fact>
@@ -66,7 +66,7 @@ Public Class ServerJobTests
         Dim libraryID As Integer
         Dim projectID = InsertProject(libraryID)
         Dim letterID = CInt(QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite) VALUES (@p0, @p1, '1000', 'Earthworks'); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID, libraryID))
-        Dim context = OpenProject(projectID, libraryID)
+        Dim context = OpenProject(projectID, libraryID).CreateBudgetConnection()
 
         Dim letter = QBClientHost.Done(context.Load(context.GetBudgetLettersQuery(libraryID, False), AddressOf QBClientHost.Handled, Nothing)).Entities.Single()
         letter.Name = "Earthworks and filling"
@@ -81,7 +81,7 @@ Public Class ServerJobTests
         Dim libraryID As Integer
         Dim projectID = InsertProject(libraryID)
         Dim locationID = CInt(QBServerHost.Execute("INSERT INTO Sijainti (Tunnus, Selite, Projekti_ID, Unit, Scale) VALUES ('L1', 'Floor 1', @p0, 'm2', 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
-        Dim context = OpenProject(projectID, libraryID)
+        Dim context = OpenProject(projectID, libraryID).CreateBudgetConnection()
 
         Dim location = QBClientHost.Done(context.Load(context.GetProjectLocationsQuery(projectID), AddressOf QBClientHost.Handled, Nothing)).Entities.Single()
         location.Scale = 2
@@ -94,12 +94,31 @@ Public Class ServerJobTests
     Public Sub AReportListComesWithEachReportsCriteria()
         Dim libraryID As Integer
         Dim projectID = InsertProject(libraryID)
-        Dim context = OpenProject(projectID, libraryID)
+        Dim context = OpenProject(projectID, libraryID).CreateBudgetConnection()
 
         Dim reports = QBClientHost.Done(context.Load(context.GetReportsQuery(LetterLibraryType.Budget, "fi"), AddressOf QBClientHost.Handled, Nothing)).Entities.ToList()
         Dim report = reports.Single(Function(r) r.ReportID = "T100")
         Assert.Contains("cidProjectID", report.CriteriaList.Select(Function(c) c.ReportCriteriaID))
         Assert.All(report.CriteriaList, Sub(c) Assert.Equal("T100", c.ReportID))
+    End Sub
+
+    <Fact>
+    Public Sub ABuildingElementComesWithItsComponentsAndResources()
+        Dim libraryID As Integer
+        Dim projectID = InsertProject(libraryID)
+        Dim calculationID = CInt(QBServerHost.Execute("INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'Calculation A1', @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        Dim elementID = CInt(QBServerHost.Execute("INSERT INTO Rakenne (Alakohde_ID, Koodi, ClassName, RTKoodi, RTSelite, Yks) VALUES (@p0, '1', 'Walls', 'W-01', 'Outer wall', 'm2'); SELECT CAST(SCOPE_IDENTITY() AS int)", calculationID))
+        QBServerHost.Execute("INSERT INTO RASijainti (Rakenne_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'L1', 10)", elementID)
+        Dim componentID = CInt(QBServerHost.Execute("INSERT INTO MaaraRivi (Alakohde_ID, ClassCode, Koodi, Selite, Yksikko) VALUES (@p0, '2', 'C1', 'Concrete', 'm3'); SELECT CAST(SCOPE_IDENTITY() AS int)", calculationID))
+        Dim linkID = CInt(QBServerHost.Execute("INSERT INTO RaErittely (Rakenne_ID, Menekki, MaaraRivi_ID) VALUES (@p0, 2, @p1); SELECT CAST(SCOPE_IDENTITY() AS int)", elementID, componentID))
+        QBServerHost.Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara, RaErittely_ID) VALUES (@p0, 'L1', 20, @p1)", componentID, linkID)
+        QBServerHost.Execute("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, Menekki, Hinta, Kerroin, KustannusLaji_Tunnus, Nimi1, MyyntiYksikko) VALUES (@p0, 0.5, 100, 1, 'M', 'Cement', 't')", componentID)
+        Dim context = OpenProject(projectID, libraryID).CreateConnection()
+
+        Dim element = QBClientHost.Done(context.Load(context.GetBuildingElementInfoQuery(projectID, elementID), AddressOf QBClientHost.Handled, Nothing)).Entities.Single()
+        Assert.Equal("W-01", element.Code)
+        Assert.Equal({"Concrete"}, element.Components.Select(Function(c) c.Name).ToArray())
+        Assert.Equal({"Cement"}, element.Resources.Select(Function(r) r.Name).ToArray())
     End Sub
 
 End Class
