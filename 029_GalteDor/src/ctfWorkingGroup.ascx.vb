@@ -93,7 +93,7 @@ Public Class ctfWorkingGroup
         vObj.ProductionLibraryID = vLibraryID
 
         ' Parameters are stored before the edit view is loaded.
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuKontrolliLomakeTyyppi.eniScheduleWorkingGroup, vObj, 0)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleWorkingGroup, vObj, 0)
 
         proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleWorkingGroup)
 

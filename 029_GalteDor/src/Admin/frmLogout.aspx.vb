@@ -33,6 +33,7 @@ Public Class frmLogout
             sCopyParams = sCopyParams & "AppMode=" & clsBtyypit.pnuAppMode.enuQM
         End If
         Me.lnkKirjaudu.NavigateUrl = "frmLogin.aspx" & sCopyParams
+        SBWebModule.ProgramEnd()
     End Sub
 
     Public Function HaeOtsikko() As String

@@ -17,10 +17,10 @@
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
         <asp:BoundColumn DataField="ID" HeaderText="ID" />
-        <asp:BoundColumn DataField="Code" HeaderText="Code" />
-        <asp:BoundColumn DataField="Description" HeaderText="Description" />
-        <asp:BoundColumn DataField="Rules" HeaderText="Rules" />
-        <asp:BoundColumn DataField="SetRule" HeaderText="Set Rule" />
+        <asp:BoundColumn DataField="Tunnus" HeaderText="Code" />
+        <asp:BoundColumn DataField="Selite" HeaderText="Description" />
+        <asp:BoundColumn HeaderText="Rules" />
+        <asp:ButtonColumn CommandName="RULE" Text="Set Rule" />
       </Columns>
     </asp:DataGrid></td></tr>
   </table>

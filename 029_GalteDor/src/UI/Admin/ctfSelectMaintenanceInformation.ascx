@@ -7,7 +7,7 @@
   <div><asp:DataGrid ID="dgSelect" runat="server" AutoGenerateColumns="false" DataKeyField="ID" CssClass="SBGrid">
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
-        <asp:BoundColumn DataField="Valitse" HeaderText="Valitse" />
+        <asp:TemplateColumn><HeaderTemplate><asp:ImageButton ID="imbKaikki" runat="server" CommandName="KAIKKI" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkValittu" runat="server" /></ItemTemplate></asp:TemplateColumn>
         <asp:BoundColumn DataField="ID" HeaderText="ID" />
         <asp:BoundColumn DataField="Teksti" HeaderText="Teksti" />
       </Columns>

@@ -11,10 +11,10 @@
       <HeaderStyle CssClass="SBGridHeader" />
       <Columns>
         <asp:BoundColumn DataField="ID" HeaderText="ID" />
-        <asp:BoundColumn DataField="Valitse" HeaderText="Valitse" />
-        <asp:BoundColumn DataField="Tunnus" HeaderText="Tunnus" />
+        <asp:TemplateColumn><HeaderTemplate><asp:ImageButton ID="imbKaikki" runat="server" CommandName="KAIKKI" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkValitse" runat="server" /></ItemTemplate></asp:TemplateColumn>
+        <asp:TemplateColumn><HeaderTemplate><asp:LinkButton ID="lnbSortTunnus" runat="server" CommandName="SORTTUNNUS" Text="Tunnus" /></HeaderTemplate><ItemTemplate><%# Eval("ProjektiTunnus") %></ItemTemplate></asp:TemplateColumn>
         <asp:BoundColumn DataField="Versio" HeaderText="Versio" />
-        <asp:BoundColumn DataField="Nimi" HeaderText="Nimi" />
+        <asp:TemplateColumn><HeaderTemplate><asp:LinkButton ID="lnbSortNimi" runat="server" CommandName="SORTNIMI" Text="Nimi" /></HeaderTemplate><ItemTemplate><%# Eval("Nimi") %></ItemTemplate></asp:TemplateColumn>
       </Columns>
     </asp:DataGrid></div>
   <div><asp:Button ID="cmdUpdate" runat="server" Text="Update" /></div>

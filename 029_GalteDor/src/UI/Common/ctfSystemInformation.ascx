@@ -16,12 +16,8 @@
     <tr><td><asp:Label ID="lblProgramLicense" runat="server" Text="Program License" /></td></tr>
     <tr><td><asp:Label ID="lblExpressHeading" runat="server" Text="Express Heading" /></td></tr>
     <tr><td><asp:Label ID="lblExpress" runat="server" Text="" /></td></tr>
-    <tr id="trBrowser" runat="server"><td></td></tr>
-    <tr><td><asp:Label ID="lblQBrowserHeading" runat="server" Text="QBrowser Heading" /></td></tr>
-    <tr><td><asp:Label ID="lblQBrowser" runat="server" Text="" /></td></tr>
-    <tr id="trProduction" runat="server"><td></td></tr>
-    <tr><td><asp:Label ID="lblProductionHeading" runat="server" Text="Production Heading" /></td></tr>
-    <tr><td><asp:Label ID="lblProduction" runat="server" Text="" /></td></tr>
+    <tr id="trBrowser" runat="server"><td><asp:Label ID="lblQBrowserHeading" runat="server" Text="QBrowser Heading" /></td><td><asp:Label ID="lblQBrowser" runat="server" Text="" /></td></tr>
+    <tr id="trProduction" runat="server"><td><asp:Label ID="lblProductionHeading" runat="server" Text="Production Heading" /></td><td><asp:Label ID="lblProduction" runat="server" Text="" /></td></tr>
     <tr><td><asp:Button ID="cmdCancel" runat="server" Text="Cancel" /></td></tr>
   </table>
 </div>
