@@ -14,9 +14,9 @@ Public Class SiteJobTests
 
     Private Const Password As String = "StandIn#Dev1"
     ''' <summary>The classification system the letter libraries of these tests belong to.</summary>
-    Private Const Library As String = "GDSITE"
+    Friend Const Library As String = "GDSITE"
 
-    Private Shared Function Fields(ParamArray pairs() As String) As Dictionary(Of String, String)
+    Friend Shared Function Fields(ParamArray pairs() As String) As Dictionary(Of String, String)
         Dim d As New Dictionary(Of String, String)
         For i = 0 To pairs.Length - 1 Step 2
             d(pairs(i)) = pairs(i + 1)
@@ -25,13 +25,13 @@ Public Class SiteJobTests
     End Function
 
     ''' <summary>The value the page's text box of the given name shows.</summary>
-    Private Shared Function FieldValue(site As AdminSite, name As String) As String
+    Friend Shared Function FieldValue(site As AdminSite, name As String) As String
         Dim input = Regex.Match(site.Page, "<input[^>]*name=""" & Regex.Escape(name) & """[^>]*>").Value
         Return Regex.Match(input, "value=""([^""]*)""").Groups(1).Value
     End Function
 
     ''' <summary>Adds the classification system of these tests where it is missing.</summary>
-    Private Shared Sub AddLibrary()
+    Friend Shared Sub AddLibrary()
         Using connection = AdminSession.OpenConnection()
             AdminSession.Execute(connection, "IF NOT EXISTS (SELECT * FROM YleNimikkeisto WHERE ID = '" & Library & "') " &
                 "INSERT INTO YleNimikkeisto (ID, MuutosvarausHuomioidaanTarkkailussa, MuutosvarausLaskunSummiin, PerustaUudetLitterat, " &
@@ -41,7 +41,7 @@ Public Class SiteJobTests
     End Sub
 
     ''' <summary>Adds a letter library of the given type (1 schedule, 2 procurement) through its page; returns its list text.</summary>
-    Private Shared Function AddLetterLibrary(site As AdminSite, type As Integer) As String
+    Friend Shared Function AddLetterLibrary(site As AdminSite, type As Integer) As String
         AddLibrary()
         Dim definition = AdminSession.UniqueCode("Lib")
         site.Get("frmMain.aspx?FORM=61&CODE=1&TYPE=" & type)
@@ -52,7 +52,7 @@ Public Class SiteJobTests
     End Function
 
     ''' <summary>Adds a letter to the library through the letters page of the type.</summary>
-    Private Shared Sub AddLetter(site As AdminSite, type As Integer, library As String, code As String)
+    Friend Shared Sub AddLetter(site As AdminSite, type As Integer, library As String, code As String)
         site.Get("frmMain.aspx?FORM=62&CODE=1&TYPE=" & type)
         site.PostBack("prlLetter$ddlLibrary", Fields("prlLetter$ddlLibrary", site.OptionValue(library)))
         site.PostBack("prlLetter$lnbAdd")
