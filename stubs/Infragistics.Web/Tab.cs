@@ -69,6 +69,13 @@ namespace Infragistics.WebUI.UltraWebTab
 
         public void RaisePostDataChangedEvent() { }
 
+        /// <summary>A hidden tab's controls take no part in the page: they are neither rendered nor posted back.</summary>
+        protected override void OnPreRender(EventArgs e)
+        {
+            base.OnPreRender(e);
+            foreach (var tab in tabs) tab.Content.Visible = tab.Visible;
+        }
+
         protected override void RenderContents(HtmlTextWriter writer)
         {
             string field = ClientID + "_sel";

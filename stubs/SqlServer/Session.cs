@@ -732,7 +732,7 @@ sealed partial class Session
         if (t == "time") return NpgsqlDbType.Time;
         if (t == "uniqueidentifier") return NpgsqlDbType.Uuid;
         if (t is "varbinary" or "binary" or "image" or "timestamp" or "rowversion") return NpgsqlDbType.Bytea;
-        if (t.Contains("char") || t.Contains("text") || t == "sysname" || t == "xml") return v == null ? NpgsqlDbType.Text : NpgsqlDbType.Unknown;
+        if (t.Contains("char") || t.Contains("text") || t == "sysname" || t == "xml") return NpgsqlDbType.Unknown;
         return v switch
         {
             null => NpgsqlDbType.Unknown, int => NpgsqlDbType.Integer, long => NpgsqlDbType.Bigint, short => NpgsqlDbType.Smallint,
@@ -769,29 +769,40 @@ sealed partial class Session
         }
         if (Program.Trace && cmd.Parameters.Count > 0)
             Console.Error.WriteLine($"[{_spid}] params: " + string.Join(", ", cmd.Parameters.Select(x => $"{x.ParameterName}={x.Value} ({x.NpgsqlDbType})")));
-        string sp = null;
-        if (_tx != null) { sp = "s" + Interlocked.Increment(ref _nextTx); _tx.Save(sp); }
-        try
+        // A NULL goes untyped, so that PostgreSQL types it from where it stands (an int column), as SQL Server
+        // converts a NULL of any type; where nothing gives it a type (@p IS NULL) it goes again as text.
+        var untypedNulls = cmd.Parameters.Where(p => p.NpgsqlDbType == NpgsqlDbType.Unknown && p.Value is DBNull).ToList();
+        for (bool retry = false; ; retry = true)
         {
-            ResultSet rs = null;
-            using (var r = cmd.ExecuteReader())
+            string sp = null;
+            if (_tx != null) { sp = "s" + Interlocked.Increment(ref _nextTx); _tx.Save(sp); }
+            try
             {
-                do
+                ResultSet rs = null;
+                using (var r = cmd.ExecuteReader())
                 {
-                    if (r.FieldCount > 0) rs = ReadResult(r);
-                } while (r.NextResult());
-                affected = r.RecordsAffected;
+                    do
+                    {
+                        if (r.FieldCount > 0) rs = ReadResult(r);
+                    } while (r.NextResult());
+                    affected = r.RecordsAffected;
+                }
+                if (Program.Trace) Console.Error.WriteLine($"[{_spid}] -> {(rs == null ? "no rows" : rs.Rows.Count + " rows")}, {affected} affected");
+                if (sp != null) _tx.Release(sp);
+                return rs;
             }
-            if (Program.Trace) Console.Error.WriteLine($"[{_spid}] -> {(rs == null ? "no rows" : rs.Rows.Count + " rows")}, {affected} affected");
-            if (sp != null) _tx.Release(sp);
-            return rs;
+            catch (PostgresException e) when (!retry && untypedNulls.Count > 0 && e.SqlState is "42P18" or "42P08")
+            {
+                if (sp != null) try { _tx.Rollback(sp); } catch { }
+                foreach (var p in untypedNulls) p.NpgsqlDbType = NpgsqlDbType.Text;
+            }
+            catch (PostgresException e)
+            {
+                if (sp != null) try { _tx.Rollback(sp); } catch { }
+                throw MapError(e);
+            }
+            catch (InvalidCastException e) { if (sp != null) try { _tx.Rollback(sp); } catch { } throw new SqlError(245, e.Message); }
         }
-        catch (PostgresException e)
-        {
-            if (sp != null) try { _tx.Rollback(sp); } catch { }
-            throw MapError(e);
-        }
-        catch (InvalidCastException e) { if (sp != null) try { _tx.Rollback(sp); } catch { } throw new SqlError(245, e.Message); }
     }
 
     static ResultSet ReadResult(NpgsqlDataReader r)

@@ -1,7 +1,8 @@
 // Stand-in for Microsoft SQL Server: EXEC of stored procedures and the security statements and
 // system procedures the programs call. Logins are PostgreSQL login roles (sysadmin = SUPERUSER,
 // securityadmin = CREATEROLE, dbcreator = CREATEDB); a database's users are rows of
-// standin.users (user name -> login role); a database role R of database D is the role "d$r".
+// standin.users (user name -> login role); a database role R of database D is the role "d$r", whose
+// comment holds R in the case it was created in.
 using Microsoft.SqlServer.TransactSql.ScriptDom;
 using Npgsql;
 using System.Text;
@@ -43,6 +44,8 @@ sealed partial class Session
     static string Q(string name) => Translator.Quote(name);
     static string Lit(string s) => "'" + (s ?? "").Replace("'", "''") + "'";
     string DbRole(string role) => _db + "$" + role.ToLowerInvariant();
+    /// <summary>SQL for the name of the database role in pg_roles row <paramref name="r"/>, as it was created.</summary>
+    string RoleName(string r) => $"coalesce(shobj_description({r}.oid, 'pg_authid'), substr({r}.rolname, {_db.Length + 2}))";
 
     // ---- EXEC -----------------------------------------------------------------------------
 
@@ -324,6 +327,7 @@ sealed partial class Session
         if (RoleExists(DbRole(role)) || RunAdmin("SELECT 1 FROM standin.users WHERE name = @n::citext", ("n", role)) != null)
             throw new SqlError(15023, $"User, group, or role '{role}' already exists in the current database.");
         RunAdmin($"CREATE ROLE {Q(DbRole(role))} NOLOGIN");
+        RunAdmin($"COMMENT ON ROLE {Q(DbRole(role))} IS {Lit(role)}");
     }
 
     void DropDbRole(string role)
@@ -423,8 +427,7 @@ sealed partial class Session
     {
         if (role != null && !RoleExists(DbRole(role)) && !FixedDbRoles.Contains(role.ToLowerInvariant()))
             throw new SqlError(15409, $"'{role}' is not a role.");
-        int cut = _db.Length + 2;
-        var rs = Query($@"SELECT substr(r.rolname, {cut})::text, coalesce(u.name::text, CASE WHEN m.rolname LIKE @p THEN substr(m.rolname, {cut}) ELSE m.rolname END)::text, m.oid::int
+        var rs = Query($@"SELECT {RoleName("r")}::text, coalesce(u.name::text, CASE WHEN m.rolname LIKE @p THEN {RoleName("m")} ELSE m.rolname END)::text, m.oid::int
             FROM pg_auth_members am JOIN pg_roles r ON r.oid = am.roleid JOIN pg_roles m ON m.oid = am.member LEFT JOIN standin.users u ON u.login = m.rolname
             WHERE r.rolname LIKE @p AND (@r::text IS NULL OR r.rolname = @r::text)
             UNION ALL SELECT 'db_owner', 'dbo', 10 WHERE @r::text IS NULL OR @r::text = @o
@@ -455,17 +458,16 @@ sealed partial class Session
 
     void HelpUser(string name)
     {
-        int cut = _db.Length + 2;
         if (name != null && RoleExists(DbRole(name)))
         {
-            var roleSet = Query($@"SELECT substr(r.rolname, {cut})::text, r.oid::int, coalesce(u.name::text, m.rolname::text), m.oid::int
+            var roleSet = Query($@"SELECT {RoleName("r")}::text, r.oid::int, coalesce(u.name::text, m.rolname::text), m.oid::int
                 FROM pg_roles r JOIN pg_auth_members am ON am.roleid = r.oid JOIN pg_roles m ON m.oid = am.member LEFT JOIN standin.users u ON u.login = m.rolname
                 WHERE r.rolname = @r ORDER BY 3", new[] { "Role_name", "Role_id", "Users_in_role", "Userid" }, ("r", DbRole(name)));
             WriteResult(roleSet);
             return;
         }
         var rs = Query($@"SELECT * FROM (
-              SELECT u.name::text AS username, coalesce(substr(r.rolname, {cut}), 'public')::text AS rolename, u.login AS loginname, @d::text AS defdb, u.default_schema AS defschema, l.oid::int AS uid, l.oid::int AS sid
+              SELECT u.name::text AS username, coalesce({RoleName("r")}, 'public')::text AS rolename, u.login AS loginname, @d::text AS defdb, u.default_schema AS defschema, l.oid::int AS uid, l.oid::int AS sid
                 FROM standin.users u JOIN pg_roles l ON l.rolname = u.login
                 LEFT JOIN pg_auth_members am ON am.member = l.oid LEFT JOIN pg_roles r ON r.oid = am.roleid AND r.rolname LIKE @p
                 WHERE am.roleid IS NULL OR r.oid IS NOT NULL

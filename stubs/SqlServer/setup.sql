@@ -114,7 +114,7 @@ CREATE OR REPLACE FUNCTION public.object_id(n text, t text DEFAULT NULL) RETURNS
       WHERE s.nspname = 'dbo' AND p.proname = x.name AND (x.type IS NULL OR x.type IN ('FN', 'IF', 'TF'))
     UNION ALL SELECT abs(hashtext(pr.name)) FROM standin.procs pr, x WHERE pr.name = x.name AND (x.type IS NULL OR x.type = 'P')
   ) o LIMIT 1 $$;
--- Catalog views, from PostgreSQL's catalog. A database role R of database D is the role "d$r".
+-- Catalog views, from PostgreSQL's catalog. A database role R of database D is the role "d$r", commented with R as created.
 DROP VIEW IF EXISTS sys.syslogins, sys.sql_logins, sys.server_principals, sys.databases, sys.sysdatabases,
   sys.database_principals, sys.database_role_members, sys.sysusers, sys.tables, sys.objects CASCADE;
 CREATE OR REPLACE VIEW sys.syslogins AS
@@ -134,7 +134,7 @@ CREATE OR REPLACE VIEW sys.database_principals AS
   SELECT u.name AS name, r.oid::int AS principal_id, 'S'::text AS type, 'SQL_USER'::text AS type_desc, u.default_schema AS default_schema_name, r.oid::int AS sid
     FROM standin.users u JOIN pg_roles r ON r.rolname = u.login
   UNION ALL
-  SELECT substr(r.rolname, length(current_database()) + 2)::citext, r.oid::int, 'R', 'DATABASE_ROLE', NULL, r.oid::int
+  SELECT coalesce(shobj_description(r.oid, 'pg_authid'), substr(r.rolname, length(current_database()) + 2))::citext, r.oid::int, 'R', 'DATABASE_ROLE', NULL, r.oid::int
     FROM pg_roles r WHERE r.rolname LIKE current_database() || '$%';
 CREATE OR REPLACE VIEW sys.database_role_members AS
   SELECT m.roleid::int AS role_principal_id, m.member::int AS member_principal_id
