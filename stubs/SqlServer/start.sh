@@ -42,15 +42,9 @@ if ! as_pg "$PGBIN/pg_ctl" -D "$PGDATA" status >/dev/null 2>&1; then
     -o "-p $PGPORT -k $PGSOCK -c listen_addresses=127.0.0.1 -c password_encryption=scram-sha-256" start >/dev/null
 fi
 PSQL=("$PGBIN/psql" -h "$PGSOCK" -p "$PGPORT" -U "$DBA" -v ON_ERROR_STOP=1 -q -X)
-ROLES="$(sed -n 's/.*CREATE ROLE \[\([^]]*\)\].*/\1/p' "$REPO"/db/*.sql | tr '\n' ' ')"
 # setup.sql goes into template1 (so new databases get it) and again into the existing databases.
 for db in template1 $(as_pg "${PSQL[@]}" -d postgres -tAc "SELECT datname FROM pg_database WHERE datname NOT IN ('template0', 'template1', 'postgres')"); do
   as_pg "${PSQL[@]}" -d "$db" -1 -f "$HERE/setup.sql" >/dev/null 2>"$RUN/pg/setup.log" || { cat "$RUN/pg/setup.log" >&2; exit 1; }
-  # Roles that db/ created before the stand-in kept the created case (in the role's comment) get it here.
-  as_pg "${PSQL[@]}" -d "$db" -v roles="$ROLES" >/dev/null <<'SQL'
-SELECT format('COMMENT ON ROLE %I IS %L', r.rolname, n) FROM unnest(string_to_array(:'roles', ' ')) n
-  JOIN pg_roles r ON r.rolname = current_database() || '$' || lower(n) WHERE shobj_description(r.oid, 'pg_authid') IS NULL \gexec
-SQL
 done
 # master is the database a login lands in without Initial Catalog.
 if [ "$(as_pg "${PSQL[@]}" -d postgres -tAc "SELECT count(*) FROM pg_database WHERE datname = 'master'")" = 0 ]; then
