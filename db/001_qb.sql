@@ -1886,6 +1886,10 @@ IF NOT EXISTS (SELECT * FROM YleSettings WHERE TCMSection = N'All_Programs' AND 
     INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES (N'All_Programs', N'EmployerExpenseCostHeaderText', N'Sos.kulut', NULL)
 IF NOT EXISTS (SELECT * FROM YleSettings WHERE TCMSection = N'All_Programs' AND TCMKey = N'DBMasterUser')
     INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES (N'All_Programs', N'DBMasterUser', N'GalteDor', NULL)
+-- No master user password saved yet: an empty one in the form the admin site stores it (029 ciSettings, clsSBCrypt),
+-- so that a sysadmin's first login is sent to the master account page, where the password is saved.
+IF NOT EXISTS (SELECT * FROM YleSettings WHERE TCMSection = N'All_Programs' AND TCMKey = N'DBMasterUserAccess')
+    INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES (N'All_Programs', N'DBMasterUserAccess', N'32260980960570590480080980280760590280960380580590280960480380560770060', NULL)
 IF NOT EXISTS (SELECT * FROM YleSettings WHERE TCMSection = N'TCM Production' AND TCMKey = N'ChangeTitleComponents')
     INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES (N'TCM Production', N'ChangeTitleComponents', NULL, 0)
 IF NOT EXISTS (SELECT * FROM YleSettings WHERE TCMSection = N'TCM Production' AND TCMKey = N'PublishToCCWithAddRights')

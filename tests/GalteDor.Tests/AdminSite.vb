@@ -62,7 +62,7 @@ Public Class AdminSite
 
     ''' <summary>
     ''' The admin account the site checks a login with (ctfTCMSettings): the DB master user, a sysadmin login whose
-    ''' password the settings hold encrypted. Other tests clear the settings, so it is set again where missing.
+    ''' password the settings hold encrypted. A new database holds an empty one, so it is set.
     ''' </summary>
     Private Shared Sub EnsureMasterUser()
         Using connection = AdminSession.OpenConnection()
@@ -71,11 +71,9 @@ Public Class AdminSite
                 AdminSession.Execute(connection, "EXEC sp_addlogin '" & user & "', '" & AdminSession.SaPassword & "'")
                 AdminSession.Execute(connection, "EXEC sp_addsrvrolemember '" & user & "', 'sysadmin'")
             End If
-            If AdminSession.Scalar(connection, "SELECT StringValue FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'") Is Nothing Then
-                Dim saved = GalteDor.Admin.ciSettings.SetDBMasterUserPW(AdminSession.SaPassword, connection)
-                Assert.False(saved.HasError, saved.SBErr.ErrorText)
-                _MasterUserSet = True
-            End If
+            Dim saved = GalteDor.Admin.ciSettings.SetDBMasterUserPW(AdminSession.SaPassword, connection)
+            Assert.False(saved.HasError, saved.SBErr.ErrorText)
+            _MasterUserSet = True
         End Using
     End Sub
 

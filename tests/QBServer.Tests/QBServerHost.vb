@@ -68,10 +68,9 @@ Public Class QBServerHost
             If CInt(Execute("SELECT COUNT(*) FROM sys.syslogins WHERE name = @p0 AND sysadmin = 1", MasterUser)) = 0 Then
                 Execute("EXEC sp_addsrvrolemember @p0, 'sysadmin'", MasterUser)
             End If
-            If Execute("SELECT StringValue FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'") Is Nothing Then
-                Execute("INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES ('All_Programs', 'DBMasterUserAccess', @p0, NULL)",
-                        New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt(SaPassword, "<MASTER_USER_CRYPT_KEY>"))
-            End If
+            Execute("DELETE FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'")
+            Execute("INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES ('All_Programs', 'DBMasterUserAccess', @p0, NULL)",
+                    New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt(SaPassword, "<MASTER_USER_CRYPT_KEY>"))
             EnsureLogin(Login, "db_TCMBrowser")
             EnsureLogin(SBDBLogin)
             _Started = True

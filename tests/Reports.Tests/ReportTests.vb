@@ -50,10 +50,9 @@ Public Class ReportTests
         If CInt(Scalar("SELECT COUNT(*) FROM sys.syslogins WHERE name = 'GalteDor' AND sysadmin = 1")) = 0 Then
             Scalar("EXEC sp_addsrvrolemember 'GalteDor', 'sysadmin'")
         End If
-        If Scalar("SELECT StringValue FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'") Is Nothing Then
-            Scalar("INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES ('All_Programs', 'DBMasterUserAccess', @p0, NULL)",
-                   New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt("StandIn#Dev1", "<MASTER_USER_CRYPT_KEY>"))
-        End If
+        Scalar("DELETE FROM YleSettings WHERE TCMSection = 'All_Programs' AND TCMKey = 'DBMasterUserAccess'")
+        Scalar("INSERT INTO YleSettings (TCMSection, TCMKey, StringValue, NumberValue) VALUES ('All_Programs', 'DBMasterUserAccess', @p0, NULL)",
+               New Selranix.QuantityBrowser.Server.Bus.Common.TCMDBCrypt().Crypt("StandIn#Dev1", "<MASTER_USER_CRYPT_KEY>"))
         _MasterUserReady = True
     End Sub
 
