@@ -160,12 +160,13 @@ Partial Public Class BudgetQuery
                                                       .Scale = l.Scale, .Unit = l.Unit, .OrderNo = l.OrderNo}).ToList
     End Function
 
-    ''' <summary>The name, unit and scale of a location change; its code stays, as the quantity rows refer to it.</summary>
+    ''' <summary>The name, unit, scale and order of a location change; its code stays, as the quantity rows refer to it.</summary>
     Public Sub UpdateProjectLocation(ByVal voLocation As ProjectLocationBasic)
         Dim loLocation = _ObjectContext.ProjectLocations.Single(Function(l) l.ProjectLocationID = voLocation.ProjectLocationID)
         loLocation.Name = voLocation.Name
         loLocation.Unit = NZ(voLocation.Unit)
         loLocation.Scale = voLocation.Scale
+        loLocation.OrderNo = voLocation.OrderNo
         _ObjectContext.SaveChanges()
     End Sub
 

@@ -85,9 +85,11 @@ Public Class ServerJobTests
 
         Dim location = QBClientHost.Done(context.Load(context.GetProjectLocationsQuery(projectID), AddressOf QBClientHost.Handled, Nothing)).Entities.Single()
         location.Scale = 2
+        location.OrderNo = 3
         QBClientHost.Done(context.SubmitChanges(AddressOf QBClientHost.Handled, Nothing))
 
         Assert.Equal(2, CInt(QBServerHost.Execute("SELECT Scale FROM Sijainti WHERE ID = @p0", locationID)))
+        Assert.Equal(3, CInt(QBServerHost.Execute("SELECT JarjestysNro FROM Sijainti WHERE ID = @p0", locationID)))
     End Sub
 
     <Fact>
