@@ -35,8 +35,12 @@ Friend Module AdminSession
         End Using
     End Function
 
-    Friend Function Scalar(connection As SqlConnection, sql As String) As Object
+    ''' <summary>Runs sql with the values as its parameters @p0, @p1, ...; returns the first value read.</summary>
+    Friend Function Scalar(connection As SqlConnection, sql As String, ParamArray values() As Object) As Object
         Using command As New SqlCommand(sql, connection)
+            For i = 0 To values.Length - 1
+                command.Parameters.AddWithValue("@p" & i, values(i))
+            Next
             Dim value = command.ExecuteScalar()
             Return If(value Is DBNull.Value, Nothing, value)
         End Using

@@ -87,16 +87,33 @@ Public Class AdminSite
     End Sub
 
     Public Sub [Get](path As String)
-        Send(New Uri(New Uri(BaseUrl), path), Nothing)
+        Send(New Uri(New Uri(BaseUrl), path), Nothing, Nothing)
     End Sub
 
     ''' <summary>Posts the last page back to its address with the fields it rendered, changed by fields.</summary>
     Public Sub Post(fields As IDictionary(Of String, String))
-        Dim form = FormFields(Page)
-        For Each f In fields
-            form(f.Key) = f.Value
+        Dim form = FormFields(Page, fields)
+        Send(Url, System.Text.Encoding.UTF8.GetBytes(String.Join("&", form.Select(Function(kv) HttpUtility.UrlEncode(kv.Key) & "=" & HttpUtility.UrlEncode(kv.Value)))),
+             "application/x-www-form-urlencoded")
+    End Sub
+
+    ''' <summary>Posts the last page back with the fields it rendered, changed by fields, and a file in its file field.</summary>
+    Public Sub PostFile(fileField As String, path As String, fields As IDictionary(Of String, String))
+        Dim boundary = "----" & Guid.NewGuid().ToString("N")
+        Dim body As New IO.MemoryStream
+        Dim write = Sub(text As String)
+                        Dim bytes = System.Text.Encoding.UTF8.GetBytes(text)
+                        body.Write(bytes, 0, bytes.Length)
+                    End Sub
+        For Each f In FormFields(Page, fields)
+            write("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
         Next
-        Send(Url, String.Join("&", form.Select(Function(kv) HttpUtility.UrlEncode(kv.Key) & "=" & HttpUtility.UrlEncode(kv.Value))))
+        write("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & fileField & """; filename=""" & IO.Path.GetFileName(path) & """" & vbCrLf &
+              "Content-Type: application/octet-stream" & vbCrLf & vbCrLf)
+        Dim content = IO.File.ReadAllBytes(path)
+        body.Write(content, 0, content.Length)
+        write(vbCrLf & "--" & boundary & "--" & vbCrLf)
+        Send(Url, body.ToArray(), "multipart/form-data; boundary=" & boundary)
     End Sub
 
     ''' <summary>A postback raised by a link or an auto-postback control (__doPostBack).</summary>
@@ -115,16 +132,15 @@ Public Class AdminSite
         Post(New Dictionary(Of String, String) From {{name & ".x", "3"}, {name & ".y", "3"}})
     End Sub
 
-    Private Sub Send(address As Uri, body As String)
+    Private Sub Send(address As Uri, body As Byte(), contentType As String)
         Dim request = CType(WebRequest.Create(address), HttpWebRequest)
         request.CookieContainer = _Cookies
         request.Timeout = 600000
         If body IsNot Nothing Then
             request.Method = "POST"
-            request.ContentType = "application/x-www-form-urlencoded"
-            Dim bytes = System.Text.Encoding.UTF8.GetBytes(body)
+            request.ContentType = contentType
             Using s = request.GetRequestStream()
-                s.Write(bytes, 0, bytes.Length)
+                s.Write(body, 0, body.Length)
             End Using
         End If
         Using response = CType(request.GetResponse(), HttpWebResponse), reader As New IO.StreamReader(response.GetResponseStream())
@@ -162,8 +178,8 @@ Public Class AdminSite
         Return Regex.Matches(Page, "name=""([^""]*)""").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).First(Function(n) n.EndsWith(suffix))
     End Function
 
-    ''' <summary>The fields a browser sends with the form: inputs, checked boxes, the selected options.</summary>
-    Private Shared Function FormFields(page As String) As Dictionary(Of String, String)
+    ''' <summary>The fields a browser sends with the form (inputs, checked boxes, the selected options), changed by changes.</summary>
+    Private Shared Function FormFields(page As String, changes As IDictionary(Of String, String)) As Dictionary(Of String, String)
         Dim form As New Dictionary(Of String, String)
         For Each tag As Match In Regex.Matches(page, "<input[^>]*>")
             Dim name = Attribute(tag.Value, "name")
@@ -180,6 +196,9 @@ Public Class AdminSite
             Dim chosen = options.FirstOrDefault(Function(o) o.Contains("selected"))
             If chosen Is Nothing Then chosen = options.FirstOrDefault()
             If chosen IsNot Nothing Then form(HttpUtility.HtmlDecode(sel.Groups(1).Value)) = If(Attribute(" " & chosen, "value"), "")
+        Next
+        For Each c In changes
+            form(c.Key) = c.Value
         Next
         Return form
     End Function

@@ -16,32 +16,21 @@ Public Class SiteSessionAndGridJobTests
         AdminSite.RemoveMasterUserSetting()
     End Sub
 
-    ''' <summary>Runs sql with the values as its parameters @p0, @p1, ...; returns the first value read.</summary>
-    Private Shared Function Sql(connection As SqlConnection, text As String, ParamArray values() As Object) As Object
-        Using command As New SqlCommand(text, connection)
-            For i = 0 To values.Length - 1
-                command.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            Dim value = command.ExecuteScalar()
-            Return If(value Is DBNull.Value, Nothing, value)
-        End Using
-    End Function
-
     ''' <summary>Adds a classification system with the given sections (code, description, calculated with percent).</summary>
     Private Shared Sub AddClassification(connection As SqlConnection, id As String, ParamArray sections() As Object)
-        Sql(connection, "INSERT INTO YleNimikkeisto (ID, MuutosvarausHuomioidaanTarkkailussa, MuutosvarausLaskunSummiin, PerustaUudetLitterat, " &
+        AdminSession.Scalar(connection, "INSERT INTO YleNimikkeisto (ID, MuutosvarausHuomioidaanTarkkailussa, MuutosvarausLaskunSummiin, PerustaUudetLitterat, " &
             "LitteraJarjestelmaNumero, SosiaaliKulunNayttoKL, SosiaaliKuluLitteraTunnus, KeskiTuntiAnsio, Tyyppi, KayttoLiittymaAsetus) " &
             "VALUES (@p0, 0, 0, 0, '', '', '', 0, 0, 0)", id)
         For i = 0 To sections.Length - 1 Step 3
-            Sql(connection, "INSERT INTO YleNimikkeistoRyhma (ID, YleNimikkeisto_ID, Tunnus, Selite, CalculateWithPercent) " &
+            AdminSession.Scalar(connection, "INSERT INTO YleNimikkeistoRyhma (ID, YleNimikkeisto_ID, Tunnus, Selite, CalculateWithPercent) " &
                 "SELECT ISNULL(MAX(ID), 0) + 1, @p0, @p1, @p2, @p3 FROM YleNimikkeistoRyhma", id, sections(i), sections(i + 1), sections(i + 2))
         Next
     End Sub
 
     Private Shared Sub RemoveClassification(connection As SqlConnection, id As String)
-        Sql(connection, "DELETE FROM YleNimikkeistoRyhmaCalculationRule WHERE YleNimikkeistoRyhma_ID IN (SELECT ID FROM YleNimikkeistoRyhma WHERE YleNimikkeisto_ID = @p0)", id)
-        Sql(connection, "DELETE FROM YleNimikkeistoRyhma WHERE YleNimikkeisto_ID = @p0", id)
-        Sql(connection, "DELETE FROM YleNimikkeisto WHERE ID = @p0", id)
+        AdminSession.Scalar(connection, "DELETE FROM YleNimikkeistoRyhmaCalculationRule WHERE YleNimikkeistoRyhma_ID IN (SELECT ID FROM YleNimikkeistoRyhma WHERE YleNimikkeisto_ID = @p0)", id)
+        AdminSession.Scalar(connection, "DELETE FROM YleNimikkeistoRyhma WHERE YleNimikkeisto_ID = @p0", id)
+        AdminSession.Scalar(connection, "DELETE FROM YleNimikkeisto WHERE ID = @p0", id)
     End Sub
 
     <Fact>
@@ -62,7 +51,7 @@ Public Class SiteSessionAndGridJobTests
             Try
                 AddClassification(connection, library, "1", "Section one", 0, "2", "Section two", 0)
                 For Each project In projects
-                    Sql(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta, YleNimikkeisto_ID) VALUES (@p0, '1', 'Site test', -1, @p1)", project, library)
+                    AdminSession.Scalar(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta, YleNimikkeisto_ID) VALUES (@p0, '1', 'Site test', -1, @p1)", project, library)
                 Next
                 Dim site = AdminSite.LogIn(Password)
                 site.Get("frmMain.aspx?FORM=23&CODE=1")
@@ -73,12 +62,12 @@ Public Class SiteSessionAndGridJobTests
                 ' The first and the last are ticked: they get the library's sections, the middle one none.
                 site.Post(SiteJobTests.Fields(page & "dgProjects$ctl01$chkValitse", "on", page & "dgProjects$ctl03$chkValitse", "on", page & "cmdUpdate", "Update"))
                 Assert.Contains("Report headers updated.", site.Text)
-                Dim sections = projects.Select(Function(p) CInt(Sql(connection, "SELECT COUNT(*) FROM NimikkeistoRyhma WHERE Projekti_ID = (SELECT ID FROM Projekti WHERE Projektitunnus = @p0)", p)))
+                Dim sections = projects.Select(Function(p) CInt(AdminSession.Scalar(connection, "SELECT COUNT(*) FROM NimikkeistoRyhma WHERE Projekti_ID = (SELECT ID FROM Projekti WHERE Projektitunnus = @p0)", p)))
                 Assert.Equal({2, 0, 2}, sections.ToArray())
             Finally
                 For Each project In projects
-                    Sql(connection, "DELETE FROM NimikkeistoRyhma WHERE Projekti_ID IN (SELECT ID FROM Projekti WHERE Projektitunnus = @p0)", project)
-                    Sql(connection, "DELETE FROM Projekti WHERE Projektitunnus = @p0", project)
+                    AdminSession.Scalar(connection, "DELETE FROM NimikkeistoRyhma WHERE Projekti_ID IN (SELECT ID FROM Projekti WHERE Projektitunnus = @p0)", project)
+                    AdminSession.Scalar(connection, "DELETE FROM Projekti WHERE Projektitunnus = @p0", project)
                 Next
                 RemoveClassification(connection, library)
             End Try
@@ -100,7 +89,7 @@ Public Class SiteSessionAndGridJobTests
                 site.Post(SiteJobTests.Fields("prlSelECE$uwtBatch$0", "on", "prlSelECE$uwtBatch$1", "on", "prlSelECE$cmdSave", "Save"))
                 Assert.Contains("FORM=47", site.Url.Query)
                 Assert.Contains("9 Percent 2, 3 Set Rule", site.Text)
-                Assert.Equal(2, CInt(Sql(connection, "SELECT COUNT(*) FROM YleNimikkeistoRyhmaCalculationRule WHERE YleNimikkeistoRyhma_ID = (SELECT ID FROM YleNimikkeistoRyhma WHERE YleNimikkeisto_ID = @p0 AND Tunnus = '9')", library)))
+                Assert.Equal(2, CInt(AdminSession.Scalar(connection, "SELECT COUNT(*) FROM YleNimikkeistoRyhmaCalculationRule WHERE YleNimikkeistoRyhma_ID = (SELECT ID FROM YleNimikkeistoRyhma WHERE YleNimikkeisto_ID = @p0 AND Tunnus = '9')", library)))
             Finally
                 RemoveClassification(connection, library)
             End Try
@@ -148,7 +137,7 @@ Public Class SiteSessionAndGridJobTests
             SiteJobTests.AddLetter(site, 1, library, code)
         Next
         Using connection = AdminSession.OpenConnection()
-            Sql(connection, "UPDATE YleLitterarivi SET Kapasiteetti = 5 WHERE Tunnus = @p0", codes(1))
+            AdminSession.Scalar(connection, "UPDATE YleLitterarivi SET Kapasiteetti = 5 WHERE Tunnus = @p0", codes(1))
             site.Get("frmMain.aspx?FORM=65&CODE=1")
             site.PostBack("prlWGr$ddlLibrary", SiteJobTests.Fields("prlWGr$ddlLibrary", site.OptionValue(library)))
             site.ClickImage("prlWGr$dgMain$" & Regex.Match(site.Page.Substring(site.Page.IndexOf(">" & codes(1) & "<")), "dgMain\$(ctl\d+)\$imbEdit").Groups(1).Value & "$imbEdit")
@@ -157,7 +146,7 @@ Public Class SiteSessionAndGridJobTests
             site.Post(SiteJobTests.Fields("prlEditWGr$wneCapacity", "8", "prlEditWGr$cmdSave", "Save"))
             Assert.Contains("FORM=65", site.Url.Query)
             Assert.Contains(codes(1) & " Letter " & codes(1) & " h 8", site.Text)
-            Assert.Equal({0.0, 8.0}, codes.Select(Function(c) CDbl(Sql(connection, "SELECT Kapasiteetti FROM YleLitterarivi WHERE Tunnus = @p0", c))).ToArray())
+            Assert.Equal({0.0, 8.0}, codes.Select(Function(c) CDbl(AdminSession.Scalar(connection, "SELECT Kapasiteetti FROM YleLitterarivi WHERE Tunnus = @p0", c))).ToArray())
         End Using
     End Sub
 
@@ -166,7 +155,7 @@ Public Class SiteSessionAndGridJobTests
         SiteJobTests.AddLibrary()
         Dim project = AdminSession.UniqueCode("GDQ")
         Using connection = AdminSession.OpenConnection()
-            Sql(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta) VALUES (@p0, '1', 'Site test', -1)", project)
+            AdminSession.Scalar(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta) VALUES (@p0, '1', 'Site test', -1)", project)
             Try
                 Dim site = AdminSite.LogIn(Password, "?AppMode=1")
                 site.Get("frmMain.aspx?FORM=52&CODE=1&AppMode=1")
@@ -174,10 +163,10 @@ Public Class SiteSessionAndGridJobTests
                 site.PostBack("prlQMUP$lbEditProperties")
                 site.Post(SiteJobTests.Fields("prlQMUPP$txtName", "Renamed by site", "prlQMUPP$ddlClassificationSystem", SiteJobTests.Library, "prlQMUPP$cmdSave", "Save"))
                 Assert.Contains("FORM=53", site.Url.Query)
-                Assert.Equal("Renamed by site", Sql(connection, "SELECT Nimi FROM Projekti WHERE Projektitunnus = @p0", project))
-                Assert.Null(Sql(connection, "SELECT PerustamisPaiva FROM Projekti WHERE Projektitunnus = @p0", project))
+                Assert.Equal("Renamed by site", AdminSession.Scalar(connection, "SELECT Nimi FROM Projekti WHERE Projektitunnus = @p0", project))
+                Assert.Null(AdminSession.Scalar(connection, "SELECT PerustamisPaiva FROM Projekti WHERE Projektitunnus = @p0", project))
             Finally
-                Sql(connection, "DELETE FROM Projekti WHERE Projektitunnus = @p0", project)
+                AdminSession.Scalar(connection, "DELETE FROM Projekti WHERE Projektitunnus = @p0", project)
             End Try
         End Using
     End Sub

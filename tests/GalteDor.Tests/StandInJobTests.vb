@@ -1,4 +1,3 @@
-Imports System.Net
 Imports System.Text.RegularExpressions
 Imports GalteDor.Admin
 Imports talnotec.db.User
@@ -93,44 +92,6 @@ Public Class StandInJobTests
             Finally
                 AdminSession.Execute(connection, "DELETE FROM YleNimikkeisto WHERE ID = '" & library & "'")
             End Try
-        End Using
-    End Sub
-
-End Class
-
-Partial Public Class AdminSite
-
-    ''' <summary>Posts the last page back with the fields it rendered, changed by fields, and a file in its file field.</summary>
-    Public Sub PostFile(fileField As String, path As String, fields As IDictionary(Of String, String))
-        Dim form = FormFields(Page)
-        For Each f In fields
-            form(f.Key) = f.Value
-        Next
-        Dim boundary = "----" & Guid.NewGuid().ToString("N")
-        Dim body As New IO.MemoryStream
-        Dim write = Sub(text As String)
-                        Dim bytes = System.Text.Encoding.UTF8.GetBytes(text)
-                        body.Write(bytes, 0, bytes.Length)
-                    End Sub
-        For Each f In form
-            write("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & f.Key & """" & vbCrLf & vbCrLf & f.Value & vbCrLf)
-        Next
-        write("--" & boundary & vbCrLf & "Content-Disposition: form-data; name=""" & fileField & """; filename=""" & IO.Path.GetFileName(path) & """" & vbCrLf &
-              "Content-Type: application/octet-stream" & vbCrLf & vbCrLf)
-        Dim content = IO.File.ReadAllBytes(path)
-        body.Write(content, 0, content.Length)
-        write(vbCrLf & "--" & boundary & "--" & vbCrLf)
-
-        Dim request = CType(WebRequest.Create(Url), HttpWebRequest)
-        request.CookieContainer = _Cookies
-        request.Method = "POST"
-        request.ContentType = "multipart/form-data; boundary=" & boundary
-        Using s = request.GetRequestStream()
-            body.WriteTo(s)
-        End Using
-        Using response = CType(request.GetResponse(), HttpWebResponse), reader As New IO.StreamReader(response.GetResponseStream())
-            Url = response.ResponseUri
-            Page = reader.ReadToEnd()
         End Using
     End Sub
 
