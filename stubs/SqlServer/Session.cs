@@ -791,17 +791,16 @@ sealed partial class Session
                 if (sp != null) _tx.Release(sp);
                 return rs;
             }
-            catch (PostgresException e) when (!retry && untypedNulls.Count > 0 && e.SqlState is "42P18" or "42P08")
+            catch (Exception e) when (e is PostgresException or InvalidCastException)
             {
                 if (sp != null) try { _tx.Rollback(sp); } catch { }
-                foreach (var p in untypedNulls) p.NpgsqlDbType = NpgsqlDbType.Text;
+                if (e is PostgresException { SqlState: "42P18" or "42P08" } && !retry && untypedNulls.Count > 0)
+                {
+                    foreach (var p in untypedNulls) p.NpgsqlDbType = NpgsqlDbType.Text;
+                    continue;
+                }
+                throw e is PostgresException pe ? MapError(pe) : new SqlError(245, e.Message);
             }
-            catch (PostgresException e)
-            {
-                if (sp != null) try { _tx.Rollback(sp); } catch { }
-                throw MapError(e);
-            }
-            catch (InvalidCastException e) { if (sp != null) try { _tx.Rollback(sp); } catch { } throw new SqlError(245, e.Message); }
         }
     }
 
