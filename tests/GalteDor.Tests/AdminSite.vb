@@ -19,6 +19,8 @@ Public Class AdminSite
     Public Property Url As Uri
     ''' <summary>The HTML of the last page.</summary>
     Public Property Page As String = ""
+    ''' <summary>The last answer's Content-Disposition header (a download names its file there).</summary>
+    Public Property Disposition As String
 
     Public Shared ReadOnly Property BaseUrl As String
         Get
@@ -145,6 +147,7 @@ Public Class AdminSite
         End If
         Using response = CType(request.GetResponse(), HttpWebResponse), reader As New IO.StreamReader(response.GetResponseStream())
             Url = response.ResponseUri
+            Disposition = response.Headers("Content-Disposition")
             Page = reader.ReadToEnd()
         End Using
     End Sub

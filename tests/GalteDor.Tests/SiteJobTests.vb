@@ -216,6 +216,43 @@ Public Class SiteJobTests
     End Sub
 
     <Fact>
+    Public Sub DeletingABuildingTypeKeepsItsGroup()
+        Dim groups = {AdminSession.UniqueCode("GDBG"), AdminSession.UniqueCode("GDBG")}
+        Using connection = AdminSession.OpenConnection()
+            Try
+                For Each group In groups
+                    AdminSession.Scalar(connection, "INSERT INTO YleRakennustyyppi (ID, Tunnus, Otsikko, AlaTunnus) VALUES (@p0, @p0, -1, '')", group)
+                    For Each type In {"1", "2"}
+                        AdminSession.Scalar(connection, "INSERT INTO YleRakennustyyppi (ID, Tunnus, Otsikko, AlaTunnus) VALUES (@p0, @p1, 0, @p2)", group & "-" & type, group, type)
+                    Next
+                Next
+                Dim site = AdminSite.LogIn(Password)
+                site.Get("frmMain.aspx?FORM=27&CODE=1")
+                Dim click = Sub(id As String) site.PostBack(Regex.Match(site.Page, "__doPostBack\(&#39;([^&]*)&#39;[^>]*>" & id & "\s*<").Groups(1).Value)
+                ' In each group, opened by its header where closed, the second type is deleted.
+                For Each group In groups
+                    If Not site.Text.Contains(group & "-2") Then click(group)
+                    click(group & "-2")
+                    site.PostBack("prlBuildingTypesPage$cmdDelete")
+                Next
+                ' The tree still lists both headers, and each header and its first type keep the group's code.
+                Assert.Contains("FORM=27", site.Url.Query)
+                For Each group In groups
+                    Assert.Contains(group, site.Text)
+                    Assert.Equal(2, CInt(AdminSession.Scalar(connection, "SELECT COUNT(*) FROM YleRakennustyyppi WHERE Tunnus = @p0", group)))
+                Next
+                ' A deleted header blanks its own types' group code; the other group keeps its own.
+                click(groups(1))
+                site.PostBack("prlBuildingTypesPage$cmdDelete")
+                Assert.Equal("", AdminSession.Scalar(connection, "SELECT Tunnus FROM YleRakennustyyppi WHERE ID = @p0", groups(1) & "-1"))
+                Assert.Equal(groups(0), AdminSession.Scalar(connection, "SELECT Tunnus FROM YleRakennustyyppi WHERE ID = @p0", groups(0) & "-1"))
+            Finally
+                AdminSession.Scalar(connection, "DELETE FROM YleRakennustyyppi WHERE ID LIKE @p0 OR ID LIKE @p1", groups(0) & "%", groups(1) & "%")
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LibraryTypeGetsASection()
         Dim site = AdminSite.LogIn(Password)
         Dim libraryType = AdminSession.UniqueCode("GDLT")
@@ -500,9 +537,10 @@ Public Class SiteJobTests
                          "prlSelectBackUpFilePage$cmdNext", "Next"))
         Assert.Contains("FORM=31", site.Url.Query)
         site.Post(Fields("prlMaintenanceBackUpPage$cmdBackUp", "Backup"))
-        ' Done: the button goes, the selections stay (a failure hides both).
-        Assert.DoesNotContain("prlMaintenanceBackUpPage$cmdBackUp", site.Page)
-        Assert.Contains("prlMaintenanceBackUpPage_tblTiedot", site.Page)
+        ' Done: the answer is the file, not the page (a failure shows the page again).
+        Assert.StartsWith("attachment; filename=", site.Disposition)
+        Assert.EndsWith(".VKY", site.Disposition)
+        Assert.DoesNotContain("__VIEWSTATE", site.Page)
     End Sub
 
 End Class

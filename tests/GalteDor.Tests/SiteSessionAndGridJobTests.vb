@@ -120,6 +120,21 @@ Public Class SiteSessionAndGridJobTests
                 site.Post(SiteJobTests.Fields(ticked(0), "on", ticked(1), "on", "prlSelectMaintenanceInformationPage$cmdSave", "Save"))
                 Assert.Contains("FORM=31", site.Url.Query)
                 Assert.Equal(String.Join(", ", chosen), SiteJobTests.FieldValue(site, "prlMaintenanceBackUpPage$txtNimikkeistot"))
+
+                ' The backup downloads; its file, uploaded on Restore, brings the two back.
+                site.Post(SiteJobTests.Fields("prlMaintenanceBackUpPage$cmdBackUp", "Backup"))
+                Assert.StartsWith("attachment", site.Disposition)
+                Dim file = IO.Path.GetTempFileName()
+                IO.File.WriteAllText(file, site.Page)
+                For Each id In chosen
+                    RemoveClassification(connection, id)
+                Next
+                site.Get("frmMain.aspx?FORM=33&CODE=1&BACKUP=False")
+                site.PostFile("prlSelectBackUpFilePage$inputFile", file, SiteJobTests.Fields("prlSelectBackUpFilePage$txtPassword", "Pw1", "prlSelectBackUpFilePage$cmdNext", "Next"))
+                Assert.Equal(String.Join(", ", chosen), SiteJobTests.FieldValue(site, "prlMaintenanceBackUpPage$txtNimikkeistot"))
+                site.Post(SiteJobTests.Fields("prlMaintenanceBackUpPage$cmdBackUp", "Restore"))
+                Assert.Equal(2, CInt(AdminSession.Scalar(connection, "SELECT COUNT(*) FROM YleNimikkeisto WHERE ID IN (@p0, @p1)", chosen(0), chosen(1))))
+                IO.File.Delete(file)
             Finally
                 For Each id In {library & "A", library & "B", library & "C"}
                     RemoveClassification(connection, id)

@@ -551,12 +551,13 @@ ByVal vOldID As String) As Boolean
 
         'Selvitet‰‰n tunnus
 
-        vSQL = "SELECT Tunnus FROM YleRakennusTyyppi WHERE ID = " & _
+        vSQL = "SELECT Tunnus, Otsikko FROM YleRakennusTyyppi WHERE ID = " & _
                 SBWebYle.YLEFormatSQLS(vID, True)
 
-        ' The Tunnus is read before the delete, because once the row is deleted its value can no
-        ' longer be read.
+        ' The Tunnus and Otsikko are read before the delete, because once the row is deleted their
+        ' values can no longer be read.
         Dim vTunnus As String = SBWebYle.YLEFormatS(proApp.DB.ReadOneValueFromSQLQuery(vSQL, "Tunnus"))
+        Dim vOtsikko As String = SBWebYle.YLEFormatS(proApp.DB.ReadOneValueFromSQLQuery(vSQL, "Otsikko"))
 
 
         vSQL = "DELETE FROM YleRakennustyyppi WHERE ID = " & SBWebYle.YLEFormatSQLS(vID, True)
@@ -564,11 +565,12 @@ ByVal vOldID As String) As Boolean
         If proApp.DB.SQLExecute(vSQL.ToString) <> -1 Then
             DeleteYleRakennustyyppi = True
 
-            ' Runs only when the deleted type had a non-blank Tunnus. All remaining rows with that
-            ' Tunnus get an empty string, not Null; UpdateYleRakennustyyppi stores Null for a
-            ' blank Tunnus. If this step fails, the type is already deleted and the function
-            ' returns False.
-            If Len(Trim(vTunnus)) Then
+            ' Runs only when the deleted row was a group header (Otsikko = -1) with a non-blank
+            ' Tunnus: its group's remaining types get an empty string, not Null;
+            ' UpdateYleRakennustyyppi stores Null for a blank Tunnus. Deleting a type leaves its
+            ' header and siblings as they are. If this step fails, the row is already deleted and
+            ' the function returns False.
+            If Len(Trim(vTunnus)) AndAlso vOtsikko = "-1" Then
                 'Uudelleen numerointi yleissuunnitelmalle
 
                 vSQL = "UPDATE YleRakennusTyyppi SET Tunnus = '' " & _

@@ -120,6 +120,8 @@ Partial Public Class ctfMaintenanceBackUp
             If Not lOK Then proApp.ERR.AsetaVirhe(-999997, priParametrisivu.TiedostoNimi)
         End If
         priParametrisivu.AsetaViewStateen(Me.ViewState)
+        ' The written file goes to the browser, as Restore takes a backup only as an upload.
+        If Not proApp.ERR.HasError Then clsFile.LataaTiedostoKayttajalle(Me, priParametrisivu.TiedostoNimi)
     End Sub
 
     ''' <summary>Reads the transfer file, decrypting it with the password when one was given. Nothing when it is no transfer file.</summary>
