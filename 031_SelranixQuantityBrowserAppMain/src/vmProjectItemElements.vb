@@ -15,7 +15,10 @@ Public Class vmProjectItemElements
     End Sub
 
     Protected Overrides Sub NavigateToDetailsView(voItem As Object)
-
+        ' Only a detailed row carries the element's ID; a basic row opens no page.
+        If TypeOf voItem Is BuildingElementDetailed Then
+            Navigator.OnShowElement(prProjectID, CType(voItem, BuildingElementDetailed).BuildingElementID)
+        End If
     End Sub
 
     Public Overrides Sub InitializeWithParams(voParams As System.Collections.Generic.IDictionary(Of String, String), voSessionCache As SessionCache)

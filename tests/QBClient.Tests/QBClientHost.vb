@@ -49,6 +49,16 @@ Public Class QBClientHost
         Return bus
     End Function
 
+    ''' <summary>A page's view model on the bus as its constructor makes it, but for the header texts, which notify through
+    ''' WPF's Application (not under Mono); the page checks its address's parameters as InitializeWithParams does.</summary>
+    Public Shared Function OpenPage(Of T)(bus As QBAppBus(Of QBNavigator), parameters As IDictionary(Of String, String)) As T
+        Dim flags = BindingFlags.NonPublic Or BindingFlags.Instance
+        Dim page = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(T)), T)
+        GetType(vmBase).GetField("_BApp", flags).SetValue(page, bus)
+        Assert.True(CBool(GetType(T).GetMethod("CheckParams", flags).Invoke(page, {parameters, New SessionCache})))
+        Return page
+    End Function
+
     ''' <summary>Waits for the operation's answer; it must have no error.</summary>
     Public Shared Function Done(Of T As OperationBase)(operation As T) As T
         Assert.True(Threading.SpinWait.SpinUntil(Function() operation.IsComplete, 120000), "The server did not answer.")

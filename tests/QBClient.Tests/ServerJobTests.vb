@@ -21,11 +21,11 @@ Public Class ServerJobTests
     End Function
 
     ''' <summary>A session's bus with the project and library current, as the pages set them.</summary>
-    Private Shared Function OpenProject(projectID As Integer, libraryID As Integer) As Selranix.QuantityBrowser.Bus.QBAppDataWS
+    Private Shared Function OpenProject(projectID As Integer, libraryID As Integer) As Selranix.QuantityBrowser.Bus.QBAppBus(Of QBNavigator)
         Dim bus = QBClientHost.StartSession()
         bus.DataWS.CurrentProject = New ProjectBasicData With {.ProjectID = projectID}
         bus.DataWS.CurrentLetterLibraryID = libraryID
-        Return bus.DataWS
+        Return bus
     End Function
 
     <Fact>
@@ -66,7 +66,7 @@ Public Class ServerJobTests
         Dim libraryID As Integer
         Dim projectID = InsertProject(libraryID)
         Dim letterID = CInt(QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite) VALUES (@p0, @p1, '1000', 'Earthworks'); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID, libraryID))
-        Dim context = OpenProject(projectID, libraryID).CreateBudgetConnection()
+        Dim context = OpenProject(projectID, libraryID).DataWS.CreateBudgetConnection()
 
         Dim letter = QBClientHost.Done(context.Load(context.GetBudgetLettersQuery(libraryID, False), AddressOf QBClientHost.Handled, Nothing)).Entities.Single()
         letter.Name = "Earthworks and filling"
@@ -81,7 +81,7 @@ Public Class ServerJobTests
         Dim libraryID As Integer
         Dim projectID = InsertProject(libraryID)
         Dim locationID = CInt(QBServerHost.Execute("INSERT INTO Sijainti (Tunnus, Selite, Projekti_ID, Unit, Scale) VALUES ('L1', 'Floor 1', @p0, 'm2', 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
-        Dim context = OpenProject(projectID, libraryID).CreateBudgetConnection()
+        Dim context = OpenProject(projectID, libraryID).DataWS.CreateBudgetConnection()
 
         Dim location = QBClientHost.Done(context.Load(context.GetProjectLocationsQuery(projectID), AddressOf QBClientHost.Handled, Nothing)).Entities.Single()
         location.Scale = 2
@@ -96,7 +96,7 @@ Public Class ServerJobTests
     Public Sub AReportListComesWithEachReportsCriteria()
         Dim libraryID As Integer
         Dim projectID = InsertProject(libraryID)
-        Dim context = OpenProject(projectID, libraryID).CreateBudgetConnection()
+        Dim context = OpenProject(projectID, libraryID).DataWS.CreateBudgetConnection()
 
         Dim reports = QBClientHost.Done(context.Load(context.GetReportsQuery(LetterLibraryType.Budget, "fi"), AddressOf QBClientHost.Handled, Nothing)).Entities.ToList()
         Dim report = reports.Single(Function(r) r.ReportID = "T100")
@@ -105,7 +105,7 @@ Public Class ServerJobTests
     End Sub
 
     <Fact>
-    Public Sub ABuildingElementComesWithItsComponentsAndResources()
+    Public Sub ASelectedElementOpensItsPageWithComponentsAndResources()
         Dim libraryID As Integer
         Dim projectID = InsertProject(libraryID)
         Dim calculationID = CInt(QBServerHost.Execute("INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'Calculation A1', @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
@@ -115,9 +115,22 @@ Public Class ServerJobTests
         Dim linkID = CInt(QBServerHost.Execute("INSERT INTO RaErittely (Rakenne_ID, Menekki, MaaraRivi_ID) VALUES (@p0, 2, @p1); SELECT CAST(SCOPE_IDENTITY() AS int)", elementID, componentID))
         QBServerHost.Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara, RaErittely_ID) VALUES (@p0, 'L1', 20, @p1)", componentID, linkID)
         QBServerHost.Execute("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, Menekki, Hinta, Kerroin, KustannusLaji_Tunnus, Nimi1, MyyntiYksikko) VALUES (@p0, 0.5, 100, 1, 'M', 'Cement', 't')", componentID)
-        Dim context = OpenProject(projectID, libraryID).CreateConnection()
+        Dim bus = OpenProject(projectID, libraryID)
 
-        Dim element = QBClientHost.Done(context.Load(context.GetBuildingElementInfoQuery(projectID, elementID), AddressOf QBClientHost.Handled, Nothing)).Entities.Single()
+        ' The element list opened for the project; a detailed row of the project is selected in it.
+        Dim list = QBClientHost.OpenPage(Of vmProjectItemElements)(bus, New Dictionary(Of String, String) From {{"id", projectID.ToString}})
+        Dim shown As Integer() = Nothing
+        AddHandler bus.EServer.Navigator.ShowElement, Sub(project, elementShown) shown = {project, elementShown}
+        Dim context = bus.DataWS.CreateConnection()
+        list.SelectedItem = QBClientHost.Done(context.Load(context.GetBuildingElementDetailedDataQuery(projectID, False, False, False, False), AddressOf QBClientHost.Handled, Nothing)).Entities.Single()
+        Assert.Equal({projectID, elementID}, shown)
+
+        ' The address QBUIApp goes to for it is the element page's, which reads the two IDs it loads the element by.
+        Dim mapped = QBUriMapper.Create().MapUri(New Uri(Windows.Browser.HttpUtility.UrlEncode(String.Format(NavigationConsts.QBPages.URL_PROJECT_ELEMENT, shown(0), shown(1))), UriKind.Relative))
+        Assert.StartsWith("/pgProjectElement.xaml?", mapped.OriginalString)
+        Dim page = QBClientHost.OpenPage(Of vmProjectElement)(bus, Windows.Navigation.UriMapper.ParseQueryString(mapped))
+        Dim field = Function(name As String) CInt(GetType(vmProjectElement).GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(page))
+        Dim element = QBClientHost.Done(context.Load(context.GetBuildingElementInfoQuery(field("prProjectID"), field("prElementID")), AddressOf QBClientHost.Handled, Nothing)).Entities.Single()
         Assert.Equal("W-01", element.Code)
         Assert.Equal({"Concrete"}, element.Components.Select(Function(c) c.Name).ToArray())
         Assert.Equal({"Cement"}, element.Resources.Select(Function(r) r.Name).ToArray())
