@@ -129,6 +129,11 @@ Public Class AdminSite
         Post(all)
     End Sub
 
+    ''' <summary>A click on the link whose text starts with text (a regular expression): its __doPostBack.</summary>
+    Public Sub ClickLink(text As String)
+        PostBack(Regex.Match(Page, "__doPostBack\(&#39;([^&]*)&#39;[^>]*>" & text).Groups(1).Value)
+    End Sub
+
     ''' <summary>A click on an image button (a grid's edit or delete).</summary>
     Public Sub ClickImage(name As String)
         Post(New Dictionary(Of String, String) From {{name & ".x", "3"}, {name & ".y", "3"}})

@@ -204,7 +204,7 @@ Public Class SiteJobTests
             ' The tree lists the group and, below it, its type.
             Assert.Contains(group & ", Site test " & type & ", Site test", site.Text)
             ' The type chosen in the tree is deleted.
-            site.PostBack(Regex.Match(site.Page, "__doPostBack\(&#39;([^&]*)&#39;[^>]*>" & type).Groups(1).Value)
+            site.ClickLink(type)
             site.PostBack("prlBuildingTypesPage$cmdDelete")
             Assert.Contains("FORM=27", site.Url.Query)
             Assert.DoesNotContain(type, site.Text)
@@ -228,7 +228,7 @@ Public Class SiteJobTests
                 Next
                 Dim site = AdminSite.LogIn(Password)
                 site.Get("frmMain.aspx?FORM=27&CODE=1")
-                Dim click = Sub(id As String) site.PostBack(Regex.Match(site.Page, "__doPostBack\(&#39;([^&]*)&#39;[^>]*>" & id & "\s*<").Groups(1).Value)
+                Dim click = Sub(id As String) site.ClickLink(id & "\s*<")
                 ' In each group, opened by its header where closed, the second type is deleted.
                 For Each group In groups
                     If Not site.Text.Contains(group & "-2") Then click(group)

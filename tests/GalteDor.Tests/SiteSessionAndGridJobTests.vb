@@ -83,7 +83,7 @@ Public Class SiteSessionAndGridJobTests
                 Dim site = AdminSite.LogIn(Password)
                 site.Get("frmMain.aspx?FORM=47&CODE=1&Percent=-1")
                 site.PostBack("prlECE$ddlNimikkeisto", SiteJobTests.Fields("prlECE$ddlNimikkeisto", library))
-                site.PostBack(Regex.Match(site.Page, "__doPostBack\(&#39;([^&]*)&#39;[^>]*>Set Rule").Groups(1).Value)
+                site.ClickLink("Set Rule")
                 ' The rule tree offers the other groups; both are ticked.
                 Assert.Contains("2, Rule two 3, Rule three", site.Text)
                 site.Post(SiteJobTests.Fields("prlSelECE$uwtBatch$0", "on", "prlSelECE$uwtBatch$1", "on", "prlSelECE$cmdSave", "Save"))
