@@ -384,6 +384,13 @@ sealed class Translator : TSqlFragmentVisitor
         }
     }
 
+    public override void ExplicitVisit(ExpressionWithSortOrder node)
+    {
+        base.ExplicitVisit(node);
+        // SQL Server sorts NULL lowest (first ascending, last descending); PostgreSQL the reverse.
+        Set(node.LastTokenIndex, (_repl[node.LastTokenIndex] ?? Default(_t[node.LastTokenIndex])) + (node.SortOrder == SortOrder.Descending ? " NULLS LAST" : " NULLS FIRST"));
+    }
+
     public override void ExplicitVisit(NamedTableReference node)
     {
         base.ExplicitVisit(node);

@@ -246,6 +246,10 @@ Public Class SiteJobTests
                 site.PostBack("prlBuildingTypesPage$cmdDelete")
                 Assert.Equal("", AdminSession.Scalar(connection, "SELECT Tunnus FROM YleRakennustyyppi WHERE ID = @p0", groups(1) & "-1"))
                 Assert.Equal(groups(0), AdminSession.Scalar(connection, "SELECT Tunnus FROM YleRakennustyyppi WHERE ID = @p0", groups(0) & "-1"))
+                ' Its type is listed under "No group", which leads the tree, and not under the other group.
+                If Not site.Text.Contains(groups(1) & "-1") Then click("No group")
+                Dim tree = site.Text
+                Assert.InRange(tree.IndexOf(groups(1) & "-1"), tree.IndexOf("No group") + 1, tree.IndexOf(groups(0)) - 1)
             Finally
                 AdminSession.Scalar(connection, "DELETE FROM YleRakennustyyppi WHERE ID LIKE @p0 OR ID LIKE @p1", groups(0) & "%", groups(1) & "%")
             End Try
