@@ -33,6 +33,8 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 						IntegratedSecurity = false
 					}).ToString();
 					SqlConnection sqlConnection = new SqlConnection();
+					try
+					{
 					using (SBFunctionResult<bool> sBFunctionResult1 = SBDB.OpenConnection(ref sqlConnection, str))
 					{
 						if (!sBFunctionResult1.HasError(list.SBErr))
@@ -74,6 +76,14 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 									list.ReturnValue = nTGroupInfos;
 								}
 							}
+						}
+					}
+					}
+					finally
+					{
+						if (sqlConnection != null)
+						{
+							sqlConnection.Dispose();
 						}
 					}
 				}
