@@ -317,6 +317,7 @@ namespace Infragistics.Web.UI.DisplayControls
 		/// </summary>
 		override protected void TrackViewState( )
 		{
+			base.TrackViewState( );
 
 			if ( this._linkedCommercialsCollection != null )
 				((System.Web.UI.IStateManager)this._linkedCommercialsCollection).TrackViewState();
