@@ -77,7 +77,7 @@ namespace Infragistics.WebUI.WebSchedule.Util
 					PropertyDescriptor pi = TypeDescriptor.GetProperties(currentObj).Find(childNode.Name, ignoreCase);
 					if (pi != null)
 					{
-						ProcessXmlData(control, childNode, pi.GetValue(currentObj));
+						ProcessXmlData(control, childNode, pi.GetValue(currentObj), ignoreCase);
 					}
 				}
 			}
