@@ -476,14 +476,16 @@ namespace Infragistics.WebUI.WebSchedule
                 // Until a value is set here, the calendar's own VisibleMonthChanged setting is
                 // reported. This means the calendar's AutoPostBack can drive this property.
                 if (this.ViewState["CalendarMonthChanged"] == null)
-                    return dateChooser.Calendar.AutoPostBack.VisibleMonthChanged;
+                    return dateChooser != null && dateChooser.Calendar.AutoPostBack.VisibleMonthChanged;
                 return (bool)this.ViewState["CalendarMonthChanged"];
             }
             set
             {
-                // The chained assignment writes the same value to the calendar's AutoPostBack and
-                // to this object's ViewState, so the two agree once set.
-                this.ViewState["CalendarMonthChanged"] = dateChooser.Calendar.AutoPostBack.VisibleMonthChanged = value;
+                // The same value is written to the calendar's AutoPostBack, when an owner exists,
+                // and to this object's ViewState, so the two agree once set.
+                if (dateChooser != null)
+                    dateChooser.Calendar.AutoPostBack.VisibleMonthChanged = value;
+                this.ViewState["CalendarMonthChanged"] = value;
             }
         }
 
