@@ -118,13 +118,13 @@ namespace Infragistics.WebUI.WebSchedule
 		public string ActivityAdding
 		{
 			get{ 
-				// Index 2 is the only event IsAutoPostBack can mark for postback. Changing the
-				// index here or in the array moves that behavior.
+				// Index 2 is not an event IsAutoPostBack marks for postback. Changing the
+				// index here or in the array could change that behavior.
 				return base.GetValue(clientNames[2],string.Empty);
 			}
 			set{ 
-                // Keep this index equal to the one in the getter and to case 2 in IsAutoPostBack.
-                // Otherwise the postback check no longer applies to the value set here.
+                // Keep this index equal to the one in the getter and to its slot in clientNames.
+                // Otherwise the value set here is stored under another event's key.
                 base.SetValue(clientNames[2], value);
 			}
 		}
@@ -342,7 +342,7 @@ namespace Infragistics.WebUI.WebSchedule
 		#endregion
 
 		/// <summary>
-		/// Only index 2 (ActivityAdding) can post back, and only while the owner reports registered
+		/// Only index 1 (ActiveDayChanged) can post back, and only while the owner reports registered
 		/// active-day events. Every other index returns false, so the remaining handlers run on the
 		/// client only. This cast assumes the owner passed to the constructor is a WebScheduleInfo.
 		/// Any other owner would make the cast throw here.
@@ -352,7 +352,7 @@ namespace Infragistics.WebUI.WebSchedule
 			bool result = false;
 			switch(indexOfClientEventName)
 			{
-				case 2: result = ((WebScheduleInfo)Owner).ActiveDayEventsRegistered(); break;
+				case 1: result = ((WebScheduleInfo)Owner).ActiveDayEventsRegistered(); break;
 				default: break;
 			}
 
@@ -364,7 +364,7 @@ namespace Infragistics.WebUI.WebSchedule
 
         /// <summary>
         /// The position of each name is the index the properties and IsAutoPostBack use. For
-        /// example, "ActivityAdding" sits at 2, which is the case IsAutoPostBack tests. Reordering
+        /// example, "ActiveDayChanged" sits at 1, which is the case IsAutoPostBack tests. Reordering
         /// or inserting a name shifts every later index. The matching property would then read and
         /// write another event's slot, and the postback rule would move to a different event.
         /// Append new names at the end, and keep the index comments above each pair in step.
