@@ -109,6 +109,7 @@ namespace Infragistics.Controls.Menus
                 GalleryTool toolOwner = this.GalleryTool;
                 if (toolOwner != null)
                 {
+                    toolOwner.PropertyChanged -= new PropertyChangedEventHandler(GalleryTool_PropertyChanged);
                     toolOwner.PropertyChanged += new PropertyChangedEventHandler(GalleryTool_PropertyChanged);
                 }
 
@@ -127,6 +128,7 @@ namespace Infragistics.Controls.Menus
 
                 if (this.GalleryItemGroup != null)
                 {
+                    this.GalleryItemGroup.GalleryItems.CollectionChanged -= new NotifyCollectionChangedEventHandler(GalleryItems_CollectionChanged);
                     this.GalleryItemGroup.GalleryItems.CollectionChanged += new NotifyCollectionChangedEventHandler(GalleryItems_CollectionChanged);
                     foreach (GalleryItem subItem in this.GalleryItemGroup.GalleryItems)
                     {
@@ -141,12 +143,15 @@ namespace Infragistics.Controls.Menus
                             newItem.OwnerMenu = this.GalleryToolControl.OwnerMenu;
                             subItem.GalleryTool.RegisterGalleryItemControl(subItem, newItem);
                             _galleryPanel.Children.Add(newItem);
+                            subItem.PropertyChanged -= new PropertyChangedEventHandler(GalleryItem_PropertyChanged);
+                            subItem.PropertyChanged += new PropertyChangedEventHandler(GalleryItem_PropertyChanged);
                         }
                     }
                 }
             }
             // This runs even when the panel part is missing, so GalleryItemGroup must be non-null
-            // here. In that case the IsEnabled handler still walks _galleryPanel.
+            // here. In that case the IsEnabled handler skips the item controls.
+            this.GalleryItemGroup.PropertyChanged -= new PropertyChangedEventHandler(OwnerGroup_PropertyChanged);
             this.GalleryItemGroup.PropertyChanged += new PropertyChangedEventHandler(OwnerGroup_PropertyChanged);
 
             // Matches the initial visual state to the group's IsEnabled without animation.
@@ -195,6 +200,7 @@ namespace Infragistics.Controls.Menus
                     // Disabling or enabling the group clears the selection of every item and sets
                     // each item's enabled state and visual state before the group control itself
                     // changes.
+                    if (_galleryPanel != null)
                     foreach (UIElement item in _galleryPanel.Children)
                     {
                         GalleryItemControl itemControl = item as GalleryItemControl;
@@ -233,10 +239,11 @@ namespace Infragistics.Controls.Menus
                         // Here the tool of this control is used for registration, while removal
                         // looks up the tool stored on the deleted item. The two must be the same
                         // tool for removal to find these controls.
+                        newSubItem.GalleryTool = this.GalleryTool;
                         this.GalleryTool.RegisterGalleryItemControl(newSubItem, newItemControl);
                         _galleryPanel.Children.Add(newItemControl);
-                        // Only items added after the template is applied get this selection
-                        // handler. Items present at that time do not.
+                        // Items added after the template is applied get this selection handler
+                        // here. Items present at that time get it when the template is applied.
                         newSubItem.PropertyChanged += new PropertyChangedEventHandler(GalleryItem_PropertyChanged);
                     }
                 }
