@@ -620,6 +620,7 @@ namespace Infragistics.Controls.Menus
 						foreach ( GalleryItemGroup group in menuTool.GalleryTool.Groups )
 						{
 							_backupGroups.Add( group );
+							group.GalleryItems.CollectionChanged -= new NotifyCollectionChangedEventHandler( GalleryItems_CollectionChanged );
 							group.GalleryItems.CollectionChanged += new NotifyCollectionChangedEventHandler( GalleryItems_CollectionChanged );
 							foreach ( GalleryItem item in group.GalleryItems )
 							{
@@ -821,7 +822,8 @@ namespace Infragistics.Controls.Menus
 				this.RehydrateItemsPanel();
 
 			MenuToolBase menuBase = (MenuToolBase)this.Tool;
-			this.IsEnabled = menuBase.IsEnabled;
+			if ( menuBase != null )
+				this.IsEnabled = menuBase.IsEnabled;
 
 			if(this._galleryPreviewPanel != null)
 			{
