@@ -188,8 +188,17 @@ namespace Infragistics.Controls.Menus
             {
                 if (value != this._applicationMenu)
                 {
+                    if (this._applicationMenu != null)
+                        this._applicationMenu.PropertyChanged -= new PropertyChangedEventHandler(ApplicationMenu_PropertyChanged);
                     this._applicationMenu = value;
+                    // The subscription lets this tab clear its own IsSelected when the menu moves its
+                    // selection to another tab.
+                    if (this._applicationMenu != null)
+                        this._applicationMenu.PropertyChanged += new PropertyChangedEventHandler(ApplicationMenu_PropertyChanged);
                 }
+
+                if (this._applicationMenu == null)
+                    return;
 
                 // When IsSelected was set before a menu was attached, IsSelectedChanged found no
                 // menu and skipped it. The selection is pushed here instead, and this tab also
@@ -199,11 +208,6 @@ namespace Infragistics.Controls.Menus
                     this._applicationMenu.SelectedTab = this;
                     this._applicationMenu.InitialSelectedTab = this;
                 }
-
-                // The subscription lets this tab clear its own IsSelected when the menu moves its
-                // selection to another tab.
-                _applicationMenu.PropertyChanged += new PropertyChangedEventHandler(ApplicationMenu_PropertyChanged);
-                this._applicationMenu = value;                
             }
         }
 
