@@ -49,6 +49,11 @@ namespace Infragistics.Controls.Menus.Primitives
             double height = 0;
             double position = 0;
 
+            if (QuickAccessToolbar == null)
+            {
+                return new Size(width, height);
+            }
+
 			// check if the available size can hold all the elements.
             // determine the max allowed width of the QAT
             if (QuickAccessToolbar.Menu != null)
