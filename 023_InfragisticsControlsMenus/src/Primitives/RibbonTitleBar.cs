@@ -184,7 +184,7 @@ namespace Infragistics.Controls.Menus.Primitives
 
 						// The tab is measured again at the summed width of its tab items, unless
 						// that sum is zero or is less than the unconstrained desired width.
-						if (width <= 0 || width >= tab.DesiredSize.Width)
+						if (width > 0 && width >= tab.DesiredSize.Width)
 						{
 							tab.Measure(new Size(width, Double.PositiveInfinity));
 						}
