@@ -303,8 +303,7 @@ namespace Infragistics.Controls.Menus.Primitives
 				{
 					// A step is at most one page. A longer run is rounded down to whole items; for
 					// example, a 300 height with 40-high items gives 7 items, or 280. When the
-					// remaining distance is a page or less, the step is a full ActualHeight, which
-					// can go past the end.
+					// remaining distance is a page or less, the step is that remaining distance.
 					if (scrollableHeight > this.ActualHeight)
 					{
 						if (this._scrollPanel.ItemHeight != 0)
@@ -312,10 +311,10 @@ namespace Infragistics.Controls.Menus.Primitives
 							int itemsPerPage = (int)(this.ActualHeight / this._scrollPanel.ItemHeight);
 							scrollableHeight = itemsPerPage * this._scrollPanel.ItemHeight;
 						}
-					}
-					else
-					{
-						scrollableHeight = this.ActualHeight;
+						else
+						{
+							scrollableHeight = this.ActualHeight;
+						}
 					}
 
 					this._orginalPosition = this._scrollPanel.ScrollPosition;
