@@ -319,7 +319,7 @@ namespace Infragistics.Controls.Menus
 
             foreach (QATItemDataModel model in this.QATVisualized)
             {
-                // This reads ImageSource, so a model with a null image will throw during export.
+                // This reads ImageSource; a model with a null image is written with an empty image.
                 entry = CreateQATNodeXml(model);
                 qat.Add(entry);
             }
@@ -426,10 +426,10 @@ namespace Infragistics.Controls.Menus
             qatEntry.SetAttributeValue("Id", qatItem.GeneratedId);
             qatEntry.SetAttributeValue("Type", qatItem.MenuType);
             qatEntry.SetAttributeValue("IsVisible", qatItem.IsVisible);
-            qatEntry.SetAttributeValue("Image", qatItem.ImageSource.OriginalString);
+            qatEntry.SetAttributeValue("Image", qatItem.ImageSource != null ? qatItem.ImageSource.OriginalString : string.Empty);
             // This records whether the image path was absolute, so import can rebuild the Uri with
             // the same kind.
-            qatEntry.SetAttributeValue("ImageKind", qatItem.ImageSource.IsAbsoluteUri);
+            qatEntry.SetAttributeValue("ImageKind", qatItem.ImageSource != null && qatItem.ImageSource.IsAbsoluteUri);
 
             return qatEntry;
         }
