@@ -684,11 +684,11 @@ namespace Infragistics.Controls.Menus
 
                     // When the popup would run past the right edge of the host, it is pulled left
                     // by the overrun plus a 5-pixel margin. For example, with a host width of
-                    // 1000, a button at x=900 and a panel width of 200, the offset is 1000 - 1100
-                    // - 5 = -105.
+                    // 1000, a button at x=900 and a panel width of 200, the offset is 900 + (1000 -
+                    // 1100) - 5 = 795.
                     if (controlWidth < absoluteHorizontalOffset + width)
                     {
-                        fixOffset = controlWidth - (absoluteHorizontalOffset + width);
+                        fixOffset += controlWidth - (absoluteHorizontalOffset + width);
                         fixOffset -= 5;
                     }
 
