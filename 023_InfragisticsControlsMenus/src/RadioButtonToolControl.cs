@@ -66,11 +66,25 @@ namespace Infragistics.Controls.Menus
 
 
                 this.Tool.Ribbon.SetMode(RibbonMode.Normal);
-                // After the ribbon goes back to normal mode, IsChecked is flipped whether or not
-                // GroupName is set. The change then reaches OnToolPropertyChanged, which raises
-                // Checked or Unchecked.
+                // After the ribbon goes back to normal mode, IsChecked is set as a click would
+                // set it, and siblings in the owner menu with the same GroupName are unchecked.
+                // The change then reaches OnToolPropertyChanged, which raises Checked or Unchecked.
                 this.Tool.Ribbon.KeyTipManager.DeactivateKeyTipContainer(this.Tool.Ribbon);
-                ((RadioButtonTool)this.Tool).IsChecked = !((RadioButtonTool)this.Tool).IsChecked;
+                RadioButtonTool tool = (RadioButtonTool)this.Tool;
+                if (string.IsNullOrEmpty(tool.GroupName))
+                    tool.IsChecked = !tool.IsChecked;
+                else
+                    tool.IsChecked = true;
+
+                if (this.OwnerMenu != null)
+                {
+                    foreach (RibbonToolBase btn in ((MenuToolBase)this.OwnerMenu.Tool).Items)
+                    {
+                        RadioButtonTool tempTool = btn as RadioButtonTool;
+                        if (tempTool != null && tempTool.GroupName == tool.GroupName && tempTool != tool)
+                            tempTool.IsChecked = false;
+                    }
+                }
 
                 // A tool shown in the Quick Access Toolbar overflow closes that overflow drop-down
                 // when invoked.
