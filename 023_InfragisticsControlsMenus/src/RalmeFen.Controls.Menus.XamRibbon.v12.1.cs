@@ -89,10 +89,12 @@ namespace Infragistics.Controls.Menus {
 						this._galleryToolPanel.Children.Add(control);
 						// Item property changes are watched so a selection change can refresh the
 						// selection look.
+						item.PropertyChanged -= new PropertyChangedEventHandler(this.GalleryItem_PropertyChanged);
 						item.PropertyChanged += new PropertyChangedEventHandler(this.GalleryItem_PropertyChanged);
 					}
 				}
 				if (tool != null) {
+					tool.PropertyChanged -= new PropertyChangedEventHandler(this.GalleryTool_PropertyChanged);
 					tool.PropertyChanged += new PropertyChangedEventHandler(this.GalleryTool_PropertyChanged);
 				}
 			}
@@ -101,11 +103,15 @@ namespace Infragistics.Controls.Menus {
 				this._galleryToolScrollViewer.MouseEnter += new MouseEventHandler(this.GalleryToolScrollViewer_MouseEnter);
 				this._galleryToolScrollViewer.MouseLeave += new MouseEventHandler(this.GalleryToolScrollViewer_MouseLeave);
 			}
+			((GalleryTool)base.Tool).PropertyChanged -= new PropertyChangedEventHandler(this.Settings_PropertyChanged);
+			((GalleryTool)base.Tool).Items.CollectionChanged -= new NotifyCollectionChangedEventHandler(this.Items_CollectionChanged);
+			((GalleryTool)base.Tool).Groups.CollectionChanged -= new NotifyCollectionChangedEventHandler(this.Groups_CollectionChanged);
 			((GalleryTool)base.Tool).PropertyChanged += new PropertyChangedEventHandler(this.Settings_PropertyChanged);
 			((GalleryTool)base.Tool).Items.CollectionChanged += new NotifyCollectionChangedEventHandler(this.Items_CollectionChanged);
 			((GalleryTool)base.Tool).Groups.CollectionChanged += new NotifyCollectionChangedEventHandler(this.Groups_CollectionChanged);
 		}
 		private void Groups_CollectionChanged(object sender, NotifyCollectionChangedEventArgs e) {
+			if (this._galleryToolPanel == null) return;
 			GalleryTool tool = base.Tool as GalleryTool;
 			// After Reset, the controls are looked up from the backup, because the collection no
 			// longer holds the removed entries.
@@ -119,10 +125,13 @@ namespace Infragistics.Controls.Menus {
 			else {
 				if (e.NewItems != null) {
 					foreach (GalleryItemGroup group2 in e.NewItems) {
+						group2.GalleryToolControl = this;
+						group2.GalleryTool = (GalleryTool)base.Tool;
 						GalleryItemGroupControl control2 = group2.ResolveToolControl();
 						control2.GalleryItemGroup = group2;
 						control2.GalleryToolControl = this;
 						control2.GalleryTool = (GalleryTool)base.Tool;
+						group2.GalleryTool.RegisterGalleryItemGroupControl(group2, control2);
 						this._galleryToolPanel.Children.Add(control2);
 					}
 				}
@@ -159,6 +168,7 @@ namespace Infragistics.Controls.Menus {
 		}
 
 		private void Items_CollectionChanged(object sender, NotifyCollectionChangedEventArgs e) {
+			if (this._galleryToolPanel == null) return;
 			if (e.Action == NotifyCollectionChangedAction.Reset) {
 				foreach (GalleryItem item in this._backupItems) {
 					foreach (GalleryItemControl control in item.GalleryTool.ResolveGalleryItemControl(item)) {
@@ -169,6 +179,7 @@ namespace Infragistics.Controls.Menus {
 			else {
 				if (e.NewItems != null) {
 					foreach (GalleryItem item2 in e.NewItems) {
+						item2.GalleryTool = (GalleryTool)base.Tool;
 						GalleryItemControl control = item2.GetGalleryItemControl();
 						control.Location = ToolLocation.Menu;
 						control.OwnerMenu = base.OwnerMenu;
