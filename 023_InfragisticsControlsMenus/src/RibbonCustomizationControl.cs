@@ -360,6 +360,8 @@ namespace Infragistics.Controls.Menus
             {
                 RibbonTabDataModel sourceData = source.Data as RibbonTabDataModel;
                 RibbonTabDataModel targetData = target.Data as RibbonTabDataModel;
+                if (targetData == null)
+                    return false;
 
                 //If both tabs aren't contextual tabs, don't allow drop
                 if (!sourceData.IsHostedInContextualTabGroup && !targetData.IsHostedInContextualTabGroup)
@@ -465,7 +467,7 @@ namespace Infragistics.Controls.Menus
 
                     foreach (RibbonTabGroupDataModel tabGroup in this.RibbonVisualized)
                     {
-                        newParent = FindItemContainer(destination as RibbonToolDataModel, tabGroup);
+                        newParent = FindItemContainer(originalTool, tabGroup);
                         if (newParent != null)
                             break;
                     }
@@ -931,14 +933,14 @@ namespace Infragistics.Controls.Menus
             //Some of the properties are common to all RibbonToolDataModel nodes and may need to be persisted.
             newNode.SetAttributeValue("Header", group.MenuHeader);
             newNode.SetAttributeValue("IsVisible", group.IsVisible);
-            newNode.SetAttributeValue("Image", group.ImageSource.OriginalString);
-            newNode.SetAttributeValue("ImageKind", group.ImageSource.IsAbsoluteUri);
+            newNode.SetAttributeValue("Image", group.ImageSource != null ? group.ImageSource.OriginalString : string.Empty);
+            newNode.SetAttributeValue("ImageKind", group.ImageSource != null && group.ImageSource.IsAbsoluteUri);
             if (group.RibbonGroupInstance != null)
             {
-                newNode.SetAttributeValue("LargeImage", group.RibbonGroupInstance.LargeImage.OriginalString);
-                newNode.SetAttributeValue("LargeImageKind", group.RibbonGroupInstance.LargeImage.IsAbsoluteUri);
-                newNode.SetAttributeValue("SmallImage", group.RibbonGroupInstance.SmallImage.OriginalString);
-                newNode.SetAttributeValue("SmallImageKind", group.RibbonGroupInstance.SmallImage.IsAbsoluteUri);
+                newNode.SetAttributeValue("LargeImage", group.RibbonGroupInstance.LargeImage != null ? group.RibbonGroupInstance.LargeImage.OriginalString : string.Empty);
+                newNode.SetAttributeValue("LargeImageKind", group.RibbonGroupInstance.LargeImage != null && group.RibbonGroupInstance.LargeImage.IsAbsoluteUri);
+                newNode.SetAttributeValue("SmallImage", group.RibbonGroupInstance.SmallImage != null ? group.RibbonGroupInstance.SmallImage.OriginalString : string.Empty);
+                newNode.SetAttributeValue("SmallImageKind", group.RibbonGroupInstance.SmallImage != null && group.RibbonGroupInstance.SmallImage.IsAbsoluteUri);
             }
 
 
@@ -1197,7 +1199,7 @@ namespace Infragistics.Controls.Menus
 
             RibbonTool rt = t as RibbonTool;
             if (rt!=null) 
-                toolDM.ImageSource = new Uri(TryReadAttribute(toolXml,"Image"),UriKind.Relative);
+                toolDM.ImageSource = new Uri(TryReadAttribute(toolXml,"Image"),UriKind.RelativeOrAbsolute);
 
 
 
