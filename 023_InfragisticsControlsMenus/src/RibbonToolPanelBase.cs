@@ -364,6 +364,7 @@ namespace Infragistics.Controls.Menus
 							{
 								this.Tools.Add(buttonGroupControl);
 							}
+							buttonGroupControl.GroupControl = this.GroupControl;
 							break;
 						// Any other item type is assumed to be a RibbonToolContainer. An item that
 						// is not one makes this cast throw.
