@@ -133,7 +133,7 @@ namespace Infragistics.Controls.Menus
             Column lastElementColumn = null;
 
             // For each element group.
-            for (int index = 0, count = this.ElementGroups.Count; index < count; index++)
+            for (int index = this.ElementGroups.Count - 1; index >= 0; index--)
             {
                 List<UIElement> elementGroup = this.ElementGroups[index];
                 int elementCount = elementGroup.Count;
@@ -422,8 +422,8 @@ namespace Infragistics.Controls.Menus
                         for (int toolIndex = elementCount - 1; toolIndex >= 0; toolIndex--)
                         {
                             // Sub-panels are measured against the panel's real available height,
-                            // not the 70-pixel floor. They are appended with Add, not Insert, so
-                            // their position relative to stacked columns depends on group order.
+                            // not the 70-pixel floor. Like the tool columns, they are inserted at
+                            // index 0 while walking backwards.
                             RibbonToolPanelBase panel = (RibbonToolPanelBase)elementGroup[toolIndex];
 
                             panel.MeasurePanel(availableSize.Height);
@@ -434,7 +434,7 @@ namespace Infragistics.Controls.Menus
 
                             Column tcolumn = new Column() { Width = panel.DesiredSize.Width };
                             tcolumn.Elements.Add(panel);
-                            this._columns.Add(tcolumn);
+                            this._columns.Insert(0, tcolumn);
 
                             // A sub-panel always closes any open stack, so tools after it start a
                             // new column.
