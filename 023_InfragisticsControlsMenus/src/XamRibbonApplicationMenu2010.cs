@@ -289,19 +289,23 @@ namespace Infragistics.Controls.Menus
 			{
 
 				// A Reset supplies no OldItems, so the tools to unregister are taken from
-				// _backupItems. That collection holds the items registered when the ribbon was
-				// assigned.
+				// _backupItems. That collection holds the items currently registered with the
+				// ribbon.
 				if ( e.Action == NotifyCollectionChangedAction.Reset )
 				{
 					foreach ( IRibbonBackStageItem item in _backupItems )
 						this.Ribbon.UnregisterTool( item );
+					_backupItems.Clear();
 				}
 				else
 				{
 					if ( e.NewItems != null )
 					{
 						foreach ( IRibbonBackStageItem item in e.NewItems )
+						{
 							this.Ribbon.RegisterTool( item );
+							_backupItems.Add( item );
+						}
 					}
 
 					if ( e.OldItems != null )
@@ -317,6 +321,7 @@ namespace Infragistics.Controls.Menus
 								tab.IsSelected = false;
 
 							this.Ribbon.UnregisterTool( item );
+							_backupItems.Remove( item );
 						}
 					}
 				}
