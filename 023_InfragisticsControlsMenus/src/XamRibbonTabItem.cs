@@ -655,8 +655,11 @@ namespace Infragistics.Controls.Menus
                 }
             }
 
-            // The backup is cleared on every change, whatever the action.
+            // The backup is refreshed on every change, whatever the action, so that it mirrors the
+            // current groups.
             this._backupGroups.Clear();
+            foreach (XamRibbonGroup backupGroup in this._groups)
+                this._backupGroups.Add(backupGroup);
 
             // Tells the tab control to refresh, so that a change to the groups of the selected tab
             // shows at once.
