@@ -774,7 +774,7 @@ namespace Infragistics.Controls.Menus
 					VisualStateManager.GoToState( this, "Normal", true );
 				}
 
-				//Need to reevaluate the QAT if we can add ourselves to it.  This happens when we were expanded/collapsed ( Issue 819 ).
+				//Need to reevaluate the QAT if we can add ourselves to it.  This happens when we were expanded/collapsed.
 				CommandSourceManager.NotifyCanExecuteChanged( typeof( AddToQATCommand ) );
 			}
 		}
@@ -1500,7 +1500,7 @@ namespace Infragistics.Controls.Menus
 				{
 					foreach ( GalleryItem item in e.OldItems )
 					{
-						// Issue 538 - this will handle flat galleries
+						// this will handle flat galleries
                         foreach ( GalleryItemControl control in item.GalleryTool.ResolveGalleryItemControl( item ) )
 						{
 							this._galleryPreviewPanel.Children.Remove( control );

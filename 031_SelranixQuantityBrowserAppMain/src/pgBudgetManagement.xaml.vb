@@ -824,7 +824,6 @@ Partial Public Class pgBudgetManagement
 
             If loDBInfo IsNot Nothing Then
 
-                'Bugfix request 8.2.1 issue 1457.402->
                 'When downloading big amounts of HCS data, system produces out of memory Exception
                 Dim loSaveFileDialog As SaveFileDialog = SaveDialogHelper.CreateSaveFileDialogFromRemoteFileInfo(loDBInfo)
 
@@ -838,7 +837,6 @@ Partial Public Class pgBudgetManagement
                         End Using
                     End Using
                 End If
-                'Bugfix request 8.2.1 issue 1457.402<-
 
             Else
                 MessageBox.Show(New ArgumentNullException("file").Message, _
