@@ -6,7 +6,6 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.SqlClient;
-using System.Runtime.CompilerServices;
 
 namespace Selranix.QuantityBrowser.Server.Bus.Common
 {
@@ -18,12 +17,12 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 
 		public static SBFunctionResult<List<NTGroupInfo>> ReturnUsersNTGroupsInCollection(SqlConnection voCurrentCon, string vApplicationName, string vAdminUserID, string vAdminUserPass)
 		{
-			SBFunctionResult<List<NTGroupInfo>> list = new SBFunctionResult<List<NTGroupInfo>>();
-			using (SBFunctionResult<string> sBFunctionResult = global::talnotec.db.User.SBDBUser.ReturnLoggedInLogin(voCurrentCon))
+			SBFunctionResult<List<NTGroupInfo>> result = new SBFunctionResult<List<NTGroupInfo>>();
+			using (SBFunctionResult<string> loginResult = global::talnotec.db.User.SBDBUser.ReturnLoggedInLogin(voCurrentCon))
 			{
-				if (!sBFunctionResult.HasError(list.SBErr))
+				if (!loginResult.HasError(result.SBErr))
 				{
-					string str = (new SqlConnectionStringBuilder()
+					string masterConnectionString = (new SqlConnectionStringBuilder()
 					{
 						ApplicationName = vApplicationName,
 						UserID = vAdminUserID,
@@ -32,37 +31,36 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 						DataSource = voCurrentCon.DataSource,
 						IntegratedSecurity = false
 					}).ToString();
-					SqlConnection sqlConnection = new SqlConnection();
+					SqlConnection masterConnection = new SqlConnection();
 					try
 					{
-					using (SBFunctionResult<bool> sBFunctionResult1 = SBDB.OpenConnection(ref sqlConnection, str))
+					using (SBFunctionResult<bool> openResult = SBDB.OpenConnection(ref masterConnection, masterConnectionString))
 					{
-						if (!sBFunctionResult1.HasError(list.SBErr))
+						if (!openResult.HasError(result.SBErr))
 						{
-							using (SBFunctionResult<System.Data.DataTable> sBFunctionResult2 = SBDB.GetDataTable(string.Concat("EXEC xp_logininfo ", SBFormat.BusToSQL_S_DB(sBFunctionResult.ReturnValue), ", 'all'"), sqlConnection))
+							using (SBFunctionResult<System.Data.DataTable> loginInfoResult = SBDB.GetDataTable(string.Concat("EXEC xp_logininfo ", SBFormat.BusToSQL_S_DB(loginResult.ReturnValue), ", 'all'"), masterConnection))
 							{
-								if (!sBFunctionResult2.HasError(list.SBErr))
+								if (!loginInfoResult.HasError(result.SBErr))
 								{
-									List<NTGroupInfo> nTGroupInfos = new List<NTGroupInfo>();
+									List<NTGroupInfo> groups = new List<NTGroupInfo>();
 									IEnumerator enumerator = default;
 									try
 									{
-										enumerator = sBFunctionResult2.ReturnValue.Rows.GetEnumerator();
-										while (((IEnumerator)enumerator).MoveNext())
+										enumerator = loginInfoResult.ReturnValue.Rows.GetEnumerator();
+										while (enumerator.MoveNext())
 										{
-											string str1 = SBFormat.RecoToBus_S(((DataRow)RuntimeHelpers.GetObjectValue(((IEnumerator)enumerator).Current))["permission path"]);
-											if (str1.Length <= 0)
+											string permissionPath = SBFormat.RecoToBus_S(((DataRow)enumerator.Current)["permission path"]);
+											if (permissionPath.Length <= 0)
 											{
 												continue;
 											}
-											using (SBFunctionResult<string> sBFunctionResult3 = SBDBUser.ReturnUserNameInDB(str1, voCurrentCon))
+											using (SBFunctionResult<string> userNameResult = SBDBUser.ReturnUserNameInDB(permissionPath, voCurrentCon))
 											{
-												if (sBFunctionResult3.HasError(sBFunctionResult3.SBErr))
+												if (userNameResult.HasError(userNameResult.SBErr))
 												{
 													continue;
 												}
-												NTGroupInfo nTGroupInfo = new NTGroupInfo(str1, sBFunctionResult3.ReturnValue);
-												nTGroupInfos.Add(nTGroupInfo);
+												groups.Add(new NTGroupInfo(permissionPath, userNameResult.ReturnValue));
 											}
 										}
 									}
@@ -73,7 +71,7 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 											(enumerator as IDisposable).Dispose();
 										}
 									}
-									list.ReturnValue = nTGroupInfos;
+									result.ReturnValue = groups;
 								}
 							}
 						}
@@ -81,14 +79,14 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 					}
 					finally
 					{
-						if (sqlConnection != null)
+						if (masterConnection != null)
 						{
-							sqlConnection.Dispose();
+							masterConnection.Dispose();
 						}
 					}
 				}
 			}
-			return list;
+			return result;
 		}
 
 		public class NTGroupInfo
