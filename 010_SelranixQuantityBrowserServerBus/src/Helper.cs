@@ -15,11 +15,11 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 		{
 			if (debugLogDir.Length > 0)
 			{
-				string str = debugLogDir + string.Format("{0}_{1}.txt", vSourceName, Guid.NewGuid().ToString().Replace("-", "_"));
+				string logFilePath = debugLogDir + string.Format("{0}_{1}.txt", vSourceName, Guid.NewGuid().ToString().Replace("-", "_"));
 				vMessage = string.Concat(DateAndTime.Now.ToString(), "\t", vMessage);
-				using (SBLogWriterMixed sBLogWriterMixed = new SBLogWriterMixed(vSourceName, str))
+				using (SBLogWriterMixed logWriter = new SBLogWriterMixed(vSourceName, logFilePath))
 				{
-					sBLogWriterMixed.Append(vMessage, vSourceName, messageLevel);
+					logWriter.Append(vMessage, vSourceName, messageLevel);
 				}
 			}
 		}

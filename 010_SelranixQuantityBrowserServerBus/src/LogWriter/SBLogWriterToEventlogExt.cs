@@ -22,28 +22,28 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common.LogWriter
 
 		protected virtual bool WriteEventLogIf()
 		{
-			bool flag;
-			string str = base.ReadLog();
-			if (str.Length <= 0)
+			bool written;
+			string logText = base.ReadLog();
+			if (logText.Length <= 0)
 			{
-				flag = false;
+				written = false;
 			}
 			else
 			{
 				try
 				{
-					SBEventLog.WriteToEventLog(str, base.EventLogSettings.AppName, base.EventLogSettings.EventLogType);
+					SBEventLog.WriteToEventLog(logText, base.EventLogSettings.AppName, base.EventLogSettings.EventLogType);
 					this.LastWritten = DateAndTime.Now;
-					flag = true;
+					written = true;
 				}
 				catch (SecurityException securityException)
 				{
 					ProjectData.SetProjectError(securityException);
-					flag = false;
+					written = false;
 					ProjectData.ClearProjectError();
 				}
 			}
-			return flag;
+			return written;
 		}
 	}
 }
