@@ -57,24 +57,24 @@ namespace Infragistics.Controls.Menus {
 				this._galleryToolPanel.MouseEnter += new MouseEventHandler(this.GalleryToolPanel_MouseEnter);
 				this._galleryToolPanel.MouseLeave += new MouseEventHandler(this.GalleryToolPanel_MouseLeave);
 				GalleryTool tool = (GalleryTool)base.Tool;
-				int? nullable = base.OwnerMenu.GalleryPreviewWrapPanel.ColumnsAtLastMeasure;
+				int? measuredColumns = base.OwnerMenu.GalleryPreviewWrapPanel.ColumnsAtLastMeasure;
 				// The preview panel's last measured column count wins only when it is at least 1.
 				// For example, 4 gives 4, while null or 0 falls back to PreferredDropDownColumns.
-				int? nullable2 = (((nullable.GetValueOrDefault() < 1) || !nullable.HasValue) ? tool.PreferredDropDownColumns : base.OwnerMenu.GalleryPreviewWrapPanel.ColumnsAtLastMeasure);
-				this._galleryToolPanel.SetValue(GalleryWrapPanel.PreferredColumnsProperty, nullable2);
+				int? preferredColumns = (((measuredColumns.GetValueOrDefault() < 1) || !measuredColumns.HasValue) ? tool.PreferredDropDownColumns : base.OwnerMenu.GalleryPreviewWrapPanel.ColumnsAtLastMeasure);
+				this._galleryToolPanel.SetValue(GalleryWrapPanel.PreferredColumnsProperty, preferredColumns);
 				this._galleryToolPanel.SetValue(GalleryWrapPanel.MaxColumnsProperty, tool.MaxDropDownColumns);
 				this._galleryToolPanel.SetValue(GalleryWrapPanel.MinColumnsProperty, tool.MinDropDownColumns);
 				// Groups take precedence, so items are added on their own only when the tool has
 				// no groups.
 				if (tool.Groups.Count > 0) {
-					foreach (GalleryItemGroup group2 in tool.Groups) {
-						this._backupGroups.Add(group2);
-						group2.GalleryToolControl = this;
-						group2.GalleryTool = (GalleryTool)base.Tool;
-						GalleryItemGroupControl groupControl = group2.ResolveToolControl();
+					foreach (GalleryItemGroup itemGroup in tool.Groups) {
+						this._backupGroups.Add(itemGroup);
+						itemGroup.GalleryToolControl = this;
+						itemGroup.GalleryTool = (GalleryTool)base.Tool;
+						GalleryItemGroupControl groupControl = itemGroup.ResolveToolControl();
 						// Registering lets ResolveGalleryItemControl find this control later when
 						// the group is removed.
-						group2.GalleryTool.RegisterGalleryItemGroupControl(group2, groupControl);
+						itemGroup.GalleryTool.RegisterGalleryItemGroupControl(itemGroup, groupControl);
 						this._galleryToolPanel.Children.Add(groupControl);
 					}
 				}
@@ -124,21 +124,21 @@ namespace Infragistics.Controls.Menus {
 			}
 			else {
 				if (e.NewItems != null) {
-					foreach (GalleryItemGroup group2 in e.NewItems) {
-						group2.GalleryToolControl = this;
-						group2.GalleryTool = (GalleryTool)base.Tool;
-						GalleryItemGroupControl control2 = group2.ResolveToolControl();
-						control2.GalleryItemGroup = group2;
-						control2.GalleryToolControl = this;
-						control2.GalleryTool = (GalleryTool)base.Tool;
-						group2.GalleryTool.RegisterGalleryItemGroupControl(group2, control2);
-						this._galleryToolPanel.Children.Add(control2);
+					foreach (GalleryItemGroup addedGroup in e.NewItems) {
+						addedGroup.GalleryToolControl = this;
+						addedGroup.GalleryTool = (GalleryTool)base.Tool;
+						GalleryItemGroupControl groupControl = addedGroup.ResolveToolControl();
+						groupControl.GalleryItemGroup = addedGroup;
+						groupControl.GalleryToolControl = this;
+						groupControl.GalleryTool = (GalleryTool)base.Tool;
+						addedGroup.GalleryTool.RegisterGalleryItemGroupControl(addedGroup, groupControl);
+						this._galleryToolPanel.Children.Add(groupControl);
 					}
 				}
 				if (e.OldItems != null) {
-					foreach (GalleryItemGroup group3 in e.OldItems) {
-						foreach (GalleryItemGroupControl control3 in group3.GalleryTool.ResolveGalleryItemControl(group3)) {
-							this._galleryToolPanel.Children.Remove(control3);
+					foreach (GalleryItemGroup removedGroup in e.OldItems) {
+						foreach (GalleryItemGroupControl removedControl in removedGroup.GalleryTool.ResolveGalleryItemControl(removedGroup)) {
+							this._galleryToolPanel.Children.Remove(removedControl);
 						}
 					}
 				}
@@ -146,8 +146,8 @@ namespace Infragistics.Controls.Menus {
 			// The backup is rebuilt after every change so that the next Reset removes exactly what
 			// is shown now.
 			this._backupGroups.Clear();
-			foreach (GalleryItemGroup group4 in tool.Groups) {
-				this._backupGroups.Add(group4);
+			foreach (GalleryItemGroup currentGroup in tool.Groups) {
+				this._backupGroups.Add(currentGroup);
 			}
 			// Adding or removing content changes the size the menu needs.
 			base.OwnerMenu.ResetMenuSize();
@@ -178,30 +178,30 @@ namespace Infragistics.Controls.Menus {
 			}
 			else {
 				if (e.NewItems != null) {
-					foreach (GalleryItem item2 in e.NewItems) {
-						item2.GalleryTool = (GalleryTool)base.Tool;
-						GalleryItemControl control = item2.GetGalleryItemControl();
+					foreach (GalleryItem addedItem in e.NewItems) {
+						addedItem.GalleryTool = (GalleryTool)base.Tool;
+						GalleryItemControl control = addedItem.GetGalleryItemControl();
 						control.Location = ToolLocation.Menu;
 						control.OwnerMenu = base.OwnerMenu;
-						item2.GalleryTool.RegisterGalleryItemControl(item2, control);
+						addedItem.GalleryTool.RegisterGalleryItemControl(addedItem, control);
 						this._galleryToolPanel.Children.Add(control);
-						item2.PropertyChanged += new PropertyChangedEventHandler(this.GalleryItem_PropertyChanged);
+						addedItem.PropertyChanged += new PropertyChangedEventHandler(this.GalleryItem_PropertyChanged);
 					}
 				}
 				if (e.OldItems != null) {
-					foreach (GalleryItem item3 in e.OldItems) {
+					foreach (GalleryItem removedItem in e.OldItems) {
 						// An item may have no registered controls here, so that case is skipped.
-						if (item3.GalleryTool.ResolveGalleryItemControl(item3) != null) {
-							foreach (GalleryItemControl control2 in item3.GalleryTool.ResolveGalleryItemControl(item3)) {
-								this._galleryToolPanel.Children.Remove(control2);
+						if (removedItem.GalleryTool.ResolveGalleryItemControl(removedItem) != null) {
+							foreach (GalleryItemControl removedControl in removedItem.GalleryTool.ResolveGalleryItemControl(removedItem)) {
+								this._galleryToolPanel.Children.Remove(removedControl);
 							}
 						}
 					}
 				}
 			}
 			this._backupItems.Clear();
-			foreach (GalleryItem item4 in ((GalleryTool)base.Tool).Items) {
-				this._backupItems.Add(item4);
+			foreach (GalleryItem currentItem in ((GalleryTool)base.Tool).Items) {
+				this._backupItems.Add(currentItem);
 			}
 			base.OwnerMenu.ResetMenuSize();
 		}
@@ -248,10 +248,10 @@ namespace Infragistics.Controls.Menus {
 							control.EnsureVisualState();
 						}
 					}
-					foreach (UIElement element2 in this._galleryToolPanel.Children) {
-						GalleryItemControl control2 = element2 as GalleryItemControl;
-						if (control2 != null) {
-							control2.EnsureVisualState();
+					foreach (UIElement dropDownElement in this._galleryToolPanel.Children) {
+						GalleryItemControl dropDownControl = dropDownElement as GalleryItemControl;
+						if (dropDownControl != null) {
+							dropDownControl.EnsureVisualState();
 						}
 					}
 				}
@@ -270,12 +270,12 @@ namespace Infragistics.Controls.Menus {
 						this._galleryToolPanel.SetValue(GalleryWrapPanel.MinColumnsProperty, tool.MinDropDownColumns);
 					}
 					else if (propertyName == "PreferredDropDownColumns") {
-						GalleryTool tool2 = (GalleryTool)base.Tool;
-						int? nullable = base.OwnerMenu.GalleryPreviewWrapPanel.ColumnsAtLastMeasure;
+						GalleryTool galleryTool = (GalleryTool)base.Tool;
+						int? measuredColumns = base.OwnerMenu.GalleryPreviewWrapPanel.ColumnsAtLastMeasure;
 						// Same fallback as when the template is applied: a measured count of 1 or
 						// more wins over PreferredDropDownColumns.
-						int? nullable2 = (((nullable.GetValueOrDefault() < 1) || !nullable.HasValue) ? tool2.PreferredDropDownColumns : base.OwnerMenu.GalleryPreviewWrapPanel.ColumnsAtLastMeasure);
-						this._galleryToolPanel.SetValue(GalleryWrapPanel.PreferredColumnsProperty, nullable2);
+						int? preferredColumns = (((measuredColumns.GetValueOrDefault() < 1) || !measuredColumns.HasValue) ? galleryTool.PreferredDropDownColumns : base.OwnerMenu.GalleryPreviewWrapPanel.ColumnsAtLastMeasure);
+						this._galleryToolPanel.SetValue(GalleryWrapPanel.PreferredColumnsProperty, preferredColumns);
 					}
 					else if (propertyName == "Height") {
 						this.Height = tool.Height;
@@ -313,9 +313,9 @@ namespace Infragistics.Controls.Menus {
 				}
 			}
 			foreach (GalleryItemGroup group in ((GalleryTool)base.Tool).Groups) {
-				foreach (GalleryItem item2 in group.GalleryItems) {
-					foreach (GalleryItemControl control2 in ((GalleryTool)base.Tool).ResolveGalleryItemControl(item2)) {
-						control2.EnsureVisualState();
+				foreach (GalleryItem groupItem in group.GalleryItems) {
+					foreach (GalleryItemControl groupItemControl in ((GalleryTool)base.Tool).ResolveGalleryItemControl(groupItem)) {
+						groupItemControl.EnsureVisualState();
 					}
 				}
 			}
