@@ -76,20 +76,20 @@ namespace Infragistics.WebUI.UltraWebListbar
         /// <returns>The localized text if any of the properties has been set; otherwise an empty string.</returns>
         public override string ToString()
         {
-            string str = string.Empty;
+            string hasDataText = string.Empty;
             if (!this.IsEmpty())
             {
                 try
                 {
                     // A missing resource leaves the result as an empty string, so the caller
                     // cannot tell "has data" from "no data".
-                    str = SR.GetString("ToString_HasData");
+                    hasDataText = SR.GetString("ToString_HasData");
                 }
                 catch (MissingManifestResourceException)
                 {
                 }
             }
-            return str;
+            return hasDataText;
         }
 
         // Properties
@@ -98,10 +98,10 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["APB_C"];
+                object viewStateValue = this.ViewState["APB_C"];
                 // A missing value or one of another type reads as true, matching the
                 // DefaultValue(true) attribute above.
-                return ((obj2 is bool) ? ((bool) obj2) : true);
+                return ((viewStateValue is bool) ? ((bool) viewStateValue) : true);
             }
             set
             {
@@ -114,8 +114,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["APB_B"];
-                return ((obj2 is bool) ? ((bool) obj2) : true);
+                object viewStateValue = this.ViewState["APB_B"];
+                return ((viewStateValue is bool) ? ((bool) viewStateValue) : true);
             }
             set
             {
@@ -128,8 +128,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["APB_A"];
-                return ((obj2 is bool) ? ((bool) obj2) : true);
+                object viewStateValue = this.ViewState["APB_A"];
+                return ((viewStateValue is bool) ? ((bool) viewStateValue) : true);
             }
             set
             {
@@ -142,8 +142,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["APB_D"];
-                return ((obj2 is bool) ? ((bool) obj2) : true);
+                object viewStateValue = this.ViewState["APB_D"];
+                return ((viewStateValue is bool) ? ((bool) viewStateValue) : true);
             }
             set
             {

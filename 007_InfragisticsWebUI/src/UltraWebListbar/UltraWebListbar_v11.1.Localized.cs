@@ -35,10 +35,10 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["BeforeItemSelected"];
+                object viewStateValue = this.ViewState["BeforeItemSelected"];
                 // A missing value or one of another type reads as an empty string, which means no
                 // script handler is attached.
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -51,8 +51,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["AfterItemSelected"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["AfterItemSelected"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -65,8 +65,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["BeforeGroupSelected"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["BeforeGroupSelected"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -79,8 +79,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["AfterGroupSelected"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["AfterGroupSelected"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -93,8 +93,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["InitializeListbar"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["InitializeListbar"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -107,8 +107,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["BeforeGroupExpanded"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["BeforeGroupExpanded"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -121,8 +121,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["AfterGroupExpanded"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["AfterGroupExpanded"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -135,8 +135,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["BeforeGroupCollapsed"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["BeforeGroupCollapsed"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -149,8 +149,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["AfterGroupCollapsed"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["AfterGroupCollapsed"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -163,8 +163,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["MouseOver"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["MouseOver"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -177,8 +177,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["MouseOut"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["MouseOut"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -191,8 +191,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["BeforeGroupMove"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["BeforeGroupMove"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -205,8 +205,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["AfterGroupMove"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["AfterGroupMove"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -219,8 +219,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["GroupDrag"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["GroupDrag"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -233,8 +233,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["HeaderClick"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["HeaderClick"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -247,8 +247,8 @@ namespace Infragistics.WebUI.UltraWebListbar
         {
             get
             {
-                object obj2 = this.ViewState["HeaderDoubleClick"];
-                return ((obj2 is string) ? ((string) obj2) : string.Empty);
+                object viewStateValue = this.ViewState["HeaderDoubleClick"];
+                return ((viewStateValue is string) ? ((string) viewStateValue) : string.Empty);
             }
             set
             {
@@ -264,13 +264,13 @@ namespace Infragistics.WebUI.UltraWebListbar
         //     The saved state, or null if there is no state.
         object IStateManager.SaveViewState()
         {
-            object obj2 = null;
+            object viewStateValue = null;
             // When no property was ever read or written, the bag was never created, and null is
             // saved instead of an empty state.
             if (this._viewState != null)
             {
-                obj2 = ((IStateManager)this._viewState).SaveViewState();
-                return obj2;
+                viewStateValue = ((IStateManager)this._viewState).SaveViewState();
+                return viewStateValue;
             }
             return null;
         }
@@ -310,9 +310,9 @@ namespace Infragistics.WebUI.UltraWebListbar
                 ICollection keys = this._viewState.Keys;
                 // Every stored key is marked dirty, so all of them are saved, including values set
                 // before tracking began.
-                foreach (string str in keys)
+                foreach (string key in keys)
                 {
-                    this._viewState.SetItemDirty(str, true);
+                    this._viewState.SetItemDirty(key, true);
                 }
             }
         }
@@ -323,18 +323,18 @@ namespace Infragistics.WebUI.UltraWebListbar
         /// <returns>The localized text if any of the properties has been set; otherwise an empty string.</returns>
         public override string ToString()
         {
-            string str = string.Empty;
+            string hasDataText = string.Empty;
             if (!this.IsEmpty())
             {
                 try
                 {
-                    str = SR.GetString("ToString_HasData");
+                    hasDataText = SR.GetString("ToString_HasData");
                 }
                 catch (MissingManifestResourceException)
                 {
                 }
             }
-            return str;
+            return hasDataText;
         }
 
         //
