@@ -551,13 +551,12 @@ ByVal vOldID As String) As Boolean
 
         'Selvitet‰‰n tunnus
 
-        vSQL = "SELECT Tunnus, Otsikko FROM YleRakennusTyyppi WHERE ID = " & _
+        vSQL = "SELECT Tunnus FROM YleRakennusTyyppi WHERE Otsikko = -1 AND ID = " & _
                 SBWebYle.YLEFormatSQLS(vID, True)
 
-        ' The Tunnus and Otsikko are read before the delete, because once the row is deleted their
-        ' values can no longer be read.
+        ' The Tunnus is read before the delete, because once the row is deleted its value can no
+        ' longer be read. Only a group header (Otsikko = -1) gives one; any other row reads blank.
         Dim vTunnus As String = SBWebYle.YLEFormatS(proApp.DB.ReadOneValueFromSQLQuery(vSQL, "Tunnus"))
-        Dim vOtsikko As String = SBWebYle.YLEFormatS(proApp.DB.ReadOneValueFromSQLQuery(vSQL, "Otsikko"))
 
 
         vSQL = "DELETE FROM YleRakennustyyppi WHERE ID = " & SBWebYle.YLEFormatSQLS(vID, True)
@@ -565,12 +564,11 @@ ByVal vOldID As String) As Boolean
         If proApp.DB.SQLExecute(vSQL.ToString) <> -1 Then
             DeleteYleRakennustyyppi = True
 
-            ' Runs only when the deleted row was a group header (Otsikko = -1) with a non-blank
-            ' Tunnus: its group's remaining types get an empty string, not Null;
-            ' UpdateYleRakennustyyppi stores Null for a blank Tunnus. Deleting a type leaves its
-            ' header and siblings as they are. If this step fails, the row is already deleted and
-            ' the function returns False.
-            If Len(Trim(vTunnus)) AndAlso vOtsikko = "-1" Then
+            ' Runs only when the deleted row was a group header with a non-blank Tunnus: its
+            ' group's remaining types get an empty string, not Null; UpdateYleRakennustyyppi stores
+            ' Null for a blank Tunnus. Deleting a type leaves its header and siblings as they are.
+            ' If this step fails, the row is already deleted and the function returns False.
+            If Len(Trim(vTunnus)) Then
                 'Uudelleen numerointi yleissuunnitelmalle
 
                 vSQL = "UPDATE YleRakennusTyyppi SET Tunnus = '' " & _
