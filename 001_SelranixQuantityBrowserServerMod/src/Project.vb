@@ -2442,6 +2442,9 @@ Public Class Project
         ''' </summary>
         <ExcludeAttribute()>  _
         Public Description As String
+        
+        <ExcludeAttribute()>  _
+        Public SalaSana As String
     End Class
     
 End Class
