@@ -24,10 +24,10 @@ Public Class ResourceBasic
                 AndAlso Me.Quantity.Value <> 0.0 Then
                 ' Example: 300 / 12 = 25. A Nothing TotalCost makes the quotient Nothing, which
                 ' becomes 0.
-                result = Me.TotalCost / Me.Quantity
+                result = (Me.TotalCost / Me.Quantity).GetValueOrDefault()
             Else
                 ' Here a Nothing TotalCost also yields 0.
-                result = Me.TotalCost
+                result = Me.TotalCost.GetValueOrDefault()
             End If
             Return result
         End Get
