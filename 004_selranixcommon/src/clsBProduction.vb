@@ -76,9 +76,9 @@ Public Class clsBProduction
         sql.Append(SBFormat.BusToSQL_TF(vDefault) & " AS Oletus ")
 
         Dim vID As Integer
-        SBDB.SQLExecuteInsertID(sql.ToString(), "YleLitteraNimikkeisto", "ID", vID, voConnection)
+        SBDB.SQLExecuteInsertIDExc(sql.ToString(), "YleLitteraNimikkeisto", "ID", vID, voConnection)
 
-        ' vID stays 0 if the call does not set it. No error is reported to the caller.
+        ' vID is set by the call when the insert succeeds. A failed insert throws instead.
         Return vID
     End Function
 
