@@ -376,12 +376,12 @@ Public Class clsbproject
 
         Try
             Dim lsProjektinNimi As String
-            If SBYle.YLEOnkoArvoTyhjaTaiNull(vProjektiReco("Nimi")) Then
+            If Not SBYle.YLEOnkoArvoTyhjaTaiNull(vProjektiReco("Nimi")) Then
                 lsProjektinNimi = SBFormat.RecoToBus_S(vProjektiReco("Nimi"))
                 loRes.ReturnValue = clsbproject.MuodostaProjektinTunnisteTiedot(SBFormat.RecoToBus_S(vProjektiReco("ProjektiTunnus")),
                                                                                  SBFormat.RecoToBus_S(vProjektiReco("Versio")),
                                                                                  lsProjektinNimi)
-            ElseIf SBYle.YLEOnkoArvoTyhjaTaiNull(vProjektiReco("ProjektiNimi")) Then
+            ElseIf Not SBYle.YLEOnkoArvoTyhjaTaiNull(vProjektiReco("ProjektiNimi")) Then
                 lsProjektinNimi = SBFormat.RecoToBus_S(vProjektiReco("ProjektiNimi"))
                 loRes.ReturnValue = clsbproject.MuodostaProjektinTunnisteTiedot(SBFormat.RecoToBus_S(vProjektiReco("ProjektiTunnus")),
                                                                                  SBFormat.RecoToBus_S(vProjektiReco("ProjektiVersio")),
@@ -785,7 +785,7 @@ Public Class clsbproject
                 Else
                     loRes.SBErr.SetError(loFuncRes.SBErr)
                 End If
-                loFuncRes.ReturnValue.Close()
+                If loFuncRes.ReturnValue IsNot Nothing Then loFuncRes.ReturnValue.Close()
                 loFuncRes = Nothing
 
             Else
@@ -1851,10 +1851,10 @@ Public Class clsbproject
         Dim lsSQL As New System.Text.StringBuilder
         If Not IsNothing(vID) Then
             lsSQL.Append("INSERT INTO YleLukitusProjekti ")
-            lsSQL.Append("SELECT <INSERTID> AS ID, ")
+            lsSQL.Append("SELECT " & SBFormat.BusToSQL_Int(vID) & " AS ID, ")
             lsSQL.Append(SBFormat.BusToSQL_S_DB(vKonetunnusJaKayttaja) & " as KoneTunnus,")
             lsSQL.Append(SBFormat.BusToSQL_Date(Now) & " as Aika,")
-            lsSQL.Append(SBFormat.BusToSQL_S_DB(vKayttajaNimi) & " as KayttajaNimi,")
+            lsSQL.Append(SBFormat.BusToSQL_S_DB(vKayttajaNimi) & " as KayttajaNimi")
 
             Dim loFuncResult As SBFunctionResult(Of Long)
             loFuncResult = SBDB.SQLExecuteInsertID(lsSQL.ToString, "YleLukitusProjekti", "ID", vViimeisinLukitusID, voConnection)
@@ -1985,6 +1985,7 @@ Public Class clsbproject
         Dim loCust = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMKustannustenMuutosvarausKoodi")
         If Not loCust.HasError Then
             Dim loFunc = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJKustannustenMuutosvarausKoodi", loCust.ReturnValue)
+            If loFunc.HasError Then loRes.SBErr.SetError(loFunc.SBErr)
         Else
             loRes.SBErr.SetError(loCust.SBErr)
         End If
@@ -1993,6 +1994,7 @@ Public Class clsbproject
             loCust = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMLisatyotKoodi")
             If Not loCust.HasError Then
                 Dim loFunc = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJLisatyotKoodi", loCust.ReturnValue)
+                If loFunc.HasError Then loRes.SBErr.SetError(loFunc.SBErr)
             Else
                 loRes.SBErr.SetError(loCust.SBErr)
             End If
@@ -2003,6 +2005,7 @@ Public Class clsbproject
             loCust = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMMuuVarausKoodi")
             If Not loCust.HasError Then
                 Dim loFunc = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJMuuVarausKoodi", loCust.ReturnValue)
+                If loFunc.HasError Then loRes.SBErr.SetError(loFunc.SBErr)
             Else
                 loRes.SBErr.SetError(loCust.SBErr)
             End If
@@ -2011,6 +2014,7 @@ Public Class clsbproject
             loCust = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMRakennustekniikanKateKoodi")
             If Not loCust.HasError Then
                 Dim loFunc = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJRakennustekniikanKateKoodi", loCust.ReturnValue)
+                If loFunc.HasError Then loRes.SBErr.SetError(loFunc.SBErr)
             Else
                 loRes.SBErr.SetError(loCust.SBErr)
             End If
@@ -2019,6 +2023,7 @@ Public Class clsbproject
             loCust = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMTalotekniikanKateKoodi")
             If Not loCust.HasError Then
                 Dim loFunc = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJTalotekniikanKateKoodi", loCust.ReturnValue)
+                If loFunc.HasError Then loRes.SBErr.SetError(loFunc.SBErr)
             Else
                 loRes.SBErr.SetError(loCust.SBErr)
             End If
@@ -2082,7 +2087,7 @@ Public Class clsbproject
                             lsSQL &= SBFormat.RecoToSQL_TF(loRyhmaRow.AluekorjausHuomioi) & " AS AluekorjausHuomioi, "
                             lsSQL &= SBFormat.RecoToSQL_TF(loRyhmaRow.IndeksiHuomioi) & " AS IndeksiHuomioi, "
                             lsSQL &= SBFormat.RecoToSQL_TF(loRyhmaRow.MuutKustannuksetHuomioi) & " AS MuutKustannuksetHuomioi, "
-                            lsSQL &= SBFormat.RecoToBus_TF(loRyhmaRow.CalculateWithPercent) & " AS CalculateWithPercent, "
+                            lsSQL &= SBFormat.RecoToSQL_TF(loRyhmaRow.CalculateWithPercent) & " AS CalculateWithPercent, "
                             lsSQL &= "(SELECT ProjectAreaGroup_ID FROM ProjectAreaGroup WHERE Projekti_ID = " & SBFormat.BusToSQL_Long(lnProjektiID)
                             lsSQL &= " AND ProjectAreaGroupName = " & SBFormat.BusToSQL_S_DB(loRyhmaRow.YleAreaGroup_ID) & ") AS ProjectAreaGroup_ID, "
 

@@ -1729,7 +1729,7 @@ Public Class clsBProject
         If Not IsNothing(vID) Then
 
             lcSQLString.Append("INSERT INTO YleLukitusProjekti ")
-            lcSQLString.Append("SELECT <INSERTID> AS ID, ")
+            lcSQLString.Append("SELECT " & BusToSQL_Int(vID) & " AS ID, ")
             lcSQLString.Append(BusToSQL_S_DB(vKonetunnusJaKayttaja))
             lcSQLString.Append(" as KoneTunnus,")
             lcSQLString.Append(BusToSQL_Date(Now, True))
@@ -1977,7 +1977,7 @@ Public Class clsBProject
                             lcSQLString &= RecoToSQL_TF(lcYLRow.AluekorjausHuomioi) + " AS AluekorjausHuomioi, "
                             lcSQLString &= RecoToSQL_TF(lcYLRow.IndeksiHuomioi) + " AS IndeksiHuomioi, "
                             lcSQLString &= RecoToSQL_TF(lcYLRow.MuutKustannuksetHuomioi) + " AS MuutKustannuksetHuomioi, "
-                            lcSQLString &= RecoToBus_TF(lcYLRow.CalculateWithPercent) & " AS CalculateWithPercent, "
+                            lcSQLString &= RecoToSQL_TF(lcYLRow.CalculateWithPercent) + " AS CalculateWithPercent, "
                             lcSQLString &= "(SELECT ProjectAreaGroup_ID FROM ProjectAreaGroup WHERE Projekti_ID = " & BusToSQL_Long(lvProjektiid)
                             lcSQLString &= " AND ProjectAreaGroupName = " & BusToSQL_S_DB(lcYLRow.YleAreaGroup_ID) + ") AS ProjectAreaGroup_ID, "
                             If lcYLRow.IncludeVAT_Nullable.HasValue Then

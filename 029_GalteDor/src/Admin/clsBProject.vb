@@ -392,7 +392,7 @@ Public Class clsBProject
         lo.Append(SBFormat.RecoToSQL_TF(voRow("AluekorjausHuomioi")) & " AS AluekorjausHuomioi, ") 'AluekorjausHuomioi
         lo.Append(SBFormat.RecoToSQL_TF(voRow("IndeksiHuomioi")) & " AS IndeksiHuomioi, ")              'IndeksiHuomioi
         lo.Append(SBFormat.RecoToSQL_TF(voRow("MuutKustannuksetHuomioi")) & " AS MuutKustannuksetHuomioi, ")  'MuutKustannuksetHuomioi
-        lo.Append(SBFormat.RecoToBus_TF(voRow("CalculateWithPercent")) & " AS CalculateWithPercent, ")
+        lo.Append(SBFormat.RecoToSQL_TF(voRow("CalculateWithPercent")) & " AS CalculateWithPercent, ")
         lo.Append("(SELECT ProjectAreaGroup_ID FROM ProjectAreaGroup WHERE Projekti_ID = " & SBFormat.BusToSQL_Int(vProjekti_ID))
         ' A library group without an area group is matched to the project's area group literally
         ' named 'Null'. If no such group exists the column is NULL; more than one match makes SQL
@@ -667,7 +667,7 @@ Public Class clsBProject
                         asSQL = asSQL & YLEFormatSQLTF(adoDA("AluekorjausHuomioi")) & " AS AluekorjausHuomioi, "              'AluekorjausHuomioi
                         asSQL = asSQL & YLEFormatSQLTF(adoDA("IndeksiHuomioi")) & " AS IndeksiHuomioi, "                        'IndeksiHuomioi
                         asSQL = asSQL & YLEFormatSQLTF(adoDA("MuutKustannuksetHuomioi")) & " AS MuutKustannuksetHuomioi, "      'MuutKustannuksetHuomioi
-                        asSQL = asSQL & SBFormat.RecoToBus_TF(adoDA("CalculateWithPercent")) & " AS CalculateWithPercent, "
+                        asSQL = asSQL & SBFormat.RecoToSQL_TF(adoDA("CalculateWithPercent")) & " AS CalculateWithPercent, "
                         asSQL = asSQL & "(SELECT ProjectAreaGroup_ID FROM ProjectAreaGroup WHERE Projekti_ID = " & YLEFormatSQLN(aiProjekti_ID, 20)
                         ' The area group is looked up by name among the project's ProjectAreaGroup
                         ' rows.
