@@ -747,7 +747,7 @@ Public Class clsBProject
                 Else
                     theReturn.SBErr.SetError(lcResult.SBErr)
                 End If
-                lcResult.ReturnValue.Close()
+                If Not IsNothing(lcResult.ReturnValue) Then lcResult.ReturnValue.Close()
                 lcResult = Nothing
             Else
                 theReturn.ReturnValue = clsBTyypit.enuProjektiOikeudet.enuProjektiRyhmanMuuttava
@@ -1735,7 +1735,7 @@ Public Class clsBProject
             lcSQLString.Append(BusToSQL_Date(Now, True))
             lcSQLString.Append(" as Aika,")
             lcSQLString.Append(BusToSQL_S_DB(vKayttajaNimi))
-            lcSQLString.Append(" as KayttajaNimi,")
+            lcSQLString.Append(" as KayttajaNimi")
 
             Dim lcResult As SBFunctionResult(Of Long)
             lcResult = SQLExecuteInsertID(lcSQLString.ToString, "YleLukitusProjekti", "ID", vViimeisinLukitusID, voConnection)
@@ -1870,7 +1870,8 @@ Public Class clsBProject
 
         lcResult = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMKustannustenMuutosvarausKoodi")
         If Not lcResult.HasError Then
-            clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJKustannustenMuutosvarausKoodi", lcResult.ReturnValue)
+            Dim lcSetResult As SBFunctionErrorResult = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJKustannustenMuutosvarausKoodi", lcResult.ReturnValue)
+            If lcSetResult.HasError Then theReturn.SBErr.SetError(lcSetResult.SBErr)
         Else
             theReturn.SBErr.SetError(lcResult.SBErr)
         End If
@@ -1878,7 +1879,8 @@ Public Class clsBProject
         If Not theReturn.HasError Then
             lcResult = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMLisatyotKoodi")
             If Not lcResult.HasError Then
-                clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJLisatyotKoodi", lcResult.ReturnValue)
+                Dim lcSetResult As SBFunctionErrorResult = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJLisatyotKoodi", lcResult.ReturnValue)
+                If lcSetResult.HasError Then theReturn.SBErr.SetError(lcSetResult.SBErr)
             Else
                 theReturn.SBErr.SetError(lcResult.SBErr)
             End If
@@ -1887,7 +1889,8 @@ Public Class clsBProject
         If Not theReturn.HasError Then
             lcResult = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMMuuVarausKoodi")
             If Not lcResult.HasError Then
-                clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJMuuVarausKoodi", lcResult.ReturnValue)
+                Dim lcSetResult As SBFunctionErrorResult = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJMuuVarausKoodi", lcResult.ReturnValue)
+                If lcSetResult.HasError Then theReturn.SBErr.SetError(lcSetResult.SBErr)
             Else
                 theReturn.SBErr.SetError(lcResult.SBErr)
             End If
@@ -1896,7 +1899,8 @@ Public Class clsBProject
         If Not theReturn.HasError Then
             lcResult = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMRakennustekniikanKateKoodi")
             If Not lcResult.HasError Then
-                clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJRakennustekniikanKateKoodi", lcResult.ReturnValue)
+                Dim lcSetResult As SBFunctionErrorResult = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJRakennustekniikanKateKoodi", lcResult.ReturnValue)
+                If lcSetResult.HasError Then theReturn.SBErr.SetError(lcSetResult.SBErr)
             Else
                 theReturn.SBErr.SetError(lcResult.SBErr)
             End If
@@ -1905,7 +1909,8 @@ Public Class clsBProject
         If Not theReturn.HasError Then
             lcResult = clsBCustomerField.GetYleCustomerField_S(voConnection, vYleNimikkeisto_ID, "enuCFNIMTalotekniikanKateKoodi")
             If Not lcResult.HasError Then
-                clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJTalotekniikanKateKoodi", lcResult.ReturnValue)
+                Dim lcSetResult As SBFunctionErrorResult = clsBCustomerField.SetCustomerField_S(voConnection, vProjektiID, Nothing, "enuAKPROJTalotekniikanKateKoodi", lcResult.ReturnValue)
+                If lcSetResult.HasError Then theReturn.SBErr.SetError(lcSetResult.SBErr)
             Else
                 theReturn.SBErr.SetError(lcResult.SBErr)
             End If
