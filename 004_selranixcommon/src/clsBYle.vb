@@ -124,7 +124,7 @@ Public Class clsBYle
         lcSQL.Append("Selite = " + SBFormat.BusToSQL_S_DB(vDefinition))
         lcSQL.Append(" WHERE ID = " + SBFormat.BusToSQL_Int(vID))
 
-        SBDB.SQLExecute(lcSQL.ToString, voConnection).HasError(loReturnValue.SBErr)
+        SBDB.SQLExecute(lcSQL.ToString, voConnection, voTransAction).HasError(loReturnValue.SBErr)
         Return loReturnValue
     End Function
 
@@ -156,7 +156,7 @@ Public Class clsBYle
         lcSQL.Append("DELETE FROM YleSaannosto ")
         lcSQL.Append(" WHERE ID = " + SBFormat.BusToSQL_Int(vID))
 
-        SBDB.SQLExecute(lcSQL.ToString, voConnection).HasError(loReturnValue.SBErr)
+        SBDB.SQLExecute(lcSQL.ToString, voConnection, voTransAction).HasError(loReturnValue.SBErr)
         Return loReturnValue
     End Function
     ''' <summary>
