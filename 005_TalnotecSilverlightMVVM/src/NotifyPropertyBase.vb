@@ -75,7 +75,7 @@ Public MustInherit Class NotifyPropertyBase : Implements INotifyPropertyChanged
             If Not IsNothing(voExecuteIfChanged) Then voExecuteIfChanged()
             Dim vsProperty As String = vPropertyName
             ' Setters pass their method name, so "set_Value" is reported as "Value".
-            If vsProperty.StartsWith("set_") Then vsProperty = vsProperty.Replace("set_", "")
+            If vsProperty.StartsWith("set_") Then vsProperty = vsProperty.Substring("set_".Length)
             NotifyPropertyChanged(vsProperty)
         End If
         Return vrblIsChanged
