@@ -55,8 +55,6 @@ Public Class SBBusyIndicator
             ' Focus returns only after the overlay is hidden and listeners have run.
             Me.RestoreFocusIF()
         End If
-
-        MyBase.OnIsBusyChanged(e)
     End Sub
 
     Private Sub SaveFocus()
