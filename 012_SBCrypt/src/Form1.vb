@@ -21,7 +21,9 @@ Public Class Form1
         If Len(Trim(txtPassword.Text)) <> 0 Then
             clsCrypt1 = New clsCrypto("YOUR-ENCRYPTION-KEY")
             txtCryptPassword.Text = (clsCrypt1.TeeKryptaus(txtPassword.Text, True))
+            Me.lblError.Visible = False
         Else
+            txtCryptPassword.Text = ""
             Me.lblError.Visible = True
         End If
 
