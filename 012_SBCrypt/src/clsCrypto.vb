@@ -32,6 +32,7 @@ Public Class clsCrypto
         inputByteArray = Convert.FromBase64String(vTeksti)
 
         AvaaKryptaus = System.Text.Encoding.ASCII.GetString(AvaaKey.TransformFinalBlock(inputByteArray, 0, inputByteArray.Length))
+        AvaaKey.Dispose()
 
     End Function
     Private Function Kryptaa(ByVal vTeksti As String) As String
@@ -49,6 +50,7 @@ Public Class clsCrypto
         inputByteArray = System.Text.Encoding.ASCII.GetBytes(vTeksti)
 
         Kryptaa = Convert.ToBase64String(KryptoKey.TransformFinalBlock(inputByteArray, 0, inputByteArray.Length))
+        KryptoKey.Dispose()
 
     End Function
 
