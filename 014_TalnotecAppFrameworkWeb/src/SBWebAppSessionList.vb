@@ -143,13 +143,15 @@ Public MustInherit Class SBWebAppSessionList(Of MyBAppType As SBWebAppBus)
     ''' </summary>
     Public Function GetBAppBySessionID(ByVal vSessionID As String) As MyBAppType
         GetBAppBySessionID = Nothing
-        If pucSessions.ContainsKey(vSessionID) Then
-            GetBAppBySessionID = pucSessions.Item(vSessionID).BApp
-        End If
+        SyncLock CType(pucSessions, ICollection).SyncRoot
+            If pucSessions.ContainsKey(vSessionID) Then
+                GetBAppBySessionID = pucSessions.Item(vSessionID).BApp
+            End If
+        End SyncLock
     End Function
     Public Function KillSession(ByVal vSessionID As String, ByVal voCurrentHTTPContext As System.Web.HttpContext) As Boolean
         _WebProgramSettings.WriteLogIF("KillSession_Start:", vSessionID, "")
-        If IsSession(vSessionID, False) Then
+        If IsSession(vSessionID, voCurrentHTTPContext IsNot Nothing AndAlso voCurrentHTTPContext.Request.IsSecureConnection) Then
             Dim rBApp As SBWebAppBus = CType(GetBAppBySessionID(vSessionID), SBWebAppBus)
             If Not IsNothing(rBApp) Then
                 rBApp.TerminateBApp()
