@@ -145,6 +145,8 @@ Public Class Addons
             UnloadWriter(CType(TheAddon, IWriter))
         ElseIf TypeOf TheAddon Is IExtension Then
             UnloadExtension(CType(TheAddon, IExtension))
+        Else
+            UnloadAddon(TheAddon)
         End If
     End Sub
 
