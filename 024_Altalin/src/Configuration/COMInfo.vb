@@ -30,7 +30,7 @@ Public Class COMInfo
     End Sub
 
     Private Sub Initialize(ByVal Name As String, ByVal CLSID As String, Optional ByVal Version As String = "")
-        Dim oTypeLib As RegistryKey
+        Dim oTypeLib As RegistryKey = Nothing
         Dim lIndex As Integer
         Dim saTypeLib() As String
         Dim sReferenceVersion As String = ""
@@ -97,6 +97,7 @@ Public Class COMInfo
             End If
 
             sInterfaceVersion = sReferenceVersion
+            oTypeLib.Close()
 
             ' The default value under version\0\win32 is taken as the path of the server file.
             oTypeLib = Registry.ClassesRoot.OpenSubKey("TypeLib\{" & CLSID & "}\" & sReferenceVersion & "\0\win32")
@@ -135,6 +136,8 @@ Public Class COMInfo
             ' store it.
             eStatus = COMStatus.UnknownError
             oExecption = ex
+        Finally
+            If oTypeLib IsNot Nothing Then oTypeLib.Close()
         End Try
 
 AfterClass:
