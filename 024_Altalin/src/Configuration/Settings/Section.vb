@@ -194,6 +194,7 @@ Public Class Section
 
         For Each sKey In MergeSection.ItemKeys
             oMergeItem = MergeSection.GetItem(sKey)
+            oItemCollection = Nothing
             If TypeOf oMergeItem Is ItemCollection Then
                 If ContainsItem(sKey) Then
                     oItem = GetItem(sKey)
