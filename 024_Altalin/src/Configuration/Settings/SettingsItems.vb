@@ -100,7 +100,7 @@ Namespace Configuration.Settings
 
         ''' <summary>Checks to see if the string is a date.</summary>
         Friend Function IsDate() As Boolean
-            If Not IsNothing(Legacy.Yle.SettingStringToDate(Me.sValue)) Then Return True
+            If Legacy.Yle.SettingStringToDate(Me.sValue) <> Nothing Then Return True
             Return False
         End Function
 

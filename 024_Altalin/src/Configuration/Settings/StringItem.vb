@@ -38,7 +38,7 @@ Partial Public Class StringItem
 
     Friend Function IsDate() As Boolean
         Dim DateValue As Date = Altalin.Utilities.Legacy.Yle.SettingStringToDate(sValue)
-        If Not IsNothing(DateValue) Then
+        If DateValue <> Nothing Then
             Return True
         Else
             Return False
