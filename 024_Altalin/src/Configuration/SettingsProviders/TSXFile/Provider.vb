@@ -93,13 +93,14 @@ Public Class Provider
             ' False.
             If Not Altalin.Configuration.Settings.Helper.EnsureFolderExists(oConnection.Path) Then Return False
             Dim Serializer As XmlSerializer = New XmlSerializer(GetType(Block))
-            ' Opening the writer truncates the existing file before the new content is serialised.
-            Dim settingsStreamWriter As StreamWriter = New StreamWriter(oConnection.FileName)
             Dim Block As Block = New Block
             Block.loadFromSource(TheBlock)
 
-            Serializer.Serialize(settingsStreamWriter, Block)
-            settingsStreamWriter.Close()
+            ' Opening the writer truncates the existing file before the new content is serialised.
+            Using settingsStreamWriter As StreamWriter = New StreamWriter(oConnection.FileName)
+                Serializer.Serialize(settingsStreamWriter, Block)
+                settingsStreamWriter.Close()
+            End Using
 
             Return True
         Catch Ex As Exception
