@@ -50,6 +50,7 @@ Namespace Models.Connection
 		''' </summary>
 		Public Sub Lock(ByVal Key As String)
 			sLockKey = Key
+			bReadOnly = True
 			PropagateReadOnly(True)
 		End Sub
 
@@ -60,6 +61,7 @@ Namespace Models.Connection
 		Public Function Unlock(ByVal Key As String) As Boolean
 			If Key = sLockKey Then
 				PropagateReadOnly(False)
+				bReadOnly = False
 				sLockKey = ""
 				Return True
 			End If
