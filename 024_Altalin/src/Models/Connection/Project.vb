@@ -305,8 +305,8 @@ Namespace Models.Connection
 				If Not IsReadOnly Then
 					' Maps these rights names case-insensitively, e.g. "ReadWrite" becomes
 					' "Modify"; any other value is stored as given.
-					If value.ToLower = "read" Then value = "Browse"
-					If value.ToLower = "readwrite" Then value = "Modify"
+					If value IsNot Nothing AndAlso value.ToLower = "read" Then value = "Browse"
+					If value IsNot Nothing AndAlso value.ToLower = "readwrite" Then value = "Modify"
 					sAccessRights = value
 				End If
 			End Set
