@@ -50,6 +50,7 @@ Namespace Models.Connection
 		Public Function Lock(ByVal Key As String) As Boolean Implements IWithModelLock.Lock
 			bReadOnly = True
 			sLockKey = Key
+			Return True
 		End Function
 
 		''' <summary>
