@@ -56,7 +56,7 @@ Namespace Models.Connection
 		Public ReadOnly Property ResolvedUserName As String
 			Get
 				If UseWindowsAuthentication And Domain <> "" Then
-					Return "\\" & Domain & "\" & UserName
+					Return Domain & "\" & UserName
 				Else
 					Return UserName
 				End If
