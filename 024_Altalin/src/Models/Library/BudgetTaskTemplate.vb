@@ -13,6 +13,7 @@ Namespace Models.Library
     ''' </summary>
     Public Sub New()
       MyBase.New()
+      Me.oChildComponentTemplates = New ChildComponentTemplateDictionary With {.ParentItem = Me}
     End Sub
 
     ''' <summary>
@@ -21,6 +22,7 @@ Namespace Models.Library
     ''' <param name="ID">ID of the new budget task template object</param>
     Public Sub New(ID As String)
       MyBase.New()
+      Me.oChildComponentTemplates = New ChildComponentTemplateDictionary With {.ParentItem = Me}
       Me.ID = ID
     End Sub
 
@@ -76,7 +78,8 @@ Namespace Models.Library
 
     Friend Overrides Sub PropagateParent()
 
-      ' Only the child component dictionary is re-pointed at this template.
+      ' The base parts are propagated first, then the child component dictionary is re-pointed at this template.
+      MyBase.PropagateParent()
       Me.oChildComponentTemplates.ParentItem = Me
 
     End Sub

@@ -75,7 +75,8 @@ Namespace Models.Library
 
     Friend Overrides Sub PropagateParent()
 
-      ' Only the child component dictionary is re-pointed at this template.
+      ' The base parts are propagated first, then the child component dictionary is re-pointed at this template.
+      MyBase.PropagateParent()
       Me.oChildComponentTemplates.ParentItem = Me
 
     End Sub
