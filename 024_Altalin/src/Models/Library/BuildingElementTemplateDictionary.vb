@@ -107,6 +107,7 @@ Namespace Models.Library
       If Not MyBase.Remove(Item.Code) Then Return False
 
       ' When removing a template from a model, remove also the corresponding instances
+      If Me.LibraryModel IsNot Nothing Then
       Select Case Me.LibraryModel.Context
         ' Model context removes the instances from the project model. Managed context removes them
         ' through the model manager. Any other context removes no instances.
@@ -117,6 +118,7 @@ Namespace Models.Library
           CType(Me.LibraryModel.ParentDictionary, LibraryModelDictionary).ModelManager.RemoveBuildingElementInstances(New TemplateReference(Item))
 
       End Select
+      End If
 
       If Me.LibraryModel IsNot Nothing Then
         ' Raised only after the instances have been removed.
