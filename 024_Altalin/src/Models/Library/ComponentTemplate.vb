@@ -313,12 +313,14 @@ Namespace Models.Library
 			' Removal also drops the component instances built from this template: from the
 			' project model in Model context, from the model manager in Managed context. Other
 			' contexts only lose the dictionary entry.
+			If LibraryModel IsNot Nothing Then
 			Select Case LibraryModel.Context
 				Case ModelContext.Model
 					CType(LibraryModel.ParentDictionary, LibraryModelDictionary).ProjectModel.RemoveComponentInstance(New TemplateReference(Item))
 				Case ModelContext.Managed
 					CType(LibraryModel.ParentDictionary, LibraryModelDictionary).ModelManager.RemoveComponentInstances(New TemplateReference(Item))
 			End Select
+			End If
 
 			If LibraryModel IsNot Nothing Then LibraryModel.RaiseComponentTemplateRemoved(DirectCast(Item.TemplateReference.Clone, TemplateReference))
 
