@@ -20,7 +20,7 @@ Namespace Models.Library
         End Sub
 
         Protected Overrides Function GetClone() As Object
-            Dim Clone As New ComponentTemplateDictionary
+            Dim Clone As New ComponentTemplateNonUniqueDictionary
             For Each Entry As DictionaryEntry In Dictionary
                 Clone.Add(CType(CType(Entry.Value, Library.ComponentTemplate).Clone, ComponentTemplate))
             Next
@@ -64,12 +64,14 @@ Namespace Models.Library
             ' leaves instances untouched and returns False.
             If Not Remove(Item.ID) Then Return False
             'Removing all Component instances corresponding to given Component template ID
+            If LibraryModel IsNot Nothing Then
             Select Case LibraryModel.Context
                 Case Enumerations.ModelContext.Model
                     CType(LibraryModel.ParentDictionary, LibraryModelDictionary).ProjectModel.RemoveComponentInstance(New TemplateReference(Item))
                 Case Enumerations.ModelContext.Managed
                     CType(LibraryModel.ParentDictionary, LibraryModelDictionary).ModelManager.RemoveComponentInstances(New TemplateReference(Item))
             End Select
+            End If
             'Raising the event associated to the removing of a component
             If LibraryModel IsNot Nothing Then LibraryModel.RaiseComponentTemplateRemoved(CType(Item.TemplateReference.Clone, TemplateReference))
             Return True
