@@ -26,7 +26,8 @@ Namespace Models.Library
             Clone.Code = Code
             Clone.Name = Name
             Clone.Description = Description
-            Clone.GroupDictionary = CType(GroupDictionary.Clone, GroupDictionary)
+            Clone.oGroups = CType(GroupDictionary.Clone, GroupDictionary)
+            Clone.PropagateParent()
             Return Clone
         End Function
 
