@@ -29,14 +29,14 @@ Namespace Models.Library
     End Sub
 
     ''' <summary>
-    ''' The clone gets the same entries but no ParentItem, so its context is not taken from any
+    ''' The clone gets copies of the entries but no ParentItem, so its context is not taken from any
     ''' parent.
     ''' </summary>
     Protected Overrides Function GetClone() As Object
       Dim oClone As New GroupReferenceHandler
 
       For Each okvp As KeyValuePair(Of String, GroupReference) In oGroupReferences
-        oClone.GroupReferenceDictionary2.Add(okvp.Key, okvp.Value)
+        oClone.GroupReferenceDictionary2.Add(okvp.Key, New GroupReference(okvp.Value.GroupCategoryCode, okvp.Value.GroupCode, okvp.Value.GroupDescription))
       Next okvp
 
       Return oClone
