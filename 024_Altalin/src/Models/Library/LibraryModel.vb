@@ -66,9 +66,7 @@ Public Class LibraryModel
         CloneModelBase(CloneModel)
         CloneModel.BuildingElementTemplateDictionary = CType(Me.BuildingElementTemplateDictionary.Clone, BuildingElementTemplateDictionary)
         CloneModel.ComponentTemplateDictionary = CType(Me.ComponentTemplateDictionary.Clone, ComponentTemplateDictionary)
-        ' This dictionary is not cloned. The clone and this model share the same instance, so
-        ' changes to it show in both.
-        CloneModel.ComponentTemplateNonUniqueDictionary = Me.ComponentTemplateNonUniqueDictionary
+        CloneModel.ComponentTemplateNonUniqueDictionary = CType(Me.ComponentTemplateNonUniqueDictionary.Clone, ComponentTemplateNonUniqueDictionary)
         CloneModel.ItemTemplateDictionary = CType(Me.ItemTemplateDictionary.Clone, ItemTemplateDictionary)
         CloneModel.UnitDefinitionDictionary = CType(Me.UnitDefinitionDictionary.Clone, UnitDefinitionDictionary)
         CloneModel.CostGroupDictionary = CType(Me.CostGroupDictionary.Clone, CostGroupDictionary)
