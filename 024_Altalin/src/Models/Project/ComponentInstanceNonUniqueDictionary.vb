@@ -95,7 +95,7 @@ Public Class ComponentInstanceNonUniqueDictionary
         ' are kept as separate entries.
         If Instance.Template.ID = "" Then Return False
         ' Use the template ID as the key
-        Dim normalizedKey As String = Instance.Template.ID
+        Dim normalizedKey As String = Instance.Template.ID.Trim.ToUpper
         ' Replace the entry if the key is already present
         If Dictionary.Contains(normalizedKey) Then
             ' Adding a second instance with the same template ID replaces the first, so the last
