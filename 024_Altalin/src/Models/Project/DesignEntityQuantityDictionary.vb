@@ -21,6 +21,7 @@ Public Class DesignEntityQuantityDictionary
 
         Me.bReadOnly = True
         Me.sLockKey = Key
+        Return True
     End Function
     Public Function Unlock(ByVal Key As String) As Boolean Implements Altalin.Interfaces.IWithModelLock.Unlock
         'Unlock for write operations, IsReadOnly property turns to False
