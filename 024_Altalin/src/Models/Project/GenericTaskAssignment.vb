@@ -158,7 +158,7 @@ Namespace Models.Project
                 Return _constructionStartDate
             End Get
             Set(value As Date?)
-                _constructionStartDate = value
+                _constructionStartDate = value.GetValueOrDefault()
             End Set
         End Property
 
@@ -170,7 +170,7 @@ Namespace Models.Project
                 Return _constructionEndDate
             End Get
             Set(value As Date?)
-                _constructionEndDate = value
+                _constructionEndDate = value.GetValueOrDefault()
             End Set
         End Property
     End Class
