@@ -21,6 +21,7 @@ Public MustInherit Class Instance
         bReadOnly = True
         sLockKey = Key
         Me.PropagateReadOnly(True)
+        Return True
     End Function
     Public Function Unlock(ByVal Key As String) As Boolean Implements Interfaces.IWithModelLock.Unlock
         ' A wrong key leaves the instance locked and returns False.
@@ -133,6 +134,7 @@ Public MustInherit Class Instance
     ''' HasDefaultLocation stays False until that location has a quantity again.
     ''' </summary>
     Public Sub ClearQuantity()
+        If Me.IsReadOnly Then Exit Sub
         Me.oQuantity = New Quantity(0)
         Me.oQuantityByLocation = New QuantityByLocationDictionary
     End Sub
@@ -232,6 +234,7 @@ Public MustInherit Class Instance
             ' one it is rejected.
             If Me.HasDefaultLocation Then
                 Me.DefaultLocation.AddQuantity(QuantityToAdd)
+                Return True
             Else
                 Return False
             End If
@@ -351,6 +354,9 @@ Public MustInherit Class Instance
         ' For factor children this removes from a computed copy, so the stored data is unchanged.
         ' When the last location goes, the scalar restarts at 0 rather than keeping the removed
         ' amount.
+        If Me.IsReadOnly Then
+            Return False
+        End If
         If Me.QuantitiesByLocation.Remove(LocationCode) Then
             'Remove was successful
             If Not Me.HasQuantitiesByLocation Then
