@@ -137,7 +137,7 @@ Public Class ProcurementTask
             Return _constructionStartDate
         End Get
         Set(ByVal Value As Date?)
-            _constructionStartDate = Value
+            _constructionStartDate = Value.GetValueOrDefault()
         End Set
     End Property
 
@@ -146,7 +146,7 @@ Public Class ProcurementTask
             Return _constructionEndDate
         End Get
         Set(ByVal Value As Date?)
-            _constructionEndDate = Value
+            _constructionEndDate = Value.GetValueOrDefault()
         End Set
     End Property
 
