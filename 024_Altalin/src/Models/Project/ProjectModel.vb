@@ -362,7 +362,7 @@ Public Class ProjectModel
         Set(ByVal Value As DesignModel)
             If Value Is Nothing Then Exit Property
             oDesignModel = Value
-
+            oDesignModel.ProjectModel = Me
         End Set
 
     End Property
@@ -374,6 +374,7 @@ Public Class ProjectModel
         Set(ByVal value As LocationDictionary)
             If value Is Nothing Then Exit Property
             oLocations = value
+            oLocations.ProjectModel = Me
         End Set
     End Property
     Public ReadOnly Property ContainsLocations As Boolean
