@@ -146,7 +146,7 @@ Namespace Models.Project
                     Next
                 Else
                     'straight quantity:
-                    dQuantity += QuantityToAdd.d
+                    dQuantity += QuantityToAdd.AdjustedQuantity
                 End If
                 'add any final unit:
                 dFinalQuantityModifier += QuantityToAdd.FinalQuantityModifier
