@@ -19,6 +19,7 @@ Public Class MessageDialog
         Dim dlg As New GenericInfo
 
         dlg.ShowMessage(Title, Description, Details)
+        dlg.Dispose()
 
     End Sub
     ''' <summary>
@@ -37,6 +38,7 @@ Public Class MessageDialog
         Dim dlg As New Altalin.UI.Forms.GenericInfo
 
         dlg.ShowMessage(Title, Description, Details, Owner)
+        dlg.Dispose()
 
     End Sub
     ''' <summary>
@@ -51,6 +53,7 @@ Public Class MessageDialog
         Dim dlg As New Altalin.UI.Forms.GenericWarning
 
         dlg.ShowMessage(Title, Description, Details)
+        dlg.Dispose()
 
     End Sub
     ''' <summary>
@@ -66,6 +69,7 @@ Public Class MessageDialog
         Dim dlg As New Altalin.UI.Forms.GenericWarning
 
         dlg.ShowMessage(Title, Description, Details, Owner)
+        dlg.Dispose()
 
     End Sub
 
@@ -88,7 +92,9 @@ Public Class MessageDialog
 
         ' Returns True for OK and also when the window is closed without pressing Cancel. Returns
         ' False only when Cancel was clicked.
-        Return Not dlg.WasCancelled
+        Dim cancelled As Boolean = dlg.WasCancelled
+        dlg.Dispose()
+        Return Not cancelled
     End Function
 
     Public Shared Function ShowWarningWithCancel(ByVal Title As String, _
@@ -98,7 +104,9 @@ Public Class MessageDialog
         dlg.showCancel()
         dlg.ShowMessage(Title, Description, Details, Owner)
 
-        Return Not dlg.WasCancelled
+        Dim cancelled As Boolean = dlg.WasCancelled
+        dlg.Dispose()
+        Return Not cancelled
     End Function
 
 
@@ -115,6 +123,7 @@ Public Class MessageDialog
         Dim dlg As New Altalin.UI.Forms.GenericError
 
         dlg.ShowMessage(Title, Description, Details)
+        dlg.Dispose()
 
     End Sub
 
@@ -131,6 +140,7 @@ Public Class MessageDialog
         Dim dlg As New Altalin.UI.Forms.GenericError
 
         dlg.ShowMessage(Title, Description, Details, Owner)
+        dlg.Dispose()
 
     End Sub
 
