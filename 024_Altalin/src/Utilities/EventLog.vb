@@ -178,7 +178,7 @@ Namespace Utilities
                 If Not TypeOf Item Is EmptyDesignEntitySelection Then
                     Return False
                 Else
-                    If Text = Item.Text Then
+                    If sText = CType(Item, EmptyDesignEntitySelection).sText Then
                         Return True
                     Else
                         Return False
@@ -346,7 +346,7 @@ Namespace Utilities
                 Else
                     If oTSpan.Seconds > 0 Then
                         If oTSpan.Seconds < 10 Then
-                            sMesg = sMesg + " [" + oTSpan.Seconds.ToString + "." + oTSpan.Milliseconds.ToString + " seconds]"
+                            sMesg = sMesg + " [" + oTSpan.Seconds.ToString + "." + oTSpan.Milliseconds.ToString("000") + " seconds]"
                         Else
                             sMesg = sMesg + " [" + oTSpan.Seconds.ToString + " seconds]"
                         End If
@@ -498,6 +498,7 @@ Namespace Utilities
                 Return -1
             Else
                 Dim lNumber As Integer
+                If oTraceBlock Is Nothing Then Return -1
                 Dim oItem As BaseItem = New BlockEndItem(oTraceBlock.Name, oTraceBlock.Sender)
 
                 lNumber = addEventLogItem(oItem)
@@ -535,10 +536,10 @@ Namespace Utilities
                     oCmp = aQueue(iC)
 
                     If Not oCmp Is Nothing Then
-                        If oCmp.BlockName = Item.BlockName Then
+                        If oCmp.BlockName = Item.BlockName AndAlso oCmp.Number > oTraceBlock.Number Then
                             If oCmp.Merge(Item) Then
                                 ' Something new is added
-                                RaiseEvent ItemMerged(Me, New EventLogItemEventArgs(Item.Number, Item.ItemType))
+                                RaiseEvent ItemMerged(Me, New EventLogItemEventArgs(oCmp.Number, oCmp.ItemType))
 
                                 Return oCmp.Number
                             End If
@@ -595,7 +596,7 @@ Namespace Utilities
                     bAdd = True
 
                     If OnlyErrorsAndWarnings Then
-                        If Not ((GetItem(iC).ItemType = Altalin.Enumerations.EventLogItemType.ErrorItem) Or (GetItem(iC).ItemType = Altalin.Enumerations.EventLogItemType.WarningItem)) Then
+                        If GetItem(iC) Is Nothing OrElse Not ((GetItem(iC).ItemType = Altalin.Enumerations.EventLogItemType.ErrorItem) Or (GetItem(iC).ItemType = Altalin.Enumerations.EventLogItemType.WarningItem)) Then
                             bAdd = False
                         End If
                     End If
