@@ -29,7 +29,7 @@ Namespace Utilities.Legacy
                 vByte = System.Convert.FromBase64String(vTeksti)
                 AvaaKryptaus = System.Text.ASCIIEncoding.ASCII.GetString(objDESDecrypter.TransformFinalBlock(vByte, 0, vByte.Length))
             Catch e As Exception
-                AvaaKryptaus = ""
+                Throw
             End Try
         End Function
         Private Overloads Shared Function Kryptaa(ByVal vTeksti As String, ByVal vKey As String) As String
