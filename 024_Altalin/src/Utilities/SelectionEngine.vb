@@ -46,7 +46,7 @@ Public Class SelectionEngine
 
             ' A leading or trailing * or % leaves that side open: "ab*" becomes ^ab, "*ab" becomes
             ' ab$, "*a_c*" becomes a.c, and plain "ab" is anchored at both ends.
-            If (sPattern.StartsWith("*") Or sPattern.StartsWith("%")) And (sPattern.EndsWith("*") Or sPattern.EndsWith("%")) Then
+            If sPattern.Length > 1 AndAlso (sPattern.StartsWith("*") Or sPattern.StartsWith("%")) And (sPattern.EndsWith("*") Or sPattern.EndsWith("%")) Then
                 sPattern = sPattern.Remove(0, 1)
                 sPattern = sPattern.Remove(sPattern.Length - 1, 1)
             ElseIf sPattern.StartsWith("*") Or sPattern.StartsWith("%") Then
@@ -98,7 +98,7 @@ Public Class SelectionEngine
         ' Unquoted patterns without a trailing wildcard get a *, so "AB" matches values starting
         ' with AB. The end checks read Pattern as passed, not the normalized text.
         If Not (sPattern.StartsWith("""") And sPattern.EndsWith("""")) Then
-            If Not (Pattern.EndsWith("*") Or Pattern.EndsWith("?") Or Pattern.EndsWith("&") Or Pattern.EndsWith("_")) Then
+            If Not (Pattern.EndsWith("*") Or Pattern.EndsWith("%") Or Pattern.EndsWith("?") Or Pattern.EndsWith("&") Or Pattern.EndsWith("_")) Then
                 sPattern &= "*"
             End If
         End If
@@ -116,7 +116,7 @@ Public Class SelectionEngine
         If Not (sPattern.StartsWith("""") And sPattern.EndsWith("""")) Then
             ' Patterns with no wildcard at either end get one on both, giving a contains match:
             ' "AB" matches "XABY".
-            If Not (Pattern.EndsWith("*") Or Pattern.EndsWith("&") Or Pattern.StartsWith("*") Or Pattern.StartsWith("&")) Then
+            If Not (Pattern.EndsWith("*") Or Pattern.EndsWith("%") Or Pattern.EndsWith("&") Or Pattern.StartsWith("*") Or Pattern.StartsWith("%") Or Pattern.StartsWith("&")) Then
                 sPattern = "*" & sPattern & "*"
             End If
         End If
@@ -129,6 +129,9 @@ Public Class SelectionEngine
 
     Private Shared Sub EscapeRegularExpressionPattern(ByRef Pattern As String)
 
+        Pattern = Pattern.Replace("\", "\\")
+        Pattern = Pattern.Replace("{", "\{")
+        Pattern = Pattern.Replace("}", "\}")
         Pattern = Pattern.Replace("[", "\[")
         Pattern = Pattern.Replace("]", "\]")
         Pattern = Pattern.Replace("^", "\^")
