@@ -39,6 +39,7 @@ Namespace Utilities
         Public Overrides Function CanBeMerged(ByRef Item As BaseItem) As Boolean
             If Item Is Nothing Then Return False
             If Not (TypeOf Item Is UnavailableComponentTemplate) Then Return False
+            If Item.GetType() IsNot Me.GetType() Then Return False
 
             If Me.ComponentCode = DirectCast(Item, UnavailableComponentTemplate).ComponentCode Then
                 Return True
