@@ -41,9 +41,10 @@ Namespace Utilities
             ' The week number depends on the week rule and first day taken from Constants. Under
             ' some rules a date early in January gets week 52 or 53.
             iWeek = oCI.Calendar.GetWeekOfYear([Date], Constants.CalendarWeekRule, CType(Constants.FirstDayOfWeek, System.DayOfWeek))
-            ' The year is the calendar year of the date, not the year the week belongs to. An
-            ' early-January date can therefore pair week 52 or 53 with the new year.
+            ' The year is the year the week belongs to, so an early-January date in week 52 or 53
+            ' is paired with the previous year.
             iYear = [Date].Year
+            If [Date].Month = 1 AndAlso iWeek >= 52 Then iYear -= 1
         End Sub
 
         ''' <summary>
