@@ -225,9 +225,9 @@ Public Class SBDB
                     If liRetryCount = 0 AndAlso vrIDArvo > -1 Then
                         liIDArvo = vrIDArvo + 1
                     Else
-                        ' The lookup runs on the command's connection but not in the command's
+                        ' The lookup runs on the command's connection and in the command's
                         ' transaction.
-                        Dim loIDResult As SBFunctionResult(Of Int32) = SBDB.GetMaxID(vIDTableName, vIDColumnName, voCommand.Connection)
+                        Dim loIDResult As SBFunctionResult(Of Int32) = SBDB.GetMaxID(vIDTableName, vIDColumnName, voCommand.Connection, voCommand.Transaction)
                         Try
                             If Not loIDResult.HasError Then
                                 liIDArvo = loIDResult.ReturnValue
@@ -1058,6 +1058,7 @@ Public Class SBDB
                 'Kaikki meni hyvin.
                 'Sijoitetaan IDArvo
                 vIDArvo = liID
+                SQLExecuteInsertID.ReturnValue = loTmpResult.ReturnValue
                 lbUeudellenyritetaan = False
             End If
         Loop While lbUeudellenyritetaan = True And liRetryCount <= 100
@@ -1136,6 +1137,7 @@ Public Class SBDB
                 'Kaikki meni hyvin.
                 'Sijoitetaan IDArvo
                 vIDArvo = liID
+                SQLExecuteInsertID.ReturnValue = loTmpResult.ReturnValue
                 lbUeudellenyritetaan = False
             End If
         Loop While lbUeudellenyritetaan = True And liRetryCount <= 100
@@ -1337,6 +1339,7 @@ Public Class SBDB
                 vIDArvo = liID
             End Try
         Loop While lbUeudellenyritetaan = True And liRetryCount <= 100
+        SQLExecuteInsertIDExc = CInt(liResult)
     End Function
 
     ''' <summary>
