@@ -149,7 +149,7 @@ Namespace SQL
                     ' +7 skips SELECT and the space after it.
                     vSelectLause = Trim(Mid(vSQL, valiSijainti + 7))
                     valiSijainti2 = InStr(UCase(vSelectLause), " WHERE")
-                    Do Until valiSijainti2 = 0 And Not SQLOnkoLainausMerkkiPaalla(vSelectLause, valiSijainti2)
+                    Do Until valiSijainti2 = 0 OrElse Not SQLOnkoLainausMerkkiPaalla(vSelectLause, valiSijainti2) AndAlso SQLOnkoSamanSulkuRajauksenSisalla(vSelectLause, 1, valiSijainti2)
                         valiSijainti2 = InStr(valiSijainti2 + 6, UCase(vSelectLause), " WHERE")
                     Loop
                     If valiSijainti2 Then vSelectLause = Trim(Mid(vSelectLause, 1, valiSijainti2))
@@ -315,10 +315,10 @@ Namespace SQL
             Dim taulunNimi As String 'todellinen tietokantaviite jossa tehdään delete
             Dim alkuIndeksi As Integer 'from-osan alkukohta
 
-            ' Requires " FROM "; without it alkuIndeksi is 0, the Mid length is negative and the
-            ' call throws. The text between DELETE and FROM starts at position 7, just after the
-            ' keyword.
+            ' Without " FROM " the statement is returned as is. The text between DELETE and FROM
+            ' starts at position 7, just after the keyword.
             alkuIndeksi = InStr(1, UCase(vSQL), " FROM ")
+            If alkuIndeksi = 0 Then Return vSQL
             taulunNimi = Mid(vSQL, 7, alkuIndeksi - 7)
             ' Examples: DELETE t.* FROM t WHERE x=1 becomes DELETE t FROM t WHERE x=1 on SQL
             ' Server and stays unchanged on other types. DELETE * FROM t becomes DELETE FROM t on
@@ -372,9 +372,10 @@ Namespace SQL
                             ' gives the sources a INNER JOIN b ON a.id=b.id, the SET list SET
                             ' a.x=b.y and the WHERE part WHERE b.z=1.
                             lahteet = Trim(Mid(vSQL, 8, Indeksi2 - 8))
-                            ' A " WHERE " must follow SET; without it the Mid length is negative
-                            ' and the call throws.
+                            ' Without a " WHERE " after SET, the SET list runs to the end and the
+                            ' WHERE part is empty.
                             tulkintaIndeksi = InStr(Indeksi2, UCase(vSQL), " WHERE ")
+                            If tulkintaIndeksi = 0 Then tulkintaIndeksi = Len(vSQL) + 1
                             vaihdettavat = Trim(Mid(vSQL, Indeksi2, tulkintaIndeksi - Indeksi2))
                             valiTeksti = Trim(Mid(vSQL, tulkintaIndeksi))
                             ' Indeksi2 points at the space before SET, so +4 lands on the space
