@@ -211,11 +211,11 @@ Public Class SBDBUser
                     If String.IsNullOrEmpty(vPassword) Then
 
                         ''OLEDB
-                        loSQL = "CREATE USER " & SBFormat.BusToSQL_S_DB(vLogin)
+                        loSQL = "CREATE USER " & SBDBSQL.SQLFormatLogin(vLogin, True)
                     Else
 
                         ''OLEDB
-                        loSQL = "CREATE USER " & SBFormat.BusToSQL_S_DB(vLogin) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(vPassword)
+                        loSQL = "CREATE USER " & SBDBSQL.SQLFormatLogin(vLogin, True) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(vPassword)
                     End If
                 Else
                     ' This exception is caught by the generic Catch below and recorded in SBErr,
@@ -255,10 +255,10 @@ Public Class SBDBUser
                     loSQL = sql
                 ElseIf userLevel = UserLevel.Contained Then
                     If String.IsNullOrEmpty(vPassword) Then
-                        Dim sql As String = "CREATE USER " & SBFormat.BusToSQL_S_DB(vLogin)
+                        Dim sql As String = "CREATE USER " & SBDBSQL.SQLFormatLogin(vLogin, True)
                         loSQL = sql
                     Else
-                        Dim sql As String = "CREATE USER " & SBFormat.BusToSQL_S_DB(vLogin) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(vPassword)
+                        Dim sql As String = "CREATE USER " & SBDBSQL.SQLFormatLogin(vLogin, True) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(vPassword)
                         loSQL = sql
                     End If
                 Else
@@ -552,7 +552,7 @@ Public Class SBDBUser
     End Function
 
     Private Shared Function GetDropUserSqlContained(user As String) As String
-        Dim sql As String = "DROP USER " & SBFormat.BusToSQL_S_DB(user)
+        Dim sql As String = "DROP USER " & SBDBSQL.SQLFormatLogin(user, True)
         Return sql
     End Function
 
@@ -730,7 +730,7 @@ Public Class SBDBUser
     End Function
 
     Private Shared Function GetAlterUserSqlContained(user As String, password As String) As String
-        Dim sql As String = "ALTER USER " & SBFormat.BusToSQL_S_DB(user) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(password)
+        Dim sql As String = "ALTER USER " & SBDBSQL.SQLFormatLogin(user, True) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(password)
         Return sql
     End Function
 
