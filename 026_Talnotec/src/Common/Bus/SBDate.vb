@@ -22,7 +22,7 @@ Public Class SBDate
             End If
         Else
             ' Check if time is over midnight
-            If vTime >= vStartTime And vTime <= New TimeSpan(23, 59, 59) Or _
+            If vTime >= vStartTime And vTime < New TimeSpan(1, 0, 0, 0) Or _
                 vTime >= New TimeSpan(0, 0, 0) And vTime <= vEndTime = True Then
                 Return True
             Else
