@@ -118,6 +118,7 @@ Public Class SBErr
         prVirheNro = vVirheNro
         prVirheTeksti = vVirheTeksti
         prVirheInfo = vVirheTarkenne
+        prUserFriendlyMessageText = ""
         RaiseEvent AfterSetError(Me, New EventArgs)
     End Sub
 
