@@ -72,10 +72,9 @@ Namespace Common.Bus
         End Function
 
         Public Shared Function UiToSQL_Date(ByVal vValue As String, ByVal vReturnTime As Boolean, ByVal vDatabasetype As enuFormatDatabasetype) As String
-            ' UiToBus_Date gives Date's default value for blank or unparseable text, and
-            ' BusToSQL_Date writes that as a date literal ("01/01/1"), never Null. RecoToSQL_Date
-            ' goes through a nullable date instead.
-            Dim lvDate As Date = UiToBus_Date(vValue)
+            ' UiToBus_NullableDate gives Nothing for blank text, which BusToSQL_Date writes as
+            ' Null. Unparseable non-blank text still gives Date's default value as a date literal.
+            Dim lvDate As Date? = UiToBus_NullableDate(vValue)
             Return BusToSQL_Date(lvDate, vReturnTime, vDatabasetype)
         End Function
 
@@ -484,9 +483,9 @@ Namespace Common.Bus
         Public Shared Function RecoToUi_Date(ByVal vValue As Object) As String
             Dim lvReturnValue As String
 
-            ' A Date always converts to a Date? that has a value, so an empty or invalid field
-            ' shows the default date text rather than "".
-            Dim lvDate As Date = RecoToBus_Date(vValue)
+            ' An empty or DBNull field gives Nothing and shows "", while an invalid non-empty
+            ' field still shows the default date text.
+            Dim lvDate As Date? = RecoToBus_NullableDate(vValue)
             lvReturnValue = BusToUi_Date(lvDate)
 
             Return lvReturnValue
@@ -795,7 +794,7 @@ Namespace Common.Bus
             ' integer, such as "1" or "-1", is true. Otherwise only the text "true", in any letter
             ' case, is true.
             If RecoToBus_Int(vValue) = False Then
-                If UCase(vValue.ToString) = "TRUE" Then
+                If UCase(Convert.ToString(vValue)) = "TRUE" Then
                     lvReturnValue = True
                 Else
                     lvReturnValue = False
