@@ -14,15 +14,15 @@ Public Class SBUriHelper
          Dim vQueryParts As String() = url.Query.Substring(1).Split(New Char() {"&"c})
          For Each paramPair In vQueryParts
 
-            Dim paramParts As String() = paramPair.Split(New Char() {"="c})
+            Dim paramParts As String() = paramPair.Split(New Char() {"="c}, 2)
 
             If isCaseSensitive Then
                If paramParts(0) = key Then
-                  vReturnValue = paramParts(1)
+                  vReturnValue = If(paramParts.Length > 1, paramParts(1), String.Empty)
                End If
             Else
                If paramParts(0).ToLower() = key.ToLower() Then
-                  vReturnValue = System.Uri.UnescapeDataString(paramParts(1))
+                  vReturnValue = System.Uri.UnescapeDataString(If(paramParts.Length > 1, paramParts(1), String.Empty))
                End If
             End If
 
