@@ -195,7 +195,7 @@ Public Class SBIsolatedStorage
 
          Try
             If Not Me.HasEnoughFreeSpace Then
-               prFirstTime = True
+               prFirstTime = False
                If Not Me.IncreaseIsolatedStorageQuota(Me.DataToWrite.Length) Then
                   If Not prFirstTime Then
                      vSBTempOperationResult.SBErr.SetError(New IsolatedStorageException("Tallennustila ei riitä."))
@@ -208,8 +208,14 @@ Public Class SBIsolatedStorage
                   ' FileMode.Create replaces any existing file at FilePath.
                   Using vWriteStream As IsolatedStorageFileStream = Me.ISFile.OpenFile(Me.FilePath, IO.FileMode.Create)
                      Dim vByteDataBuffer As Byte() = New Byte(Me.DataToWrite.Length - 1) {}
-                     Me.DataToWrite.Read(vByteDataBuffer, 0, vByteDataBuffer.Length)
-                     vWriteStream.Write(vByteDataBuffer, 0, vByteDataBuffer.Length)
+                     Dim vTotalRead As Integer = 0
+                     Dim vBytesRead As Integer = -1
+                     Me.DataToWrite.Position = 0
+                     Do While vTotalRead < vByteDataBuffer.Length AndAlso vBytesRead <> 0
+                        vBytesRead = Me.DataToWrite.Read(vByteDataBuffer, vTotalRead, vByteDataBuffer.Length - vTotalRead)
+                        vTotalRead += vBytesRead
+                     Loop
+                     vWriteStream.Write(vByteDataBuffer, 0, vTotalRead)
                      vWriteStream.Flush()
                      vWriteStream.Close()
                   End Using
@@ -232,7 +238,7 @@ Public Class SBIsolatedStorage
       If Not Me.disposedValue Then
          If disposing Then
             ' Dispose other state (managed objects).
-            Me.ISFile.Dispose()
+            If Me.ISFile IsNot Nothing Then Me.ISFile.Dispose()
          End If
 
          ' Set large fields to null.
