@@ -82,11 +82,19 @@ Public Class SBXamGridBase
         ' A Nothing value leaves the current grid selection and active cell exactly as they are.
         If (e.NewValue IsNot Nothing) Then
             oGrid = DirectCast(d, SBXamGridBase)
+            Dim vrlSelectionCleared As Boolean = False
             For Each oRow As Row In oGrid.Rows
                 ' Matching is by reference (Is), so an equal but separate copy of the data object
                 ' never matches. The loop does not stop at the first match: every row holding the
                 ' object gets selected, and the last one becomes SelectedRecord.
                 If oRow.Data Is e.NewValue Then
+                    ' A value set from the parent replaces the previous selection.
+                    If Not oGrid.prSettingSelectedRecords AndAlso Not vrlSelectionCleared Then
+                        oGrid.prSettingSelectedRecords = True
+                        oGrid.SelectionSettings.SelectedRows.Clear()
+                        oGrid.prSettingSelectedRecords = False
+                        vrlSelectionCleared = True
+                    End If
                     oRow.IsSelected = True
                     oGrid.SelectedRecord = oRow
 
