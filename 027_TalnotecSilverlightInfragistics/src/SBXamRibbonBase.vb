@@ -16,13 +16,30 @@ Public Class SBXamRibbonBase
 
     Public Sub New()
         MyBase.New()
-        ' The handler is attached only to this instance; a collection assigned later through
-        ' the setter or a binding is not watched.
+        ' The handler is attached by the property changed callback, so a collection assigned
+        ' later through the setter or a binding is watched as well.
         SBContextualTabs = New ObservableCollection(Of XamRibbonContextualTab)()
-        AddHandler SBContextualTabs.CollectionChanged, AddressOf SBContextualTabs_Changed
     End Sub
 
-    Public Shared ReadOnly SBContextualTabsProperty As DependencyProperty = DependencyProperty.Register("SBContextualTabs", GetType(ObservableCollection(Of XamRibbonContextualTab)), GetType(SBXamRibbonBase), New PropertyMetadata(Nothing))
+    Public Shared ReadOnly SBContextualTabsProperty As DependencyProperty = DependencyProperty.Register("SBContextualTabs", GetType(ObservableCollection(Of XamRibbonContextualTab)), GetType(SBXamRibbonBase), New PropertyMetadata(Nothing, AddressOf OnSBContextualTabsChanged))
+
+    Private Shared Sub OnSBContextualTabsChanged(d As DependencyObject, e As DependencyPropertyChangedEventArgs)
+        Dim ribbon As SBXamRibbonBase = CType(d, SBXamRibbonBase)
+        Dim oldTabs As ObservableCollection(Of XamRibbonContextualTab) = TryCast(e.OldValue, ObservableCollection(Of XamRibbonContextualTab))
+        Dim newTabs As ObservableCollection(Of XamRibbonContextualTab) = TryCast(e.NewValue, ObservableCollection(Of XamRibbonContextualTab))
+        If oldTabs IsNot Nothing Then
+            RemoveHandler oldTabs.CollectionChanged, AddressOf ribbon.SBContextualTabs_Changed
+            For Each tab As XamRibbonContextualTab In oldTabs
+                ribbon.ContextualTabs.Remove(tab)
+            Next
+        End If
+        If newTabs IsNot Nothing Then
+            For Each tab As XamRibbonContextualTab In newTabs
+                ribbon.ContextualTabs.Add(tab)
+            Next
+            AddHandler newTabs.CollectionChanged, AddressOf ribbon.SBContextualTabs_Changed
+        End If
+    End Sub
 
     Public Property SBContextualTabs() As ObservableCollection(Of XamRibbonContextualTab)
         Get
@@ -34,11 +51,22 @@ Public Class SBXamRibbonBase
     End Property
 
     ''' <summary>
-    ''' Only Add is forwarded to the base ContextualTabs; removing, replacing or clearing items
-    ''' here leaves the ribbon's tabs unchanged.
+    ''' Adding, removing, replacing and clearing items are forwarded to the base ContextualTabs.
     ''' </summary>
     Private Sub SBContextualTabs_Changed(sender As Object, args As NotifyCollectionChangedEventArgs)
-        If args.Action = NotifyCollectionChangedAction.Add Then
+        If args.Action = NotifyCollectionChangedAction.Reset Then
+            MyBase.ContextualTabs.Clear()
+            For Each item As Object In CType(sender, ObservableCollection(Of XamRibbonContextualTab))
+                MyBase.ContextualTabs.Add(CType(item, XamRibbonContextualTab))
+            Next
+            Return
+        End If
+        If args.OldItems IsNot Nothing Then
+            For Each item As Object In args.OldItems
+                MyBase.ContextualTabs.Remove(CType(item, XamRibbonContextualTab))
+            Next
+        End If
+        If args.NewItems IsNot Nothing Then
             For Each item As Object In args.NewItems
                 MyBase.ContextualTabs.Add(CType(item, XamRibbonContextualTab))
             Next
@@ -46,8 +74,8 @@ Public Class SBXamRibbonBase
     End Sub
 
     Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
-        RemoveHandler SBContextualTabs.CollectionChanged, AddressOf SBContextualTabs_Changed
         If SBContextualTabs IsNot Nothing Then
+            RemoveHandler SBContextualTabs.CollectionChanged, AddressOf SBContextualTabs_Changed
             ' The handler is already detached, so this Clear does not reach the base ribbon
             ' and its tabs stay.
             SBContextualTabs.Clear()
