@@ -134,8 +134,9 @@ Public Class SBConvert
     Public Shared Function CompressFile(ByVal vSourceFileName As String, ByVal vDestFileName As String) As SBFunctionResult(Of Boolean)
         Dim vRes As New SBFunctionResult(Of Boolean)
 
+        Dim vFileStream As FileStream = Nothing
         Try
-            Dim vFileStream As New FileStream(vSourceFileName, FileMode.Open)
+            vFileStream = New FileStream(vSourceFileName, FileMode.Open)
             Dim vByte() As Byte = New Byte(vFileStream.Length - 1) {}
             vFileStream.Read(vByte, 0, vFileStream.Length)
             vFileStream.Close()
@@ -147,6 +148,8 @@ Public Class SBConvert
         Catch ex As Exception
             vRes.ReturnValue = False
             vRes.SBErr.SetError(ex)
+        Finally
+            If vFileStream IsNot Nothing Then vFileStream.Close()
         End Try
 
         Return vRes
@@ -228,9 +231,10 @@ Public Class SBConvert
     Public Shared Function UncomporessFile(ByVal vSourceFileName As String, ByVal vDestFileName As String) As SBFunctionResult(Of Boolean)
         Dim vRes As New SBFunctionResult(Of Boolean)
 
+        Dim vMSstream As FileStream = Nothing
         Try
 
-            Dim vMSstream As New FileStream(vSourceFileName, FileMode.Open)
+            vMSstream = New FileStream(vSourceFileName, FileMode.Open)
             Dim vStreamIN As System.IO.Compression.GZipStream = New System.IO.Compression.GZipStream(vMSstream, System.IO.Compression.CompressionMode.Decompress)
 
             'Read the last 4 bytes to get the length  
@@ -272,6 +276,8 @@ Public Class SBConvert
         Catch ex As Exception
             vRes.ReturnValue = False
             vRes.SBErr.SetError(ex)
+        Finally
+            If vMSstream IsNot Nothing Then vMSstream.Close()
         End Try
 
         Return vRes
@@ -280,15 +286,23 @@ Public Class SBConvert
     Public Shared Function WriteByteArrayToFile(ByVal vByteArray() As Byte, ByVal vFileName As String) As SBFunctionResult(Of Boolean)
         Dim vRes As New SBFunctionResult(Of Boolean)
 
-        Dim voFileStream As New FileStream(vFileName, FileMode.Create)
+        Dim voFileStream As FileStream = Nothing
+        Try
+            voFileStream = New FileStream(vFileName, FileMode.Create)
 
-        voFileStream.Write(vByteArray, 0, vByteArray.Length)
+            voFileStream.Write(vByteArray, 0, vByteArray.Length)
 
-        voFileStream.Flush()
-        voFileStream.Close()
-        vRes.ReturnValue = True
-        voFileStream.Dispose()
-        voFileStream = Nothing
+            voFileStream.Flush()
+            voFileStream.Close()
+            vRes.ReturnValue = True
+            voFileStream.Dispose()
+            voFileStream = Nothing
+        Catch ex As Exception
+            vRes.ReturnValue = False
+            vRes.SBErr.SetError(ex)
+        Finally
+            If voFileStream IsNot Nothing Then voFileStream.Close()
+        End Try
 
         Return vRes
     End Function
@@ -297,16 +311,24 @@ Public Class SBConvert
                                                    ByVal vFileName As String) As SBFunctionResult(Of Boolean)
         Dim vRes As New SBFunctionResult(Of Boolean)
 
-        Dim voFileStream As New FileStream(vFileName, FileMode.Create)
+        Dim voFileStream As FileStream = Nothing
+        Try
+            voFileStream = New FileStream(vFileName, FileMode.Create)
 
-        Dim vByte() As Byte = voStream.ToArray()
-        voFileStream.Write(vByte, 0, vByte.Length)
+            Dim vByte() As Byte = voStream.ToArray()
+            voFileStream.Write(vByte, 0, vByte.Length)
 
-        voFileStream.Flush()
-        voFileStream.Close()
-        vRes.ReturnValue = True
-        voFileStream.Dispose()
-        voFileStream = Nothing
+            voFileStream.Flush()
+            voFileStream.Close()
+            vRes.ReturnValue = True
+            voFileStream.Dispose()
+            voFileStream = Nothing
+        Catch ex As Exception
+            vRes.ReturnValue = False
+            vRes.SBErr.SetError(ex)
+        Finally
+            If voFileStream IsNot Nothing Then voFileStream.Close()
+        End Try
 
         Return vRes
     End Function
