@@ -287,7 +287,7 @@ Public Class SBCrypt3
                         Else
                             CorrectCrypt = (OrigChar - PosVal) + 1
 
-                            If CorrectCrypt < 0 Then
+                            If CorrectCrypt <= 0 Then
                                 CorrectCrypt = (MAX_CHAR - PosVal + 1) + (OrigChar - Diff + 1)
                             End If
                             DeCryptChar = (Diff + CorrectCrypt) - 1
@@ -321,7 +321,7 @@ Public Class SBCrypt3
                         Else
                             CorrectCrypt = (OrigChar - PosVal) + 1
 
-                            If CorrectCrypt < 0 Then
+                            If CorrectCrypt <= 0 Then
                                 CorrectCrypt = (MAX_CHAR - PosVal + 1) + (OrigChar - Diff + 1)
                             End If
                             DeCryptChar = (Diff + CorrectCrypt) - 1
@@ -340,7 +340,7 @@ Public Class SBCrypt3
                         Else
                             CorrectCrypt = (OrigChar - PosVal) + 1
 
-                            If CorrectCrypt < 0 Then
+                            If CorrectCrypt <= 0 Then
                                 CorrectCrypt = (MAX_CHAR - PosVal + 1) + (OrigChar - Diff + 1)
                             End If
                             DeCryptChar = (Diff + CorrectCrypt) - 1
