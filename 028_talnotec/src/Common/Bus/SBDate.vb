@@ -69,9 +69,9 @@ Namespace Common.Bus
 
             Dim lcRV As String = Nothing
 
-            ' Hours is the 0-23 hour component of the span. For example, 1 day 2 h 30 min gives
-            ' "00230".
-            lcRV = vTimeSpan.Hours.ToString.PadLeft(3, "0")
+            ' Whole hours are the total hours of the span. For example, 1 day 2 h 30 min gives
+            ' "02630".
+            lcRV = CInt(Math.Truncate(vTimeSpan.TotalHours)).ToString.PadLeft(3, "0")
             lcRV += vTimeSpan.Minutes.ToString.PadLeft(2, "0")
 
             Return lcRV
@@ -162,7 +162,7 @@ Namespace Common.Bus
             If vWeekStartDay <= vDate.DayOfWeek Then
                 lcDay = vWeekStartDay - vDate.DayOfWeek
             Else
-                lcDay = vWeekStartDay - (vWeekStartDay + 6)
+                lcDay = vWeekStartDay - vDate.DayOfWeek - 7
             End If
 
             ' DateAdd keeps the time of day of vDate.
@@ -270,9 +270,9 @@ Namespace Common.Bus
 
             Else
 
-                ' VB And binds tighter than Or, so this reads as (start to 23:59:59) Or (00:00 to
+                ' VB And binds tighter than Or, so this reads as (start to midnight) Or (00:00 to
                 ' end).
-                If vTime >= vStartTime And vTime <= New TimeSpan(23, 59, 59) Or vTime >= New TimeSpan(0, 0, 0) And vTime <= vEndTime Then
+                If vTime >= vStartTime And vTime < New TimeSpan(1, 0, 0, 0) Or vTime >= New TimeSpan(0, 0, 0) And vTime <= vEndTime Then
 
                     Return True
 
