@@ -108,7 +108,7 @@ Namespace Common.Bus
                 Return prVirheTeksti
             End Get
             Set(ByVal Value As String)
-                prUserFriendlyMessageText = Value
+                prUserFriendlyMessageText = If(Value, "")
             End Set
         End Property
 
@@ -127,21 +127,22 @@ Namespace Common.Bus
             prVirheNro = vVirheNro
             prVirheTeksti = vVirheTeksti
             prVirheInfo = vVirheTarkenne
-            prUserFriendlyMessageText = vUserFriendlyErrorText
+            prUserFriendlyMessageText = If(vUserFriendlyErrorText, "")
 
             ' Alert all clients that are attached to the AfterSetError event
             RaiseEvent AfterSetError(Me, New EventArgs)
         End Sub
 
         ''' <summary>
-        ''' The friendly text is left untouched here, so one set by an earlier four-argument call
-        ''' survives this overload.
+        ''' The friendly text is cleared here, so one set by an earlier four-argument call does
+        ''' not survive this overload.
         ''' </summary>
         Public Overridable Sub SetError(ByVal vVirheNro As Integer, ByVal vVirheTeksti As String, ByVal vVirheTarkenne As String)
 
             prVirheNro = vVirheNro
             prVirheTeksti = vVirheTeksti
             prVirheInfo = vVirheTarkenne
+            prUserFriendlyMessageText = ""
 
 
             ' Alert all clients that are attached to the AfterSetError event
@@ -191,7 +192,7 @@ Namespace Common.Bus
             Dim lcText As String
 
             'Get SOAP error description
-            If voSoapEx.Detail.ChildNodes.Count > 0 Then
+            If voSoapEx.Detail IsNot Nothing AndAlso voSoapEx.Detail.ChildNodes.Count > 0 AndAlso voSoapEx.Detail.ChildNodes(0).Attributes IsNot Nothing AndAlso voSoapEx.Detail.ChildNodes(0).Attributes("Code") IsNot Nothing AndAlso voSoapEx.Detail.ChildNodes(0).Attributes("Message") IsNot Nothing Then
                 ' Reads the Code and Message attributes of the first detail child node only.
                 lcText = voSoapEx.Detail.ChildNodes(0).Attributes("Code").Value & " " & voSoapEx.Detail.ChildNodes(0).Attributes("Message").Value
             Else
