@@ -45,6 +45,7 @@ Namespace Common.Bus
             '   Jos halutaan kirjata virheet eri event logiin. Oletus 'Application'
 
             Dim objEventLog As New EventLog()
+            Try
 
             'Register the App as an Event Source
             If Not EventLog.SourceExists(vAppName) Then
@@ -60,7 +61,9 @@ Namespace Common.Bus
             ' Write an informational entry to the event log.    
             objEventLog.WriteEntry(vEntry, vEventType)
 
-            objEventLog.Dispose()
+            Finally
+                objEventLog.Dispose()
+            End Try
 
             Return True
 
