@@ -129,8 +129,8 @@ Public Class SBFile
 
         Dim vRo As New SBFunctionResult(Of Byte())
 
+        Dim vFS As System.IO.FileStream = Nothing
         Try
-            Dim vFS As System.IO.FileStream
 
             ' Open file for reading.
             vFS = System.IO.File.OpenRead(vFileName)
@@ -149,6 +149,8 @@ Public Class SBFile
         Catch ex As Exception
             vRo.ReturnValue = Nothing
             vRo.SBErr.SetError(ex)
+        Finally
+            If vFS IsNot Nothing Then vFS.Dispose()
         End Try
 
         Return vRo
@@ -528,7 +530,7 @@ Public Class SBFile
 
         If (vFileAccessAtts.CanWrite = False) Then
             Try
-                File.SetAttributes(vPath, File.GetAttributes(vPath) - FileAttributes.ReadOnly)
+                File.SetAttributes(vPath, File.GetAttributes(vPath) And Not FileAttributes.ReadOnly)
             Catch ex As Exception
                 SBErr.SetError(ex)
             End Try
@@ -630,6 +632,7 @@ Public Class SBFile
 
                     Catch ex As ArgumentException
                         SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameIllegal, vFileName))
+                        vRetVal = False
 
                     Catch ex As Exception
                         SBErr.SetError(ex)
@@ -655,6 +658,7 @@ Public Class SBFile
 
                     Catch ex As ArgumentException
                         SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameIllegal, vFileName))
+                        vRetVal = False
 
                     Catch ex As Exception
                         SBErr.SetError(ex)
@@ -699,6 +703,7 @@ Public Class SBFile
 
             Catch ex As ArgumentException
                 SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameIllegal, vDirectoryName))
+                vRetVal = False
 
             Catch ex As Exception
                 SBErr.SetError(ex)
