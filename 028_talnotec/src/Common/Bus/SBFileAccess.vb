@@ -69,9 +69,9 @@ Namespace Common.Bus
                 ' The attribute and rights objects are built only for an existing file and stay
                 ' Nothing otherwise. Each check tests HasFile first so they are never used.
                 If File.Exists(vPath) Then
-                    Me._HasFile = True
                     Me.FileAccessAttributes = New SBFileAccessAttributes(vPath)
                     Me.FileAccessUserRights = New SBFileAccessUserRights(vPath)
+                    Me._HasFile = True
                 Else
                     Me._HasFile = False
                 End If
