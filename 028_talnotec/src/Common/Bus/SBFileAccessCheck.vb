@@ -179,7 +179,7 @@ Public Class SBFileAccessCheck
 				Case lSBFileAccess.HasError
 					vSBErr.SetError(lSBFileAccess.SBErr)
 				Case Else
-					vSBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNoAccessRights, vPath))
+					vSBErr.SetError(-999999, String.Format(My.Resources.UIString.DirectoryNoAccessRights, vPath))
 			End Select
 
 			lSBFileAccess = Nothing
