@@ -417,9 +417,9 @@ Public Class SBFormat
     ''' <remarks></remarks>
     Public Overloads Shared Function UiToSQL_Date(ByVal vValue As String, ByVal vReturnTime As Boolean, _
                                   ByVal vDatabasetype As enuFormatDatabasetype) As String
-        ' UiToBus_Date never returns Nothing; blank or unreadable text reaches BusToSQL_Date as
-        ' Date.MinValue.
-        Dim vReturnValue As DateTime = UiToBus_Date(vValue)
+        ' Blank text gives Nothing and so Null; unreadable non-blank text reaches BusToSQL_Date
+        ' as Date.MinValue.
+        Dim vReturnValue As DateTime? = UiToBus_NullableDate(vValue)
 
         Return BusToSQL_Date(vReturnValue, vReturnTime, vDatabasetype)
     End Function
@@ -1567,9 +1567,9 @@ Public Class SBFormat
     ''' <returns>UI-muodollinen string.</returns>
     ''' <remarks></remarks>
     Public Overloads Shared Function RecoToUi_Date(ByVal vValue As Object, ByVal vReturnTimeFormat As enuUIDateFormat) As String
-        ' RecoToBus_Date is not nullable, so DBNull and unreadable input are formatted as
-        ' Date.MinValue instead of "".
-        Return BusToUi_Date(RecoToBus_Date(vValue), vReturnTimeFormat)
+        ' DBNull and empty input show as ""; unreadable non-empty input is formatted as
+        ' Date.MinValue.
+        Return BusToUi_Date(RecoToBus_NullableDate(vValue), vReturnTimeFormat)
     End Function
 
     '''<summary>Konvertoidaan tietokannasta listattu arvo UI-arvoksi.</summary>
@@ -1578,8 +1578,8 @@ Public Class SBFormat
     ''' <returns>UI-muodollinen string.</returns>
     ''' <remarks></remarks>
     Public Overloads Shared Function RecoToUi_Date(ByVal vValue As Object, ByVal vReturnTime As Boolean) As String
-        ' DBNull and unreadable input are formatted as Date.MinValue instead of "".
-        Return BusToUi_Date(RecoToBus_Date(vValue), vReturnTime)
+        ' DBNull and empty input show as ""; unreadable non-empty input is formatted as Date.MinValue.
+        Return BusToUi_Date(RecoToBus_NullableDate(vValue), vReturnTime)
     End Function
 
     '''<summary>Konvertoidaan tietokannasta listattu arvo Bus arvoksi.</summary>
@@ -1639,7 +1639,7 @@ Public Class SBFormat
         ' This runs only for text that both IsNumeric and Long.TryParse rejected. The text is
         ' scanned from the right and ASCII digits are kept. The first ',' or '.' met, which is the
         ' rightmost one, becomes the OS decimal separator; a character equal to the OS separator
-        ' also counts. Every other character is dropped, and so is any separator met later.
+        ' also counts. Every other character except '-' is dropped, and so is any separator met later.
         ' Example with ',' as the OS separator: "12,7 kg" becomes "12,7", and CLng rounds it to
         ' 13.
         For i = Len(sOrgValue) To 1 Step -1
@@ -1654,10 +1654,12 @@ Public Class SBFormat
                 ElseIf nAscii = cLokiDesimaalierotin Then ' esim. excelistä kopioitaessa voi olla lokalisoitu erotin.
                     nAscii = nAscii
                     bDecimalSeparatorFound = True
+                ElseIf nAscii = 45 Then
+                    nAscii = nAscii ' miinusmerkki säilytetään.
                 Else
                     nAscii = 0 'ei numero, jätetään pois.
                 End If
-            Else
+            ElseIf nAscii <> 45 Then
                 nAscii = 0 'desimaalierotin on jo löytynyt, eikä toista oteta mukaan.
             End If
 
@@ -1708,7 +1710,7 @@ Public Class SBFormat
         bDecimalSeparatorFound = False
         'Tulevalle desimaalierottimeksi merkataan OS asetusten mukainen erotin.
         Dim cLokiDesimaalierotin As Integer = Asc(YLEPalautaWindowsErotin)
-        ' Same right-to-left cleanup as RecoToBus_Long. Only digits and one separator survive, and
+        ' Same right-to-left cleanup as RecoToBus_Long. Only digits, '-' and one separator survive, and
         ' the rightmost ',' or '.' wins: "1.234,5" becomes "1234,5", and CInt rounds it to 1234.
         For i = Len(sOrgValue) To 1 Step -1
             nAscii = Asc(Mid(sOrgValue, i, 1))
@@ -1722,10 +1724,12 @@ Public Class SBFormat
                 ElseIf nAscii = cLokiDesimaalierotin Then ' esim. excelistä kopioitaessa voi olla lokalisoitu erotin.
                     nAscii = nAscii
                     bDecimalSeparatorFound = True
+                ElseIf nAscii = 45 Then
+                    nAscii = nAscii ' miinusmerkki säilytetään.
                 Else
                     nAscii = 0 'ei numero, jätetään pois.
                 End If
-            Else
+            ElseIf nAscii <> 45 Then
                 nAscii = 0 'desimaalierotin on jo löytynyt, eikä toista oteta mukaan.
             End If
 
@@ -1772,8 +1776,8 @@ Public Class SBFormat
         bDecimalSeparatorFound = False
         'Tulevalle desimaalierottimeksi merkataan OS asetusten mukainen erotin.
         Dim cLokiDesimaalierotin As Integer = Asc(YLEPalautaWindowsErotin)
-        ' Same right-to-left cleanup as RecoToBus_Long, but once the separator is found a '-' is
-        ' kept as well. Example with ',' as the OS separator: "-12,50 EUR" becomes "-12,50" and
+        ' Same right-to-left cleanup as RecoToBus_Long; a '-' is kept before and after the
+        ' separator. Example with ',' as the OS separator: "-12,50 EUR" becomes "-12,50" and
         ' returns -12.5. "1.234,5" keeps the rightmost ',' and drops the '.', which gives 1234.5.
         For i = Len(sOrgValue) To 1 Step -1
             nAscii = Asc(Mid(sOrgValue, i, 1))
@@ -1787,6 +1791,8 @@ Public Class SBFormat
                 ElseIf nAscii = cLokiDesimaalierotin Then ' esim. excelistä kopioitaessa voi olla lokalisoitu erotin.
                     nAscii = nAscii
                     bDecimalSeparatorFound = True
+                ElseIf nAscii = 45 Then
+                    nAscii = nAscii ' miinusmerkki säilytetään.
                 Else
                     nAscii = 0 'ei numero, jätetään pois.
                 End If
@@ -1850,6 +1856,8 @@ Public Class SBFormat
                 ElseIf nAscii = cLokiDesimaalierotin Then ' esim. excelistä kopioitaessa voi olla lokalisoitu erotin.
                     nAscii = nAscii
                     bDecimalSeparatorFound = True
+                ElseIf nAscii = 45 Then
+                    nAscii = nAscii ' miinusmerkki säilytetään.
                 Else
                     nAscii = 0 'ei numero, jätetään pois.
                 End If
@@ -1902,7 +1910,7 @@ Public Class SBFormat
         bDecimalSeparatorFound = False
         'Tulevalle desimaalierottimeksi merkataan OS asetusten mukainen erotin.
         Dim cLokiDesimaalierotin As Integer = Asc(YLEPalautaWindowsErotin)
-        ' Same right-to-left cleanup as RecoToBus_Long: only digits and the rightmost ',' or '.'
+        ' Same right-to-left cleanup as RecoToBus_Long: only digits, '-' and the rightmost ',' or '.'
         ' are kept.
         For i = Len(sOrgValue) To 1 Step -1
             nAscii = Asc(Mid(sOrgValue, i, 1))
@@ -1916,10 +1924,12 @@ Public Class SBFormat
                 ElseIf nAscii = cLokiDesimaalierotin Then ' esim. excelistä kopioitaessa voi olla lokalisoitu erotin.
                     nAscii = nAscii
                     bDecimalSeparatorFound = True
+                ElseIf nAscii = 45 Then
+                    nAscii = nAscii ' miinusmerkki säilytetään.
                 Else
                     nAscii = 0 'ei numero, jätetään pois.
                 End If
-            Else
+            ElseIf nAscii <> 45 Then
                 nAscii = 0 'desimaalierotin on jo löytynyt, eikä toista oteta mukaan.
             End If
 
@@ -1942,9 +1952,11 @@ Public Class SBFormat
     Public Overloads Shared Function RecoToBus_Date(ByVal vValue As Object) As Date
         If IsDate(vValue) Then
             Dim lvDate As Date
-            ' The value is turned into current-culture text and parsed back. A Date cell therefore
-            ' loses its fractional seconds: 12:30:15.250 comes back as 12:30:15. Text is read in
-            ' the current culture's date order.
+            ' A Date cell is returned as it is, so its fractional seconds are kept. Other values
+            ' are turned into current-culture text and parsed in the current culture's date order.
+            If TypeOf vValue Is Date Then
+                Return DirectCast(vValue, Date)
+            End If
             If Date.TryParse(vValue.ToString, lvDate) Then
                 Return lvDate
             Else
