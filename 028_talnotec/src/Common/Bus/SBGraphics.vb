@@ -57,6 +57,10 @@ Public Class SBGraphics
         Catch ex As Exception
             SBErr.SetError(ex)
             mbSuccess = False
+        Finally
+            If mgGraph IsNot Nothing Then mgGraph.Dispose()
+            If mNewImage IsNot Nothing Then mNewImage.Dispose()
+            If miSourceImage IsNot Nothing Then miSourceImage.Dispose()
         End Try
 
         Return mbSuccess
@@ -93,7 +97,8 @@ Public Class SBGraphics
             End If
 
             imgThumbnailImage = imgSrcImage.GetThumbnailImage(vWidth, vHeight, Nothing, datablockStruct)
-            imgThumbnailImage.Save(vDestImageNameWithpath, imgThumbnailImage.RawFormat)
+            imgThumbnailImage.Save(vDestImageNameWithpath, imgSrcImage.RawFormat)
+            imgThumbnailImage.Dispose()
             imgThumbnailImage = Nothing
 
             mbSuccess = True
@@ -101,6 +106,9 @@ Public Class SBGraphics
         Catch ex As Exception
             SBErr.SetError(ex)
             mbSuccess = False
+        Finally
+            If imgThumbnailImage IsNot Nothing Then imgThumbnailImage.Dispose()
+            If imgSrcImage IsNot Nothing Then imgSrcImage.Dispose()
         End Try
         imgSrcImage = Nothing
         Return mbSuccess
@@ -159,6 +167,10 @@ Public Class SBGraphics
                 SBErr.SetError(ex)
             End Try
         Finally
+            If miSG IsNot Nothing Then miSG.Dispose()
+            If iug IsNot Nothing Then iug.Dispose()
+            If mi1 IsNot Nothing Then mi1.Dispose()
+            If mi2 IsNot Nothing Then mi2.Dispose()
         End Try
 
         iug = Nothing
