@@ -29,9 +29,10 @@ Public Class SBProxy
             Dim mWebProxy As IWebProxy
             Dim mCredentials As NetworkCredential
 
-            ' Exit Try leaves voWS.Proxy as it already was; it is not cleared.
+            ' An empty WebProxy is set so that requests go directly, without any proxy.
             If vProxyMode = eniProxyMode.eniDoNotUseProxy Then
                 'dont use proxy at all
+                voWS.Proxy = New WebProxy()
                 Exit Try
             ElseIf vProxyMode = eniProxyMode.eniUseIEDefaultSettings Then
                 mWebProxy = WebRequest.GetSystemWebProxy
