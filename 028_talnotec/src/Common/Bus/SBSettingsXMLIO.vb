@@ -52,7 +52,14 @@ Public Class SBSettingsXMLIO
             proSettingsReco = New DataSet
             ' A missing file still succeeds here, because an empty table is created and reads then
             ' return vDefault.
-            If SettingsRecoFill(proSettingsReco) Then
+            Dim blFilled As Boolean
+            Try
+                blFilled = SettingsRecoFill(proSettingsReco)
+            Catch
+                proSettingsReco = Nothing
+                Throw
+            End Try
+            If blFilled Then
                 If SettingsRecoFilter(proSettingsReco, vSection, prConfKey, vKey) Then
                     blSettingsReady = True
                 Else
@@ -85,7 +92,7 @@ Public Class SBSettingsXMLIO
                     Case "SYSTEM.INT16"
                         vValue = CInt(SBFormat.RecoToBus_Short(proSettingsReco.Tables("YleSettings").DefaultView(0).Item("NumberValue")))
                     Case "SYSTEM.INT32"
-                        vValue = CInt(SBFormat.RecoToBus_Short(proSettingsReco.Tables("YleSettings").DefaultView(0).Item("NumberValue")))
+                        vValue = CInt(SBFormat.RecoToBus_Dbl(proSettingsReco.Tables("YleSettings").DefaultView(0).Item("NumberValue")))
                     Case "SYSTEM.DOUBLE"
                         vValue = SBFormat.RecoToBus_Dbl(proSettingsReco.Tables("YleSettings").DefaultView(0).Item("NumberValue"))
                     Case "SYSTEM.BOOLEAN"
