@@ -49,7 +49,7 @@ Namespace Common.Bus
         ' their order. lnNumericStringLen ends as the count of leading zeros in that run, because
         ' it resets whenever a non-zero digit becomes the first one.
         Do While vString.Length
-          If IsNumeric(Right(vString, 1)) Then
+          If IsNumeric(IIf(vStartingRight, Right(vString, 1), Left(vString, 1)).ToString()) Then
             lcNumericStr = IIf(vStartingRight, Right(vString, 1), Left(vString, 1)).ToString() & lcNumericStr
             vString = IIf(vStartingRight, Left(vString, Len(vString) - 1), Right(vString, Len(vString) - 1)).ToString()
 
@@ -295,15 +295,17 @@ Namespace Common.Bus
       ' A missing file gives an empty dictionary rather than an error.
       If File.Exists(vResourceFile) Then
         rsxr = New ResXResourceReader(vResourceFile)
-        Dim myReader As IDictionaryEnumerator = rsxr.GetEnumerator()
-        Dim myDictionaryEntry As DictionaryEntry
+        Try
+          Dim myReader As IDictionaryEnumerator = rsxr.GetEnumerator()
+          Dim myDictionaryEntry As DictionaryEntry
 
-        For Each myDictionaryEntry In rsxr
-          ' Values are stored as their ToString text, and Add throws on a repeated key.
-          locParameterDic.Add(myDictionaryEntry.Key.ToString(), myDictionaryEntry.Value.ToString())
-        Next
-
-        rsxr.Close()
+          For Each myDictionaryEntry In rsxr
+            ' Values are stored as their ToString text, and Add throws on a repeated key.
+            locParameterDic.Add(myDictionaryEntry.Key.ToString(), myDictionaryEntry.Value.ToString())
+          Next
+        Finally
+          rsxr.Close()
+        End Try
       End If
 
       rsxr = Nothing
