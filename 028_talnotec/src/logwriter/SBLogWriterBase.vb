@@ -200,7 +200,7 @@ Public MustInherit Class SBLogWriterBase
         If Me.CounterCollection.ContainsKey(vItemKey) Then
 
 
-            Dim aMyValueText As String = String.Format(vText, Me.MemoryItem_CurrentValue(Of MyType)(vItemKey).ToString)
+            Dim aMyValueText As String = Me.MemoryItem_CurrentValue(Of MyType)(vItemKey).ToString
 
             If vText.IndexOf("{0}") > -1 Then
                 Me.Append(String.Format(vText, aMyValueText))
