@@ -41,10 +41,10 @@ Public Class SBLogWriterToEventLog
         ' The entry type only rises. Error sticks once seen, and Warning replaces only
         ' Information. The type is kept in the settings object, so writers sharing that object
         ' share it.
-        Select Case vLevel
-            Case LogTextLevel.Error
+        Select Case True
+            Case (vLevel And LogTextLevel.Error) = LogTextLevel.Error
                 EventLogSettings.EventLogType = EventLogEntryType.Error
-            Case LogTextLevel.Warning
+            Case (vLevel And LogTextLevel.Warning) = LogTextLevel.Warning
                 If EventLogSettings.EventLogType <> EventLogEntryType.Error Then
                     EventLogSettings.EventLogType = EventLogEntryType.Warning
 

@@ -38,10 +38,10 @@ Public Class SBLogWriterToSmtp
         ByVal vLevel As LogTextLevel)
         MyBase.AppendToCurrentWriter(vText, vValue, vLevel)
 
-        Select Case vLevel
-            Case LogTextLevel.Error
+        Select Case True
+            Case (vLevel And LogTextLevel.Error) = LogTextLevel.Error
                 Me.EventLogType = EventLogEntryType.Error
-            Case LogTextLevel.Warning
+            Case (vLevel And LogTextLevel.Warning) = LogTextLevel.Warning
                 If Me.EventLogType <> EventLogEntryType.Error Then
                     Me.EventLogType = EventLogEntryType.Warning
 
