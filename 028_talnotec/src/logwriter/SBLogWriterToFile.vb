@@ -38,7 +38,18 @@ Public Class SBLogWriterToFile
 
 
     Public Function ReadLog() As String
-        Return voS.ToString
+        voS.Flush()
+        Dim aPos As Long = voS.Position
+        voS.Position = 0
+        Dim aByteS(CInt(voS.Length) - 1) As Byte
+        Dim aRead As Integer = 0
+        Do While aRead < aByteS.Length
+            Dim aCount As Integer = voS.Read(aByteS, aRead, aByteS.Length - aRead)
+            If aCount = 0 Then Exit Do
+            aRead += aCount
+        Loop
+        voS.Position = aPos
+        Return New UTF8Encoding().GetString(aByteS, 0, aRead)
     End Function
 
 
