@@ -160,13 +160,15 @@ Namespace smtp
       client.UseDefaultCredentials = False
       AddHandler client.SendCompleted, AddressOf SendCompleted
       Dim token As String = "Sending Message"
-      client.Send(message)
+      Try
+        client.Send(message)
 
-      mailsent = False
-      Console.WriteLine(vbLf & "Sending Message to " + [To])
-
-      message.Dispose()
-      client.Dispose()
+        mailsent = False
+        Console.WriteLine(vbLf & "Sending Message to " + [To])
+      Finally
+        message.Dispose()
+        client.Dispose()
+      End Try
 
     End Sub
 
@@ -182,7 +184,7 @@ Namespace smtp
       buildstring.Append("--" + boundary + vbCrLf)
       buildstring.Append("Content-Type: text/html; charset=us-ascii" + vbCrLf)
       buildstring.Append("Content-Transfer-Encoding: ")
-      buildstring.Append("quoted - printable")
+      buildstring.Append("7bit")
       buildstring.Append(vbCrLf & vbCrLf)
       ' Body is inserted as is and later encoded as ASCII, so characters outside ASCII become "?".
       buildstring.Append(Body)
@@ -263,7 +265,7 @@ Namespace smtp
       ' needs one.
       Dim encryptedBuffer As Byte() = DoEncrypt(buildstring.ToString(), GetCertificateFromStore(EncryptCertificate))
       Dim xmlStream As MemoryStream = New MemoryStream(encryptedBuffer)
-      Dim view As AlternateView = New AlternateView(xmlStream, "application/pkcs7-mime; smime-type=signed-data;name=smime.p7m")
+      Dim view As AlternateView = New AlternateView(xmlStream, "application/pkcs7-mime; smime-type=enveloped-data;name=smime.p7m")
       view.TransferEncoding = System.Net.Mime.TransferEncoding.Base64
 
       Return view
