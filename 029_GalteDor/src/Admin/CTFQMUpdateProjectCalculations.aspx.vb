@@ -52,8 +52,8 @@ Partial Class ctfQMUpdateProjectCalculations
         Dim liSalasanaSuojattu As Boolean
         Dim liAccessRight As Boolean = True
 
-        ' Appends the project name to the heading text set in the markup.
-        lblHeading.Text += priParametrisivu.ProjectDisplayName
+        ' Appends the project name to the heading text set in the markup, on first load only.
+        If Not IsPostBack Then lblHeading.Text += priParametrisivu.ProjectDisplayName
         lnbAddProject.Visible = clsBOther.ReturnProjectAccessRight(priParametrisivu.ProjectAccessRight)
 
         ' The labels around the add link are hidden with it when the user has no access right.
