@@ -116,7 +116,7 @@ Public Class SBCollection
             If index > Count - 1 Or index < 0 Then
                 Return Nothing
             Else
-                Return List.Item(index).LomakeNimi
+                Return CType(List.Item(index), SBCollectionItemBase).Name
             End If
         End Get
         Set(ByVal Value As String)
