@@ -204,7 +204,12 @@ Public Class ctfQMMaintainProjectLocations
 
         Using ppConnection As New SqlClient.SqlConnection()
 
-            If Not SBDB.OpenConnection(ppConnection, proApp.DB.ReturnConnectionString()).HasError Then
+            Dim loORes As SBFunctionResult(Of Boolean) = SBDB.OpenConnection(ppConnection, proApp.DB.ReturnConnectionString())
+            If loORes.HasError Then
+                loRes.SBErr.SetError(loORes.SBErr)
+            End If
+
+            If Not loORes.HasError Then
                 Dim loFRes As SBFunctionResult(Of Boolean) = CheckMaintenanceData(ppConnection, vCode, vOriginalCode, vProjekti_ID, _
                                                     vbUpdateOtherLocationDetails, vAskUser)
 
@@ -295,7 +300,12 @@ Public Class ctfQMMaintainProjectLocations
 
         Using ppConnection As New SqlClient.SqlConnection
 
-            If Not SBDB.OpenConnection(ppConnection, proApp.DB.ReturnConnectionString()).HasError Then
+            Dim loORes As SBFunctionResult(Of Boolean) = SBDB.OpenConnection(ppConnection, proApp.DB.ReturnConnectionString())
+            If loORes.HasError Then
+                loRes.SBErr.SetError(loORes.SBErr)
+            End If
+
+            If Not loORes.HasError Then
                 loConn = ppConnection
                 loTrans = ppConnection.BeginTransaction
 
