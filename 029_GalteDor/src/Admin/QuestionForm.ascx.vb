@@ -80,7 +80,7 @@ Partial Class ctfQuestionForm
                         CType(Page, SBPage).VirheKirjoita(loReturn.SBErr.ErrorNumber, loReturn.SBErr.ErrorText)
                     End If
                 Else
-                    loReturn.SBErr.SetError(loReturn.SBErr)
+                    CType(Page, SBPage).VirheKirjoita(loReturn.SBErr.ErrorNumber, loReturn.SBErr.ErrorText)
                 End If
                 talnotec.db.SBDB.CloseConnection(loConnection)
             End Using
