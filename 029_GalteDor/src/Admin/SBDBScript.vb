@@ -40,6 +40,7 @@ Public Class SBDBScript
                 lDB.Database = "master"
                 lSQL.Append("CREATE DATABASE [" + Replace(vDataBaseName, "]", "]]") + "]")
                 lDB.SQLExecute(lSQL.ToString)
+                lDB.Database = vDataBaseName
                 If lDB.TestConnection Then
                     CreateDatabase = True
                     vDatabaseWasCreated = True
@@ -82,7 +83,8 @@ Public Class SBDBScript
                                 SBErr.AsetaVirhe(lDB.SBErr.VirheNro, lDB.SBErr.Virheteksti)
                             End If
                         Catch ex As Exception
-                            SBErr.AsetaVirhe(lDB.SBErr.VirheNro, lDB.SBErr.Virheteksti)
+                            RunScriptFile = False
+                            SBErr.AsetaVirhe(-999997, ex.Message)
                         End Try
                     End If
                     lSQL = Nothing
@@ -92,6 +94,11 @@ Public Class SBDBScript
                     lSQL.Append(" ")
                 End If
             Loop
+            If Len(Trim(lSQL.ToString)) Then
+                If lDB.SQLExecute(lSQL.ToString) = -1 Then
+                    SBErr.AsetaVirhe(lDB.SBErr.VirheNro, lDB.SBErr.Virheteksti)
+                End If
+            End If
         Catch ex As Exception
             RunScriptFile = False
             SBErr.AsetaVirhe(-999997, ex.Message)
