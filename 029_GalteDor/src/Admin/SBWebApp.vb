@@ -661,7 +661,11 @@ Public Class SBWebApp
   Public Function AppPathImage(Optional pFileName As String = Nothing) As String
     Dim uReturn As String = Nothing
 
-    uReturn = Me.AppPath() & AddPathToPath(UIS.puImagePath.ImageDir)
+    Dim uImageDir As String = UIS.puImagePath.ImageDir
+    If Not IsNothing(uImageDir) AndAlso uImageDir.StartsWith("~/") Then
+      uImageDir = uImageDir.Substring(2)
+    End If
+    uReturn = Me.AppPath() & AddPathToPath(uImageDir)
 
     If Not IsNothing(pFileName) Then
       uReturn = uReturn & AddFileToPath(pFileName)
