@@ -224,6 +224,7 @@ Namespace Admin
 
             voConnection = New System.Data.SqlClient.SqlConnection(prConnectionString)
             voConnection.Open()
+            Try
 
             vSQL = "SELECT " & vField & " FROM " & vTable & " " & vWhere
             vdcCommand = New System.Data.SqlClient.SqlCommand(vSQL, voConnection)
@@ -254,7 +255,9 @@ Namespace Admin
             Else
                 vReturnValue = Nothing
             End If
-            voConnection.Close()
+            Finally
+                voConnection.Close()
+            End Try
             ReadOneValueFromDB = vReturnValue
         End Function
 
@@ -276,6 +279,7 @@ Namespace Admin
             vConnectionString = ReturnConnectionString(vServeriNimi, vServLogin, vServSalasana, vDatabase, vWindowsSuojausKaytossa, vConnectionStringLisaMaare)
             voConnection = New System.Data.SqlClient.SqlConnection(vConnectionString)
             voConnection.Open()
+            Try
 
             vSQL = "SELECT " & vField & " FROM " & vTable & " " & vWhere
             vdcCommand = New System.Data.SqlClient.SqlCommand(vSQL, voConnection)
@@ -306,7 +310,9 @@ Namespace Admin
             Else
                 vReturnValue = Nothing
             End If
-            voConnection.Close()
+            Finally
+                voConnection.Close()
+            End Try
             ReadOneValueFromDB = vReturnValue
         End Function
 
@@ -318,6 +324,7 @@ Namespace Admin
 
             voConnection = New System.Data.SqlClient.SqlConnection(prConnectionString)
             voConnection.Open()
+            Try
 
             vdcCommand = New System.Data.SqlClient.SqlCommand(vSQL, voConnection)
 
@@ -347,7 +354,9 @@ Namespace Admin
             Else
                 vReturnValue = Nothing
             End If
-            voConnection.Close()
+            Finally
+                voConnection.Close()
+            End Try
             ReadOneValueFromSQLQuery = vReturnValue
         End Function
 
@@ -368,6 +377,7 @@ Namespace Admin
             vConnectionString = ReturnConnectionString(vServeriNimi, vServLogin, vServSalasana, vDatabase, vWindowsSuojausKaytossa, vConnectionStringLisaMaare)
             voConnection = New System.Data.SqlClient.SqlConnection(vConnectionString)
             voConnection.Open()
+            Try
 
             vdcCommand = New System.Data.SqlClient.SqlCommand(vSQL, voConnection)
 
@@ -397,7 +407,9 @@ Namespace Admin
             Else
                 vReturnValue = Nothing
             End If
-            voConnection.Close()
+            Finally
+                voConnection.Close()
+            End Try
             ReadOneValueFromSQLQuery = vReturnValue
         End Function
 
@@ -611,6 +623,7 @@ Namespace Admin
             Do While vdrReader.Read()
                 ReturnValuesInString += vdrReader(0) & ", "
             Loop
+            vdrReader.Close()
             If Len(Trim(ReturnValuesInString)) > 2 Then
                 ReturnValuesInString = Trim(ReturnValuesInString)
                 ReturnValuesInString = ReturnValuesInString.Substring(0, ReturnValuesInString.Length - 1)
@@ -644,6 +657,7 @@ Namespace Admin
             Catch ex As SqlException
                 SBErr.AsetaVirhe(ex.ErrorCode, ex.Message)
                 FillDataset = False
+                vConnection.Close()
                 Exit Function
             End Try
 
@@ -738,7 +752,7 @@ Namespace Admin
                     vSQL4 = Trim(Mid(vSQL, vSelectPaikka + 7))
                     vWherePaikka = InStr(UCase(vSQL4), " WHERE")
 
-                    While vWherePaikka <> 0 Or SBWebYle.SQLOnkoLainausMerkkiPaalla(vSQL4, vWherePaikka)
+                    While vWherePaikka <> 0 AndAlso (SBWebYle.SQLOnkoLainausMerkkiPaalla(vSQL4, vWherePaikka) OrElse Not SQLOnkoSamanSulkuRajauksenSisalla(vSQL4, 1, vWherePaikka))
                         vWherePaikka = InStr(vWherePaikka + 6, UCase(vSQL4), " WHERE")
                     End While
                     If vWherePaikka <> 0 Then
@@ -1136,6 +1150,7 @@ Namespace Admin
                             vSet = InStr(vOnkoHalutunTyyppinenSyntaksi, UCase(vSQL), " SET ")
                             vUpdateTaulu = Trim(Mid(vSQL, 8, vSet - 8))
                             vWhere = InStr(vSet, UCase(vSQL), " WHERE ")
+                            If vWhere = 0 Then vWhere = Len(vSQL) + 1
                             vSetTaulu = Trim(Mid(vSQL, vSet, vWhere - vSet))
                             vWhereTaulu = Trim(Mid(vSQL, vWhere))
                             ' Haetaan vielä päivitettävän taulun dao-taulun nimi
@@ -1299,6 +1314,7 @@ Namespace Admin
         ' Ei muuteta mitään
         Private Shared Function DBMuunnaDELETELauseADOMuotoon(ByVal vSQL As String, ByVal vTietokannanTyyppi As pnuADOTietokannanTyyppi) As String
             Dim vDELETEINDEKSI As Integer = InStr(1, UCase(vSQL), " FROM ")
+            If vDELETEINDEKSI = 0 Then Return vSQL
             Dim vDELETETAULU As String
             vDELETETAULU = Mid(vSQL, 7, vDELETEINDEKSI - 7)
             Dim vAliasIndex As Integer = InStr(vDELETETAULU, ".")
@@ -1336,7 +1352,7 @@ Namespace Admin
 
             ' Haetaan rekisteridata
             If vType = VariantType.Char Then
-                vApuSQL = "SELECT MAX(Clng(" & valiKentta & ")) AS NUMERO FROM " & valiTaulu & " WHERE IsNumeric(" & valiKentta & ")"
+                vApuSQL = "SELECT MAX(CONVERT(Int," & valiKentta & ")) AS NUMERO FROM " & valiTaulu & " WHERE IsNumeric(" & valiKentta & ") = 1"
             Else
                 vApuSQL = "SELECT MAX(" & valiKentta & ") AS NUMERO FROM " & valiTaulu
             End If
@@ -1346,7 +1362,7 @@ Namespace Admin
 
             If Not IsNothing(vdrReader) Then
                 If vdrReader.Read() Then
-                    If Len(Trim(vdrReader("Numero"))) Then
+                    If Not IsDBNull(vdrReader("Numero")) AndAlso Len(Trim(vdrReader("Numero"))) Then
                         vRetu_Arvo = vdrReader("Numero")
                     Else
                         vRetu_Arvo = 0
