@@ -271,7 +271,7 @@ Inherits SBWebErr
    ''' </history>
    Public Function PoistaNTRyhmanKayttajienOikeudet(ByVal vNTGroup As String, ByVal vProjectGroup As String) As Boolean
 
-   Dim vmyOK As Boolean
+   Dim vmyOK As Boolean = True
    Dim vmyQuery As String
    Dim vmyDbMaster As SBWebDb
    Dim rsDataReader As SqlDataReader
@@ -293,15 +293,18 @@ Inherits SBWebErr
                vmyQuery = vmyQuery & "WHERE YleProjektiRyhma_ID = " & YLEFormatSQLS(vProjectGroup, True)
                vmyQuery = vmyQuery & " AND YleSAKayttajat_ID = " & YLEFormatSQLS(vmyLogin, True)
                If Db.SQLExecute(vmyQuery) = -1 Then
+                  vmyOK = False
                   Me.AsetaVirhe(Db.SBErr.VirheNro, Db.SBErr.Virheteksti)
                End If
             End While
             rsDataReader.Close()
          Else
+            vmyOK = False
             Me.AsetaVirhe(vmyDbMaster.SBErr.VirheNro, vmyDbMaster.SBErr.Virheteksti)
          End If
          vmyDbMaster.CloseConnection()
       Else
+               vmyOK = False
                Me.AsetaVirhe(vmyDbMaster.SBErr.VirheNro, vmyDbMaster.SBErr.Virheteksti)
       End If
 
@@ -712,7 +715,7 @@ Inherits SBWebErr
                End While
             Else
                vmyOK = False
-               Me.AsetaVirhe(Db.SBErr.VirheNro, Db.SBErr.Virheteksti)
+               Me.AsetaVirhe(vmySbDBMaster.SBErr.VirheNro, vmySbDBMaster.SBErr.Virheteksti)
             End If
             vmySbDBMaster.CloseConnection()
          Else
@@ -978,14 +981,11 @@ Inherits SBWebErr
 
       If vmyOK Then
          vmySbDBMaster = SetUpMasterDBConnection("master", False, False)
-         ' The master user is created with the same name as the login.
+         ' The master user is created with the same name as the login. A repeated save finds it
+         ' already there, so an error here is not a failure; the grant below reports a real one.
          vmyQuery = "EXEC sp_adduser " & YLEFormatSQLS(vLogin, True) & ", " & YLEFormatSQLS(vLogin, True)
-         If vmySbDBMaster.SQLExecute(vmyQuery) = -1 Then
-            If Not IsNothing(Db.SBErr.Virheteksti) Then
-               vmyOK = False
-               Me.AsetaVirhe(Db.SBErr.VirheNro, Db.SBErr.Virheteksti)
-            End If
-         End If
+         vmySbDBMaster.SQLExecute(vmyQuery)
+         vmySbDBMaster.SBErr.AsetaVirhe(0, Nothing)
       End If
 
       If vmyOK Then
@@ -994,9 +994,9 @@ Inherits SBWebErr
          ' group lookups in this class depend on.
          vmyQuery = "grant exec on xp_logininfo to [" & Replace(vLogin, "]", "]]") & "]"
          If vmySbDBMaster.SQLExecute(vmyQuery) = -1 Then
-            If Not IsNothing(Db.SBErr.Virheteksti) Then
+            If Not IsNothing(vmySbDBMaster.SBErr.Virheteksti) Then
                vmyOK = False
-               Me.AsetaVirhe(Db.SBErr.VirheNro, Db.SBErr.Virheteksti)
+               Me.AsetaVirhe(vmySbDBMaster.SBErr.VirheNro, vmySbDBMaster.SBErr.Virheteksti)
             End If
          End If
       End If
@@ -1610,8 +1610,10 @@ Inherits SBWebErr
    Dim vmyQuery As String
 
       vmyQuery = "EXEC sp_droprolemember @rolename = " & YLEFormatSQLS(vRole, True) & ", @membername =" & YLEFormatSQLS(vLogin, True)
-      ' Only results below -1 count as failure, so a -1 result is treated as success here.
-      If Db.SQLExecute(vmyQuery) < -1 Then
+      ' Results below -1 count as failure, and so does a -1 result when error text was recorded.
+      Db.SBErr.AsetaVirhe(0, Nothing)
+      Dim vmyTulos As Long = CLng(Db.SQLExecute(vmyQuery))
+      If vmyTulos < -1 OrElse (vmyTulos = -1 AndAlso Not IsNothing(Db.SBErr.Virheteksti)) Then
          vmyOK = False
          Me.AsetaVirhe(Db.SBErr.VirheNro, Db.SBErr.Virheteksti)
       End If
@@ -1680,6 +1682,7 @@ Inherits SBWebErr
    Dim vmyI1 As Integer
    Dim vmyI2 As Integer
    Dim vmyDBHelp As SBWebDb
+   Dim vmyDBHelp2 As SBWebDb
 
       ' Any runtime error makes the method return Nothing, with the error number and text set on
       ' this object.
@@ -1708,8 +1711,9 @@ Inherits SBWebErr
                         vmyItem = New CISBItem
                         vmyItem.Initialize("Login", "Name", "Type", "Groups", "IsUserInDB")
                         vmyQuery = "EXEC sp_helpuser " & YLEFormatSQLS(vmyUserName, True)
-                        vmyDBHelp.OpenConnection()
-                        vmyReader2 = vmyDBHelp.FillDataReader(vmyQuery)
+                        vmyDBHelp2 = SetUpMasterDBConnection(vDatabase, False, False)
+                        vmyDBHelp2.OpenConnection()
+                        vmyReader2 = vmyDBHelp2.FillDataReader(vmyQuery)
                         If Not IsNothing(vmyReader2) Then
                            While vmyReader2.Read
                               vmyUserLogin = YLEFormatS(vmyReader2.Item("LoginName"))
@@ -1726,7 +1730,8 @@ Inherits SBWebErr
                            End While
                            vmyReader2.Close()
                         End If
-                        vmyDBHelp.CloseConnection()
+                        vmyDBHelp2.CloseConnection()
+                        vmyDBHelp2 = Nothing
                         If vmyOtaJatkoon Then
                            ' The Type codes 0, 1 and 2 are the same as pnuLoginType: Windows user,
                            ' Windows group, SQL Server login.
@@ -2501,10 +2506,11 @@ Inherits SBWebErr
 
    Dim vmyQuery As String
 
+      Db.SBErr.AsetaVirhe(0, Nothing)
       vmyQuery = "EXEC sp_password " & YLEFormatSQLS(vVanhaSalasana, True) & ", " & YLEFormatSQLS(vUusiSalasana, True) & ", " & YLEFormatSQLS(vLogin, True)
-      ' Unlike the other executes in this class, any -1 result is a failure here, whether or not
-      ' error text was set.
-      If Db.SQLExecute(vmyQuery) <> -1 Then
+      ' As with the other executes in this class, a -1 result is a failure only when error text
+      ' was set.
+      If Db.SQLExecute(vmyQuery) <> -1 OrElse IsNothing(Db.SBErr.Virheteksti) Then
          VaihdaLoginSalasana = True
       Else
          VaihdaLoginSalasana = False
