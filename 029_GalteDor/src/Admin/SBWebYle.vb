@@ -199,7 +199,7 @@ Public Class SBWebYle
         If Not IsNothing(vNumero) Then
             Dim sTeksti As String
 
-            If Not IsNothing(vFormat) Then
+            If IsNothing(vFormat) Then
                 sTeksti = YLEFormatN(vNumero, vTyyppi, , 0)
             Else
                 sTeksti = YLEFormatN(vNumero, vTyyppi, vFormat, 0)
