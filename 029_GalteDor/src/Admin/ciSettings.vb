@@ -475,7 +475,8 @@ Namespace Admin
                     ' columns in this order.
                     vsSQL.Append(BusToSQL_S_DB(vSection) & " AS TCMSection, ")
                     vsSQL.Append(BusToSQL_S_DB(vKey) & " AS TCMKey, ")
-                    vsSQL.Append(BusToSQL_S_DB(RecoToBus_S(vValue)) & " AS StringValue ")
+                    vsSQL.Append(BusToSQL_S_DB(RecoToBus_S(vValue)) & " AS StringValue, ")
+                    vsSQL.Append("NULL AS NumberValue ")
 
                     loReturn = Nothing
                     loReturn = talnotec.db.SBDB.SQLExecute(vsSQL.ToString, voConnection)
@@ -517,6 +518,7 @@ Namespace Admin
                     vsSQL.Append("INSERT INTO YleSettings SELECT ")
                     vsSQL.Append(BusToSQL_S_DB(vSection) & " AS TCMSection, ")
                     vsSQL.Append(BusToSQL_S_DB(vKey) & " AS TCMKey, ")
+                    vsSQL.Append("NULL AS StringValue, ")
                     vsSQL.Append(BusToSQL_Int(CInt(vValue)) & " AS NumberValue ")
 
                     loReturn = Nothing
@@ -557,6 +559,7 @@ Namespace Admin
                     vsSQL.Append("INSERT INTO YleSettings SELECT ")
                     vsSQL.Append(BusToSQL_S_DB(vSection) & " AS TCMSection, ")
                     vsSQL.Append(BusToSQL_S_DB(vKey) & " AS TCMKey, ")
+                    vsSQL.Append("NULL AS StringValue, ")
                     vsSQL.Append(BusToSQL_Dbl(vValue) & " AS NumberValue ")
 
                     loReturn = Nothing
