@@ -202,10 +202,12 @@ Namespace Admin
                 Do While oReader.Read
                     LisaaTietueComboon(voCombo, YLEFormatS(oReader.Item("Description")), YLEFormatN(oReader.Item("YleReportHeading_ID")), -1)
                 Loop
+                oReader.Close()
             Else
                 TaytaReportHeadingCombo = False
                 SBErr.AsetaVirhe(proApp.DB.SBErr.VirheNro, proApp.DB.SBErr.Virheteksti)
             End If
+            proApp.DB.CloseConnection()
 
             oReader = Nothing
             SQLstring = Nothing
