@@ -154,14 +154,14 @@ ByVal vOldID As String) As Boolean
             Case SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationInsert
                 vSQL.Append("INSERT INTO YleAlue SELECT ")
                 vSQL.Append(SBWebYle.YLEFormatSQLS(vID, True) & " AS ID, ")
-                vSQL.Append(SBWebYle.YLEFormatN(vCoverPercent, VariantType.Double, Nothing, 0) & " AS CoverPercent, ")
+                vSQL.Append(SBWebYle.YLEFormatSQLN(vCoverPercent, VariantType.Double, Nothing, False) & " AS CoverPercent, ")
                 vSQL.Append(SBWebYle.YLEFormatSQLTF(vOletus) & " AS Oletus, ")
                 vSQL.Append(SBWebYle.YLEFormatSQLN(vAreaIndex, VariantType.Double, Nothing, False) & " AS AreaIndex, ")
                 vSQL.Append(SBWebYle.YLEFormatSQLS(vAreaIndexDescription, True) & " AS AreaIndexDescription ")
             Case SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationUpdate
                 vSQL.Append("UPDATE YleAlue SET ")
                 If vID <> vOldID Then vSQL.Append("ID = " & SBWebYle.YLEFormatSQLS(vID, True) & ", ")
-                vSQL.Append("CoverPercent = " & SBWebYle.YLEFormatN(vCoverPercent, VariantType.Double, Nothing, 0))
+                vSQL.Append("CoverPercent = " & SBWebYle.YLEFormatSQLN(vCoverPercent, VariantType.Double, Nothing, False))
                 vSQL.Append(", Oletus = " & SBWebYle.YLEFormatSQLTF(vOletus))
                 vSQL.Append(", AreaIndex = " & SBWebYle.YLEFormatSQLN(vAreaIndex, VariantType.Double, Nothing, False))
                 vSQL.Append(", AreaIndexDescription = " & SBWebYle.YLEFormatSQLS(vAreaIndexDescription, True))
@@ -1520,7 +1520,10 @@ ByVal vOldID As String) As Boolean
             ' before every real group under ORDER BY Jarjestys, ID.
             vSQL = vSQL & " SELECT " & SBWebYle.YLEFormatSQLS(vEiRyhmaaTeksti, True) & " AS ID, " & _
             SBWebYle.YLEFormatSQLS(vEiRyhmaaTeksti, True) & " AS Projektiryhma, '' as YritysNumero, " & _
-            SBWebYle.YLEFormatSQLS(vEiRyhmaaTeksti, True) & " AS ShortID, '' as MarketArea "
+            SBWebYle.YLEFormatSQLS(vEiRyhmaaTeksti, True) & " AS ShortID "
+            If proApp.DB.DBVersion >= 400200 Then
+                vSQL = vSQL & ", '' as MarketArea "
+            End If
             vSQL = vSQL & ", (SELECT COUNT(ID) FROM Projekti " & _
             "WHERE (Projekti.YleProjektiRyhma_ID = '' OR " & _
             "Projekti.YleProjektiRyhma_ID IS NULL) AND " & _
@@ -2134,7 +2137,7 @@ ByVal vOldID As String) As Boolean
                 vSQL.Append(SBWebYle.YLEFormatSQLS(vYleTypeCategoryID, True) & " AS YleTypeCategory_ID ")
             Case SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationUpdate
                 vSQL.Append("UPDATE YleTypeCategory SET ")
-                If vYleTypeCategoryID <> vOldID Then vSQL.Append("YleTypeCategory_ID = " & SBWebYle.YLEFormatSQLS(vYleTypeCategoryID, True))
+                vSQL.Append("YleTypeCategory_ID = " & SBWebYle.YLEFormatSQLS(vYleTypeCategoryID, True))
                 vSQL.Append(" WHERE YleTypeCategory_ID = " & SBWebYle.YLEFormatSQLS(vOldID, True))
         End Select
 
@@ -2209,7 +2212,7 @@ ByVal vOldID As String) As Boolean
                 vSQL.Append(SBWebYle.YLEFormatSQLS(vYleAddressAreaID, True) & " AS YleAddressArea_ID ")
             Case SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationUpdate
                 vSQL.Append("UPDATE YleAddressArea SET ")
-                If vYleAddressAreaID <> vOldID Then vSQL.Append("YleAddressArea_ID = " & SBWebYle.YLEFormatSQLS(vYleAddressAreaID, True))
+                vSQL.Append("YleAddressArea_ID = " & SBWebYle.YLEFormatSQLS(vYleAddressAreaID, True))
                 vSQL.Append(" WHERE YleAddressArea_ID = " & SBWebYle.YLEFormatSQLS(vOldID, True))
         End Select
 
@@ -2284,7 +2287,7 @@ ByVal vOldID As String) As Boolean
                 vSQL.Append(SBWebYle.YLEFormatSQLS(vYleCostCategoryID, True) & " AS YleCostCategory_ID ")
             Case SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationUpdate
                 vSQL.Append("UPDATE YleCostCategory SET ")
-                If vYleCostCategoryID <> vOldID Then vSQL.Append("YleCostCategory_ID = " & SBWebYle.YLEFormatSQLS(vYleCostCategoryID, True))
+                vSQL.Append("YleCostCategory_ID = " & SBWebYle.YLEFormatSQLS(vYleCostCategoryID, True))
                 vSQL.Append(" WHERE YleCostCategory_ID = " & SBWebYle.YLEFormatSQLS(vOldID, True))
         End Select
 
