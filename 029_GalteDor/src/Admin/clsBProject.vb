@@ -683,20 +683,27 @@ Public Class clsBProject
                                     asSQL = asSQL & alRA_ID & " AS NimikkeistoRyhma_ID, "
                                     asSQL = asSQL & "(SELECT ProjectReportHeading_ID FROM ProjectReportHeading WHERE Projekti_ID = " & YLEFormatSQLN(aiProjekti_ID, 20)
                                     asSQL = asSQL & " AND Description = " & YLEFormatSQLS(adoDA("ReportHeading"), True) & ") AS ProjectReportHeading_ID "
-                                    proApp.DB.SQLExecuteInsertID(asSQL, "NimikkeistoRyhmaReportHeading", "NimikkeistoRyhmaReportHeading_ID")
+                                    If proApp.DB.SQLExecuteInsertID(asSQL, "NimikkeistoRyhmaReportHeading", "NimikkeistoRyhmaReportHeading_ID") = -1 Then
+                                        abBack = False
+                                        Exit Do
+                                    End If
                                 End If
                             End If
                         Else
                             abBack = False
-                            Exit For
+                            Exit Do
                         End If
                     Loop
                 Else
                     abBack = False
+                    proApp.DB.CloseConnection()
                     Exit For
                 End If
                 adoDA.Close()
                 proApp.DB.CloseConnection()
+                If Not abBack Then
+                    Exit For
+                End If
             Else
                 abBack = False
                 Exit For
