@@ -26,14 +26,14 @@ Public Class clsCrypto
         des.Mode = CipherMode.ECB
         Dim desdencrypt As ICryptoTransform = des.CreateDecryptor()
         Dim buff() As Byte = Convert.FromBase64String(vTeksti)
-        Return Encoding.ASCII.GetString(desdencrypt.TransformFinalBlock(buff, 0, buff.Length))
+        Return Encoding.UTF8.GetString(desdencrypt.TransformFinalBlock(buff, 0, buff.Length))
     End Function
     Private Function Kryptaa(ByVal vTeksti As String) As String
         des.Key = hashmd5.ComputeHash(Encoding.ASCII.GetBytes(myKey))
         des.Mode = CipherMode.ECB
         Dim desdencrypt As ICryptoTransform = des.CreateEncryptor()
         Dim lAscii As New ASCIIEncoding
-        Dim buff() As Byte = UnicodeEncoding.ASCII.GetBytes(vTeksti)
+        Dim buff() As Byte = Encoding.UTF8.GetBytes(vTeksti)
         Return Convert.ToBase64String(desdencrypt.TransformFinalBlock(buff, 0, buff.Length))
     End Function
 
