@@ -58,6 +58,7 @@ Public Class clsFile
         FileOpen(mLahdeNro, vLahdeNimi, OpenMode.Binary, OpenAccess.Read)
         mKohdeNro = FreeFile()
         FileOpen(mKohdeNro, vKohdeNimi, OpenMode.Binary, OpenAccess.Write)
+        Try
 
         lData2 = "1" + New String(" ", 511)
         FilePut(mKohdeNro, lData2)
@@ -76,8 +77,10 @@ Loop2:
             FileGet(mLahdeNro, lData)
             FilePut(mKohdeNro, lData)
         Loop
-        FileClose(mKohdeNro)
-        FileClose(mLahdeNro)
+        Finally
+            FileClose(mKohdeNro)
+            FileClose(mLahdeNro)
+        End Try
     End Function
 
     Public Function CopyRestoreFile(ByVal vLahdeNimi As String, ByVal vKohdeNimi As String, ByVal vSuojausTunniste As String, ByVal vTunnisteTieto1 As String, ByVal vTunnisteTieto2 As String, ByRef vKeskeytaSiirto As Boolean) As Boolean
@@ -100,6 +103,7 @@ Loop2:
         FileOpen(mLahdeNro, vLahdeNimi, OpenMode.Binary, OpenAccess.Read)
         mKohdeNro = FreeFile()
         FileOpen(mKohdeNro, vKohdeNimi, OpenMode.Binary, OpenAccess.Write)
+        Try
 
         FileGet(mLahdeNro, lData)
 
@@ -126,8 +130,10 @@ Loop2:
             FileGet(mLahdeNro, lData)
             FilePut(mKohdeNro, lData)
         Loop
-        FileClose(mKohdeNro)
-        FileClose(mLahdeNro)
+        Finally
+            FileClose(mKohdeNro)
+            FileClose(mLahdeNro)
+        End Try
     End Function
 
     Public Function LueMerkitJonoksi(ByVal vObject As Object) As String
