@@ -1336,7 +1336,7 @@ Namespace Admin
                 voB("ValitutNimikkeistot") = ValitutNimikkeistot
                 voB("ValitutKopiointiVaihtoehdot") = ValitutKopiointiVaihtoehdot
                 voB("TiedostoNimi") = TiedostoNimi
-                voB("TiedostonSalasana") = TiedostonSalasana
+                System.Web.HttpContext.Current.Session("TiedostonSalasana") = TiedostonSalasana
                 voB("KaikkiValittu") = KaikkiValittu
 
                 voB("ValitutYhteenvetoMallit") = ValitutYhteenvetoMallit
@@ -1357,7 +1357,7 @@ Namespace Admin
 
                 ValitutKopiointiVaihtoehdot = SBFormat.RecoToBus_Short(voB("ValitutKopiointiVaihtoehdot"))
                 TiedostoNimi = SBFormat.RecoToBus_S(voB("TiedostoNimi"))
-                TiedostonSalasana = SBFormat.RecoToBus_S(voB("TiedostonSalasana"))
+                TiedostonSalasana = SBFormat.RecoToBus_S(System.Web.HttpContext.Current.Session("TiedostonSalasana"))
                 KaikkiValittu = SBFormat.RecoToBus_TF(voB("KaikkiValittu"))
                 ' A list that was never written comes back as Nothing, the same as its initial
                 ' value. Code using these fields has to handle Nothing.
