@@ -171,6 +171,8 @@ Public Class ctfAreaPercent
                     End If
                 Loop
                 vrSBDr.Close()
+            Else
+                proApp.UIS.puMainForm.VirheNayta(vrSBData.SBErr)
             End If
 
             proApp.DB.CloseConnection()
