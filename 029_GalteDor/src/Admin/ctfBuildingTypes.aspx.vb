@@ -133,11 +133,11 @@ Public Class ctfBuildingTypes
 
                         If ctlBuildingType.Riveja > 0 Then
 
-                            ' The next row is selected, or the previous one when the deleted row
-                            ' was last. With Rivi 3 and 5 rows left, row 4 is selected. With Rivi
-                            ' 5 and 5 rows, row 4 is selected.
-                            If priParametrisivu.Rivi < ctlBuildingType.Riveja Then
-                                ctlBuildingType.ValitseRivi(priParametrisivu.Rivi + 1)
+                            ' The row that moved into the deleted row's place is selected, or the
+                            ' previous one when the deleted row was last. With Rivi 3 and 5 rows
+                            ' left, row 3 is selected. With Rivi 6 and 5 rows, row 5 is selected.
+                            If priParametrisivu.Rivi <= ctlBuildingType.Riveja Then
+                                ctlBuildingType.ValitseRivi(priParametrisivu.Rivi)
                             Else
                                 ctlBuildingType.ValitseRivi(priParametrisivu.Rivi - 1)
                             End If
