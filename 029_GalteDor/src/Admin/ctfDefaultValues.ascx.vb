@@ -16,9 +16,9 @@ Partial Public Class ctfDefaultValues
             HaeTiedot()
         End If
         txtValuutta.Focus()
-        txtIndex.Attributes.Add("OnKeyPress", "return IsNumeric(event)")
 
         AsetaDefaultButton()
+        txtIndex.Attributes.Add("OnKeyPress", "enterKeyPress(" + cmdSave.ClientID + ",event); return IsNumeric(event)")
     End Sub
 
     Private Sub AsetaDefaultButton()
