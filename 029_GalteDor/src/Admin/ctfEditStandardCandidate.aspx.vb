@@ -118,6 +118,9 @@ Partial Public Class ctfEditStandardCandidate
         Dim objBProject As New clsBProject
         If Me.priParametrisivu.Projekti_ID <> -1 Then
             objBProject.FillAlakohdeCombo(ddlSection, Me.priParametrisivu.Projekti_ID)
+            If Not IsNothing(ddlSection.Items.FindByValue(CStr(Me.priParametrisivu.Alakohde_ID))) Then
+                ddlSection.SelectedValue = CStr(Me.priParametrisivu.Alakohde_ID)
+            End If
         Else
             ddlSection.Items.Clear()
         End If
