@@ -183,6 +183,9 @@ Public Class ctfEditStandardProject
 
         If priParametrisivu.Projekti_ID <> -1 Then
             objProject.FillAlakohdeCombo(Me.ddlSection, priParametrisivu.Projekti_ID)
+            If priParametrisivu.Alakohde_ID <> -1 AndAlso IsNothing(Me.ddlSection.Items.FindByValue(CStr(priParametrisivu.Alakohde_ID))) = False Then
+                Me.ddlSection.SelectedValue = CStr(priParametrisivu.Alakohde_ID)
+            End If
         Else
             Me.ddlSection.Items.Clear()
         End If
