@@ -571,6 +571,7 @@ Public Class ctfLogins
         Dim lbGood As Boolean = True
         Dim lsbDBError As SBFunctionResult(Of Boolean)
 
+        Try
         lsbDBError = SBDB.OpenConnection(llconn, proApp.DB.ConnectionString)
         If lsbDBError.HasError Then
             lbGood = False
@@ -685,7 +686,9 @@ Public Class ctfLogins
 
         End If
 
-        llconn.Dispose()
+        Finally
+            llconn.Dispose()
+        End Try
 
         lsbErr = Nothing
         llbCreateExcel = Nothing
