@@ -30,6 +30,9 @@ Public Class ctfQMUpdateProject
         If IsPostBack = False Then
             Dim loRV As SBFunctionErrorResult
             loRV = LomakeTayta()
+            If loRV.HasError = True Then
+                CType(Page, SBPage).VirheNayta(loRV.SBErr)
+            End If
 
         End If
 
