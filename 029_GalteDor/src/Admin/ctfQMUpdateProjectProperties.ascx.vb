@@ -691,6 +691,9 @@ Public Class ctfQMUpdateProjectProperties
             Dim vlrGetDataRow As talnotec.Common.Bus.SBFunctionResult(Of selranix.common.dsProject.ProjektiRow) = GetProjectDataRow(SBFormat.RecoToBus_Int(priParametrisivu.Edit_Editoitavan_ID), voConnection)
             If Not vlrGetDataRow.HasError Then
                 vlrDataRow = vlrGetDataRow.ReturnValue
+                If IsNothing(vlrDataRow) Then
+                    vlrReturn.SBErr.SetError(-999998, Me.GetLocalResourceObject("VIE00006").ToString)
+                End If
             Else
                 vlrReturn.SBErr = vlrGetDataRow.SBErr
             End If
@@ -814,12 +817,9 @@ Public Class ctfQMUpdateProjectProperties
                     .Indeksikausi = ""
 
                     'Additional values to avoid errors
-                    .Insinoorinkate = 0
                     .NaytaPanoskerroin = 0
                     .Omakohde = 0
                     .KayttoliittymaAsetus = 2
-                    .EiValuuttaKasittelya = 0
-                    .PerustaUudetLitterat = 0
 
                     .AlvProsOmaKohde = 0
                     .Toteutusmuoto = ""
@@ -934,9 +934,10 @@ Public Class ctfQMUpdateProjectProperties
             ' the database.
             vrctb.Rtf = vMemoTextFromDB
             vsText = vrctb.Text
-            vrctb = Nothing
         Catch ex As Exception
             vsText = vMemoTextFromDB
+        Finally
+            vrctb.Dispose()
         End Try
         ' If the RichTextBox gives back the same text, or nothing, the memo is treated as plain.
         ' Otherwise it held RTF: only the stripped text is shown, the field is disabled, and
