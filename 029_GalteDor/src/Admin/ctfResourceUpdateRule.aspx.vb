@@ -64,6 +64,7 @@ Public Class ctfResourceUpdateRule
     End Sub
 
     Private Sub Tallenna()
+        If IsNothing(rblPanokset.SelectedItem) Then Exit Sub
         proApp.Settings.YlePanosHinnastonPaivitysTapa = CType(YLEFormatN(rblPanokset.SelectedItem.Value, 3, Nothing, 0), clsBtyypit.enuYlePanosHinnastonPaivitysTapa)
     End Sub
 
