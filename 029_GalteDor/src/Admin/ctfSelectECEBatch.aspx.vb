@@ -90,6 +90,7 @@ Public Class ctfSelectECEBatch
         Else
           ' The parent is the row whose Tunnus is one character shorter. For example, "123" hangs
           ' under "12".
+          lasTn = Nothing
           rowArray = yleDataTable.Select("Tunnus = " & BusToSQL_S_DataTable(Left(purRivi.Tunnus, (Len(purRivi.Tunnus) - 1))))
           If rowArray.Length > 0 Then
             lasTn = uwtBatch.Find(CType(rowArray(0), dsECE.YleNimikkeistoRyhmaRow).ID)
@@ -283,9 +284,11 @@ Public Class ctfSelectECEBatch
         If (Len(Trim(lSearchString.ToString)) <> 0) Then
           lSearchString2.Append(" AND YleNimikkeistoRyhma_Rule_ID NOT IN(" & lSearchString.ToString & ")")
         End If
-        leFun2 = clsBLibraryType.DeleteYleNimikkeistoRyhmaCalculationRule(lSearchString2.ToString, lSqlConn)
-        If leFun2.HasError Then
-          leFun.SBErr.SetError(leFun2.SBErr)
+        If leFun.HasError = False Then
+          leFun2 = clsBLibraryType.DeleteYleNimikkeistoRyhmaCalculationRule(lSearchString2.ToString, lSqlConn)
+          If leFun2.HasError Then
+            leFun.SBErr.SetError(leFun2.SBErr)
+          End If
         End If
         leFun2 = Nothing
       End If
