@@ -300,7 +300,7 @@ Public Class ctfTCMSettings
                             End If
                         End If
                     End If
-                Else
+                ElseIf Not vResultOpenConnection.HasError Then
                     vResult = Me.ChangePW(Me.txtUser.Text, Me.txtPW.Text, vconn)
 
                     If vResult Then
