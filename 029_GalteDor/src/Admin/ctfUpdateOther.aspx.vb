@@ -313,6 +313,7 @@ Public Class ctfUpdateOther
         ' The connection opened here is closed at the end of the method, after the reader, and
         ' every case reaches that one exit.
         proApp.DB.OpenConnection()
+        Try
 
         Select Case priParametrisivu.Lomaketyyppi
             Case clsBtyypit.enuUpdateOtherType.eniYleReportHeading
@@ -461,12 +462,14 @@ Public Class ctfUpdateOther
 
         End Select
 
+        Finally
         If IsNothing(SQLReader) = False Then
             SQLReader.Close()
             SQLReader = Nothing
         End If
 
         proApp.DB.CloseConnection()
+        End Try
 
     End Sub
     ''' <summary>
