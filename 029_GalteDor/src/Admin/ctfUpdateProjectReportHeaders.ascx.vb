@@ -215,6 +215,8 @@ Namespace Admin
                 proApp.UIS.puMainForm.VirheKirjoita(-999999, loMsg.ToString)
 
                 ' Rebinding shows the updated data but clears all checkbox selections.
+                priParametrisivu.KaikkiValittu = False
+                priParametrisivu.AsetaViewStateen(Me.ViewState)
                 BindGrid()
             Else
                 CType(Me.Page, SBPage).VirheNayta(vaoResults.SBErr)
