@@ -296,7 +296,7 @@ Public Class ctfUser
     Private Function FillOtherApplicationRights(ByVal vLogin As String, ByVal vUserName As String) As SBFunctionErrorResult
         Dim loRet As New SBFunctionErrorResult
         If chkUseTCMBrowser.Visible Or chkUseTCMProduction.Visible Then
-            chkUseTCMBrowser.Enabled = True
+            chkUseTCMBrowser.Enabled = proApp.USER.DoesLoggedUserHaveRoleMemberRightsToDB
             Dim lvNTGroup As Boolean = priParametrisivu.NTUser
             'Tutkitaan onko käyttäjällä kyseinen rooli, jos on, laitetaan valinta päälle
             Using lo_Conn As New SqlClient.SqlConnection()
@@ -702,6 +702,9 @@ Public Class ctfUser
                             pnuSuojaus = 2
                             For Each lcLogin As String In loYleSALoginList
                                 loRet = clsBProject.UpdateInsertYleSAKayttajatProjektiRyhmaTav(pcYleProjectGroup_ID, lcLogin, pnuSuojaus, voConnection)
+                                If loRet.HasError Then
+                                    Exit For
+                                End If
                             Next
                         End If
                     End If
@@ -901,7 +904,11 @@ Public Class ctfUser
             End If
 
             priParametrisivu.AsetaViewStateen(ViewState)
-            HaeLogininTiedot(True, priParametrisivu.SelectedLogin)
+            Dim loRetHae As SBFunctionErrorResult = HaeLogininTiedot(True, priParametrisivu.SelectedLogin)
+            If loRetHae.HasError Then
+                CType(Page, SBPage).VirheNayta(loRetHae.SBErr)
+            End If
+            loRetHae = Nothing
             SetSelectLoginControls(False)
         End If
     End Sub
