@@ -276,6 +276,7 @@ Partial Public Class ctfUserRights
                                     If Not IsNothing(vDR) Then
                                         vDGProjektit.DataSource = vDR
                                         vDGProjektit.DataBind()
+                                        vDR.Close()
 
                                         vSelaus = CType(e.Item.FindControl("chkSelaus"), CheckBox).Checked
                                         vMuokkaus = CType(e.Item.FindControl("chkMuokkaus"), CheckBox).Checked
@@ -285,6 +286,7 @@ Partial Public Class ctfUserRights
                                     Else
                                         proApp.UIS.puMainForm.VirheNayta(vBDBase.SBErr)
                                     End If
+                                    proApp.DB.CloseConnection()
                                 End If
                             Else
                                 vDGProjektit.Visible = False
@@ -778,6 +780,9 @@ Partial Public Class ctfUserRights
                             End If
                         End If
                     Next
+                    If Not TallennaValitutOikeudet Then
+                        Exit For
+                    End If
                 Else
                     'Projektien oikeudet puuttuu, katsotaan poistetaanko kaikki loginin oikeudet projekteihin
                     If Not vEiProjektiRyhmaa Then
