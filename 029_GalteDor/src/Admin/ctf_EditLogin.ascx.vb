@@ -113,6 +113,7 @@ Public Class ctfEditLogin
             ' If the connection can't be opened, nothing is written and llOn stays False.
             If loResultBool.HasError Then
                 loResult.SBErr.SetError(loResultBool.SBErr)
+                proApp.UIS.puMainForm.VirheKirjoita(loResultBool.SBErr.ErrorNumber, loResultBool.SBErr.ErrorText)
             End If
             loResultBool = Nothing
 
