@@ -148,7 +148,7 @@ Partial Public Class Migrated_ctlDateSelect
 
         If (Cal.Visible) Then
             If Cal.Enabled Then
-                If (IsDate(Cal.SelectedDate.Date.ToShortDateString())) Then
+                If (Cal.SelectedDate.Date <> Date.MinValue) Then
                     Me.txtDate.Text = Cal.SelectedDate.Date.ToShortDateString()
                     Me.pryDate = Cal.SelectedDate.Date.ToShortDateString
                 Else
