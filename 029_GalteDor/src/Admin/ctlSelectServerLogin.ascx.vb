@@ -31,8 +31,8 @@ Public Class ctlSelectServerLogin
                 ' A blank or whitespace-only filter shows every remaining login.
                 If Len(Trim(txtFilter.Text)) Then
                     ' Single quotes are doubled so a quote typed in the filter stays inside the
-                    ' LIKE string literal.
-                    vDS.Logins.DefaultView.RowFilter = "Login like '%" & Replace(txtFilter.Text, "'", "''") & "%'"
+                    ' LIKE string literal; wildcard and bracket characters match literally.
+                    vDS.Logins.DefaultView.RowFilter = "Login like '%" & EscapeLikeValue(txtFilter.Text) & "%'"
                 End If
                 vDS.Logins.DefaultView.Sort = "Login"
                 dgLogin.DataMember = "Logins"
@@ -128,6 +128,21 @@ Public Class ctlSelectServerLogin
         End If
 
         Return vRes
+    End Function
+
+    Private Function EscapeLikeValue(ByVal vValue As String) As String
+        Dim vSb As New System.Text.StringBuilder
+        For Each vChar As Char In vValue
+            Select Case vChar
+                Case "*"c, "%"c, "["c, "]"c
+                    vSb.Append("[").Append(vChar).Append("]")
+                Case "'"c
+                    vSb.Append("''")
+                Case Else
+                    vSb.Append(vChar)
+            End Select
+        Next
+        Return vSb.ToString()
     End Function
 
     Private Sub cmdGet_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdGet.Click
