@@ -13,21 +13,25 @@ Class clsBTCMSoapIniHandler
     End Sub
 
     ''' <summary>
-    ''' The file is overwritten. Opening it is outside the Try, so an open failure reaches the
-    ''' caller, while a serialize error is only shown in a message box.
+    ''' The file is overwritten only after serializing succeeds. Writing it is outside the Try, so a
+    ''' write failure reaches the caller; a serialize error is shown in a message box and also reaches the caller.
     ''' </summary>
     Public Sub Save(ByVal vFile As String)
         Dim oSerializer As XmlSerializer
         Dim oWriter As System.IO.StreamWriter
+        Dim oBuffer As New System.IO.MemoryStream
         oSerializer = New XmlSerializer(GetType(IniSectionCollection))
-        oWriter = New System.IO.StreamWriter(vFile)
+        oWriter = New System.IO.StreamWriter(oBuffer)
         Try
             oSerializer.Serialize(oWriter, oCollection)
+            oWriter.Flush()
         Catch cEx As Exception
             MsgBox(cEx.Message & vbCrLf & cEx.Source & vbCrLf & cEx.StackTrace)
-
+            Throw
+        Finally
+            oWriter.Close()
         End Try
-        oWriter.Close()
+        File.WriteAllBytes(vFile, oBuffer.ToArray())
     End Sub
     ''' <summary>
     ''' A missing file leaves the current collection unchanged. An existing file replaces it
@@ -41,9 +45,11 @@ Class clsBTCMSoapIniHandler
 
             oReader = New StreamReader(vFile)
 
-            oCollection = CType(oSerializer.Deserialize(oReader), IniSectionCollection)
-
-            oReader.Close()
+            Try
+                oCollection = CType(oSerializer.Deserialize(oReader), IniSectionCollection)
+            Finally
+                oReader.Close()
+            End Try
         End If
     End Sub
 
