@@ -78,6 +78,7 @@ Public Class ctfEditLetter
                     vOpenedIn = "?"
 
                     cmdSave.Enabled = False
+                    cmdSaveNew.Enabled = False
                     proApp.UIS.puMainForm.VirheKirjoita(-999999, GetLocalResourceObject("VIE00005").ToString)
 
                 End If
