@@ -80,11 +80,15 @@ Public Class ctfLetter
             ' caught inside the import; it lands in the Catch below and becomes message VIE00018.
             If Not String.IsNullOrEmpty(PriParams.ExportFilename) Then
                 Try
-                    ImportLibraryFromExcelFile(PriParams.ExportFilename)
+                    Dim lImportResult As SBFunctionErrorResult = ImportLibraryFromExcelFile(PriParams.ExportFilename)
                     ' Both outcomes are stored as error -999997, so the caller's HasError check is
                     ' true and VirheNayta displays the message. Success is reported through the
                     ' error channel as well.
-                    lResult.SBErr.SetError(-999997, Me.GetLocalResourceObject("VIE00017").ToString)
+                    If lImportResult.HasError Then
+                        lResult.SBErr.SetError(-999997, Me.GetLocalResourceObject("VIE00018").ToString.Replace("<1>", lImportResult.SBErr.ErrorText))
+                    Else
+                        lResult.SBErr.SetError(-999997, Me.GetLocalResourceObject("VIE00017").ToString)
+                    End If
                 Catch ex As Exception
                     lResult.SBErr.SetError(-999997, Me.GetLocalResourceObject("VIE00018").ToString.Replace("<1>", ex.Message))
 
@@ -346,7 +350,13 @@ Public Class ctfLetter
             Return rResult
         End If
 
-        Dim lLetters As List(Of ExportedLetter) = GetExportLetters(lLibraryID.Value)
+        Dim lLetters As List(Of ExportedLetter)
+        Try
+            lLetters = GetExportLetters(lLibraryID.Value)
+        Catch ex As Exception
+            rResult.SBErr.SetError(ex)
+            Return rResult
+        End Try
         ' Now.Ticks advances every 100 ns, giving each export its own file name in the server temp
         ' directory.
         Dim lExportedFilename As String = proApp.PhysicalServerTempDir(Nothing) & Now.Ticks & ".xls"
@@ -387,7 +397,9 @@ Public Class ctfLetter
 
         Dim rResult = ExportClassificationLibraryIntoExcelFile()
         If Not rResult.HasError Then
-            clsFile.LataaTiedostoKayttajalle(Me, PriParams.ExportFilename)
+            Dim lFilename As String = PriParams.ExportFilename
+            PriParams.ExportFilename = String.Empty
+            clsFile.LataaTiedostoKayttajalle(Me, lFilename)
 
         Else
             proApp.UIS.puMainForm.VirheNayta(rResult.SBErr)
@@ -436,9 +448,8 @@ Public Class ctfLetter
             Return _letters
 
         Catch ex As Exception
-            ' Any query failure yields an empty list. Export then writes a header-only file, and
-            ' import deletes nothing before inserting.
-            Return New List(Of ExportedLetter)
+            ' Any query failure is passed on to the caller.
+            Throw
         End Try
 
     End Function
@@ -550,6 +561,7 @@ Public Class ctfLetter
                 Next
                 If lErrors Then
                     proApp.ERR.AsetaVirhe(-999997, SBWebLanguage.FormatLanguageString(Resource.VIE00416, "Nimikkeistön tuonti epäonnistui. Nimikkeistön kaikkia vanhoja litteroita ei voitu poistaa.<1>", lErrorText, "", ""))
+                    rResult.SBErr.SetError(New InvalidOperationException(proApp.ERR.Virheteksti))
                 End If
 
             End If
@@ -568,6 +580,7 @@ Public Class ctfLetter
                 Next
                 If lErrors Then
                     proApp.ERR.AsetaVirhe(-999997, SBWebLanguage.FormatLanguageString(Resource.VIE00417, "Nimikkeistön tuonti epäonnistui. Kaikkia uusia litteroita ei voitu lisätä.<1>", lErrorText, "", ""))
+                    rResult.SBErr.SetError(New InvalidOperationException(proApp.ERR.Virheteksti))
 
                 End If
 
@@ -635,8 +648,8 @@ Public Class ctfLetter
                         Dim letter As New ExportedLetter With
                         {
                          .Code = lWorkSheet.Rows(lRow).Cells(0).Value.ToString(),
-                         .Name = lWorkSheet.Rows(lRow).Cells(1).Value.ToString(),
-                         .Unit = lWorkSheet.Rows(lRow).Cells(2).Value.ToString()
+                         .Name = Convert.ToString(lWorkSheet.Rows(lRow).Cells(1).Value),
+                         .Unit = Convert.ToString(lWorkSheet.Rows(lRow).Cells(2).Value)
                         }
                         rList.Add(letter)
 
