@@ -73,8 +73,8 @@ Partial Public Class ctfResourceTitle
                 'Fill the grid
                 Dim selectedLibraryID As Integer? = ReturnSelectedLibraryID()
 
-                ' With no library selected the grid is not rebound, so it keeps whatever rows it
-                ' showed before.
+                ' With no library selected the grid is bound to an empty list, so no rows from
+                ' a previous library remain.
                 If selectedLibraryID.HasValue Then
                     Dim rows = From l In db.YleResourceTitle _
                                Where l.YleLitteraNimikkeisto_ID = selectedLibraryID _
@@ -84,6 +84,9 @@ Partial Public Class ctfResourceTitle
                     ' The query is deferred and runs inside DataBind. Binding must therefore
                     ' happen before the context is disposed at the end of the Using block.
                     dgResourceTitle.DataSource = rows
+                    dgResourceTitle.DataBind()
+                Else
+                    dgResourceTitle.DataSource = New System.Collections.Generic.List(Of GridDataItem)()
                     dgResourceTitle.DataBind()
                 End If
 
