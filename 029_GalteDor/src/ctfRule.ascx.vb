@@ -159,9 +159,9 @@ Partial Class ctfRule
         Using dbconn As New SqlClient.SqlConnection
             talnotec.db.SBDB.OpenConnection(dbconn, proApp.DB.ConnectionString).HasError(resT.SBErr)
             ' Nothing is deleted if the connection fails to open. The list is refreshed only after
-            ' a successful delete, and any error from the refresh is not returned.
+            ' a successful delete, and any error from the refresh is returned.
             If Not resT.HasError AndAlso Not clsBYle.DeleteYleSaannosto(vID, dbconn, Nothing).HasError(resT.SBErr) Then
-                Call FillInformation()  ' to read in the changed information
+                FillInformation().HasError(resT.SBErr)  ' to read in the changed information
             End If
         End Using
 
