@@ -180,6 +180,7 @@ Public Class ctfRuleRows
                     ' The dropdown lists the letter rows of the rule's own letter library, ordered
                     ' by code. The stored value is the code, and the shown text is the code, a
                     ' space and the description, e.g. "1200 Foundations".
+                    If Not IsNothing(voQueryRule) Then
                     Dim voqueryLetterRow = (From l In voEntities.YleLitterarivi Where _
                                                                   l.YleLitteranimikkeisto_ID _
                                                                   =  _
@@ -192,6 +193,7 @@ Public Class ctfRuleRows
                     CType(editLitteraDropdown.EditorControl, Infragistics.Web.UI.ListControls.WebDropDown).TextField = "DisplayText"
                     CType(editLitteraDropdown.EditorControl, Infragistics.Web.UI.ListControls.WebDropDown).DataSource = voqueryLetterRow
                     CType(editLitteraDropdown.EditorControl, Infragistics.Web.UI.ListControls.WebDropDown).DataBind()
+                    End If
 
                 End Using
 
@@ -446,7 +448,9 @@ Public Class ctfRuleRows
 
                 ' Marks every row of the session table unchanged, so GetChanges returns only edits
                 ' made after this point.
-                voDT.AcceptChanges()
+                If Not voERR.HasError Then
+                    voDT.AcceptChanges()
+                End If
 
             Else
 
