@@ -71,7 +71,7 @@ Public Class ctfShiftHours
             SBDB.OpenConnection(objConnection, proApp.DB.ConnectionString).HasError(ReturnValue.SBErr)
             If Not ReturnValue.HasError() Then
 
-                Admin.ciSettings.SaveNumberSettingValue("TCMTuotanto", "ShiftHours", pdblLength, objConnection)
+                Admin.ciSettings.SaveNumberSettingValue("TCMTuotanto", "ShiftHours", pdblLength, objConnection).HasError(ReturnValue.SBErr)
 
             End If
         End Using
