@@ -106,8 +106,11 @@ Public Class SBWebDbSettings
         ' ReturnValue is left unset whenever either credential lookup failed, so callers must
         ' check HasError before using it.
         If Not lcResult.HasError Then
+            Dim lcCred As New System.Text.StringBuilder()
+            System.Data.Common.DbConnectionStringBuilder.AppendKeyValuePair(lcCred, "User ID", lcUser)
+            System.Data.Common.DbConnectionStringBuilder.AppendKeyValuePair(lcCred, "password", lcPW)
             lcResult.ReturnValue = "Provider=MSDataShape;Data Provider=SQLOLEDB.1;Application Name=QuariRex;" &
-                                    "User ID=" & lcUser & ";password=" & lcPW & ";" &
+                                    lcCred.ToString() & ";" &
                                     "Initial Catalog=master;Data Source = " & prServer & ";"
         End If
         Return lcResult
