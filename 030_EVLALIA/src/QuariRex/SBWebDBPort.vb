@@ -169,8 +169,8 @@ Namespace QuariRex
 
     Public Function ReadOneValueFromSQLQuery(ByVal vSQL As String, ByVal vField As String) As String
 
+      Dim loConnection As New SqlConnection(prConnectionString)
       Try
-        Dim loConnection As New SqlConnection(prConnectionString)
         loConnection.Open()
         Dim loSQLCmd As New SqlClient.SqlCommand(vSQL, loConnection)
         ReadOneValueFromSQLQuery = loSQLCmd.ExecuteScalar
@@ -179,6 +179,8 @@ Namespace QuariRex
         Dim myError As New XmlQualifiedName("Client.Unexpected")
         SBErr.AsetaVirhe(ex.ErrorCode, ex.Message, myError, "An unexpected exception occured on the server", False)
         Return Nothing
+      Finally
+        loConnection.Close()
       End Try
 
     End Function
@@ -188,7 +190,8 @@ Namespace QuariRex
       Try
         Dim loSQLCmd As New SqlClient.SqlCommand(vSQL, voConnection)
         loSQLCmd.Transaction = voTransaction
-        ReadOneValueFromSQLQuery = loSQLCmd.ExecuteScalar
+        Dim loValue As Object = loSQLCmd.ExecuteScalar
+        If Not IsDBNull(loValue) Then ReadOneValueFromSQLQuery = loValue
 
       Catch ex As SqlException
         Dim myError As New XmlQualifiedName("Client.Unexpected")
@@ -255,8 +258,8 @@ Namespace QuariRex
           vReturnCode = vCMD.ExecuteNonQuery
           vDeadLockSayac = 0
         Catch ex As SqlException
-          Select Case ex.ErrorCode
-            Case VMY_SQLEXECUTE_ERROR_PRIMARYKEY, VMY_SQLEXECUTE_ERROR_PRIMARYKEY2
+          Select Case ex.Number
+            Case Is <> VMY_FILLDATASET_ERROR_DEADLOCK_VICTIM
               Dim myError As New XmlQualifiedName("Client.Unexpected")
               SBErr.AsetaVirhe(ex.ErrorCode, ex.Message, myError, "An unexpected exception occured on the server", False)
               vReturnCode = -1
@@ -338,6 +341,8 @@ Namespace QuariRex
 
           vMyskipteksti = SBWebYle.SQLVaihdaLainaustenUlkopuolisetMerkit(vQuery, "<INSERTID>", vMyID)
 
+        Else
+          vMyskipteksti = vQuery
         End If
 
         vErrorFunc = SQLExecute(vMyskipteksti)
@@ -386,6 +391,8 @@ Namespace QuariRex
 
           vMyskipteksti = SBWebYle.SQLVaihdaLainaustenUlkopuolisetMerkit(vQuery, "<INSERTID>", vMyID)
 
+        Else
+          vMyskipteksti = vQuery
         End If
 
         vErrorFunc = SQLExecute(vMyskipteksti, voConnection, voTransaction)
@@ -432,6 +439,7 @@ Namespace QuariRex
         ReturnValuesInString = ReturnValuesInString + (vDr(0) & ", ")
 
       Loop
+      vDr.Close()
 
       If Len(Trim(ReturnValuesInString)) > 2 Then
         ReturnValuesInString = Trim(ReturnValuesInString)
@@ -596,7 +604,7 @@ Namespace QuariRex
 
           vWhereKohta = InStr(UCase(vMyoslause), " WHERE")
 
-          Do While vWhereKohta <> 0 Or SBWebYle.SQLOnkoLainausMerkkiPaalla(vMyoslause, vWhereKohta)
+          Do While vWhereKohta <> 0 AndAlso (SBWebYle.SQLOnkoLainausMerkkiPaalla(vMyoslause, vWhereKohta) OrElse Not SQLOnkoSamanSulkuRajauksenSisalla(vMyoslause, 1, vWhereKohta))
             vWhereKohta = InStr(vWhereKohta + 6, UCase(vMyoslause), " WHERE")
           Loop
 
@@ -708,12 +716,14 @@ Namespace QuariRex
         vErrorFunc = SQLExecute(vSQL)
         CloseConnection()
 
-        Return True
+        Return vErrorFunc <> -1
       Catch ex As SqlException
         Dim myError As New XmlQualifiedName("Client.Unexpected")
         SBErr.AsetaVirhe(ex.ErrorCode, ex.Message, myError, "An unexpected exception occured on the server", False)
         Return False
       Catch ex As Exception
+        Dim myError As New XmlQualifiedName("Client.Unexpected")
+        SBErr.AsetaVirhe(-100001, ex.Message, myError, "An unexpected exception occured on the server", False)
         DeleteRecordFromDb = False
       End Try
 
@@ -1200,6 +1210,7 @@ Namespace QuariRex
       Dim vTmp As String
 
       vPos = InStr(1, UCase(vSQL), " FROM ")
+      If vPos = 0 Then Return vSQL
       vTmp = Mid(vSQL, 7, vPos - 7)
       If InStr(vTmp, ".") <> 0 Then
         Select Case vTietokannanTyyppi
@@ -1232,7 +1243,8 @@ Namespace QuariRex
       Dim vSQLCoord As String
 
       If vType = VariantType.Char Then
-        vSQLCoord = "SELECT MAX(Clng(" + valiKentta + ")) AS NUMERO FROM " + valiTaulu + " WHERE IsNumeric(" + valiKentta + ")"
+        vSQLCoord = "SELECT MAX(CLNG(" + valiKentta + ")) AS NUMERO FROM " + valiTaulu + " WHERE IsNumeric(" + valiKentta + ")"
+        vSQLCoord = DBDAOSQLToADO(vSQLCoord, SBWebDbSettings.pnuADOTietokannanTyyppi.pniMicrosoftSQLServer)
       Else
         vSQLCoord = "SELECT MAX(" + valiKentta + ") AS NUMERO FROM " + valiTaulu
       End If
@@ -1242,7 +1254,7 @@ Namespace QuariRex
 
       If Not IsNothing(vLoRead) Then
         If vLoRead.Read Then
-          If Len(Trim(vLoRead("Numero"))) <> 0 Then
+          If Not IsDBNull(vLoRead("Numero")) AndAlso Len(Trim(vLoRead("Numero"))) <> 0 Then
             vRetVal = CInt(vLoRead("Numero"))
           Else
             vRetVal = 0
