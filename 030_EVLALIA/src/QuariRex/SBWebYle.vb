@@ -147,7 +147,7 @@ Public Class SBWebYle
         Dim tsmNumero As String
         If Not (IsNothing(vNumero)) Then
 
-            If Not (IsNothing(vFormat)) Then
+            If IsNothing(vFormat) Then
                 tsmNumero = YLEFormatN(vNumero, vTyyppi, 0)
             Else
                 tsmNumero = YLEFormatN(vNumero, vTyyppi, CInt(vFormat))
@@ -503,7 +503,7 @@ Public Class SBWebYle
         Return valiTeksti
     End Function
     Public Shared Function YLEPalautaWindowsErotin() As String
-        YLEPalautaWindowsErotin = 1.2.ToString.Substring(2, 1)
+        YLEPalautaWindowsErotin = 1.2.ToString.Substring(1, 1)
     End Function
     ''' <summary>
     ''' The separator is added only when both parts are non-blank. ("a", "", "-") gives "a" and
@@ -603,7 +603,7 @@ Public Class SBWebYle
         nDApu = vKuukausi - 1
         Apu = DateAdd("yyyy", nAdd, "1.1.1900")
         Apu = DateAdd("m", nDApu, Apu)
-        Apu = DateAdd("d", vPaiva, Apu)
+        Apu = DateAdd("d", vPaiva - 1, Apu)
         YLEPalautaPaivays = Apu
     End Function
     ''' <summary>
