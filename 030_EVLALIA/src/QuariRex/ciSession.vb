@@ -124,8 +124,8 @@ Public Class ciSession
                     vsMasterDBConnectionString = loMasterDBConnectionString.ReturnValue
                     'Solve all windows groups where the user belongs to
                     loUsersNTGroups = ReturnUsersNTGroupsInCollection(Me.UserName, vsMasterDBConnectionString, voLogiWriter)
-                    ' A group lookup whose query fails still comes back without an error and with
-                    ' an empty list, so it reaches this success branch.
+                    ' A group lookup whose query fails comes back with an error, so it reaches the
+                    ' error branch below.
                     If loUsersNTGroups.HasError = False Then
                         voLogiWriter.WriteLog("InitSessionOK", "", "", "")
                         vyle = True
@@ -225,8 +225,9 @@ Public Class ciSession
                     loDataReader = Nothing
 
                 Else
-                    ' A query failure is only logged and does not set an error on the result.
+                    ' A query failure is logged and sets an error on the result.
                     voLogiWriter.WriteLog("Error in solving users NT-groups", loReader.SBErr.ErrorText, loReader.SBErr.ErrorNumber.ToString, "")
+                    loResult.SBErr.SetError(loReader.SBErr)
                 End If
 
                 loReader = Nothing
