@@ -183,13 +183,13 @@ Namespace QuariRex
                         ' quantity, divided by the element quantity. For example, 20 × 1 × 50 =
                         ' 1000, and with an element quantity of 10 the value is 100. A zero
                         ' element quantity yields 0 instead of a division by zero.
-                        lcSQL = lcSQL & "CASE WHEN QRakenneMaaralla.RakenteenMaara <> 0 THEN (QKustannusLaskelmaSijaintiKurssilla.HintaOmallaValuutalla * "
+                        lcSQL = lcSQL & "CASE WHEN QRM.RakenteenMaara <> 0 THEN (QKustannusLaskelmaSijaintiKurssilla.HintaOmallaValuutalla * "
                         lcSQL = lcSQL & "QKustannusLaskelmaSijaintiKurssilla.ValuuttaKurssiKerroin * "
                         lcSQL = lcSQL & "QKustannusLaskelmaSijaintiKurssilla.MRSMaara) "
-                        lcSQL = lcSQL & " / QRakenneMaaralla.RakenteenMaara ELSE 0 END)"
+                        lcSQL = lcSQL & " / QRM.RakenteenMaara ELSE 0 END)"
                         lcSQL = lcSQL & " FROM RaErittely INNER JOIN QKustannusLaskelmaSijaintiKurssilla ON "
                         lcSQL = lcSQL & " RaErittely.RaErittely_ID = QKustannusLaskelmaSijaintiKurssilla.RAEID "
-                        lcSQL = lcSQL & " INNER JOIN QRakenneMaaralla ON RAErittely.Rakenne_ID = QRakenneMaaralla.Rakenne_ID "
+                        lcSQL = lcSQL & " INNER JOIN QRakenneMaaralla QRM ON RAErittely.Rakenne_ID = QRM.Rakenne_ID "
                         lcSQL = lcSQL & " WHERE RaErittely.Rakenne_ID = QRakenneMaaralla.Rakenne_ID "
                         lcSQL = lcSQL & ") As SimpleCostValue "
                         ' The FROM clause is part of each branch because the cost branch needs
