@@ -90,6 +90,7 @@ Partial Public Class clsBAssembly
 
                                         Else
                                             ' insert failed
+                                            proDBPort.RollbackTransaction()
                                             loAssemblyTemplate.Description = "Error in inserting assembly"
                                             lnResultCount = AddAssemblyTemplateToAddAssemblyTemplateListResponse(laAssemblyTemplateList, loAssemblyTemplate, lnResultCount)
                                         End If
