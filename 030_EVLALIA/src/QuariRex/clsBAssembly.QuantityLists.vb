@@ -399,12 +399,12 @@ Namespace QuariRex
                                     lVirheitaEsiintyi = True
                                 End If
 
-                                ' This block runs after the element transaction has ended, whether
-                                ' it committed, rolled back or never began. Its component
+                                ' This block runs only after the element transaction has
+                                ' committed. Its component
                                 ' transactions are separate, so a component failure leaves a
                                 ' committed element quantity in place and only marks the item
                                 ' rejected with lbQuantityOK False.
-                                If SBWebYle.YLEIsObjValid(loAssemblyInstance.AssemblyInstanceList) Then
+                                If Not lVirheitaEsiintyi AndAlso SBWebYle.YLEIsObjValid(loAssemblyInstance.AssemblyInstanceList) Then
                                     If viSession.puoDBSettings.DatabaseVersion >= 400000 Then
                                         lnaInstanceTuple = loAssemblyInstance
 
