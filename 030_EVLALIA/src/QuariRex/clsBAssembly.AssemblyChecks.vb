@@ -338,7 +338,9 @@ Partial Public Class clsBAssembly
                                     End If
 
                                 Else
+                                    Me.SBErr.AsetaVirheO(proDBPort.SBErr)
                                     voLogiWriter.WriteLog("clsBAssembly_ClearExistingQuantities", "proDBPort.BeginTransaction", proDBPort.SBErr.VirheNro.ToString, proDBPort.SBErr.Virheteksti)
+                                    vlSuccess = False
                                 End If
 
                                 ' Closed whether the transaction committed, rolled back or never
@@ -640,7 +642,10 @@ Partial Public Class clsBAssembly
                 End If
             End If
         Else
-            IsValidAssembly = True
+            IsValidAssembly = False
+            If vSetError Then
+                Me.SBErr.AsetaVirheO(proDBPort.SBErr)
+            End If
             GoTo Lopetus
         End If
 
