@@ -213,7 +213,7 @@ Partial Public Class clsBAssembly
                             loDs.Dispose()
                         End If
                     Else
-                        lbOk = True
+                        lbOk = (liCount > 0)
                     End If
                 End If
             ElseIf vRAErittelyLisatty Then
