@@ -162,7 +162,13 @@ Namespace QuariRex
             If vGetTags = True Then
                ' The tags reuse SQLParts2, so they are filtered by exactly the same calculation or
                ' project condition as the templates.
-               loDs.Tables.Add(GetAssemblyTemplateTagsDS(vAssemblyType, SQLParts2).Tables("AssemblyTag").Copy)
+               Dim loTagDs As DataSet = GetAssemblyTemplateTagsDS(vAssemblyType, SQLParts2)
+               If IsNothing(loTagDs) = False Then
+                  loDs.Tables.Add(loTagDs.Tables("AssemblyTag").Copy)
+               Else
+                  loDs.Dispose()
+                  loDs = Nothing
+               End If
             End If
          End If
          Return loDs
