@@ -641,7 +641,8 @@ Namespace QuariRex
                 End If
                 loDs.Dispose()
             Else
-                IsValidProject = True
+                IsValidProject = False
+                SBErr.AsetaVirheO(proDBPort.SBErr)
             End If
 
             loDs = Nothing
@@ -997,6 +998,8 @@ Namespace QuariRex
                     Else
                         voSBError.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     End If
+                Else
+                    voSBError.AsetaVirhe(loIsUserRestricted.SBErr)
                 End If
 
                 loIsUserRestricted = Nothing
