@@ -508,11 +508,14 @@ Partial Public Class drarovoXML
 
                                 End If
                             Else
-                                ' This branch is reached when the permission check fails, yet it
-                                ' reports -100007 rather than a rights error. It also skips the
-                                ' CheckProjectCalculationID lookup used by the child-template
-                                ' methods.
-                                webErr.AsetaVirhe(-100007, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                ' This branch is reached when the permission check fails. As in the
+                                ' child-template methods, an existing calculation ID means missing
+                                ' rights (-100020), otherwise the ID is invalid (-100007).
+                                If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) AndAlso proBProject.CheckProjectCalculationID(modtcmXML.puoSessions.pucSessions(SesID), YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)) Then
+                                    webErr.AsetaVirhe(-100020, "No write access", New XmlQualifiedName("Client.Permission"), "The user has insufficient rights for the operation", False)
+                                Else
+                                    webErr.AsetaVirhe(-100007, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                End If
                             End If
 
                             proBDBX = Nothing
