@@ -75,6 +75,14 @@ Partial Public Class drarovoXML
             oWriteLog.WriteLog("CreateSession_Result:", "Authentication failed", "", "")
             oVirhe = New XmlQualifiedName("Client.Authentication")
             ErrH.AsetaVirhe(-100000, "Invalid username or password", oVirhe, "Authentication failed", False)
+            clsBSoapException.ThrowException(ErrH.HeaderException,
+                                             ErrH.SoapFaultString,
+                                             ErrH.SoapFaultCode,
+                                             Context.Request.Url.AbsoluteUri,
+                                             Me.GetType.Assembly.GetName.Version.Major,
+                                             Me.GetType.Assembly.GetName.Version.Minor,
+                                             Me.GetType.Assembly.GetName.Version.Build,
+                                             ErrH.VirheNro, ErrH.Virheteksti)
         End If
         Return proResponse
     End Function
