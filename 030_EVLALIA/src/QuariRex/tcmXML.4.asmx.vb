@@ -262,13 +262,13 @@ Partial Public Class drarovoXML
         Finally
             proBProject = Nothing
             If uoSBWebErr.VirheNro <> 0 Then
+                proBWriteLog.WriteLog("setExternalData Error", uoSBWebErr.VirheNro.ToString, uoSBWebErr.Virheteksti, "")
                 clsBSoapException.ThrowException(uoSBWebErr.HeaderException, _
                                     uoSBWebErr.SoapFaultString, uoSBWebErr.SoapFaultCode, _
                                     Context.Request.Url.AbsoluteUri, _
                                     Me.GetType().Assembly.GetName().Version.Major, _
                     Me.GetType().Assembly.GetName().Version.Minor, Me.GetType().Assembly.GetName().Version.Build, _
                     uoSBWebErr.VirheNro, uoSBWebErr.Virheteksti)
-                proBWriteLog.WriteLog("setExternalData Error", uoSBWebErr.VirheNro.ToString, uoSBWebErr.Virheteksti, "")
             Else
                 proBWriteLog.WriteLog("setExternalData", "End", "", "")
             End If
