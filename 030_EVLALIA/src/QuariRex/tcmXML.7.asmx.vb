@@ -90,8 +90,8 @@ Partial Public Class drarovoXML
                                 End If
                             Else
                                 ' Reached when the user lacks MYSA_PROJECTMODIFY on the project,
-                                ' despite the message text.
-                                voSBErr.AsetaVirhe(-100007, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                                ' reported the same way as in the other methods.
+                                voSBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                             End If
                             ' Releases the local references. The connection string came from the
                             ' session, so the session settings are not affected.
