@@ -55,6 +55,7 @@ Namespace QuariRex
             Dim rekPermission As clsBProject.pnuProjectPermission
             Dim Logi As New clsBWriteLog
             Dim DBTCMPort As SBWebDBPort
+            Dim bConnectionOpen As Boolean = False
             Dim SBErr As New SBWebErr 'Oma virheluokka
             Dim sessionID As String
             Try
@@ -89,7 +90,7 @@ Namespace QuariRex
                             ' This is the only method here that opens the connection itself. Its
                             ' result is a SqlDataReader, which needs the connection open until
                             ' FillProjectUnitResponse has read every row.
-                            DBTCMPort.OpenConnection()
+                            bConnectionOpen = DBTCMPort.OpenConnection()
                             'Haetaan tietokannasta
                             rst = projectBTCM.GetProjectUnits(iProjectID)
                             If IsNothing(rst) Then
@@ -107,6 +108,7 @@ Namespace QuariRex
                                 rst.Close()
                             End If
                             DBTCMPort.CloseConnection()
+                            bConnectionOpen = False
                         End If
                         DBTCMPort = Nothing
                     End If
@@ -117,6 +119,12 @@ Namespace QuariRex
                 ' error reaches the caller.
                 SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
             Finally
+                If Not IsNothing(rst) AndAlso Not rst.IsClosed Then
+                    rst.Close()
+                End If
+                If bConnectionOpen AndAlso Not IsNothing(DBTCMPort) Then
+                    DBTCMPort.CloseConnection()
+                End If
                 rst = Nothing
                 projectBTCM = Nothing
                 Logi = Nothing
