@@ -543,7 +543,7 @@ Namespace QuariRex
         End Function
 
         ''' <summary>
-        ''' Returns False only for a COMPONENT whose first instance carries a non-empty child list.
+        ''' Returns False only for a COMPONENT where any instance carries a non-empty child list.
         ''' All other types, an empty list and a Nothing child list return True.
         ''' AssemblyInstanceList itself must not be Nothing, since .Length is read without a guard.
         ''' </summary>
@@ -553,12 +553,14 @@ Namespace QuariRex
 
             If AssemblyType = AssemblyTypeEnum.COMPONENT Then
                 If AssemblyInstanceList.Length > 0 Then
-                    ' Only element 0 is examined; later instances in the list are not inspected.
-                    If SBWebYle.YLEIsObjValid(AssemblyInstanceList(0).AssemblyInstanceList) Then
-                        If AssemblyInstanceList(0).AssemblyInstanceList.Length > 0 Then
-                            CheckChildAssembliesForComponent = False
+                    ' Every instance in the list is examined.
+                    For Each loInstance As AssemblyInstance In AssemblyInstanceList
+                        If SBWebYle.YLEIsObjValid(loInstance.AssemblyInstanceList) Then
+                            If loInstance.AssemblyInstanceList.Length > 0 Then
+                                CheckChildAssembliesForComponent = False
+                            End If
                         End If
-                    End If
+                    Next
                 End If
             End If
         End Function
