@@ -41,6 +41,8 @@ Public Class clsBExternalData
             loResult.WebErr = loCheckResult.WebErr
             If Not IsNothing(loCheckResult.DetailedErr) Then
                 loFunctionErrorResult.SBErr = loCheckResult.DetailedErr
+                loResult.WebErr.AsetaVirhe(-100001L, loCheckResult.DetailedErr.ErrorText, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+                voLogiWriter.WriteLog("getExternalData error ", loCheckResult.DetailedErr.ErrorNumber.ToString, loCheckResult.DetailedErr.ErrorText, loCheckResult.DetailedErr.ErrorInfo)
             End If
         End If
         loCheckResult = Nothing
@@ -151,6 +153,8 @@ Public Class clsBExternalData
             loResult.WebErr = loCheckResult.WebErr
             If Not IsNothing(loCheckResult.DetailedErr) Then
                 loFunctionErrorResult.SBErr = loCheckResult.DetailedErr
+                loResult.WebErr.AsetaVirhe(-100001L, loCheckResult.DetailedErr.ErrorText, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+                voLogiWriter.WriteLog("getExternalData error ", loCheckResult.DetailedErr.ErrorNumber.ToString, loCheckResult.DetailedErr.ErrorText, loCheckResult.DetailedErr.ErrorInfo)
             End If
         End If
         loCheckResult = Nothing
@@ -262,6 +266,7 @@ Public Class clsBExternalData
             loResult.WebErr = loCheckResult.WebErr
             If Not IsNothing(loCheckResult.DetailedErr) Then
                 loFunctionErrorResult.SBErr = loCheckResult.DetailedErr
+                loResult.WebErr.AsetaVirhe(-100001L, loCheckResult.DetailedErr.ErrorText, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
             End If
             voLogiWriter.WriteLog("setExternalData CheckExternalData error ", loResult.WebErr.VirheNro.ToString,
                                   loResult.WebErr.Virheteksti,
