@@ -461,6 +461,14 @@ Public Class clsBTask
 
 
                             Dim vLitteraDT = ReturnLetterDT(vProjectLetterLibraryID.Value, vConnection)
+                            Dim vShiftHours As Double
+                            Using vCmd As New SqlClient.SqlCommand("SELECT ShiftHours FROM Projekti WHERE Projekti.ID = @p0", vConnection)
+                                vCmd.Parameters.AddWithValue("@p0", vProjectID)
+                                vShiftHours = RecoToBus_Dbl(vCmd.ExecuteScalar())
+                            End Using
+                            If vShiftHours <= 0 Then
+                                vShiftHours = 8
+                            End If
                             Dim vTransaction = vConnection.BeginTransaction
 
                             Dim bSucceded As Boolean
@@ -518,7 +526,7 @@ Public Class clsBTask
                                             Dim vDuration As Double
                                             Dim vWorkingConsumption As Double = 0
 
-                                            vQuantityPerDuration = vTaskComposite.TaskTemplate.QuantityPerDuration
+                                            vQuantityPerDuration = vTaskComposite.TaskTemplate.QuantityPerDuration * vShiftHours
 
                                             If Not IsNothing(vTaskComposite.TaskInstance) Then
 
@@ -532,7 +540,7 @@ Public Class clsBTask
 
                                             End If
 
-                                            vDuration = vTaskComposite.TaskInstance.Duration
+                                            vDuration = vTaskComposite.TaskInstance.Duration / vShiftHours
 
                                             If vQuantity <> 0 Then
 
@@ -602,6 +610,10 @@ Public Class clsBTask
                                 If bSucceded Then
 
                                     vTransaction.Commit()
+
+                                ElseIf Not IsNothing(vTransaction.Connection) Then
+
+                                    vTransaction.Rollback()
 
                                 End If
                                 ' Runs on every path out of the Try, including after rollback. The
@@ -757,7 +769,7 @@ Public Class clsBTask
             ' checkout, so they are stored together or not at all.
             For Each vLetterRow As dsScheduleTask.LitterariviRow In voTaskDS.Litterarivi
 
-                UpdateLetterScheduleQuantity(vLetterRow.ID, vLetterRow.LetterQuantity, voConnection, vTransaction)
+                If Not vLetterRow.IsLetterQuantityNull Then UpdateLetterScheduleQuantity(vLetterRow.ID, vLetterRow.LetterQuantity, voConnection, vTransaction)
 
             Next
 
@@ -1072,7 +1084,7 @@ Public Class clsBTask
 
             ' Resource hours are the sum of the working groups' hours per unit times the letter
             ' quantity. For example, (0.5 + 0.25) * 200 = 150 h.
-            CreateTaskInstance.ResourceHours = vWorkingGroupHoursTotal * voLittera.LetterQuantity
+            CreateTaskInstance.ResourceHours = vWorkingGroupHoursTotal * If(voLittera.IsLetterQuantityNull, 0.0, voLittera.LetterQuantity)
             CreateTaskInstance.TaskLocations = FillTaskLocationList(voLittera, voTaskDS, costCurrency, vShiftHours, voTaskTemplate)
 
         Else    'Kumpikin tapaus tarvitaan oletuspaikka (Ja spesiaalin tapauksessa sitä ei lypsetä pois kuten vuokaavioissa sanotaan)
@@ -1113,7 +1125,7 @@ Public Class clsBTask
         ' The letter's Duration is multiplied by shift hours, so it is treated as a count of
         ' shifts. For example, 3 * 8 = 24 h.
         vDuration = voLittera.Duration * vShiftHours
-        vLocationQuantity = voLittera.Maara
+        vLocationQuantity = If(voLittera.IsMaaraNull, 0.0, voLittera.Maara)
         vTaskLocation.Code = vDefaultLocationCode
         vTaskLocation.Description = vDefaultLocationDescription
         vTaskLocation.Quantity = CreateQuantity(voLittera.Yksikko, vLocationQuantity)
