@@ -205,7 +205,6 @@ Public Class DataView
                 Case DataViewHelper.ViewOwnerEnum.Component, DataViewHelper.ViewOwnerEnum.Resource
                     ' Add Element data to Component and Resource view
                     Columns.Add(DataViewHelper.CreateColumn("ElementClassCode", ViewOwner))
-                    Columns.Add(DataViewHelper.CreateColumn("ElementClassCode", ViewOwner))
                     Columns.Add(DataViewHelper.CreateColumn("ElementCode", ViewOwner))
                     Columns.Add(DataViewHelper.CreateColumn("ElementName", ViewOwner))
             End Select
