@@ -120,4 +120,11 @@ Public Class QBModelTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub ResourceBasic_GivesCostPerUnitZeroForAResourceWithoutTotalCost()
+        Assert.Equal(25.0, New ResourceBasic With {.Quantity = 12, .TotalCost = 300}.CostPerUnit)
+        Assert.Equal(0.0, New ResourceBasic With {.Quantity = 12}.CostPerUnit)
+        Assert.Equal(0.0, New ResourceBasic().CostPerUnit)
+    End Sub
+
 End Class
