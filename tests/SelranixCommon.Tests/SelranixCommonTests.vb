@@ -139,6 +139,14 @@ Public Class SelranixCommonTests
     End Sub
 
     <Fact>
+    Public Sub ClsBProduction_ThrowsWhenALetterLibraryIsNotInserted()
+        Using connection = OpenConnection()
+            ' Selite holds 255 characters.
+            Assert.ThrowsAny(Of Exception)(Function() clsBProduction.InsertLetterLibrary(UniqueCode("N"), 3, True, New String("x"c, 300), connection))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClsBCustomerField_SetsAndReadsProjectAndSectionValues()
         Using connection = OpenConnection()
             Dim projectID = UnusedProjectID(connection)
