@@ -1,0 +1,23 @@
+Imports Altalin.Models.Library
+Imports Altalin.Models.Project
+
+Public Class ProjectModelTests
+
+    Private Shared Function Components(ParamArray ids As String()) As ComponentInstanceNonUniqueDictionary
+        Dim result As New ComponentInstanceNonUniqueDictionary
+        For Each id As String In ids
+            result.Add(New ComponentInstance With {.Template = New ComponentTemplate With {.ID = id, .Code = id}})
+        Next
+        Return result
+    End Function
+
+    <Fact>
+    Public Sub LockingADictionaryLocksEveryInstance()
+        Dim instances As ComponentInstanceNonUniqueDictionary = Components("a1", "b2")
+        Assert.True(instances.Lock("k"))
+        For Each instance As ComponentInstance In instances.Values
+            Assert.True(instance.IsReadOnly)
+        Next
+    End Sub
+
+End Class
