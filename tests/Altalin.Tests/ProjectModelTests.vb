@@ -20,4 +20,12 @@ Public Class ProjectModelTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub RemovesAComponentByTheTemplateIDItWasAddedWith()
+        Dim instances As ComponentInstanceNonUniqueDictionary = Components("a1", "b2")
+        Assert.True(instances.Remove("a1"))
+        Assert.Null(instances("a1"))
+        Assert.Equal(1, instances.Count)
+    End Sub
+
 End Class
