@@ -28,4 +28,13 @@ Public Class ProjectModelTests
         Assert.Equal(1, instances.Count)
     End Sub
 
+    <Fact>
+    Public Sub AddingAQuantityWithAFinalQuantityAddsThatFinalQuantityOnce()
+        Dim total As New Quantity(10)
+        Dim added As New Quantity(5)
+        added.SetFinalQuantity(7)
+        Assert.True(total.AddQuantity(added))
+        Assert.Equal(17.0, total.d)
+    End Sub
+
 End Class
