@@ -87,6 +87,26 @@ Public Class SBDBTests
     End Sub
 
     <Fact>
+    Public Sub CommandInsertIDInATransactionWritesTheRow()
+        ' The command runs in a transaction: the MAX(ID) lookup must run in it too.
+        Using trans = _conn.BeginTransaction()
+            Dim cmd As New SqlCommand("INSERT INTO " & _table & " (ID, Nimi) VALUES (@ID, @Nimi)", _conn, trans)
+            cmd.Parameters.Add("@ID", SqlDbType.Int).SourceColumn = "ID"
+            cmd.Parameters.Add("@Nimi", SqlDbType.NVarChar, 50).SourceColumn = "Nimi"
+            Dim dt As New DataTable()
+            dt.Columns.Add("ID", GetType(Integer))
+            dt.Columns.Add("Nimi", GetType(String))
+            Dim row = dt.Rows.Add(DBNull.Value, "in trans")
+            Dim lastID As Integer = -1
+            Dim result = SBDB.CommandExecuteInsertID(cmd, row, _table, "ID", Nothing, True, lastID)
+            Assert.False(result.HasError, result.SBErr.ErrorText)
+            Assert.Equal(1, lastID)
+            trans.Commit()
+        End Using
+        Assert.Equal("in trans", SBDB.ReadOneValueFromDBWithQuery("SELECT Nimi FROM " & _table & " WHERE ID = 1", _conn).ReturnValue)
+    End Sub
+
+    <Fact>
     Public Sub WrongPasswordComesBackAsLoginFailed()
         Dim conn As SqlConnection = Nothing
         Dim opened = SBDB.OpenConnection(conn, ConnectionString("sa", "not the password"))
