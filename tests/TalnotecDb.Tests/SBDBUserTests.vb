@@ -65,6 +65,16 @@ Public Class SBDBUserTests
     End Sub
 
     <Fact>
+    Public Sub ContainedLevelDropsTheDatabaseUser()
+        Assert.False(SBDBUser.AddNewLogin(_login, Password, SBDBUser.pnuLoginType.pniSQLServer, "TCM", _admin, SBDBUser.UserLevel.Server).HasError)
+        Assert.True(SBDBUser.GrantLoginAccessToDatabase(_login, _login, _admin, False).ReturnValue)
+        Dim dropped = SBDBUser.DeleteLogin(_login, _login, SBDBUser.pnuLoginType.pniSQLServer, _admin, SBDBUser.UserLevel.Contained)
+        Assert.True(dropped.ReturnValue, dropped.SBErr.ErrorText)
+        ' The user is gone, so access can be granted again.
+        Assert.True(SBDBUser.GrantLoginAccessToDatabase(_login, _login, _admin, False).ReturnValue)
+    End Sub
+
+    <Fact>
     Public Sub UnknownLoginDoesNotExist()
         Dim result = SBDBUser.DoesLoginExist(_login, SBDBUser.pnuLoginType.pniSQLServer, _admin, True)
         Assert.False(result.HasError, result.SBErr.ErrorText)
