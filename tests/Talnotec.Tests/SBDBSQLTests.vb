@@ -17,6 +17,12 @@ Public Class SBDBSQLTests
     End Sub
 
     <Fact>
+    Public Sub DBDAOSQLToADO_RewritesUpdateJoinWithoutWhere()
+        Assert.Equal("UPDATE a SET a.x=b.y FROM a INNER JOIN b ON a.id=b.id",
+                     SBDBSQL.DBDAOSQLToADO("UPDATE a INNER JOIN b ON a.id=b.id SET a.x=b.y", SBConst.SBADODatabaseType.SQLServer))
+    End Sub
+
+    <Fact>
     Public Sub DBDAOSQLToADO_DeleteStarFromTable()
         Assert.Equal("DELETE t FROM t WHERE t.k='x'",
                      SBDBSQL.DBDAOSQLToADO("DELETE t.* FROM t WHERE t.k='x'", SBConst.SBADODatabaseType.SqlServer2000))
