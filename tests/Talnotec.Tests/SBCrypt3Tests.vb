@@ -19,6 +19,16 @@ Public Class SBCrypt3Tests
     End Sub
 
     <Fact>
+    Public Sub PlainAnd2x53Modes_RoundTrip_TheHighestCharacter()
+        ' The highest character of a mode wraps to the key character minus one when encrypted.
+        Dim aPlain As String = SBCrypt3.IB1300StringCrypt(ChrW(255) & "a", "key", SBCrypt3.SBCryptModeEnum.Encrypt)
+        Assert.Equal(ChrW(255) & "a", SBCrypt3.IB1300StringCrypt(aPlain, "key", SBCrypt3.SBCryptModeEnum.Decrypt))
+
+        Dim a2x53 As String = SBCrypt3.IB1300StringCrypt(ChrW(2808) & "a", "key", SBCrypt3.SBCryptModeEnum.EncryptBase2x53)
+        Assert.Equal(ChrW(2808) & "a", SBCrypt3.IB1300StringCrypt(a2x53, "key", SBCrypt3.SBCryptModeEnum.DecryptBase2x53))
+    End Sub
+
+    <Fact>
     Public Sub SBCrypt_LicenceModes_RoundTrip()
         ' The licence callers use the older class name and mode names.
         ' (Qualified: the SBCrypt tool's namespace is referenced here too.)
