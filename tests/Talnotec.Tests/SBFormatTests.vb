@@ -25,6 +25,19 @@ Public Class SBFormatTests
     End Sub
 
     <Fact>
+    Public Sub UiToBus_KeepsTheMinusSignOfAnAmountWithAUnit()
+        Assert.Equal(-12.5, InCulture("en-US", Function() SBFormat.UiToBus_Dbl("-12.5 EUR")))
+        Assert.Equal(-12, InCulture("en-US", Function() SBFormat.UiToBus_Int("-12 kg")))
+    End Sub
+
+    <Fact>
+    Public Sub RecoToBus_Date_KeepsTheMilliseconds()
+        Dim aDate As New Date(2024, 3, 7, 9, 5, 3, 250)
+
+        Assert.Equal(aDate, SBFormat.RecoToBus_Date(aDate))
+    End Sub
+
+    <Fact>
     Public Sub BusToSQL_Dbl_WritesDotInACommaCulture()
         Assert.Equal("1234.5", InCulture("fi-FI", Function() SBFormat.BusToSQL_Dbl(1234.5)))
     End Sub
