@@ -1,0 +1,17 @@
+Imports System.IO
+Imports talnotec.Common.Bus
+Imports Xunit
+
+Public Class SBSettingsXMLIOTests
+
+    <Fact>
+    Public Sub HaeAsetuksetArvo_Int32_ReadsAValueBeyondTheShortRange()
+        Using aSettings As New SBSettingsXMLIO(Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml"), "CONF")
+            aSettings.HaeAsetuksetArvo("Section", "Timeout", "")
+            aSettings.AsetaAsetuksetArvo("Section", "Timeout", 40000)
+
+            Assert.Equal("40000", aSettings.HaeAsetuksetArvo("Section", "Timeout", "0", "System.Int32"))
+        End Using
+    End Sub
+
+End Class
