@@ -187,6 +187,27 @@ Public Class SiteSessionAndGridJobTests
     End Sub
 
     <Fact>
+    Public Sub NewQMProjectKeepsItsDefaultFlags()
+        SiteJobTests.AddLibrary()
+        Dim project = AdminSession.UniqueCode("GDN")
+        Using connection = AdminSession.OpenConnection()
+            Try
+                Dim site = AdminSite.LogIn(Password, "?AppMode=1")
+                site.Get("frmMain.aspx?FORM=52&CODE=1&AppMode=1")
+                site.PostBack("prlQMPB$lnbAddProject")
+                site.Post(SiteJobTests.Fields("prlQMUPP$txtNumber", project, "prlQMUPP$txtVersion", "1", "prlQMUPP$txtName", "New by site",
+                                              "prlQMUPP$ddlClassificationSystem", SiteJobTests.Library, "prlQMUPP$cmdSave", "Save"))
+                ' A new project starts with new letters founded and no currency handling (-1), as set for new projects.
+                Assert.Equal(-1, CInt(AdminSession.Scalar(connection, "SELECT PerustaUudetLitterat FROM Projekti WHERE Projektitunnus = @p0", project)))
+                Assert.Equal(-1, CInt(AdminSession.Scalar(connection, "SELECT EiValuuttaKasittelya FROM Projekti WHERE Projektitunnus = @p0", project)))
+            Finally
+                AdminSession.Scalar(connection, "DELETE FROM Alakohde WHERE Projekti_ID IN (SELECT ID FROM Projekti WHERE Projektitunnus = @p0)", project)
+                AdminSession.Scalar(connection, "DELETE FROM Projekti WHERE Projektitunnus = @p0", project)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SystemInformationShowsNoRowsOfProgramsWithoutActivation()
         Dim site = AdminSite.LogIn(Password)
         site.Get("frmMain.aspx?FORM=46&CODE=1")
