@@ -242,6 +242,52 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub ScheduleTasks_SetBackAsGot_KeepTheCapacityPerShift()
+        Const PROJECT As Integer = 930013
+        Dim lnCalculation As Integer = NewProject(PROJECT)
+        Try
+            Execute("SET IDENTITY_INSERT Asiakaskentta ON; INSERT INTO Asiakaskentta (Asiakaskentta_ID, Tunnus, Projekti_ID, ArvoN) SELECT COALESCE(MAX(Asiakaskentta_ID), 0) + 1, 'enuAKPROJPublishedToPlanner', @p0, -1 FROM Asiakaskentta; SET IDENTITY_INSERT Asiakaskentta OFF", PROJECT)
+            Execute("INSERT INTO Sijainti (Tunnus, Selite, Projekti_ID) VALUES ('A', 'Floor 1', @p0)", PROJECT)
+            Dim lnComponent As Integer = CInt(Execute("INSERT INTO MaaraRivi (Alakohde_ID, Koodi, Selite, Yksikko) VALUES (@p0, 'K4', 'Screed', 'm2'); SELECT SCOPE_IDENTITY()", lnCalculation))
+            Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'A', 8)", lnComponent)
+            Dim lnLibrary As Integer = CInt(Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi) VALUES (@p0, 'AIK', 1); SELECT SCOPE_IDENTITY()", PROJECT))
+            ' 40 m2 per 8-hour shift (the project's default shift), sent to the planner as 5 m2/h.
+            Dim lnLetter As Integer = CInt(Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite, Yksikko, Maara, Kapasiteetti, CreateTime) VALUES (@p0, @p1, '300', 'Screeding', 'm2', 8, 40, GETDATE()); SELECT SCOPE_IDENTITY()", PROJECT, lnLibrary))
+            Execute("INSERT INTO LitteraConnect (Littera, MaaraRivi_ID, UserName, ScheduleQuantity, Summa, ProjektiLitteraNimikkeisto_ID, ConnectType, Sijainti_Tunnus) VALUES ('300', @p0, 'sa', 8, -1, @p1, 3, 'A')",
+                    lnComponent, lnLibrary)
+            Dim loSession As ciSession = NewSession()
+            Dim loError As New SBWebErr
+            Dim loList As TaskCompositeList = clsBTask.getScheduleTaskListByLocation(loSession, PROJECT, New clsBWriteLog, loError).TaskCompositeList
+            Assert.False(loError.HasError, loError.Virheteksti)
+            Dim loTask As TaskComposite = Assert.Single(loList.TaskComposites)
+            Assert.Equal(5.0, loTask.TaskTemplate.QuantityPerDuration)
+            loTask.TaskInstance.StartDate = #1/5/2026#
+            loTask.TaskInstance.EndDate = #1/5/2026#
+            For Each loLocation As TaskLocation In loTask.TaskInstance.TaskLocations
+                For Each loAssembly As TaskAssemblyComposite In loLocation.TaskAssemblyComposites
+                    loAssembly.TaskAssemblyInstance.StartDate = #1/5/2026#
+                    loAssembly.TaskAssemblyInstance.EndDate = #1/5/2026#
+                Next
+            Next
+
+            clsBTask.setScheduleTaskListByLocation(loSession, PROJECT, loList, New clsBWriteLog, loError)
+            Assert.False(loError.HasError, loError.Virheteksti)
+
+            ' The letter keeps its capacity per shift, and the planned hours are stored as shifts.
+            Assert.Equal(40.0, CDbl(Execute("SELECT Kapasiteetti FROM LitteraRivi WHERE ID = @p0", lnLetter)))
+            Assert.Equal(loTask.TaskInstance.Duration / 8, CDbl(Execute("SELECT Duration FROM LitteraRivi WHERE ID = @p0", lnLetter)), 6)
+        Finally
+            For Each lcSQL As String In {"DELETE FROM LitteraConnect WHERE ProjektiLitteraNimikkeisto_ID IN (SELECT ProjektiLitteraNimikkeisto_ID FROM ProjektiLitteraNimikkeisto WHERE Projekti_ID = @p0)",
+                                         "DELETE FROM LitteraRivi WHERE Projekti_ID = @p0",
+                                         "DELETE FROM ProjektiLitteraNimikkeisto WHERE Projekti_ID = @p0", "DELETE FROM Asiakaskentta WHERE Projekti_ID = @p0",
+                                         "DELETE FROM LocationSnapshot WHERE Projekti_ID = @p0"}
+                Execute(lcSQL, PROJECT)
+            Next
+            DeleteProject(PROJECT)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Items_OfCalculation_AreListedWithTheirQuantity_WholeAndByLocation()
         Const PROJECT As Integer = 930011
         Dim lnCalculation As Integer = NewProject(PROJECT)
