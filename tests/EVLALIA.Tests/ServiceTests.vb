@@ -17,6 +17,11 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub SessionWithCredentials_WithoutWindowsLogin_IsRefused()
+        Assert.Equal(-100000L, FaultCode(Sub() Soap("createSessionWithCredentials", "")))
+    End Sub
+
+    <Fact>
     Public Sub CallWithoutSession_GetsSessionFault()
         Assert.Equal(-100002L, FaultCode(Sub() Soap("getProjectList", "<WithDetails>true</WithDetails><ElementFilter>0</ElementFilter>", Guid.NewGuid.ToString)))
         Assert.Equal(-100002L, FaultCode(Sub() Soap("getLocationList", "<ElementFilter>0</ElementFilter>")))
