@@ -326,6 +326,25 @@ Public Class SiteJobTests
     End Sub
 
     <Fact>
+    Public Sub AreaIsAddedWithADecimalCoverPercent()
+        Dim site = AdminSite.LogIn(Password)
+        Dim area = AdminSession.UniqueCode("GDA")
+        Try
+            site.Get("frmMain.aspx?FORM=10&CODE=1")
+            site.PostBack("prlAreaPage$lnbAddArea")
+            ' The page's culture (fi) writes the decimal with a comma.
+            site.Post(Fields("prlEditAreaPage$txtID", area, "prlEditAreaPage$txtCoverPercent", "12,5", "prlEditAreaPage$cmdSave", "Save"))
+            Using connection = AdminSession.OpenConnection()
+                Assert.Equal(12.5, CDbl(AdminSession.Scalar(connection, "SELECT CoverPercent FROM YleAlue WHERE ID = @p0", area)))
+            End Using
+        Finally
+            Using connection = AdminSession.OpenConnection()
+                AdminSession.Execute(connection, "DELETE FROM YleAlue WHERE ID = '" & area & "'")
+            End Using
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub OtherBatchIsAddedWithItsFormula()
         Dim site = AdminSite.LogIn(Password)
         Dim batch = AdminSession.UniqueCode("GDB")
@@ -368,6 +387,64 @@ Public Class SiteJobTests
                 AdminSession.Execute(connection, "DELETE FROM Alakohde WHERE Projekti_ID = " & id)
                 AdminSession.Execute(connection, "DELETE FROM Projekti WHERE ID = " & id)
                 AdminSession.Execute(connection, "DELETE FROM YleRakennustyyppi WHERE ID = '" & buildingType & "'")
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StandardProjectKeepsItsSectionWhenSavedAgain()
+        AddLibrary()
+        Dim project = AdminSession.UniqueCode("GDS")
+        Using connection = AdminSession.OpenConnection()
+            AdminSession.Execute(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta, YleNimikkeisto_ID) VALUES ('" & project & "', '1', 'Standard', -1, '" & Library & "')")
+            Dim id = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Projekti WHERE Projektitunnus = '" & project & "'"))
+            AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'First', " & id & ")")
+            AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A2', 'Second', " & id & ")")
+            Dim second = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Alakohde WHERE Projekti_ID = @p0 AND Tunnus = 'A2'", id))
+            Dim row = CInt(AdminSession.Scalar(connection, "SELECT COALESCE(MAX(ID), 0) + 1 FROM YleRakennusTyypinStandardiKohteet"))
+            AdminSession.Scalar(connection, "INSERT INTO YleRakennusTyypinStandardiKohteet (ID, YleNimikkeisto_ID, Alakohde_ID) VALUES (@p0, @p1, @p2)", row, Library, second)
+            Try
+                Dim site = AdminSite.LogIn(Password)
+                site.Get("frmMain.aspx?FORM=24&CODE=1")
+                Dim edit = Regex.Match(site.Page.Substring(site.Page.IndexOf(project)), "dgStandardProjects\$ctl\d+\$imbEdit").Value
+                site.ClickImage("prlStandardProjectsPage$" & edit)
+                ' Saved unchanged, the row keeps its section, the project's second.
+                site.Post(Fields("prlEditStandardProjectPage$cmdSave", "Save"))
+                Assert.Contains("FORM=24", site.Url.Query)
+                Assert.Equal(second, CInt(AdminSession.Scalar(connection, "SELECT Alakohde_ID FROM YleRakennusTyypinStandardiKohteet WHERE ID = @p0", row)))
+            Finally
+                AdminSession.Execute(connection, "DELETE FROM YleRakennusTyypinStandardiKohteet WHERE ID = " & row)
+                AdminSession.Execute(connection, "DELETE FROM Alakohde WHERE Projekti_ID = " & id)
+                AdminSession.Execute(connection, "DELETE FROM Projekti WHERE ID = " & id)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub StandardCandidateKeepsItsSectionWhenSavedAgain()
+        Dim library = AdminSession.UniqueCode("GDC"), project = AdminSession.UniqueCode("GDS")
+        Using connection = AdminSession.OpenConnection()
+            AdminSession.Execute(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta) VALUES ('" & project & "', '1', 'Candidate', -1)")
+            Dim id = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Projekti WHERE Projektitunnus = '" & project & "'"))
+            AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'First', " & id & ")")
+            AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A2', 'Second', " & id & ")")
+            Dim second = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Alakohde WHERE Projekti_ID = @p0 AND Tunnus = 'A2'", id))
+            AdminSession.Scalar(connection, "INSERT INTO YleNimikkeisto (ID, MuutosvarausHuomioidaanTarkkailussa, MuutosvarausLaskunSummiin, PerustaUudetLitterat, " &
+                "LitteraJarjestelmaNumero, SosiaaliKulunNayttoKL, SosiaaliKuluLitteraTunnus, KeskiTuntiAnsio, Tyyppi, KayttoLiittymaAsetus, StandardiEhdokas_Alakohde_ID) " &
+                "VALUES (@p0, 0, 0, 0, '', '', '', 0, 0, 0, @p1)", library, second)
+            Try
+                Dim site = AdminSite.LogIn(Password)
+                site.Get("frmMain.aspx?FORM=41&CODE=1")
+                Dim edit = Regex.Match(site.Page.Substring(site.Page.IndexOf(library)), "dgStandardCandidate\$ctl\d+\$imbEdit").Value
+                site.ClickImage("prlStandardCandidatePage$" & edit)
+                ' Saved unchanged, the library keeps its candidate section, the project's second.
+                site.Post(Fields("prlEditStandardCandidatePage$cmdSave", "Save"))
+                Assert.Contains("FORM=41", site.Url.Query)
+                Assert.Equal(second, CInt(AdminSession.Scalar(connection, "SELECT StandardiEhdokas_Alakohde_ID FROM YleNimikkeisto WHERE ID = @p0", library)))
+            Finally
+                AdminSession.Scalar(connection, "DELETE FROM YleNimikkeisto WHERE ID = @p0", library)
+                AdminSession.Execute(connection, "DELETE FROM Alakohde WHERE Projekti_ID = " & id)
+                AdminSession.Execute(connection, "DELETE FROM Projekti WHERE ID = " & id)
             End Try
         End Using
     End Sub
