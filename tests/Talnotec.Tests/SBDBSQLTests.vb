@@ -29,6 +29,12 @@ Public Class SBDBSQLTests
     End Sub
 
     <Fact>
+    Public Sub DBDAOSQLToADO_DeleteWithoutFromIsKept()
+        Assert.Equal("DELETE t WHERE t.k='x'",
+                     SBDBSQL.DBDAOSQLToADO("DELETE t WHERE t.k='x'", SBConst.SBADODatabaseType.SqlServer2000))
+    End Sub
+
+    <Fact>
     Public Sub DBDAOSQLToADO_KeepsOnlyTheBranchOfThisDatabase()
         Assert.Equal("SELECT GETDATE() AS d",
                      SBDBSQL.DBDAOSQLToADO("SELECT SB_SRVC(SQLSERVER,GETDATE())SB_SRVC(ACCESS,Now()) AS d", SBConst.SBADODatabaseType.SQLServer))
