@@ -119,6 +119,9 @@ Public Class JobTests
             Assert.Equal("North", loTemplate.AssemblyIdentification.Tag2)
             Assert.Equal("C20", loTemplate.ClassificationReference.ReferencedItem)
             Assert.Equal("m3", loTemplate.QuantityTemplate.UnitCode)
+            ' Asked under another project than its own, the calculation lists no templates.
+            Assert.Empty(loAssembly.GetAssemblyTemplateList(loSession, PROJECT + 1, lnCalculation, AssemblyTemplateTypeEnum.COMPONENT,
+                                                            True, False, False, False, False, False, False, False, False).Tables("AssemblyTemplate").Rows)
         Finally
             Execute("DELETE FROM ComponentTag WHERE Component_ID IN (SELECT ID FROM MaaraRivi WHERE Alakohde_ID = @p0)", PROJECT * 10)
             DeleteProject(PROJECT)
