@@ -309,28 +309,7 @@ Public Class SBConvert
 
     Public Shared Function WriteMemoryStreamToFile(ByVal voStream As IO.MemoryStream, _
                                                    ByVal vFileName As String) As SBFunctionResult(Of Boolean)
-        Dim vRes As New SBFunctionResult(Of Boolean)
-
-        Dim voFileStream As FileStream = Nothing
-        Try
-            voFileStream = New FileStream(vFileName, FileMode.Create)
-
-            Dim vByte() As Byte = voStream.ToArray()
-            voFileStream.Write(vByte, 0, vByte.Length)
-
-            voFileStream.Flush()
-            voFileStream.Close()
-            vRes.ReturnValue = True
-            voFileStream.Dispose()
-            voFileStream = Nothing
-        Catch ex As Exception
-            vRes.ReturnValue = False
-            vRes.SBErr.SetError(ex)
-        Finally
-            If voFileStream IsNot Nothing Then voFileStream.Close()
-        End Try
-
-        Return vRes
+        Return WriteByteArrayToFile(voStream.ToArray(), vFileName)
     End Function
 
     Public Shared Function CompressByteArray(ByVal vByteArray() As Byte) As SBFunctionResult(Of Byte())
