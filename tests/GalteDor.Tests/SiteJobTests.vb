@@ -391,16 +391,21 @@ Public Class SiteJobTests
         End Using
     End Sub
 
+    ''' <summary>Adds a project with the sections A1 and A2 and returns its ID and the ID of A2.</summary>
+    Private Shared Function AddProjectWithTwoSections(connection As SqlConnection, project As String, library As Object) As Integer()
+        AdminSession.Scalar(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta, YleNimikkeisto_ID) VALUES (@p0, '1', 'Standard', -1, @p1)", project, library)
+        Dim id = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Projekti WHERE Projektitunnus = @p0", project))
+        AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'First', " & id & "), ('A2', 'Second', " & id & ")")
+        Return {id, CInt(AdminSession.Scalar(connection, "SELECT ID FROM Alakohde WHERE Projekti_ID = @p0 AND Tunnus = 'A2'", id))}
+    End Function
+
     <Fact>
     Public Sub StandardProjectKeepsItsSectionWhenSavedAgain()
         AddLibrary()
         Dim project = AdminSession.UniqueCode("GDS")
         Using connection = AdminSession.OpenConnection()
-            AdminSession.Execute(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta, YleNimikkeisto_ID) VALUES ('" & project & "', '1', 'Standard', -1, '" & Library & "')")
-            Dim id = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Projekti WHERE Projektitunnus = '" & project & "'"))
-            AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'First', " & id & ")")
-            AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A2', 'Second', " & id & ")")
-            Dim second = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Alakohde WHERE Projekti_ID = @p0 AND Tunnus = 'A2'", id))
+            Dim ids = AddProjectWithTwoSections(connection, project, Library)
+            Dim id = ids(0), second = ids(1)
             Dim row = CInt(AdminSession.Scalar(connection, "SELECT COALESCE(MAX(ID), 0) + 1 FROM YleRakennusTyypinStandardiKohteet"))
             AdminSession.Scalar(connection, "INSERT INTO YleRakennusTyypinStandardiKohteet (ID, YleNimikkeisto_ID, Alakohde_ID) VALUES (@p0, @p1, @p2)", row, Library, second)
             Try
@@ -424,11 +429,8 @@ Public Class SiteJobTests
     Public Sub StandardCandidateKeepsItsSectionWhenSavedAgain()
         Dim library = AdminSession.UniqueCode("GDC"), project = AdminSession.UniqueCode("GDS")
         Using connection = AdminSession.OpenConnection()
-            AdminSession.Execute(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, Tarjouslaskenta) VALUES ('" & project & "', '1', 'Candidate', -1)")
-            Dim id = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Projekti WHERE Projektitunnus = '" & project & "'"))
-            AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'First', " & id & ")")
-            AdminSession.Execute(connection, "INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A2', 'Second', " & id & ")")
-            Dim second = CInt(AdminSession.Scalar(connection, "SELECT ID FROM Alakohde WHERE Projekti_ID = @p0 AND Tunnus = 'A2'", id))
+            Dim ids = AddProjectWithTwoSections(connection, project, DBNull.Value)
+            Dim id = ids(0), second = ids(1)
             AdminSession.Scalar(connection, "INSERT INTO YleNimikkeisto (ID, MuutosvarausHuomioidaanTarkkailussa, MuutosvarausLaskunSummiin, PerustaUudetLitterat, " &
                 "LitteraJarjestelmaNumero, SosiaaliKulunNayttoKL, SosiaaliKuluLitteraTunnus, KeskiTuntiAnsio, Tyyppi, KayttoLiittymaAsetus, StandardiEhdokas_Alakohde_ID) " &
                 "VALUES (@p0, 0, 0, 0, '', '', '', 0, 0, 0, @p1)", library, second)
