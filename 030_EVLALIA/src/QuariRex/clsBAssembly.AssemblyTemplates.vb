@@ -102,7 +102,7 @@ Namespace QuariRex
                     ' A calculation ID above zero limits the result to that calculation. Zero or
                     ' less takes every calculation of the project.
                     If vCalculationID > 0 Then
-                        lcWhere = "Maararivi.Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & YLEFormatSQLN(vCalculationID, 3, Nothing, False) & " AND Projekti_ID = " & YLEFormatSQLN(vProjectID, 3, Nothing, False) & ")"
+                        lcWhere = CalculationOfProjectWhere("Maararivi.Alakohde_ID", vCalculationID, vProjectID)
                     Else
                         lcWhere = "Maararivi.Alakohde_ID IN (SELECT ID FROM Alakohde "
                         lcWhere = lcWhere & "WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, 3, Nothing, False) & ")"
@@ -202,7 +202,7 @@ Namespace QuariRex
                     End If
 
                     If vCalculationID > 0 Then
-                        lcWhere = "QRakenneMaaralla.Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & YLEFormatSQLN(vCalculationID, 3, Nothing, False) & " AND Projekti_ID = " & YLEFormatSQLN(vProjectID, 3, Nothing, False) & ")"
+                        lcWhere = CalculationOfProjectWhere("QRakenneMaaralla.Alakohde_ID", vCalculationID, vProjectID)
                     Else
                         lcWhere = "QRakenneMaaralla.Alakohde_ID IN (SELECT ID FROM Alakohde "
                         lcWhere = lcWhere & "WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, 3, Nothing, False) & ")"

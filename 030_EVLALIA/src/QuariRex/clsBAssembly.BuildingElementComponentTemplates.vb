@@ -286,7 +286,7 @@ Partial Public Class clsBAssembly
         lnCount = AssemblyTemplateList.GetLength(0)
 
         ' Restricts all lookups to the calculation; also the base of the code uniqueness filter.
-        lcWhere = "Rakenne.Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBFormat.BusToSQL_Int(vCalculationID) & " AND Projekti_ID = " & SBFormat.BusToSQL_Int(vProjectID) & ")"
+        lcWhere = CalculationOfProjectWhere("Rakenne.Alakohde_ID", vCalculationID, vProjectID)
 
         Dim loResult As SBFunctionResult(Of Long)
 

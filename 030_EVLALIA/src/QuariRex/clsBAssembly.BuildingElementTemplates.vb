@@ -47,7 +47,7 @@ Partial Public Class clsBAssembly
         lnAssemblyTemplateCount = AssemblyTemplateList.GetLength(0)
         ' Only rows in this calculation are found, so an ID belonging to another calculation is
         ' skipped and left out of the response.
-        lsWhere = "Maararivi.Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBFormat.BusToSQL_Int(vCalculationID) & " AND Projekti_ID = " & SBFormat.BusToSQL_Int(vProjectID) & ")"
+        lsWhere = CalculationOfProjectWhere("Maararivi.Alakohde_ID", vCalculationID, vProjectID)
 
         For lnAssemblyTemplate = 0 To lnAssemblyTemplateCount - 1
             loAssemblyTemplate = AssemblyTemplateList(lnAssemblyTemplate)

@@ -214,7 +214,7 @@ Namespace QuariRex
             Next
 
             ' Where fragment that ties the IsValidAssembly check to rows of the given calculation.
-            lcAllExistingRowIDs = "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(vCalculationID) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(vProjectID) & ")"
+            lcAllExistingRowIDs = CalculationOfProjectWhere("Alakohde_ID", vCalculationID, vProjectID)
 
             ' Resolved once before the loop; every item in this call is saved under this one
             ' location code, which is first made to exist in the project.
@@ -337,7 +337,7 @@ Namespace QuariRex
                 End If
             Next
 
-            lcAllExistingRowIDs = "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(vCalculationID) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(vProjectID) & ")"
+            lcAllExistingRowIDs = CalculationOfProjectWhere("Alakohde_ID", vCalculationID, vProjectID)
             lcLocationCode = GetQuantityCode(viSession, vProjectID)
             CheckAndInsertProjectLocation(viSession, vProjectID, lcLocationCode, "", voLogiWriter)
 

@@ -50,7 +50,7 @@ Partial Public Class clsBAssembly
         Dim loRejected() As AssemblyInstance = Nothing
         Dim lnRejected As Integer = 0
         Dim lcDefaultLocation As String = GetQuantityCode(viSession, vProjectID)
-        Dim lcCalculationWhere As String = "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(vCalculationID) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(vProjectID) & ")"
+        Dim lcCalculationWhere As String = CalculationOfProjectWhere("Alakohde_ID", vCalculationID, vProjectID)
         Dim leAssemblyType As AssemblyTypeEnum = AssemblyType
 
         SBErr.ClearError()

@@ -7,6 +7,14 @@ Namespace QuariRex
       Private proDBPort As SBWebDBPort
       Private proYle As clsBYle
 
+      ''' <summary>
+      ''' The condition that ties vColumn to the calculation and the calculation to the project whose
+      ''' permission was checked, so a calculation of another project matches no rows.
+      ''' </summary>
+      Friend Shared Function CalculationOfProjectWhere(ByVal vColumn As String, ByVal vCalculationID As Object, ByVal vProjectID As Object) As String
+         Return vColumn & " IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(vCalculationID) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(vProjectID) & ")"
+      End Function
+
       Public Function GetAssemblyTemplateList(
          ByVal viSession As ciSession,
          ByVal vProjectID As Integer,
@@ -57,7 +65,7 @@ Namespace QuariRex
                ' A calculation ID of zero or less means every calculation of vProjectID. A
                ' positive ID limits the rows to that one calculation.
                If vCalculationID > 0 Then
-                  SQLParts2 = "Rakenne.Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " + SBWebYle.YLEFormatSQLN(vCalculationID, 3, Nothing, False) + " AND Projekti_ID = " + SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False) + ")"
+                  SQLParts2 = CalculationOfProjectWhere("Rakenne.Alakohde_ID", vCalculationID, vProjectID)
                Else
                   SQLParts2 = "Rakenne.Alakohde_ID IN (SELECT ID FROM Alakohde "
                   SQLParts2 = SQLParts2 & "WHERE Projekti_ID = " + SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False) + ")"
@@ -105,7 +113,7 @@ Namespace QuariRex
                End If
                SQLParts1 = SQLParts1 & "FROM Maararivi "
                If vCalculationID > 0 Then
-                  SQLParts2 = "Maararivi.Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " + SBWebYle.YLEFormatSQLN(vCalculationID, 3, Nothing, False) + " AND Projekti_ID = " + SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False) + ")"
+                  SQLParts2 = CalculationOfProjectWhere("Maararivi.Alakohde_ID", vCalculationID, vProjectID)
                Else
                   SQLParts2 = "Maararivi.Alakohde_ID IN (SELECT ID FROM Alakohde "
                   SQLParts2 = SQLParts2 & "WHERE Projekti_ID = " + SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False) + ")"
@@ -391,7 +399,7 @@ Namespace QuariRex
                ' Only components of the given calculation that the parent building element
                ' references through its RaErittely rows are returned. DISTINCT keeps a component
                ' that is referenced more than once from repeating in the subquery.
-               SQLParts2 = "Maararivi.Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(vCalculationID, 3, Nothing, False) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False) & ")"
+               SQLParts2 = CalculationOfProjectWhere("Maararivi.Alakohde_ID", vCalculationID, vProjectID)
                SQLParts2 = SQLParts2 & " AND Maararivi.ID IN "
                SQLParts2 = SQLParts2 & "(SELECT DISTINCT Maararivi_ID FROM RaErittely WHERE RaErittely.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vParentAssemblyID, 3, Nothing, False) & ")"
                If vGetClassification = True Then

@@ -193,13 +193,13 @@ Partial Public Class drarovoXML
                                     lnuProjectCalculationType = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.ProjectCalculation, 3, 0)
                                     Select Case AssemblyTemplateType
                                         Case AssemblyTemplateTypeEnum.BUILDINGELEMENT
-                                            blnAssemblyValid = pro.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT, False, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(lnuProjectCalculationType, 3, ) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, 3, ) & ")")
+                                            blnAssemblyValid = pro.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT, False, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
                                         Case AssemblyTemplateTypeEnum.COMPONENT
-                                            blnAssemblyValid = pro.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.COMPONENT, False, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(lnuProjectCalculationType, 3, ) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, 3, ) & ")")
+                                            blnAssemblyValid = pro.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.COMPONENT, False, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
                                             ' A parent is validated only when its ID parses above
                                             ' zero, so a component can be listed without a parent.
                                             If blnAssemblyValid AndAlso SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0) > 0 Then
-                                                blnAssemblyValid = pro.IsValidAssembly(puoSessions.pucSessions(usSession), ParentAssemblyTemplateID, AssemblyTypeEnum.BUILDINGELEMENT, True, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(lnuProjectCalculationType, 3, ) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, 3, ) & ")")
+                                                blnAssemblyValid = pro.IsValidAssembly(puoSessions.pucSessions(usSession), ParentAssemblyTemplateID, AssemblyTypeEnum.BUILDINGELEMENT, True, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
                                             End If
                                     End Select
 

@@ -276,7 +276,7 @@ Partial Public Class drarovoXML
                                         ' text with a fraction is rounded to even, so "2.5" gives
                                         ' 2 and "3.5" gives 4. The filter ties the parent to the
                                         ' request's calculation through Alakohde_ID.
-                                        If proBAssembly.IsValidAssembly(modtcmXML.puoSessions.pucSessions(SesID), CInt(ParentAssemblyTemplateID), ParentAssemblyTemplateType, True, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(NewProjectCalculationID, 3, Nothing, False) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(NewProjectID, 3, Nothing, False) & ")", True) Then
+                                        If proBAssembly.IsValidAssembly(modtcmXML.puoSessions.pucSessions(SesID), CInt(ParentAssemblyTemplateID), ParentAssemblyTemplateType, True, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", NewProjectCalculationID, NewProjectID), True) Then
                                             If YLEIsObjValid(ChildAssemblyTemplateList) Then
                                                 ' An empty array is refused here with -100023.
                                                 ' setChildAssemblyTemplateList accepts one.
@@ -389,7 +389,7 @@ Partial Public Class drarovoXML
                                 proBassembly = New clsBAssembly(proBDBX, myproSy)
                                 ' CInt failures on ParentAssemblyTemplateID surface as -100001
                                 ' "Server error" through the Catch.
-                                If proBassembly.IsValidAssembly(modtcmXML.puoSessions.pucSessions(SesID), CInt(ParentAssemblyTemplateID), ParentAssemblyTemplateType, True, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE ID = " & SBWebYle.YLEFormatSQLN(NewProjectCalculationID, 3, Nothing, False) & " AND Projekti_ID = " & SBWebYle.YLEFormatSQLN(NewProjectID, 3, Nothing, False) & ")", True) Then
+                                If proBassembly.IsValidAssembly(modtcmXML.puoSessions.pucSessions(SesID), CInt(ParentAssemblyTemplateID), ParentAssemblyTemplateType, True, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", NewProjectCalculationID, NewProjectID), True) Then
                                     ' Only Nothing is rejected. An empty array passes through to
                                     ' SetChildAssemblyTemplateList.
                                     If YLEIsObjValid(ChildAssemblyTemplateList) Then
