@@ -118,9 +118,7 @@ Namespace Models.Library
           CType(Me.LibraryModel.ParentDictionary, LibraryModelDictionary).ModelManager.RemoveBuildingElementInstances(New TemplateReference(Item))
 
       End Select
-      End If
 
-      If Me.LibraryModel IsNot Nothing Then
         ' Raised only after the instances have been removed.
         Me.LibraryModel.RaiseBuildingElementTemplateRemoved(Item.TemplateReference.Clone)
       End If

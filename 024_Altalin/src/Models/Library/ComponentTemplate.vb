@@ -320,9 +320,9 @@ Namespace Models.Library
 				Case ModelContext.Managed
 					CType(LibraryModel.ParentDictionary, LibraryModelDictionary).ModelManager.RemoveComponentInstances(New TemplateReference(Item))
 			End Select
-			End If
 
-			If LibraryModel IsNot Nothing Then LibraryModel.RaiseComponentTemplateRemoved(DirectCast(Item.TemplateReference.Clone, TemplateReference))
+			LibraryModel.RaiseComponentTemplateRemoved(DirectCast(Item.TemplateReference.Clone, TemplateReference))
+			End If
 
 			Return True
 		End Function

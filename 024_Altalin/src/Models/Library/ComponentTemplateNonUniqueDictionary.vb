@@ -71,9 +71,9 @@ Namespace Models.Library
                 Case Enumerations.ModelContext.Managed
                     CType(LibraryModel.ParentDictionary, LibraryModelDictionary).ModelManager.RemoveComponentInstances(New TemplateReference(Item))
             End Select
-            End If
             'Raising the event associated to the removing of a component
-            If LibraryModel IsNot Nothing Then LibraryModel.RaiseComponentTemplateRemoved(CType(Item.TemplateReference.Clone, TemplateReference))
+            LibraryModel.RaiseComponentTemplateRemoved(CType(Item.TemplateReference.Clone, TemplateReference))
+            End If
             Return True
         End Function
 
