@@ -420,7 +420,7 @@ Public Class DataViewHelper
         Friend Const CalculationDescription As String = "CalcDescription"
 
         Friend Const ElementClassCode As String = "ElementClassCode"
-        Friend Const ElementClassDescription As String = "ElementClassCode"
+        Friend Const ElementClassDescription As String = "ElementClassDescription"
 
         Friend Const ElementCode As String = "ElementCode"
         Friend Const ElementName As String = "ElementName"
@@ -543,7 +543,7 @@ Public Class DataViewHelper
 
 
             Case ColumnKeyConsts.ElementClassCode.ToUpper : Return My.Resources.QMStrings.String12
-            Case ColumnKeyConsts.ElementClassCode.ToUpper : Return My.Resources.QMStrings.String75
+            Case ColumnKeyConsts.ElementClassDescription.ToUpper : Return My.Resources.QMStrings.String75
             Case ColumnKeyConsts.ElementCode.ToUpper : Return My.Resources.QMStrings.String13
             Case ColumnKeyConsts.ElementName.ToUpper : Return My.Resources.QMStrings.String14
 
