@@ -391,11 +391,12 @@ Public Class EditableComboBoxColumnContentProvider
     #End Region 'private methods
 
     ''' <summary>
-    ''' This passes the whole selected data item, while ResolveValueFromEditor returns
-    ''' SelectedValue.
+    ''' This passes SelectedValue when a selected value path is set, like ResolveValueFromEditor,
+    ''' and the whole selected data item otherwise.
     ''' </summary>
     Private Sub ComboEditor_SelectionChanged(sender As Object, e As EventArgs)
-        Dim vSelected As Object = DirectCast(sender, XamComboEditorEx).SelectedItem
+        Dim vCombo As XamComboEditorEx = DirectCast(sender, XamComboEditorEx)
+        Dim vSelected As Object = If(String.IsNullOrEmpty(vCombo.SelectedValuePath), vCombo.SelectedItem, vCombo.SelectedValue)
 
         NotifyEditorValueChanged(vSelected)
     End Sub
@@ -459,11 +460,11 @@ Public Class XamComboEditorEx
         Set(value As Object)
 
             ' Primitive items are compared directly: a value of 5 matches an Integer item 5. Other
-            ' items have the property named by SelectedValuePath read by reflection and compared.
+            ' items have the property named by SelectedValuePath read by reflection and compared,
+            ' or are compared directly when no path is set.
             ' The first match wins, so with duplicate values the earliest item is selected.
             Dim vSelected As ComboEditorItem = (From item In Items
-                                                Where item.Data.GetType().IsPrimitive AndAlso item.Data.Equals(value) _
-                                                    OrElse Not item.Data.GetType().IsPrimitive AndAlso item.Data.GetType().GetProperty(SelectedValuePath).GetValue(item.Data, Nothing).Equals(value)
+                                                Where ItemMatchesValue(item.Data, value)
                                                 Select item).FirstOrDefault
 
             ' When no item matches, the selection is cleared.
@@ -478,6 +479,13 @@ Public Class XamComboEditorEx
     Public Shared Sub SelectedValueChanged(d As DependencyObject, e As DependencyPropertyChangedEventArgs)
         DirectCast(d, XamComboEditorEx).SelectedValue = e.NewValue
     End Sub
+
+    Private Function ItemMatchesValue(voData As Object, voValue As Object) As Boolean
+        If voData.GetType().IsPrimitive OrElse String.IsNullOrEmpty(SelectedValuePath) Then Return voData.Equals(voValue)
+        Dim vInfo As System.Reflection.PropertyInfo = voData.GetType().GetProperty(SelectedValuePath)
+        If vInfo Is Nothing Then Return False
+        Return Object.Equals(vInfo.GetValue(voData, Nothing), voValue)
+    End Function
 
     ''' <summary>
     ''' Every selection change recomputes SelectedValue, whether it came from the user or from the
