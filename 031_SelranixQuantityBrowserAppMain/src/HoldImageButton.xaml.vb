@@ -90,8 +90,8 @@ Public Class HoldImageButton
             ' A new worker starts on each press. Executions come at about 50, 500, 850, 1100, 1250
             ' and 1300 ms, then every 50 ms, because the extra wait shrinks 400, 300, 200, 100, 0
             ' and then stays at 0.
+            holdThreadRunning = True
             holdThread = New Thread(Sub()
-                                        holdThreadRunning = True
                                         Dim interval As Integer = 400
                                         While holdThreadRunning
                                             System.Threading.Thread.Sleep(50)
@@ -100,8 +100,8 @@ Public Class HoldImageButton
                                             ' before every execution.
                                             If Not Dispatcher.CheckAccess() Then
                                                 Dispatcher.BeginInvoke(Sub()
-                                                                           If HoldCommand.CanExecute(CommandParameter) Then
-                                                                               HoldCommand.Execute(CommandParameter)
+                                                                           If HoldCommand.CanExecute(HoldCommandParameter) Then
+                                                                               HoldCommand.Execute(HoldCommandParameter)
                                                                            End If
                                                                        End Sub)
                                             End If
