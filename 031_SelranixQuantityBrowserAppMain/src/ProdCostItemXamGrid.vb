@@ -63,11 +63,13 @@ Public Class ProdCostItemXamGrid
             Case "EndDate", "StartDate"
                 e.IsDirty = True
                 ' Rows other than ScheduleComponentLocation count as differing, so their date
-                ' cells are marked too. The brush is only ever applied here, never reset.
+                ' cells are marked too. The brush is applied here and cleared when quantities match.
                 If Not AreQuantitiesSame(e.Cell.Row.Data) Then
                     ' Needs a SolidColorBrush named GridErrorBrush in the application
                     ' resources.
                     CType(e.Cell.Control, Control).Foreground = CType(Application.Current.Resources.Item("GridErrorBrush"), SolidColorBrush)
+                Else
+                    CType(e.Cell.Control, Control).ClearValue(Control.ForegroundProperty)
                 End If
 
             Case Else
@@ -169,7 +171,7 @@ Public Class ProdCostItemXamGrid
         ElseIf e.Key = Key.Space Then
             ' Space toggles sums except in filter and add-new cells, where it stays ordinary
             ' input. These are exact type checks, so derived cell types are not excluded.
-            If MyBase.ActiveCell.GetType IsNot GetType(FilterRowCell) AndAlso MyBase.ActiveCell.GetType IsNot GetType(AddNewRowCell) Then
+            If MyBase.ActiveCell Is Nothing OrElse (MyBase.ActiveCell.GetType IsNot GetType(FilterRowCell) AndAlso MyBase.ActiveCell.GetType IsNot GetType(AddNewRowCell)) Then
                 SetSumCheckForSelectedRows()
                 e.Handled = True
             End If
