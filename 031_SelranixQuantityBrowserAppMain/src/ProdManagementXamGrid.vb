@@ -81,6 +81,8 @@ Public Class ProdManagementXamGrid
                         ' Change font color if quantity is different from planner quantity
                         If CalculationFormulas.CommonFormulas.CompareQuantities(rps.Quantity, rps.PlannerQuantity) <> 0 Then
                             e.Cell.Control.Foreground = System.Windows.Application.Current.Resources("GridErrorBrush")
+                        Else
+                            e.Cell.Control.ClearValue(Control.ForegroundProperty)
                         End If
 
                         e.IsDirty = True
