@@ -248,7 +248,7 @@ Public Class QBXamGrid
 
     Public Sub HideSelectedColumns()
         Me.Focus()
-        If Not IsNothing(SelectedCells) Then
+        If Not IsNothing(SelectedCells) AndAlso SelectedCells.Count > 0 Then
             For Each cell As Cell In SelectedCells
                 cell.Column.Visibility = Visibility.Collapsed
             Next
@@ -456,6 +456,7 @@ Public Class QBXamGrid
         If Me.SBUseDDSFiltering Then
 
             Dim oFilterRow As FilterRow = Me.SBGetFilterRow
+            prCancelFiltering = False
             If Not oFilterRow Is Nothing Then
                 For Each oCell As FilterRowCell In oFilterRow.Cells
                     If oCell.IsEditing Then
@@ -600,7 +601,7 @@ Public Class QBXamGrid
     Protected Overrides Sub OnKeyDown(ByVal e As System.Windows.Input.KeyEventArgs)
         If e.Key = Key.Down Or e.Key = Key.Right Then
             prActiveItem = Me.ActiveCell
-        ElseIf e.Key = Key.Enter AndAlso Me.ActiveCell.Row.RowType = RowType.AddNewRow Then
+        ElseIf e.Key = Key.Enter AndAlso Not Me.ActiveCell Is Nothing AndAlso Me.ActiveCell.Row.RowType = RowType.AddNewRow Then
             Dim loEntity As Entity = TryCast(Me.ActiveCell.Row.Data, Entity)
             If Not loEntity Is Nothing Then
                 If loEntity.HasValidationErrors Then
@@ -646,7 +647,7 @@ Public Class QBXamGrid
     ''' must find its target itself.
     ''' </summary>
     Private Sub HandleDeleteKey()
-        If Me.ActiveCell.GetType IsNot GetType(AddNewRowCell) Then
+        If Me.ActiveCell Is Nothing OrElse Me.ActiveCell.GetType IsNot GetType(AddNewRowCell) Then
             If Not Me.DeleteRowCommand Is Nothing AndAlso Me.DeleteRowCommand.CanExecute(Nothing) Then
                 Me.DeleteRowCommand.Execute(Nothing)
             End If
@@ -727,7 +728,7 @@ Public Class QBXamGrid
 
                         ' Taken before SBClearSelection, which empties the selection that
                         ' NewSelectedItems comes from.
-                        Dim prItemForSel As Row = e.NewSelectedItems(0)
+                        Dim prItemForSel As Row = If(e.NewSelectedItems.Count > 0, e.NewSelectedItems(0), Nothing)
                         SBClearSelection()
                         If Not prItemForSel Is Nothing Then Me.SelectRow(prItemForSel, CType(3, InvokeAction))
 
