@@ -38,6 +38,7 @@ Public Class ScheduleCostHourEstimateChanger
                            IsLoadingResources = False
                        End Sub,
                        Sub(e)
+                           SubmitFailed = e.HasError
                            If e.HasError Then e.MarkErrorAsHandled()
                            IsSubmittingChanges = False
                        End Sub, New System.Windows.Controls.Parameter() With {.ParameterName = "ProjectLetterLibraryID", .Value = ViewModel.ProjectLetterLibraryID},
@@ -51,6 +52,7 @@ Public Class ScheduleCostHourEstimateChanger
                           IsLoadingLetters = False
                       End Sub,
                       Sub(e)
+                          SubmitFailed = e.HasError
                           If e.HasError Then e.MarkErrorAsHandled()
                           IsSubmittingChanges = False
                       End Sub, New System.Windows.Controls.Parameter() With {.ParameterName = "ProjectLetterLibraryID", .Value = ViewModel.ProjectLetterLibraryID})
@@ -154,6 +156,8 @@ Public Class ScheduleCostHourEstimateChanger
                                               ' nothing was changed, for example when StartLoading
                                               ' returns False or no letters are selected.
                                               _SyncContext.Post(Sub(o) RaiseEvent CostEstimateHoursChanged(Me, EventArgs.Empty), Nothing)
+                                          Catch ex As Exception
+                                              OnUseCostEstimateHoursMessageDisplayRequested(ex.Message)
                                           Finally
                                               ViewModel.CallPropertyChange = True
                                               ViewModel.CompleteLoading()
@@ -185,6 +189,7 @@ Public Class ScheduleCostHourEstimateChanger
             ChangeEstimatesForLetters(letters)
         End If
 
+        SubmitFailed = False
         IsSubmittingChanges = True
         ' The flag takes SaveChanges' return value. If that is False, the wait below ends at
         ' once. Otherwise it lasts until the submit callback clears the flag.
@@ -193,6 +198,7 @@ Public Class ScheduleCostHourEstimateChanger
         While IsSubmittingChanges
             Thread.Sleep(10)
         End While
+        If SubmitFailed Then OnUseCostEstimateHoursMessageDisplayRequested("Tehtävien tallentaminen epäonnistui. Muutoksia ei tallennettu.")
     End Sub
 
     Private Sub ChangeEstimatesForLetters(letters As IEnumerable(Of ScheduleLetter))
@@ -201,6 +207,7 @@ Public Class ScheduleCostHourEstimateChanger
         Dim noKuaLetters As New List(Of ScheduleLetter)
         Dim kuaOk As New List(Of ScheduleLetter)
         Dim kuaIsZero As New List(Of ScheduleLetter)
+        Dim saveFailed As New List(Of ScheduleLetter)
 
         ' Locked letters are never recalculated. A KuaTotalHours of 0 skips the calculation
         ' and the resource round trip.
@@ -211,6 +218,8 @@ Public Class ScheduleCostHourEstimateChanger
                 If letter.KuaTotalHours <> 0 Then
                     If UseKuaTotalHours(letter) Then
                         kuaOk.Add(letter)
+                    ElseIf SubmitFailed Then
+                        saveFailed.Add(letter)
                     Else
                         noKuaLetters.Add(letter)
                     End If
@@ -244,6 +253,13 @@ Public Class ScheduleCostHourEstimateChanger
             Next
             sb.AppendLine()
         End If
+        If saveFailed.Count > 0 Then
+            sb.AppendLine([String].Format("{0} tehtävän työsaavutusten tallentaminen epäonnistui. Muutoksia ei tallennettu:", saveFailed.Count))
+            For Each l As ScheduleLetter In saveFailed
+                sb.AppendLine(CStr(ltc.Convert(l, Nothing, Nothing, Nothing)))
+            Next
+            sb.AppendLine()
+        End If
 
 
 
@@ -263,6 +279,7 @@ Public Class ScheduleCostHourEstimateChanger
 
     Private Function UseKuaTotalHours(ByVal letter As ScheduleLetter) As Boolean
         Dim success As Boolean = True
+        SubmitFailed = False
         IsLoadingResources = True
         ' The resources source is reloaded for each letter, so the entity set read below holds
         ' only this letter's resources. This means one load, and possibly one save, per
@@ -300,6 +317,7 @@ Public Class ScheduleCostHourEstimateChanger
             While IsSubmittingChanges
                 Thread.Sleep(10)
             End While
+            success = Not SubmitFailed
         End If
         Return success
     End Function
@@ -384,6 +402,7 @@ Public Class ScheduleCostHourEstimateChanger
     Private IsLoadingLetters As Boolean = False
     Private IsLoadingResources As Boolean = False
     Private IsSubmittingChanges As Boolean = False
+    Private SubmitFailed As Boolean = False
 
     Private Enum UseCostEstimateHoursSelectionType
         None
