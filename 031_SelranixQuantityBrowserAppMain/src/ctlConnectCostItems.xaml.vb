@@ -311,7 +311,7 @@ Partial Public Class ctlConnectCostItems
         voGrid.Columns.AddTextColumn("Name", My.Resources.ProdStrings.Connect_Components_columnName, True, "auto")
         voGrid.Columns.AddSBXamNumericEditorTemplateColumn("Quantity", My.Resources.ProdStrings.Connect_Components_columnQuantity, True, "auto", 0, "{0:#}")
         voGrid.Columns.AddTextColumn("Unit", My.Resources.ProdStrings.Connect_Components_columnUnit, True, "auto")
-        voGrid.Columns.AddSBXamNumericEditorTemplateColumn("TotalSum", My.Resources.ProdStrings.Connect_ComponentsWithLocations_columnTotalSum, True, "auto", 0, "{0:#}")
+        Me.AddTotalSumColumn(voGrid.Columns, "TotalSum", My.Resources.ProdStrings.Connect_ComponentsWithLocations_columnTotalSum, True, "auto")
         Me.AddLetterColumn(voGrid.Columns, "LetterCode", Me.GetLetterCodeColumnHeader(_ViewModel.LetterLibraryType), "auto")
         Me.AddUserColumn(voGrid.Columns, "User", My.Resources.ProdStrings.Connect_Components_columnUser, True, "100")
         Me.AddChangeDateColumn(voGrid.Columns, "ChangeDate", My.Resources.ProdStrings.Connect_Components_columnChangeDate, True, "100")
@@ -424,6 +424,7 @@ Partial Public Class ctlConnectCostItems
         lvColumn.HeaderText = vHeader
         lvColumn.IsReadOnly = vIsReadOnly
         lvColumn.ValueConverter = New Talnotec.Silverlight.ui.DateTimeUtcToLocalValueConverter
+        lvColumn.SetColumnWidth(vWidth)
         ' A new column takes the current visibility because the change callback only reaches
         ' columns that already exist. Without this, a column created after a toggle would ignore
         ' it.
