@@ -170,16 +170,16 @@ Partial Public Class ctlReportParameterInput
     End If
 
 
-    ' FillUIValues finds controls by searching the visual tree, so filling waits about 100 ms
-    ' off the UI thread and then runs back on it through the Dispatcher. Each rebuild queues its
-    ' own fill.
-    Task.Factory.StartNew(Sub()
-                            Thread.Sleep(100)
-                            Me.Dispatcher.BeginInvoke(Sub()
-                                                        FillUIValues()
-                                                      End Sub)
-                          End Sub)
+    ' FillUIValues finds controls by searching the visual tree, so filling waits for the next
+    ' layout pass. Only the latest rebuild keeps a pending fill.
+    RemoveHandler LayoutRoot.LayoutUpdated, AddressOf LayoutRoot_LayoutUpdatedFill
+    AddHandler LayoutRoot.LayoutUpdated, AddressOf LayoutRoot_LayoutUpdatedFill
 
+  End Sub
+
+  Private Sub LayoutRoot_LayoutUpdatedFill(ByVal sender As Object, ByVal e As EventArgs)
+    RemoveHandler LayoutRoot.LayoutUpdated, AddressOf LayoutRoot_LayoutUpdatedFill
+    FillUIValues()
   End Sub
 
   ''' <summary>
@@ -262,7 +262,9 @@ Partial Public Class ctlReportParameterInput
             Dim vCriteria As ReportCriteria = vCombo.DataContext
             ' The raw editor text is stored, so a value shown as "AB,CD," is saved with its
             ' trailing comma.
-            vCriteria.UserValue = vTextBox.Text
+            If vTextBox IsNot Nothing Then
+              vCriteria.UserValue = vTextBox.Text
+            End If
 
           ElseIf TypeOf g Is TextBox Then
             Dim vTextBox As TextBox = g
