@@ -108,8 +108,7 @@ Partial Public Class ctlViewBar
                     ' The resource must be a SolidColorBrush and the cell control must be a
                     ' Control, or the cast throws.
                     If differentLinks Then CType(e.Cell.Control, Control).Foreground = CType(Application.Current.Resources("GridCellDifferentLinksBrush"), SolidColorBrush)
-                    ' Set for schedule columns only; procurement and budget columns leave IsDirty
-                    ' unchanged.
+                    ' Set for schedule, procurement and budget columns alike.
                     e.IsDirty = True
 
                 Case "ProcurementCode", "ProcurementName"
@@ -123,6 +122,7 @@ Partial Public Class ctlViewBar
                     End Select
 
                     If differentLinks Then CType(e.Cell.Control, Control).Foreground = CType(Application.Current.Resources("GridCellDifferentLinksBrush"), SolidColorBrush)
+                    e.IsDirty = True
 
                 Case "BudgetCode", "BudgetName"
                     Select Case True
@@ -135,6 +135,7 @@ Partial Public Class ctlViewBar
                     End Select
 
                     If differentLinks Then CType(e.Cell.Control, Control).Foreground = CType(Application.Current.Resources("GridCellDifferentLinksBrush"), SolidColorBrush)
+                    e.IsDirty = True
             End Select
 
         End If
