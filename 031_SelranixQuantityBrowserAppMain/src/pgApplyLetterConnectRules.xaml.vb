@@ -131,6 +131,9 @@ Partial Public Class pgApplyLetterConnectRules
 			RemoveHandler proViewModel.RuleAdding, AddressOf VM_RuleAdding
 			RemoveHandler proViewModel.RuleRemoving, AddressOf VM_RuleRemoving
 			RemoveHandler proViewModel.RulesApplying, AddressOf VM_RulesApplying
+			RemoveHandler proViewModel.RulesLoaded, AddressOf VM_RulesLoaded
+			RemoveHandler proViewModel.RuleLibraryChanged, AddressOf VM_RuleLibraryChanged
+			RemoveHandler proViewModel.RuleLibraryChangeCancelled, AddressOf VM_RuleLibraryChangeCancelled
 
 			proViewModel = Nothing
 		End If
