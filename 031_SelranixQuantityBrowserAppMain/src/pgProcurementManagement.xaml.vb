@@ -546,7 +546,9 @@ Partial Public Class pgProcurementManagement
             RemoveHandler voVM.LettersLoaded, AddressOf Me.VM_LettersLoaded
             RemoveHandler voVM.SelectedLetterChanged, AddressOf Me.VM_SelectedLetterChanged
             RemoveHandler voVM.AddOnRemoveFileDownloadCompleted, AddressOf Me.VM_AddOnRemoveFileDownloadCompleted
-            RemoveHandler voVM.LetterUnitChanged, AddressOf Me.VM_LetterUnitChanged
+            RemoveHandler voVM.ProcurementLetterUnitChanged, AddressOf Me.VM_LetterUnitChanged
+            RemoveHandler voVM.PlannerScheduleReceived, AddressOf VM_PlannerScheduleReceived
+            RemoveHandler voVM.DetailLevelChanged, AddressOf Me.VM_DetailLevelChanged
         End If
 
         If Me._ReportViewHandler IsNot Nothing Then
