@@ -75,8 +75,7 @@ Partial Public Class pgProject
 
     Private Sub HoverButton(voActiveButton As Button, vSetSlider As Boolean)
 
-        ' 1-based position in the panel. It lines up with liNumber below and with the slider
-        ' value.
+        ' 1-based position in the panel. It lines up with liNumber below.
         Dim liActiveButtonNumber As Integer = panButtons.Children.IndexOf(voActiveButton) + 1
         Dim liNumber As Integer
 
@@ -113,7 +112,7 @@ Partial Public Class pgProject
             'suppress event slider
             prSuppressInternalEvents = True
             ' The flag stops Slider1_ValueChanged from styling the buttons a second time.
-            Slider1.Value = liActiveButtonNumber
+            Slider1.Value = panButtons.Children.Cast(Of UIElement)().Where(Function(loBut) DirectCast(loBut, Button).IsEnabled And loBut.Visibility = Windows.Visibility.Visible).ToList().IndexOf(voActiveButton) + 1
             prSuppressInternalEvents = False
 
         End If
