@@ -110,6 +110,7 @@ Public MustInherit Class vmAccountInformationBase
         Else
             ' On failure the page stays where it is and the error text is shown.
             Navigator.OnShowMessage(voRes.Error.ToString(), My.Resources.QMStrings.String29)
+            voRes.MarkErrorAsHandled()
         End If
     End Sub
 
