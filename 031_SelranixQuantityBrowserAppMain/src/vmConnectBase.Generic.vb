@@ -171,7 +171,7 @@ Public MustInherit Class vmConnectBase(Of ComponentLocationType As Entity)
         If StartLoading() Then
             RIA.GetProjectTotalSum(prProjectID, Sub(result As InvokeOperation(Of Double))
                                                     If Not result.HasError Then
-                                                        GetCostItemOptionsWithSumByOptions(Global.Selranix.QuantityBrowser.AppMain.CostItemOptions.AllCostItems).Sum = result.Value
+                                                        If Not CostItemOptions Is Nothing Then GetCostItemOptionsWithSumByOptions(Global.Selranix.QuantityBrowser.AppMain.CostItemOptions.AllCostItems).Sum = result.Value
                                                     Else
                                                         HandleError(result.Error, My.Resources.ProdStrings.Title)
                                                         result.MarkErrorAsHandled()
@@ -187,7 +187,7 @@ Public MustInherit Class vmConnectBase(Of ComponentLocationType As Entity)
             ' unlinked total.
             RIA.GetProjectLetterLibraryNotLinkedTotalSum(prProjectID, prProjectLetterLibraryID, Sub(result As InvokeOperation(Of Double))
                                                                                                     If Not result.HasError Then
-                                                                                                        GetCostItemOptionsWithSumByOptions(Global.Selranix.QuantityBrowser.AppMain.CostItemOptions.UnboundCostItems).Sum = result.Value
+                                                                                                        If Not CostItemOptions Is Nothing Then GetCostItemOptionsWithSumByOptions(Global.Selranix.QuantityBrowser.AppMain.CostItemOptions.UnboundCostItems).Sum = result.Value
                                                                                                     Else
                                                                                                         HandleError(result.Error, My.Resources.ProdStrings.Title)
                                                                                                         result.MarkErrorAsHandled()
@@ -342,6 +342,7 @@ Public MustInherit Class vmConnectBase(Of ComponentLocationType As Entity)
                 ' until the run ends.
                 vTotalUpdateCount = SelectedComponents.Count
                 vCurrentUpdateIndex = 0
+                vIsUpdating = vTotalUpdateCount > 0
             End If
             If vTotalUpdateCount > 0 Then
                 If StartLoading() Then
@@ -378,6 +379,7 @@ Public MustInherit Class vmConnectBase(Of ComponentLocationType As Entity)
                 vIsUpdating = True
                 vTotalUpdateCount = SelectedComponents.Count
                 vCurrentUpdateIndex = 0
+                vIsUpdating = vTotalUpdateCount > 0
             End If
             If vTotalUpdateCount > 0 Then
                 If StartLoading() Then
@@ -409,6 +411,7 @@ Public MustInherit Class vmConnectBase(Of ComponentLocationType As Entity)
                 vIsUpdating = True
                 vTotalUpdateCount = SelectedComponentLocations.Count
                 vCurrentUpdateIndex = 0
+                vIsUpdating = vTotalUpdateCount > 0
             End If
             If vTotalUpdateCount > 0 Then
                 If StartLoading() Then
@@ -443,6 +446,7 @@ Public MustInherit Class vmConnectBase(Of ComponentLocationType As Entity)
                 vIsUpdating = True
                 vTotalUpdateCount = SelectedResources.Count
                 vCurrentUpdateIndex = 0
+                vIsUpdating = vTotalUpdateCount > 0
             End If
             If vTotalUpdateCount > 0 Then
                 If StartLoading() Then
@@ -485,6 +489,7 @@ Public MustInherit Class vmConnectBase(Of ComponentLocationType As Entity)
                 vIsUpdating = True
                 vTotalUpdateCount = SelectedResourceLocations.Count
                 vCurrentUpdateIndex = 0
+                vIsUpdating = vTotalUpdateCount > 0
             End If
             If vTotalUpdateCount > 0 Then
                 If StartLoading() Then
