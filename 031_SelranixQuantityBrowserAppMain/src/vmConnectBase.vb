@@ -31,7 +31,7 @@ Public MustInherit Class vmConnectBase
 
     Public Overridable Sub Terminate()
         ' Letters are cleared before RIA is set to Nothing, because LetterCodes reads through RIA
-        ' and would fail once it is Nothing.
+        ' and returns Nothing once it is Nothing.
         ClearProjectLetters()
         RIA = Nothing
     End Sub
@@ -58,7 +58,8 @@ Public MustInherit Class vmConnectBase
 
     Public ReadOnly Property LetterCodes() As EntitySet(Of LetterBasic)
         Get
-            ' Depends on RIA being set, so this is only usable between construction and Terminate.
+            ' Depends on RIA being set, so this returns Nothing once Terminate has run.
+            If RIA Is Nothing Then Return Nothing
             Return RIA.LetterBasics
         End Get
     End Property
