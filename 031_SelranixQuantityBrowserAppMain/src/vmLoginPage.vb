@@ -79,12 +79,16 @@ Public Class vmLoginPage
             ' ShowLanguages is a "|"-separated list such as "fi|en". Only "en" and "fi" are
             ' recognised, and English is always listed before Suomi regardless of their order in
             ' the list.
-            Dim alErr As String() = clsApp.ShowLanguages.Split(CChar("|"))
+            Dim alErr As String() = clsApp.ShowLanguages.Split(CChar("|")).Select(Function(vLang As String) vLang.Trim()).ToArray()
 
             If alErr.Contains("en") Then
                 Me.Languages.Add(New clsLanguage() With {.LanguageText = "English", .LanguageValue = "en"})
             End If
             If alErr.Contains("fi") Then
+                Me.Languages.Add(New clsLanguage() With {.LanguageText = "Suomi", .LanguageValue = "fi"})
+            End If
+            ' A list naming neither language falls back to Suomi, as when no list is configured.
+            If Me.Languages.Count = 0 Then
                 Me.Languages.Add(New clsLanguage() With {.LanguageText = "Suomi", .LanguageValue = "fi"})
             End If
 
@@ -249,9 +253,8 @@ Public Class vmLoginPage
         ' Retrieve the original state object 
         Dim request As HttpWebRequest = DirectCast(result.AsyncState, HttpWebRequest)
         HelpExists = False
-        ' The path is built again from the stored language instead of being taken from the
-        ' request.
-        HelpPath = ReturnHelpFile()
+        ' The path is taken from the request that was checked.
+        HelpPath = request.RequestUri.AbsoluteUri
 
         Try
             Dim response As HttpWebResponse = CType(request.EndGetResponse(result), HttpWebResponse)
@@ -260,6 +263,7 @@ Public Class vmLoginPage
                     HelpExists = True
 
             End Select
+            response.Close()
         Catch ex As Net.WebException
             'Catch crappy non-existent 404 pages. 
             'Unfortunately this doesn't stop an event on the server a 404 was requested
