@@ -625,6 +625,12 @@ Public MustInherit Class vmManagementBase(Of LetterType As {New, Entity}, Compon
                     RaiseEvent CostItemConnectionRemoving(cancel)
                     If Not cancel Then
                         Dim sc = SynchronizationContext.Current
+                        Dim vComponentList = voComponents.Cast(Of ComponentType).ToArray
+
+                        ' The item to select afterwards is computed from the
+                        ' view before anything is removed, while the
+                        ' selected items are still in it.
+                        Dim voLetterCopy As ComponentType = GetNextOrPrevious(voComponentSet.Cast(Of ComponentType), vComponentList)
 
                         ' The work runs on a Task, so sc must be captured here on the UI
                         ' thread. sc.Send blocks the worker until each UI step is done. That
@@ -633,12 +639,6 @@ Public MustInherit Class vmManagementBase(Of LetterType As {New, Entity}, Compon
                         ' ComponentRemoved are raised on the worker thread, so handlers that
                         ' touch the UI must marshal themselves.
                         Dim deleteLettersInNewThread As Action = Sub()
-                                                                     Dim vComponentList = voComponents.Cast(Of ComponentType).ToArray
-
-                                                                     ' The item to select afterwards is computed from the
-                                                                     ' view before anything is removed, while the
-                                                                     ' selected items are still in it.
-                                                                     Dim voLetterCopy As ComponentType = GetNextOrPrevious(voComponentSet.Cast(Of ComponentType), vComponentList)
                                                                      Dim canContinue As Boolean = False
 
                                                                      sc.Send(Sub(o)
@@ -671,6 +671,8 @@ Public MustInherit Class vmManagementBase(Of LetterType As {New, Entity}, Compon
                         tsk.Start()
                     End If
                 End If
+            Else
+                Me.Navigator.OnShowMessage(My.Resources.ProdStrings.String68, My.Resources.ProdStrings.Title)
             End If
         Else
             Me.Navigator.OnShowMessage(My.Resources.ProdStrings.String68, My.Resources.ProdStrings.Title)
@@ -698,14 +700,14 @@ Public MustInherit Class vmManagementBase(Of LetterType As {New, Entity}, Compon
                     RaiseEvent CostItemConnectionRemoving(cancel)
                     If Not cancel Then
                         Dim sc = SynchronizationContext.Current
+                        Dim vResourceList = voResources.Cast(Of ResourceType).ToArray
+
+                        Dim voLetterCopy As ResourceType = GetNextOrPrevious(voResourceSet.Cast(Of ResourceType), vResourceList)
 
                         ' Mirrors the component variant. sc is captured on the UI thread, UI
                         ' work is sent through it, and ResourceConnectionRemoved and
                         ' ResourceRemoved are raised on the worker thread.
                         Dim deleteLettersInNewThread As Action = Sub()
-                                                                     Dim vResourceList = voResources.Cast(Of ResourceType).ToArray
-
-                                                                     Dim voLetterCopy As ResourceType = GetNextOrPrevious(voResourceSet.Cast(Of ResourceType), vResourceList)
                                                                      Dim canContinue As Boolean = False
 
                                                                      sc.Send(Sub(o)
@@ -737,6 +739,8 @@ Public MustInherit Class vmManagementBase(Of LetterType As {New, Entity}, Compon
                         tsk.Start()
                     End If
                 End If
+            Else
+                Me.Navigator.OnShowMessage(My.Resources.ProdStrings.String68, My.Resources.ProdStrings.Title)
             End If
         Else
             Me.Navigator.OnShowMessage(My.Resources.ProdStrings.String68, My.Resources.ProdStrings.Title)
@@ -861,7 +865,7 @@ Public MustInherit Class vmManagementBase(Of LetterType As {New, Entity}, Compon
                                     voResult.MarkErrorAsHandled()
                                 End If
                                 If prCheckedDeleteLettersCount = prDeleteLettersCount Then
-                                    AskConfirmAndDeleteLetters(letters, prHasConnections)
+                                    AskConfirmAndDeleteLetters(lettersCopy.Cast(Of Object)(), prHasConnections)
                                 End If
                                 CompleteLoading()
                             End SyncLock
@@ -893,7 +897,7 @@ Public MustInherit Class vmManagementBase(Of LetterType As {New, Entity}, Compon
                 submittedHandler = _
                     Sub(o, e)
                         RemoveHandler DDSLetters.SubmittedChanges, submittedHandler
-                        RaiseEvent LettersRemoved(Me, New LettersRemovedEventArgs(Of LetterType)(New LetterType() {letter}, voLetter))
+                        RaiseEvent LettersRemoved(Me, New LettersRemovedEventArgs(Of LetterType)(letters.ToArray(), voLetter))
 
                         If prDeletedAll Then
                             If hasConnections Then
