@@ -58,7 +58,9 @@ Public MustInherit Class vmManagementBase : Inherits vmPageBase
     ''' retries it.
     ''' </summary>
     Private prSubmitAgain As Boolean = False
+    Private prSubmitAgainDDS As New List(Of DomainDataSource)
     Private prRIALock As New Object
+    Private prTerminated As Boolean = False
 
     '******************************************************************************************************************************
     Protected Sub New(vTitle As String, voBApp As Bus.QBAppBus(Of QBNavigator))
@@ -93,14 +95,15 @@ Public MustInherit Class vmManagementBase : Inherits vmPageBase
 
     Protected Sub SaveAllChanges()
         For Each ds As DomainDataSource In Me.GetAllDomainDataSources()
-            Me.RIASaveChanges(ds)
+            ' DDSProjectInfo is Nothing once Terminate has run.
+            If ds IsNot Nothing Then Me.RIASaveChanges(ds)
         Next
     End Sub
 
     Protected Sub CancelAllSubmits()
         For Each ds As DomainDataSource In Me.GetAllDomainDataSources()
             ' Only sources that are submitting are cancelled. Idle sources are left untouched.
-            If ds.IsSubmittingChanges Then ds.CancelSubmit()
+            If ds IsNot Nothing AndAlso ds.IsSubmittingChanges Then ds.CancelSubmit()
         Next
     End Sub
 
@@ -119,6 +122,7 @@ Public MustInherit Class vmManagementBase : Inherits vmPageBase
 
         Me.ProjectInfo = Nothing
 
+        prTerminated = True
         ' Setting Nothing goes through the setter, which detaches the data source handlers.
         Me.DDSProjectInfo = Nothing
     End Sub
@@ -169,8 +173,8 @@ Public MustInherit Class vmManagementBase : Inherits vmPageBase
     Public Overridable Property DDSProjectInfo As DomainDataSource
         Get
             ' The getter creates the source on first access, so reading it never returns
-            ' Nothing while ProjectID is set.
-            Me.InitializeDDSProjectInfo(Me.ProjectID)
+            ' Nothing while ProjectID is set, until Terminate has run.
+            If Not prTerminated Then Me.InitializeDDSProjectInfo(Me.ProjectID)
             Return _DDSProjectInfo
         End Get
         Set(value As DomainDataSource)
@@ -259,6 +263,9 @@ Public MustInherit Class vmManagementBase : Inherits vmPageBase
 #End Region
 
     Private Sub LoadProjectInfo(vProjectID As Integer)
+        ' The checks before this load can answer after the screen was left; a terminated
+        ' screen loads nothing.
+        If prTerminated Then Return
         ' A missing domain context means no budget connection could be created, so the user is
         ' sent to the login page instead of loading.
         If Me.DDSProjectInfo.DomainContext Is Nothing Then
@@ -328,6 +335,7 @@ Public MustInherit Class vmManagementBase : Inherits vmPageBase
                             Else
                                 lStarted = False
                                 prSubmitAgain = True
+                                If Not prSubmitAgainDDS.Contains(voDDS) Then prSubmitAgainDDS.Add(voDDS)
                             End If
                         End If
                     Else
@@ -352,7 +360,11 @@ Public MustInherit Class vmManagementBase : Inherits vmPageBase
             ' flag stays set until a later submit succeeds.
             If prSubmitAgain Then
                 prSubmitAgain = False
-                Me.RIASaveChanges(DirectCast(sender, DomainDataSource))
+                Dim lDeferred As DomainDataSource() = prSubmitAgainDDS.ToArray()
+                prSubmitAgainDDS.Clear()
+                For Each lDDS As DomainDataSource In lDeferred
+                    Me.RIASaveChanges(lDDS)
+                Next
             End If
         Else
             Me.HandleError(e.Error, My.Resources.ProdStrings.Title)
