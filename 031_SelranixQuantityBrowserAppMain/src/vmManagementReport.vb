@@ -447,7 +447,7 @@ Public Class vmManagementReport
 
         SaveCriteriasToStorage(voReportInfo)
 
-        If Not StartLoading() Then Exit Sub
+        If voReportInfo Is Nothing OrElse Not StartLoading() Then Exit Sub
 
         RIA.PrintReport(voReportInfo, voReportInfo.CriteriaList.ToList,
             Sub(result As InvokeOperation(Of GeneratedReport))
@@ -457,6 +457,7 @@ Public Class vmManagementReport
                 Else
                     ' On failure GeneratedReport keeps its previous value and no completed
                     ' event is raised.
+                    Me.HandleError(result.Error, My.Resources.ProdStrings.Title)
                     result.MarkErrorAsHandled()
                 End If
                 Me.CompleteLoading()
