@@ -26,6 +26,7 @@ Public Class vmNormalUsers
         If Not prInitialized Then
             Me.BreadCrumb1Text = My.Resources.QMStrings.String32
             If Me.StartLoading Then
+                prInitialized = True
                 Dim loARipContext As QBProgramAccessContext = Me._BApp.DataWS.CreateProgramAccessConnection()
                 Me.DomainDataSource = New System.Windows.Controls.DomainDataSource
                 Me.DomainDataSource.DomainContext = loARipContext
