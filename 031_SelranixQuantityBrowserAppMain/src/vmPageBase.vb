@@ -82,6 +82,7 @@ Public MustInherit Class vmPageBase
             If myResp.StatusCode = HttpStatusCode.OK Then
                 exists = True
             End If
+            myResp.Close()
         Catch ex As WebException
 
         End Try
