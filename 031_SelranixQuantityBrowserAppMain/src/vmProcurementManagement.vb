@@ -168,9 +168,13 @@ Public Class vmProcurementManagement
         ' PlannerScheduleReceived fires once per successful reply.
         If (Not SelectedLetters Is Nothing AndAlso SelectedLetters.Count > 0 AndAlso StartLoading()) Then
             Dim voWS As BudgetContext = _BApp.DataWS.CreateBudgetConnection()
+            Dim vnPendingReplies As Integer = SelectedLetters.Count
             For Each _letter As ProcurementLetter In SelectedLetters
                 voWS.GetLetterPlannerSchedule(Me.ProjectLetterLibraryID, _letter.Code, Sub(result)
-                                                                                           CompleteLoading()
+                                                                                           vnPendingReplies -= 1
+                                                                                           If vnPendingReplies = 0 Then
+                                                                                               CompleteLoading()
+                                                                                           End If
                                                                                            If Not result.HasError Then
                                                                                                _letter.StartDate = result.Value.StartDate
                                                                                                _letter.EndDate = result.Value.EndDate
