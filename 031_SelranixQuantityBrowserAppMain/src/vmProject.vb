@@ -385,6 +385,7 @@ Public Class vmProject
                                                                      ' On failure the user stays on this page; on success
                                                                      ' the project list is shown.
                                                                      Navigator.OnShowError(voRes.Error, "Set project finished")
+                                                                     voRes.MarkErrorAsHandled()
                                                                  Else
                                                                      Navigator.OnShowProjects()
                                                                  End If
