@@ -129,7 +129,7 @@ Public MustInherit Class vmProjectItemBase
             ' query starts while the header may still be pending. Associates get no detailed
             ' views.
             Dim viShowDetailedView As Boolean = _BApp.DataWS.UserRole <> UserRoleEnum.TemporaryUser
-            _Views = DataViewHelper.LoadFromSettings(prOwner, viShowDetailedView)
+            Views = DataViewHelper.LoadFromSettings(prOwner, viShowDetailedView)
             If _Views.Count > 0 Then
                 ' Restores the last used view by name. If that view is gone or no name is stored,
                 ' the first view is used. Assigning SelectedView triggers ViewChanged and so the
