@@ -122,6 +122,8 @@ Public Class vmProjectLocationsChanged
             ClearFileInformation()
             Navigator.OnShowMessage(My.Resources.ProdStrings.String109, My.Resources.ProdStrings.Title)
         Catch ex As Exception
+            MyBase.HandleError(ex, My.Resources.ProdStrings.Title)
+            ClearFileInformation()
         End Try
     End Sub
 
