@@ -177,6 +177,7 @@ Public Class vmProjectSpecificUserEdit
     End Sub
 
     Private Sub SaveUserCompleted(ByVal voRes As InvokeOperation(Of Boolean))
+        Me.CompleteLoading()
         If Not voRes.HasError Then
             If CBool(voRes.UserState) Then
                 Me.EmailAccountInformation(prProjectID)
@@ -205,6 +206,7 @@ Public Class vmProjectSpecificUserEdit
             If Me.StartLoading Then
                 Me._BApp.DataWS.CreateProgramAccessConnection.DeleteProjectSpecificUser(Me.prProjectID, Me.prUserID, _
                                                                                         Sub(voRes As InvokeOperation(Of Boolean))
+                                                                                            Me.CompleteLoading()
                                                                                             If Not voRes.HasError Then
                                                                                                 Me.Navigator.OnShowProjectSpecificUsers(prProjectID)
                                                                                             Else
