@@ -47,6 +47,7 @@ Public Class vmProjectElement
                                                                                                                                     End If
 
                                                                                                                                 End Sub, Nothing)
+            prInitialized = True
         End If
 
     End Sub

@@ -139,6 +139,8 @@ Public MustInherit Class vmProjectItemBase
                 End If
                 If SelectedView Is Nothing Then SelectedView = _Views(0)
             End If
+
+            prInitialized = True
         End If
     End Sub
 

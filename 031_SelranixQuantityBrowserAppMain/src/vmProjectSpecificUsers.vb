@@ -135,6 +135,8 @@ Public Class vmProjectSpecificUsers
                 DomainDataSource.Load()
             End If
 
+            prInitialized = True
+
         End If
 
     End Sub

@@ -31,6 +31,7 @@ Public Class vmProjects
         Me.LoadRecentProjects()
         Me.LoadAllProjects()
         Me.LoadFinishedProjects()
+        prInitialized = True
     End Sub
 
     Public Overrides Sub InitializeWithParams(ByVal voParams As System.Collections.Generic.IDictionary(Of String, String), ByVal voSessionCache As SessionCache)
