@@ -826,6 +826,7 @@ Public Class vmScheduleManagement
                         voChangedResource.TotalHours = CalculationFormulas.WorkingGroupResource.CalculateTotalHours2(voChangedResource, ProjectInfo.ShiftHours)
                         voChangedResource.HoursPerUnit = CalculationFormulas.WorkingGroupResource.CalculateHoursPerUnit2(voChangedResource, Me.SelectedLetter)
                         UpdateLetterTotalHoursAndWorkingConsumption(Me.SelectedLetter, GetEntitySet(Of P.WorkingGroupResource)(DDSWorkingGroupResources))
+                        bChanged = True
 
                 End Select
                 CallPropertyChange = True
