@@ -465,8 +465,8 @@ Public Class vmUpdateProjectLocation : Inherits vmPageBase
         Return vPreviousNumber + CInt((vNextNumber - vPreviousNumber) / 2)
     End Function
     Private Sub UpdateDistinctLocationBasics(ByVal voList As List(Of ProjectLocationBasic))
-        ' Distinct keeps the first item for each OrderNo. Later items sharing that number are
-        ' not renumbered.
+        ' Distinct keeps the first item for each OrderNo. All items are still renumbered in
+        ' order, so later items sharing that number get their own numbers too.
         Dim loDistinctLocationBasics As IEnumerable(Of ProjectLocationBasic) = voList.Distinct(New ProjectLocationBasicOrderNoComparer)
         Dim loSortedItems As IEnumerable(Of ProjectLocationBasic)
 
@@ -476,7 +476,7 @@ Public Class vmUpdateProjectLocation : Inherits vmPageBase
         If loDistinctLocationBasics.Count = 1 AndAlso voList.Count > 1 Then
             loSortedItems = voList.OrderBy(Function(voL) voL.OrderNo)
         Else
-            loSortedItems = loDistinctLocationBasics.OrderBy(Function(voL) voL.OrderNo)
+            loSortedItems = voList.OrderBy(Function(voL) voL.OrderNo)
         End If
 
         Dim liOrderNo As Integer = 0
