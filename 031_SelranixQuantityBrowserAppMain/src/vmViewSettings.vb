@@ -317,6 +317,7 @@ Public Class vmViewSettings
       loOriginalView.SetValues(SelectedView)
       ' Clearing IsAdded lets RefreshAddNewState re-enable New and Copy.
       SelectedView.IsAdded = False
+      loOriginalView.IsAdded = False
       Me.RefreshAddNewState()
       'To refresh Name combo with correct text
       Dim loChagned As SBNotifyComboItem(Of Guid) = Me.FindViewNameItemByKey(SelectedView.Key)
