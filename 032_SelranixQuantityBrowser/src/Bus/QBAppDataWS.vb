@@ -264,6 +264,9 @@ Public Class QBAppDataWS
     ''' Resets to "no session" whatever the server returned, including on error.
     ''' </summary>
     Private Sub KillSessionCompleted(ByVal voRes As InvokeOperation(Of Boolean))
+        If voRes.HasError Then
+            voRes.MarkErrorAsHandled()
+        End If
         _SessionID = "-1"
         modBus.CurrentSessionID = _SessionID
         RaiseEvent SessionStateChanged()
