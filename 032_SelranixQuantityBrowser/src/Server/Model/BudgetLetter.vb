@@ -58,14 +58,15 @@ Namespace Server.Model
         Public Property IsCancelled As Boolean Implements ICancellable.IsCancelled
 
         ''' <summary>
-        ''' Runs only on a Code change and does nothing while IsCancelled is True. It clears every
-        ''' entry in ValidationErrors, whichever member it names, and then adds the required-code
-        ''' error when Code is Nothing or empty. Errors stored for other members before a Code
-        ''' change do not survive it.
+        ''' Runs only on a Code change and does nothing while IsCancelled is True. It removes only a
+        ''' previous required-code error and then adds it again when Code is Nothing or empty. Errors
+        ''' stored for other members, and those of property validation, survive a Code change.
         ''' </summary>
         Private Sub OnCodeChanged()
             If Not IsCancelled Then
-                ValidationErrors.Clear()
+                For Each existing As ValidationResult In ValidationErrors.Where(Function(e) e.ErrorMessage = My.Resources.BusStrings.String1 AndAlso e.MemberNames.Contains("Code")).ToList()
+                    ValidationErrors.Remove(existing)
+                Next
                 ' Nothing and "" both count as missing here, although the setter treats them as
                 ' different values. Changing Nothing to "" still raises the change notifications
                 ' and then records the error.

@@ -210,13 +210,16 @@ Namespace Server.Model
         End Sub
        
         ''' <summary>
-        ''' Removes only errors for Code, so date-range errors survive an edit to the code. A null
-        ''' or empty code is an error, but whitespace passes this check.
+        ''' Removes only a previous required-code error, so date-range errors and the length error
+        ''' of property validation survive an edit to the code. A null or empty code is an error,
+        ''' but whitespace passes this check.
         ''' </summary>
         Private Sub OnCodeChanged()
             If Me.IsCancelled Then Return
             
-            RemoveErrors(Me, "Code")
+            For Each existing As ValidationResult In Me.ValidationErrors.Where(Function(e) e.ErrorMessage = My.Resources.BusStrings.String2 AndAlso e.MemberNames.Contains("Code")).ToList()
+                Me.ValidationErrors.Remove(existing)
+            Next
             
             If String.IsNullOrEmpty(Me.Code) Then
                 Me.ValidationErrors.Add(New ValidationResult(My.Resources.BusStrings.String2, New String() {"Code"}))

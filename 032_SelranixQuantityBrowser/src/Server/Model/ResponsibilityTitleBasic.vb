@@ -1,4 +1,5 @@
 Imports System.ComponentModel.DataAnnotations
+Imports System.Linq
 Imports System.Runtime.Serialization
 Imports System.ServiceModel.DomainServices.Client
 
@@ -29,9 +30,11 @@ Namespace Server.Model
         Private Sub OnCodeChanged()
             If Me.IsCancelled Then Return
             
-            ' Clears every error on the entity, not only those for Code. After that, only the
-            ' empty-code error is added back.
-            Me.ValidationErrors.Clear()
+            ' Removes only a previous empty-code error, so errors from property validation stay.
+            ' After that, the empty-code error is added back if it still applies.
+            For Each existing As ValidationResult In Me.ValidationErrors.Where(Function(e) e.ErrorMessage = My.Resources.BusStrings.String1 AndAlso e.MemberNames.Contains("Code")).ToList()
+                Me.ValidationErrors.Remove(existing)
+            Next
             
             If String.IsNullOrEmpty(Me.Code) Then
                 Me.ValidationErrors.Add(New ValidationResult(My.Resources.BusStrings.String1, New String() {"Code"}))

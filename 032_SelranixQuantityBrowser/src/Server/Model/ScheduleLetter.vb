@@ -74,13 +74,15 @@ Namespace Server.Model
         End Property
         
         ''' <summary>
-        ''' Clears every validation error on the entity, not only those for Code, and then re-adds
-        ''' the required-Code error. It runs only after Code really changes, so a new instance whose
-        ''' Code was never assigned carries no error.
+        ''' Removes only a previous required-Code error, so errors on other members and those of
+        ''' property validation stay, and then re-adds it when it still applies. It runs only after
+        ''' Code really changes, so a new instance whose Code was never assigned carries no error.
         ''' </summary>
         Private Sub OnCodeChanged()
             If Not Me.IsCancelled Then
-                Me.ValidationErrors.Clear()
+                For Each existing As ValidationResult In Me.ValidationErrors.Where(Function(e) e.ErrorMessage = My.Resources.BusStrings.String5 AndAlso e.MemberNames.Contains("Code")).ToList()
+                    Me.ValidationErrors.Remove(existing)
+                Next
                 ' Only Nothing and "" fail. A code made of spaces passes.
                 If String.IsNullOrEmpty(Me.Code) Then
                     Me.ValidationErrors.Add(New ValidationResult(My.Resources.BusStrings.String5, New String() {"Code"}))
