@@ -1,4 +1,5 @@
 Imports System.ComponentModel.DataAnnotations
+Imports System.Linq
 Imports System.Runtime.Serialization
 Imports System.ServiceModel.DomainServices.Client
 
@@ -13,12 +14,14 @@ Namespace Server.Model
         Inherits Entity
         
         ''' <summary>
-        ''' Unlike ScheduleLetter, this class has no cancel flag. Every real Name change clears all
-        ''' validation errors on the entity and re-adds the required-Name error when Name is Nothing
+        ''' Unlike ScheduleLetter, this class has no cancel flag. Every real Name change clears the
+        ''' validation errors on Name and re-adds the required-Name error when Name is Nothing
         ''' or "". A Name made of spaces passes.
         ''' </summary>
         Private Sub OnNameChanged()
-            Me.ValidationErrors.Clear()
+            For Each result As ValidationResult In Me.ValidationErrors.Where(Function(r) r.MemberNames.Contains("Name")).ToList()
+                Me.ValidationErrors.Remove(result)
+            Next
             If String.IsNullOrEmpty(Me.Name) Then
                 Me.ValidationErrors.Add(New ValidationResult(My.Resources.BusStrings.String4, New String() {"Name"}))
             End If
