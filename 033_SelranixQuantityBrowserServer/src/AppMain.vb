@@ -45,7 +45,11 @@ Public Class AppMain
     End Function
     Friend Shared Function ReadProjectLetterLibraryFromHeader() As Integer?
         Try
-            Return CInt(System.Web.HttpContext.Current.Request.Headers("LetterLibraryID"))
+            Dim vLetterLibraryID As String = System.Web.HttpContext.Current.Request.Headers("LetterLibraryID")
+            If vLetterLibraryID Is Nothing Then
+                Return Nothing
+            End If
+            Return CInt(vLetterLibraryID)
         Catch ex As Exception
             Return Nothing
         End Try
