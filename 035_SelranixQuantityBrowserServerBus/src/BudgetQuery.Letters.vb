@@ -168,9 +168,18 @@ Partial Public Class BudgetQuery
         End If
     End Sub
 
-    ''' <summary>Deletes the letter with its working groups and precursive plan rows (its connections are deleted by the caller).</summary>
-    Public Sub DeleteLetter(ByVal vLetterID As Integer)
-        ExecuteSql("DELETE FROM PrecursivePlan WHERE Litterarivi_ID = {0}; DELETE FROM LitteraWorkingGroup WHERE Litterarivi_ID = {0}; DELETE FROM LitteraRivi WHERE ID = {0}", vLetterID)
+    ''' <summary>
+    ''' Deletes the letter with its working groups and precursive plan rows, together with its connections (by
+    ''' library and code, as DeleteLetterConnections, which also marks the letter values to calculate), in one
+    ''' batch so that the connections go only with the letter.
+    ''' </summary>
+    Public Sub DeleteLetterWithConnections(ByVal vLetterID As Integer, ByVal vProjectLetterLibraryID As Integer, ByVal vLetterCode As String)
+        ExecuteSql("SET XACT_ABORT ON; BEGIN TRANSACTION; " &
+                   "IF EXISTS (SELECT * FROM LitteraConnect WHERE ProjektiLitteraNimikkeisto_ID = {1} AND Littera = {2}) " &
+                   "UPDATE ProjektiLitteraNimikkeisto SET CalculateLetterValues = -1 WHERE ProjektiLitteraNimikkeisto_ID = {1}; " &
+                   "DELETE FROM LitteraConnect WHERE ProjektiLitteraNimikkeisto_ID = {1} AND Littera = {2}; " &
+                   "DELETE FROM PrecursivePlan WHERE Litterarivi_ID = {0}; DELETE FROM LitteraWorkingGroup WHERE Litterarivi_ID = {0}; " &
+                   "DELETE FROM LitteraRivi WHERE ID = {0}; COMMIT TRANSACTION", vLetterID, vProjectLetterLibraryID, vLetterCode)
     End Sub
 
     Public Function DoesLetterHaveLetterConnections(ByVal vProjectLetterLibraryID As Integer, ByVal vLetterCode As String) As Boolean

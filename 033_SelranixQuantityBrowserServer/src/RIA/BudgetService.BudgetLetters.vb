@@ -163,15 +163,9 @@ Namespace RIA
                     Using mQuery As New BudgetQuery(mBApp.DataDB)
 
                         ' Connections are found by library ID and letter code, not by LetterID.
-                        ' They are removed before the letter so that none remain for a code that
-                        ' no longer exists.
-                        If mQuery.DoesLetterHaveLetterConnections(budgetLetter.ProjectLetterLibraryID, budgetLetter.Code) Then
-                            mQuery.DeleteLetterConnections(budgetLetter.ProjectLetterLibraryID, budgetLetter.Code)
-                        End If
-
-                        ' The letter itself is removed by its ID only after its connections are
-                        ' gone.
-                        mQuery.DeleteLetter(budgetLetter.LetterID)
+                        ' They are removed with the letter in one transaction, so that none remain
+                        ' for a code that no longer exists and none go while the letter stays.
+                        mQuery.DeleteLetterWithConnections(budgetLetter.LetterID, budgetLetter.ProjectLetterLibraryID, budgetLetter.Code)
                     End Using
                 End If
 

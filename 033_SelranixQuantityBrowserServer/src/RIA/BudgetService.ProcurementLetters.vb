@@ -387,11 +387,8 @@ Partial Public Class BudgetService
                 Using BQ = New BudgetQuery(BApp.DataDB)
                     ' Connections are found by library ID and code, but the letter is deleted by
                     ' LetterID, so the entity passed in must carry all three. Connections are
-                    ' removed before the letter.
-                    If BQ.DoesLetterHaveLetterConnections(procurementLetter.ProjectLetterLibraryID, procurementLetter.Code) Then
-                        BQ.DeleteLetterConnections(procurementLetter.ProjectLetterLibraryID, procurementLetter.Code)
-                    End If
-                    BQ.DeleteLetter(procurementLetter.LetterID)
+                    ' removed with the letter in one transaction.
+                    BQ.DeleteLetterWithConnections(procurementLetter.LetterID, procurementLetter.ProjectLetterLibraryID, procurementLetter.Code)
                 End Using
             Else
                 SBDomainException.ThrowServerError()

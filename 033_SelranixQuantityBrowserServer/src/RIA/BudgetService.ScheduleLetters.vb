@@ -258,10 +258,7 @@ Partial Public Class BudgetService
                 If AppMain.HasRightsToProjectInHeader(projectID, TCMProjectRights.pniPROJECTWRITE, bapp, False) Then
 
                     Using bq As New BudgetQuery(bapp.DataDB)
-                        If bq.DoesLetterHaveLetterConnections(scheduleLetter.ProjectLetterLibraryID, scheduleLetter.Code) Then
-                            bq.DeleteLetterConnections(scheduleLetter.ProjectLetterLibraryID, scheduleLetter.Code)
-                        End If
-                        bq.DeleteLetter(scheduleLetter.LetterID)
+                        bq.DeleteLetterWithConnections(scheduleLetter.LetterID, scheduleLetter.ProjectLetterLibraryID, scheduleLetter.Code)
                     End Using
 
                 Else
