@@ -219,10 +219,10 @@ Namespace RIA
                         addonDirs.Add(talnotec.Common.Bus.SBFormat.RecoToBus_S(ConfigurationManager.AppSettings("AddOnDir")))
                         Dim addons = bApp.TCMEngine.Addons(addonDirs, lt)
                         If Not IsNothing(addons.Writers) Then
-                            ' The loop variable is typed IFileWriter, so each item in Writers is
-                            ' converted to IFileWriter as the loop reaches it. A writer is picked
+                            ' The loop variable is typed IWriter, and an item is used only when it
+                            ' is also an IFileWriter. A writer is picked
                             ' only when its GUID equals the AddOnID sent by the client.
-                            For Each w As Altalin.Interfaces.IFileWriter In addons.Writers
+                            For Each w As Altalin.Interfaces.IWriter In addons.Writers
                                 If w.GUID = selectedAddOn.AddOnID Then
                                     If TypeOf w Is Altalin.Interfaces.IFileWriter Then
                                         writer = CType(w, Altalin.Interfaces.IFileWriter)
@@ -321,6 +321,7 @@ Namespace RIA
                         Using bq As New ProjectQuery(bApp.DataDB)
 
                             bq.AddToRecentProjects(ProjectID, RecentProjectsListName)
+                            returnAdded = True
                         End Using
                     Else
                         SBDomainException.ThrowServerError()
