@@ -36,6 +36,7 @@ Partial Public Class BudgetService
 
                     Using BQuery As New BudgetQuery(BApp.DataDB)
                         BQuery.DeleteUnusedBudgetLetters(projectLetterLibraryId)
+                        DeleteUnlinkedBudgetLetters = True
                     End Using
                 Else
                     'No rights to project
@@ -66,6 +67,7 @@ Partial Public Class BudgetService
 
                     Using budgetQuery As New BudgetQuery(BApp.DataDB)
                         budgetQuery.DeleteProjectLetterLibrary(projectLetterLibraryID)
+                        DeleteProjectLetterLibrary = True
                     End Using
                 Else
                     'No rights to project
