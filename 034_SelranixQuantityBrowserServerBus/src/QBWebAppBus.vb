@@ -133,7 +133,7 @@ Public Class QBWebAppBus
 
                 If lDBOldBuildResult.HasError(returnValue.SBErr) = False Then
                     If CInt(lDBOldBuildResult.ReturnValue) < 400900 Then
-                        NewResult.SBErr.SetError(-100007, "Database version is older than the application.")
+                        returnValue.SBErr.SetError(-100007, "Database version is older than the application.")
 
                     End If
                 End If
@@ -159,7 +159,7 @@ Public Class QBWebAppBus
 
                 If lDBOldBuildResult.HasError(returnValue.SBErr) = False Then
                     If CInt(lDBOldBuildResult.ReturnValue) < 90 Then
-                        NewResult.SBErr.SetError(-100012, "Incorrect Database Compatibility Level. Minimum SQL Server 2005 required.")
+                        returnValue.SBErr.SetError(-100012, "Incorrect Database Compatibility Level. Minimum SQL Server 2005 required.")
 
                     End If
                 End If
