@@ -22,6 +22,7 @@ Public Class SBTemp
 
 		' Output starts at the element itself, with no XML declaration.
 		vxSettings.OmitXmlDeclaration = True
+		vxSettings.Indent = True
 		Dim vxWriter As XmlWriter = XmlWriter.Create(vsBuilder, vxSettings)
 		voElement.Save(vxWriter)
 		' Closing flushes the writer; reading the builder before this could return incomplete
