@@ -82,10 +82,10 @@ Public Class ServerReader
             Dim lProject As Connection.Project
             Dim lLibraryModel As Library.LibraryModel
 
-            proServerReaderBase.LaborReaderIsActive = Active
-            proServerReaderBase.CostReaderIsActive = Active
-            proServerReaderBase.CostBreakdownReaderIsActive = Active
-            proServerReaderBase.GroupReaderIsActive = Active
+            proServerReaderBase.LaborReaderIsActive = bLibraryLabor
+            proServerReaderBase.CostReaderIsActive = bLibraryCost
+            proServerReaderBase.CostBreakdownReaderIsActive = bLibraryCostBreakdown
+            proServerReaderBase.GroupReaderIsActive = bLibraryGroup
 
             ' The project payload becomes ServerConnection.Project and is handed on to
             ' GetLibraryModel.
@@ -276,6 +276,7 @@ Public Class ServerReader
             If bBudgetTasks Then
                 lInstanceResult = proServerReaderBase.GetBudgetTaskList(voApp, projectID, projectLetterLibraryID)
                 If lInstanceResult.ResultType = Enumerations.ResultType.Failed Then
+                    oResult.ResultType = Enumerations.ResultType.Failed
                     oResult.ErrorDescription = "Failed to read budget tasks"
                     lInstanceResult.toStringIndentLevel = 1
                     oResult.ErrorDetails = lInstanceResult.ToString
@@ -386,6 +387,7 @@ Public Class ServerReader
             If bProcurementPackages Then
                 lInstanceResult = proServerReaderBase.GetProcurementTaskList(voApp, projectID, projectLetterLibraryID)
                 If lInstanceResult.ResultType = Enumerations.ResultType.Failed Then
+                    oResult.ResultType = Enumerations.ResultType.Failed
                     oResult.ErrorDescription = "Failed to read procurement tasks"
                     lInstanceResult.toStringIndentLevel = 1
                     oResult.ErrorDetails = lInstanceResult.ToString
@@ -404,6 +406,7 @@ Public Class ServerReader
             If bGenericTaskAssignments Then
                 lInstanceResult = proServerReaderBase.GetGenericTaskAssignmentList(voApp, projectID)
                 If lInstanceResult.ResultType = Enumerations.ResultType.Failed Then
+                    oResult.ResultType = Enumerations.ResultType.Failed
                     oResult.ErrorDescription = "Failed to read generig task assignments"
                     lInstanceResult.toStringIndentLevel = 1
                     oResult.ErrorDetails = lInstanceResult.ToString
