@@ -405,6 +405,7 @@ Public Class ServerReaderBase
                     oResult.Payload.Add(oProject)
                 Next
             End Using
+            oResult.ResultType = Enumerations.ResultType.OK
 
         Catch ex As Exception
             Helper.CopySystemExeption(ex, oResult)
