@@ -21,9 +21,10 @@ Public Class ProgramAccessQuery
 
            ' Each write opens its own context, so entities tracked by the shared _ObjectContext
            ' used for reads are never saved here.
-           Dim newObjectContext As New TCMProgramAccessEntities(_DataDB.SourceProperties.EntityConnectionString("ProgramAccess"))
+           Using newObjectContext As New TCMProgramAccessEntities(_DataDB.SourceProperties.EntityConnectionString("ProgramAccess"))
 
-           newObjectContext.spProgramAccessLog_InsertOrUpdate(vProgramCode, vUserID, vUserType)
+               newObjectContext.spProgramAccessLog_InsertOrUpdate(vProgramCode, vUserID, vUserType)
+           End Using
 
            ' Always returns 0, whatever the stored procedure did.
            Return Nothing
@@ -251,12 +252,11 @@ Public Class ProgramAccessQuery
        End Function
 
        Public Function AddProjectTemporaryUser(ByVal voUser As ProjectTemporaryUser) As Integer
-           Dim newObjectContext As TCMProgramAccessEntities
+           Using newObjectContext As New TCMProgramAccessEntities(_DataDB.SourceProperties.EntityConnectionString("ProgramAccess"))
+               newObjectContext.ProjectTemporaryUsers.AddObject(voUser)
 
-           newObjectContext = New TCMProgramAccessEntities(_DataDB.SourceProperties.EntityConnectionString("ProgramAccess"))
-           newObjectContext.ProjectTemporaryUsers.AddObject(voUser)
-
-           Return newObjectContext.SaveChanges()
+               Return newObjectContext.SaveChanges()
+           End Using
 
        End Function
 
