@@ -112,13 +112,13 @@ Partial Public Class ProjectQuery
                                 .Name = re.Name, .Quantity = re.Quantity, .Unit = re.Unit, .TotalCost = re.TotalPrice}).ToList
 
         Else
-            ' Without prices, only resources with a nonzero CostClassLabor are listed, though
-            ' TotalCost is still filled.
+            ' Without prices, only resources with a zero CostClassLabor are listed, and
+            ' TotalCost is left unset.
             ResourceBasic = (From re In _ObjectContext.QResourceBasicSummaries
-                             Where re.Project_ID = ProjectID AndAlso re.CostClassLabor <> 0
+                             Where re.Project_ID = ProjectID AndAlso re.CostClassLabor = 0
                              Order By re.ClassCode, re.Name, re.Unit
                              Select New ResourceBasic With {.ClassCode = re.ClassCode,
-                                .Name = re.Name, .Quantity = re.Quantity, .Unit = re.Unit, .TotalCost = re.TotalPrice}).ToList
+                                .Name = re.Name, .Quantity = re.Quantity, .Unit = re.Unit}).ToList
         End If
 
         If vReturnPricesAndHours Then
