@@ -21,7 +21,7 @@ Partial Public Class ProjectQuery
         If vFinished = True Then
             Using lobjDB As New TCMProgramAccessEntities(_DataDB.SourceProperties.EntityConnectionString("ProgramAccess"))
                 Dim RemoveList = (From T In lobjDB.ProjectTemporaryUsers
-                                 Where T.Project_ID = vProjectID
+                                 Where T.Project_ID = vProjectID And T.ProgramCode = "QBrowser"
                                  Select T.UserID).ToList
                 If Not IsNothing(RemoveList) AndAlso RemoveList.Count > 0 Then
                     ' A user keeps access when they are a QBrowser temporary user of any other
