@@ -81,7 +81,7 @@ Partial Public Class ProjectQuery
             If returnCostClassAll Then
                 projectCostclasses = ReturnProjectCostClasses(ProjectID)
                 costclasses = (From ccp In _ObjectContext.QComponentDetailedSummaryByCostClasses
-                               Where ccp.Project_ID = ProjectID And ccp.CostClassLabor = -1
+                               Where ccp.Project_ID = ProjectID
                                Select New CostClassPriceHelper With {
                                 .Component_ID = ccp.Component_ID,
                                 .BuildingElement_ID = ccp.BuildingElement_ID,
