@@ -173,7 +173,7 @@ Partial Public Class ServerReaderQuery
                 Next
 
             Catch ex As Exception
-
+                Throw
             End Try
 
 
