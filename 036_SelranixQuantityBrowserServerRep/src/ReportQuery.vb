@@ -447,7 +447,7 @@ Public Class ReportQuery
                                                           Where pc.Code = nsResourceClassCode).FirstOrDefault()
 
                                     loCostItem.CostClassCode = nsResourceClassCode
-                                    loCostItem.CostClassName = loProjectCostClass.Definition
+                                    loCostItem.CostClassName = loProjectCostClass?.Definition
 
 
                                     ' Input-priced resources show their own code, built by
@@ -519,7 +519,7 @@ Public Class ReportQuery
                                                     ' Hours count only for classes marked UseHours. The
                                                     ' class tested is the one found for the current sum
                                                     ' row.
-                                                    If loProjectCostClass.UseHours Then loCostItem.TotalHours += SBFormat.RecoToBus_Dbl(loDataRowSums("TotalHours"))
+                                                    If loProjectCostClass IsNot Nothing AndAlso loProjectCostClass.UseHours Then loCostItem.TotalHours += SBFormat.RecoToBus_Dbl(loDataRowSums("TotalHours"))
                                                 Next
                                             End If
                                         End Using
@@ -692,7 +692,7 @@ Public Class ReportQuery
                                 .LetterCode = SBFormat.RecoToBus_S(loDataRow("LetterCode")),
                                 .ComponentCode = SBFormat.RecoToBus_S(loDataRow("ComponentCode")),
                                 .CostClassCode = nsResourceClassCode,
-                                .CostClassName = loProjectCostClass.Definition,
+                                .CostClassName = loProjectCostClass?.Definition,
                                 .PricePerUnit = SBFormat.RecoToBus_Dbl(loDataRow("PricePerUnit")),
                                 .Consumption = SBFormat.RecoToBus_Dbl(loDataRow("Menekki")),
                                 .LossPercentage = SBFormat.RecoToBus_Dbl(loDataRow("Hukkapros")),
@@ -739,11 +739,12 @@ Public Class ReportQuery
                         ' the anonymous type compare by value. Consumption, employer expenses,
                         ' TotalSum and Quantity are added per group.
                         loRetVal.ReturnValue = (From ci As ReportCostItem In loFinalResult
-                                                Group ci By grouping = New With {Key ci.LetterCode, Key ci.ComponentCode, Key ci.Name, Key ci.PricePerUnit, Key ci.Unit, Key ci.Code, Key ci.CostClassCode, Key ci.CostClassName, Key ci.LossPercentage} Into gr = Group, consumption = Sum(ci.Consumption), employerExpenses = Sum(ci.EmployerExpenses), netPrice = Sum(ci.TotalSum), quantity = Sum(ci.Quantity)
+                                                Group ci By grouping = New With {Key ci.LetterCode, Key ci.ComponentCode, Key ci.Name, Key ci.PricePerUnit, Key ci.Unit, Key ci.Code, Key ci.CostClassCode, Key ci.CostClassName, Key ci.LossPercentage} Into gr = Group, consumption = Sum(ci.Consumption), employerExpenses = Sum(ci.EmployerExpenses), netPrice = Sum(ci.TotalSum), quantity = Sum(ci.Quantity), cc1Sum = Sum(ci.CostClass1TotalSum), cc2Sum = Sum(ci.CostClass2TotalSum), cc3Sum = Sum(ci.CostClass3TotalSum), cc4Sum = Sum(ci.CostClass4TotalSum), ccOtherSum = Sum(ci.CostClassOtherTotalSum)
                                                 Select New ReportCostItem With {.LetterCode = grouping.LetterCode, .ComponentCode = grouping.ComponentCode, .Name = grouping.Name,
                                                                                 .PricePerUnit = grouping.PricePerUnit, .Unit = grouping.Unit, .Code = grouping.Code,
                                                                                 .CostClassCode = grouping.CostClassCode, .CostClassName = grouping.CostClassName, .LossPercentage = grouping.LossPercentage,
-                                                                                .Consumption = consumption, .EmployerExpenses = employerExpenses, .TotalSum = netPrice, .Quantity = quantity}
+                                                                                .Consumption = consumption, .EmployerExpenses = employerExpenses, .TotalSum = netPrice, .Quantity = quantity,
+                                                                                .CostClass1TotalSum = cc1Sum, .CostClass2TotalSum = cc2Sum, .CostClass3TotalSum = cc3Sum, .CostClass4TotalSum = cc4Sum, .CostClassOtherTotalSum = ccOtherSum}
                                                 ).ToList()
 
                         ' IDs are renumbered 1, 2, 3 because a merged row has no single source
@@ -1035,7 +1036,7 @@ Public Class ReportQuery
                                                 ' Hours are placed only for UseHours classes with
                                                 ' nonzero hours. The class is looked up again in the
                                                 ' hour list to find its hour column.
-                                                If loPC.UseHours Then
+                                                If loPC IsNot Nothing AndAlso loPC.UseHours Then
                                                     If ndTotalHours <> 0 Then
                                                         Dim niHIndex As Integer = 1
 
@@ -1368,7 +1369,7 @@ Public Class ReportQuery
                                         End If
 
                                     End If
-                                    If loPC.UseHours Then
+                                    If loPC IsNot Nothing AndAlso loPC.UseHours Then
                                         If ndTotalHours <> 0 Then
                                             Dim niHIndex As Integer = 1
 
