@@ -419,11 +419,18 @@ Public MustInherit Class SBReport
 				Return Double.Parse(vString, Globalization.NumberStyles.Any)
 			Catch exc As Exception
 				' Fallback: if a default-style parse also fails, every character except
-				' digits, '.' and ',' is dropped, which drops any sign or exponent too.
+				' digits, '.' and ',' is dropped, apart from a sign or exponent that sits next
+				' to the digits.
 				If Not Double.TryParse(vString, lcExcD) Then
 					Dim sb As New StringBuilder
-					For Each c As Char In vString
+					For i As Integer = 0 To vString.Length - 1
+						Dim c As Char = vString(i)
 						If Char.IsNumber(c) OrElse c = "." OrElse c = "," Then
+							sb.Append(c)
+						ElseIf (c = "-"c OrElse c = "+"c) AndAlso IsDigitOrPointAt(vString, i + 1) Then
+							sb.Append(c)
+						ElseIf (c = "e"c OrElse c = "E"c) AndAlso i > 0 AndAlso Char.IsDigit(vString(i - 1)) AndAlso
+							(IsDigitOrPointAt(vString, i + 1) OrElse ((i + 1 < vString.Length AndAlso (vString(i + 1) = "-"c OrElse vString(i + 1) = "+"c)) AndAlso IsDigitOrPointAt(vString, i + 2))) Then
 							sb.Append(c)
 						End If
 					Next
@@ -435,6 +442,10 @@ Public MustInherit Class SBReport
 			End Try
 		End If
 		Return lcExcD
+	End Function
+
+	Private Function IsDigitOrPointAt(vString As String, vIndex As Integer) As Boolean
+		Return vIndex < vString.Length AndAlso (Char.IsDigit(vString(vIndex)) OrElse vString(vIndex) = "."c)
 	End Function
 
 	''' <summary>
