@@ -156,6 +156,27 @@ Public Class BehindLicenceTests
     End Sub
 
     <Fact>
+    Public Sub ADeletedBudgetLetterTakesItsConnectionsAlong()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        Dim library = CInt(QBServerHost.Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Budget', 3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        Dim letterID = CInt(QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite) VALUES (@p0, @p1, '1000', 'Earthworks'); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID, library))
+        QBServerHost.Execute("INSERT INTO LitteraConnect (Littera, ProjektiLitteraNimikkeisto_ID, ConnectType, Sijainti_Tunnus) VALUES ('1000', @p0, 3, 'A')", library)
+
+        Dim xsi As XNamespace = "http://www.w3.org/2001/XMLSchema-instance"
+        Dim entity = New XElement(Ria + "Entity", New XAttribute(XNamespace.Xmlns + "b", ModelNs.NamespaceName), New XAttribute(xsi + "type", "b:BudgetLetter"),
+                                  New XElement(ModelNs + "Code", "1000"), New XElement(ModelNs + "LetterID", letterID),
+                                  New XElement(ModelNs + "ProjectID", projectID), New XElement(ModelNs + "ProjectLetterLibraryID", library))
+        Dim changeSet = New XElement(T + "changeSet", New XElement(Ria + "ChangeSetEntry", entity, New XElement(Ria + "Id", 0), New XElement(Ria + "Operation", "Delete")))
+        QBServerHost.CallInProcess("BudgetService", "SubmitChanges", {changeSet}, Headers(projectID, library))
+
+        Assert.Equal(0, CInt(QBServerHost.Execute("SELECT COUNT(*) FROM LitteraRivi WHERE ID = @p0", letterID)))
+        Assert.Equal(0, CInt(QBServerHost.Execute("SELECT COUNT(*) FROM LitteraConnect WHERE ProjektiLitteraNimikkeisto_ID = @p0", library)))
+        ' A removed connection leaves the library's letter values to calculate.
+        Assert.Equal(-1, CInt(QBServerHost.Execute("SELECT CalculateLetterValues FROM ProjektiLitteraNimikkeisto WHERE ProjektiLitteraNimikkeisto_ID = @p0", library)))
+    End Sub
+
+    <Fact>
     Public Sub LoadAddonsAnswersWithNoAddOnsWithoutALicence()
         Dim reply = QBServerHost.CallInProcess("BudgetService", "LoadAddons", {New XElement(T + "letterLibraryType", "Budget"), New XElement(T + "language", "en")}, Headers())
         Assert.Empty(RootResults(reply))
