@@ -177,6 +177,28 @@ Public Class BehindLicenceTests
     End Sub
 
     <Fact>
+    Public Sub AddToRecentProjectsOfTheBudgetServiceAnswersTrueWhenAdded()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        Dim added = QBServerHost.CallInProcess("BudgetService", "AddToRecentProjects", {New XElement(T + "ProjectID", projectID)}, Headers())
+        Assert.Equal("true", added.Value)
+    End Sub
+
+    <Fact>
+    Public Sub DeletingUnlinkedLettersAndTheLibraryAnswersTrueWhenDone()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        Dim library = CInt(QBServerHost.Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Budget', 3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite) VALUES (@p0, @p1, '1000', 'Earthworks')", projectID, library)
+        Dim h = Headers(projectID, library)
+
+        Assert.Equal("true", QBServerHost.CallInProcess("BudgetService", "DeleteUnlinkedBudgetLetters", {New XElement(T + "projectLetterLibraryId", library)}, h).Value)
+        Assert.Equal(0, CInt(QBServerHost.Execute("SELECT COUNT(*) FROM LitteraRivi WHERE ProjektiLitteraNimikkeisto_ID = @p0", library)))
+        Assert.Equal("true", QBServerHost.CallInProcess("BudgetService", "DeleteProjectLetterLibrary", {New XElement(T + "projectLetterLibraryID", library)}, h).Value)
+        Assert.Equal(0, CInt(QBServerHost.Execute("SELECT COUNT(*) FROM ProjektiLitteraNimikkeisto WHERE ProjektiLitteraNimikkeisto_ID = @p0", library)))
+    End Sub
+
+    <Fact>
     Public Sub LoadAddonsAnswersWithNoAddOnsWithoutALicence()
         Dim reply = QBServerHost.CallInProcess("BudgetService", "LoadAddons", {New XElement(T + "letterLibraryType", "Budget"), New XElement(T + "language", "en")}, Headers())
         Assert.Empty(RootResults(reply))
