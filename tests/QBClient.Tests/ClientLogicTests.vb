@@ -30,6 +30,16 @@ Public Class ClientLogicTests
     End Sub
 
     <Fact>
+    Public Sub ProcurementTypeCodeChange_KeepsTheErrorsOfOtherMembers()
+        Dim loType As New ProcurementTypeBasic
+        loType.ValidationErrors.Add(New ComponentModel.DataAnnotations.ValidationResult("Library", {"ProjectLetterLibraryID"}))
+
+        loType.Code = ""
+        loType.Code = "P1"
+        Assert.Equal({"ProjectLetterLibraryID"}, loType.ValidationErrors.SelectMany(Function(e) e.MemberNames).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub CompareQuantities_IgnoresDifferencesBelowSixDecimals()
         Assert.Equal(0, CalculationFormulas.CommonFormulas.CompareQuantities(1.0000001, 1.0))
         Assert.Equal(1, CalculationFormulas.CommonFormulas.CompareQuantities(1.00001, 1.0))
