@@ -91,9 +91,9 @@ Public Class ReportTests
     ''' <summary>
     ''' A project with cost classes L (labour) and M (material) and component K1 (10 m2, resource R1: 1 m3/m2
     ''' at 2 = 20) and K2 (5 m, resource R2: 0.5 h/m at 30 = 75), both connected to letter 100 (95 in all);
-    ''' letter 200 has no connections.
+    ''' letter 200 has no connections. An extra resource class gives K1 a resource R3 (1 pcs/m2 at 3) of that class.
     ''' </summary>
-    Private Shared Function InsertProject(libraryType As CT.LetterLibraryType) As TestProject
+    Private Shared Function InsertProject(libraryType As CT.LetterLibraryType, Optional extraResourceClass As String = Nothing) As TestProject
         Dim p As New TestProject
         p.Name = "RPT-" & Guid.NewGuid().ToString("N").Substring(0, 8)
         p.ProjectID = Insert("INSERT INTO Projekti (Projektitunnus, Versio, Nimi, OhjelmaTyyppi) VALUES (@p0, '1', @p0, 8)", p.Name)
@@ -107,6 +107,9 @@ Public Class ReportTests
         Insert("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'S1', 5)", component2)
         Insert("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, RowCode, Nimi1, MyyntiYksikko, KustannusLaji_Tunnus, Menekki, Hinta, Kerroin) VALUES (@p0, 'R1', 'Concrete', 'm3', 'M', 1, 2, 1)", component1)
         Insert("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, RowCode, Nimi1, MyyntiYksikko, KustannusLaji_Tunnus, Menekki, Hinta, Kerroin) VALUES (@p0, 'R2', 'Work', 'h', 'L', 0.5, 30, 1)", component2)
+        If extraResourceClass IsNot Nothing Then
+            Insert("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, RowCode, Nimi1, MyyntiYksikko, KustannusLaji_Tunnus, Menekki, Hinta, Kerroin) VALUES (@p0, 'R3', 'Fixings', 'pcs', @p1, 1, 3, 1)", component1, extraResourceClass)
+        End If
         p.Library = Insert("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Lib', @p1, 1)", p.ProjectID, CShort(libraryType))
         ' Letter 100 lists its components as cost item rows (detail level 1) and has a precursive plan row.
         Dim letter100 = Insert("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite, Yksikko, DetailLevel) VALUES (@p0, @p1, '100', 'Letter 100', 'kpl', 1)", p.ProjectID, p.Library)
@@ -175,6 +178,19 @@ Public Class ReportTests
         Else
             Assert.Contains("(" & 95.0.ToString("#,##0.00") & ")", document)
         End If
+    End Sub
+
+    <Theory>
+    <InlineData("T100", RIA.LetterLibraryType.Budget, 1)>
+    <InlineData("T110", RIA.LetterLibraryType.Budget, 1)>
+    <InlineData("H100", RIA.LetterLibraryType.Procurement, 1)>
+    <InlineData("H100", RIA.LetterLibraryType.Procurement, 2)>
+    Public Sub AReport_PrintsWhenAResourceHasAClassTheProjectLacks(reportID As String, libraryType As RIA.LetterLibraryType, detailLevel As Short)
+        ' R3's class X is no cost class of the project, so its class sum and cost item rows match no class.
+        Dim p = InsertProject(CType(libraryType, CT.LetterLibraryType), "X")
+        Scalar("UPDATE LitteraRivi SET DetailLevel = @p0 WHERE ProjektiLitteraNimikkeisto_ID = @p1 AND Tunnus = '100'", detailLevel, p.Library)
+        Dim document = PrintReport(p, libraryType, reportID, If(reportID = "H100", {"cidShowDetails", "True"}, New String() {}))
+        Assert.Contains("(Letter 100)", document)
     End Sub
 
     <Theory>
