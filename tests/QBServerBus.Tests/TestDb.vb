@@ -149,4 +149,21 @@ Public Class TestDb
         Return id
     End Function
 
+    ''' <summary>A cost class of the project; labour classes have TyoKasittely -1.</summary>
+    Public Shared Sub InsertCostClass(projectID As Integer, code As String, labour As Boolean)
+        Execute("INSERT INTO KustannusLaji (Projekti_ID, Tunnus, Selite, TyoKasittely, Kerroin) VALUES (@p0, @p1, @p1, @p2, 1)", projectID, code, If(labour, -1, 0))
+    End Sub
+
+    ''' <summary>A component (no building element, no location) with its quantity; returns its ID.</summary>
+    Public Shared Function InsertComponent(subProjectID As Integer, code As String, unit As String, quantity As Double) As Integer
+        Dim id = CInt(Execute("INSERT INTO MaaraRivi (Alakohde_ID, Koodi, Selite, Yksikko) VALUES (@p0, @p1, @p1, @p2); SELECT CAST(SCOPE_IDENTITY() AS int)", subProjectID, code, unit))
+        Execute("INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (@p0, '', @p1)", id, quantity)
+        Return id
+    End Function
+
+    ''' <summary>A resource of a component: consumption per component unit and price per resource unit.</summary>
+    Public Shared Sub InsertResource(componentID As Integer, costClass As String, name As String, consumption As Double, price As Double)
+        Execute("INSERT INTO MaaraRivinPanokset (MaaraRivi_ID, KustannusLaji_Tunnus, Nimi1, MyyntiYksikko, Menekki, Hinta, Kerroin) VALUES (@p0, @p1, @p2, 'pcs', @p3, @p4, 1)", componentID, costClass, name, consumption, price)
+    End Sub
+
 End Class
