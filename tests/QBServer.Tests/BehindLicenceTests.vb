@@ -50,6 +50,11 @@ Public Class BehindLicenceTests
         Return projectID
     End Function
 
+    ''' <summary>A budget letter library of the project; returns its ID.</summary>
+    Private Shared Function InsertBudgetLibrary(projectID As Integer) As Integer
+        Return CInt(QBServerHost.Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Budget', 3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+    End Function
+
     <Fact>
     Public Sub GetBuildingElementBasicDataReturnsTheProjectsElements()
         Dim calculationID As Integer
@@ -130,7 +135,7 @@ Public Class BehindLicenceTests
     Public Sub AnInsertedBudgetLetterRoundTripsThroughASubmit()
         Dim calculationID As Integer
         Dim projectID = InsertProject(calculationID)
-        Dim library = CInt(QBServerHost.Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Budget', 3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        Dim library = InsertBudgetLibrary(projectID)
         QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite) VALUES (@p0, @p1, '1000', 'Earthworks')", projectID, library)
         Dim h = Headers(projectID, library)
         Dim getLetters = Function() RootResults(QBServerHost.CallInProcess("BudgetService", "GetBudgetLetters",
@@ -159,7 +164,7 @@ Public Class BehindLicenceTests
     Public Sub ADeletedBudgetLetterTakesItsConnectionsAlong()
         Dim calculationID As Integer
         Dim projectID = InsertProject(calculationID)
-        Dim library = CInt(QBServerHost.Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Budget', 3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        Dim library = InsertBudgetLibrary(projectID)
         Dim letterID = CInt(QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite) VALUES (@p0, @p1, '1000', 'Earthworks'); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID, library))
         QBServerHost.Execute("INSERT INTO LitteraConnect (Littera, ProjektiLitteraNimikkeisto_ID, ConnectType, Sijainti_Tunnus) VALUES ('1000', @p0, 3, 'A')", library)
 
@@ -188,7 +193,7 @@ Public Class BehindLicenceTests
     Public Sub DeletingUnlinkedLettersAndTheLibraryAnswersTrueWhenDone()
         Dim calculationID As Integer
         Dim projectID = InsertProject(calculationID)
-        Dim library = CInt(QBServerHost.Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Budget', 3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        Dim library = InsertBudgetLibrary(projectID)
         QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite) VALUES (@p0, @p1, '1000', 'Earthworks')", projectID, library)
         Dim h = Headers(projectID, library)
 
@@ -209,7 +214,7 @@ Public Class BehindLicenceTests
         Dim calculationID As Integer
         Dim projectID = InsertProject(calculationID)
         Dim projectName = CStr(QBServerHost.Execute("SELECT Nimi FROM Projekti WHERE ID = @p0", projectID))
-        Dim library = CInt(QBServerHost.Execute("INSERT INTO ProjektiLitteraNimikkeisto (Projekti_ID, LitteraNimikkeisto, NimikkeistoTyyppi, MaaraSummausTaso) VALUES (@p0, 'Budget', 3, 1); SELECT CAST(SCOPE_IDENTITY() AS int)", projectID))
+        Dim library = InsertBudgetLibrary(projectID)
         QBServerHost.Execute("INSERT INTO LitteraRivi (Projekti_ID, ProjektiLitteraNimikkeisto_ID, Tunnus, Selite, Yksikko) VALUES (@p0, @p1, '100', 'Letter 100', 'kpl')", projectID, library)
         Dim h = Headers(projectID, library)
         Dim reportNs As XNamespace = "http://schemas.datacontract.org/2004/07/Selranix.QuantityBrowser.Server.Report"
