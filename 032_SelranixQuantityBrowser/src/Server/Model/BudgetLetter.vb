@@ -64,9 +64,7 @@ Namespace Server.Model
         ''' </summary>
         Private Sub OnCodeChanged()
             If Not IsCancelled Then
-                For Each existing As ValidationResult In ValidationErrors.Where(Function(e) e.ErrorMessage = My.Resources.BusStrings.String1 AndAlso e.MemberNames.Contains("Code")).ToList()
-                    ValidationErrors.Remove(existing)
-                Next
+                ProcurementLetter.RemoveErrors(Me, "Code", My.Resources.BusStrings.String1)
                 ' Nothing and "" both count as missing here, although the setter treats them as
                 ' different values. Changing Nothing to "" still raises the change notifications
                 ' and then records the error.

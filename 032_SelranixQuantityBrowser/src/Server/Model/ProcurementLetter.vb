@@ -146,13 +146,13 @@ Namespace Server.Model
         ''' <summary>
         ''' Removes from any entity the errors whose member names include propertyName exactly. An
         ''' error listed under several names, such as "StartDate" and "StartDateStr", is removed as
-        ''' soon as one of them matches.
+        ''' soon as one of them matches. With errorMessage, only the errors with that message go.
         ''' </summary>
-        Public Shared Sub RemoveErrors(entity As Entity, propertyName As String)
+        Public Shared Sub RemoveErrors(entity As Entity, propertyName As String, Optional errorMessage As String = Nothing)
             ' ToArray takes a snapshot first, because removing items from the live collection
             ' while enumerating it would break the loop.
             For Each item In (From err In entity.ValidationErrors
-                                    Where err.MemberNames.Contains(propertyName)).ToArray
+                                    Where err.MemberNames.Contains(propertyName) AndAlso (errorMessage Is Nothing OrElse err.ErrorMessage = errorMessage)).ToArray
                 entity.ValidationErrors.Remove(item)
             Next
         End Sub
@@ -217,9 +217,7 @@ Namespace Server.Model
         Private Sub OnCodeChanged()
             If Me.IsCancelled Then Return
             
-            For Each existing As ValidationResult In Me.ValidationErrors.Where(Function(e) e.ErrorMessage = My.Resources.BusStrings.String2 AndAlso e.MemberNames.Contains("Code")).ToList()
-                Me.ValidationErrors.Remove(existing)
-            Next
+            RemoveErrors(Me, "Code", My.Resources.BusStrings.String2)
             
             If String.IsNullOrEmpty(Me.Code) Then
                 Me.ValidationErrors.Add(New ValidationResult(My.Resources.BusStrings.String2, New String() {"Code"}))

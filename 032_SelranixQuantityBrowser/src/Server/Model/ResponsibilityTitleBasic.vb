@@ -1,5 +1,4 @@
 Imports System.ComponentModel.DataAnnotations
-Imports System.Linq
 Imports System.Runtime.Serialization
 Imports System.ServiceModel.DomainServices.Client
 
@@ -32,9 +31,7 @@ Namespace Server.Model
             
             ' Removes only a previous empty-code error, so errors from property validation stay.
             ' After that, the empty-code error is added back if it still applies.
-            For Each existing As ValidationResult In Me.ValidationErrors.Where(Function(e) e.ErrorMessage = My.Resources.BusStrings.String1 AndAlso e.MemberNames.Contains("Code")).ToList()
-                Me.ValidationErrors.Remove(existing)
-            Next
+            ProcurementLetter.RemoveErrors(Me, "Code", My.Resources.BusStrings.String1)
             
             If String.IsNullOrEmpty(Me.Code) Then
                 Me.ValidationErrors.Add(New ValidationResult(My.Resources.BusStrings.String1, New String() {"Code"}))

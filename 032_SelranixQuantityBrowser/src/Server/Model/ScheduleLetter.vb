@@ -80,9 +80,7 @@ Namespace Server.Model
         ''' </summary>
         Private Sub OnCodeChanged()
             If Not Me.IsCancelled Then
-                For Each existing As ValidationResult In Me.ValidationErrors.Where(Function(e) e.ErrorMessage = My.Resources.BusStrings.String5 AndAlso e.MemberNames.Contains("Code")).ToList()
-                    Me.ValidationErrors.Remove(existing)
-                Next
+                ProcurementLetter.RemoveErrors(Me, "Code", My.Resources.BusStrings.String5)
                 ' Only Nothing and "" fail. A code made of spaces passes.
                 If String.IsNullOrEmpty(Me.Code) Then
                     Me.ValidationErrors.Add(New ValidationResult(My.Resources.BusStrings.String5, New String() {"Code"}))

@@ -1,5 +1,4 @@
 Imports System.ComponentModel.DataAnnotations
-Imports System.Linq
 Imports System.Runtime.Serialization
 Imports System.ServiceModel.DomainServices.Client
 
@@ -19,9 +18,7 @@ Namespace Server.Model
         ''' or "". A Name made of spaces passes.
         ''' </summary>
         Private Sub OnNameChanged()
-            For Each result As ValidationResult In Me.ValidationErrors.Where(Function(r) r.MemberNames.Contains("Name")).ToList()
-                Me.ValidationErrors.Remove(result)
-            Next
+            ProcurementLetter.RemoveErrors(Me, "Name")
             If String.IsNullOrEmpty(Me.Name) Then
                 Me.ValidationErrors.Add(New ValidationResult(My.Resources.BusStrings.String4, New String() {"Name"}))
             End If
