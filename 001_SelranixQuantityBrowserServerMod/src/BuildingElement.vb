@@ -332,10 +332,10 @@ Public Class BuildingElement
         Get
             ' The Calculation and CalculationReference properties read the same relationship end,
             ' so they always refer to the same related object.
-            Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("TCMModel.CalculationBuildingElement", "Calculation"),EntityReference(Of Calculation)).Value
+            Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("TCMModel.CalculationBuildingElement", "Calculation").Value
         End Get
         Set
-            CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("TCMModel.CalculationBuildingElement", "Calculation"),EntityReference(Of Calculation)).Value = value
+            CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("TCMModel.CalculationBuildingElement", "Calculation").Value = value
         End Set
     End Property
     
@@ -343,7 +343,7 @@ Public Class BuildingElement
      DataMemberAttribute()>  _
     Public Property CalculationReference() As EntityReference(Of Calculation)
         Get
-            Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("TCMModel.CalculationBuildingElement", "Calculation"),EntityReference(Of Calculation))
+            Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Calculation)("TCMModel.CalculationBuildingElement", "Calculation")
         End Get
         Set
             ' A reference built outside this entity, as after deserialization, is handed to the
@@ -363,7 +363,7 @@ Public Class BuildingElement
         Get
             ' The returned collection is the one held by the relationship manager. Adding a
             ' quantity to it links that quantity to this element.
-            Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of BuildingElementQuantity)("TCMModel.BuildingElementBuildingElementQuantity", "BuildingElementQuantity"),EntityCollection(Of BuildingElementQuantity))
+            Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of BuildingElementQuantity)("TCMModel.BuildingElementBuildingElementQuantity", "BuildingElementQuantity")
         End Get
         Set
             ' Nothing is skipped here as well, so an absent member never replaces the existing
@@ -380,7 +380,7 @@ Public Class BuildingElement
      EdmRelationshipNavigationPropertyAttribute("TCMModel", "BuildingElementBuildingElementComponent", "BuildingElementComponent")>  _
     Public Property BuildingElementComponents() As EntityCollection(Of BuildingElementComponent)
         Get
-            Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of BuildingElementComponent)("TCMModel.BuildingElementBuildingElementComponent", "BuildingElementComponent"),EntityCollection(Of BuildingElementComponent))
+            Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedCollection(Of BuildingElementComponent)("TCMModel.BuildingElementBuildingElementComponent", "BuildingElementComponent")
         End Get
         Set
             If (Not (value) Is Nothing) Then

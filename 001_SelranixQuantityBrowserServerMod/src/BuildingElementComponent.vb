@@ -150,13 +150,13 @@ Public Class BuildingElementComponent
      EdmRelationshipNavigationPropertyAttribute("TCMModel", "BuildingElementBuildingElementComponent", "BuildingElement")>  _
     Public Property BuildingElement() As BuildingElement
         Get
-            Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of BuildingElement)("TCMModel.BuildingElementBuildingElementComponent", "BuildingElement"),EntityReference(Of BuildingElement)).Value
+            Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of BuildingElement)("TCMModel.BuildingElementBuildingElementComponent", "BuildingElement").Value
         End Get
         Set
             ' Assigning Nothing removes the link to the building element. When the related element
             ' has not been loaded, the getter can return Nothing even though BuildingElementID
             ' holds a value.
-            CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of BuildingElement)("TCMModel.BuildingElementBuildingElementComponent", "BuildingElement"),EntityReference(Of BuildingElement)).Value = value
+            CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of BuildingElement)("TCMModel.BuildingElementBuildingElementComponent", "BuildingElement").Value = value
         End Set
     End Property
     
@@ -164,7 +164,7 @@ Public Class BuildingElementComponent
      DataMemberAttribute()>  _
     Public Property BuildingElementReference() As EntityReference(Of BuildingElement)
         Get
-            Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of BuildingElement)("TCMModel.BuildingElementBuildingElementComponent", "BuildingElement"),EntityReference(Of BuildingElement))
+            Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of BuildingElement)("TCMModel.BuildingElementBuildingElementComponent", "BuildingElement")
         End Get
         Set
             ' A reference built outside this entity, as after deserialization, is handed to the
@@ -182,12 +182,12 @@ Public Class BuildingElementComponent
      EdmRelationshipNavigationPropertyAttribute("TCMModel", "ComponentBuildingElementComponent", "Component")>  _
     Public Property Component() As Component
         Get
-            Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("TCMModel.ComponentBuildingElementComponent", "Component"),EntityReference(Of Component)).Value
+            Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("TCMModel.ComponentBuildingElementComponent", "Component").Value
         End Get
         Set
             ' Works like the BuildingElement navigation property, through the
             ' ComponentBuildingElementComponent relationship; Nothing removes the link.
-            CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("TCMModel.ComponentBuildingElementComponent", "Component"),EntityReference(Of Component)).Value = value
+            CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("TCMModel.ComponentBuildingElementComponent", "Component").Value = value
         End Set
     End Property
     
@@ -195,7 +195,7 @@ Public Class BuildingElementComponent
      DataMemberAttribute()>  _
     Public Property ComponentReference() As EntityReference(Of Component)
         Get
-            Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("TCMModel.ComponentBuildingElementComponent", "Component"),EntityReference(Of Component))
+            Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of Component)("TCMModel.ComponentBuildingElementComponent", "Component")
         End Get
         Set
             If (Not (value) Is Nothing) Then

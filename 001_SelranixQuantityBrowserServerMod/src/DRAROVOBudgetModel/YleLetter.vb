@@ -187,7 +187,7 @@ Namespace TCMBudgetModel
             Get
                 ' Reads Nothing when the library is not set or not loaded. Assigning Nothing
                 ' through the setter removes the link to the library.
-                Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary").Value,YleLetterLibrary)
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary").Value
             End Get
             Set
                 CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleLetter", "YleLetterLibrary").Value = value

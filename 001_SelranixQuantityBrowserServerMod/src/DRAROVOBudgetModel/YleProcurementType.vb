@@ -107,7 +107,7 @@ Namespace TCMBudgetModel
             Get
                 ' Reads Nothing when the library is not loaded or not set. Assigning Nothing
                 ' through the setter removes the link.
-                Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary").Value,YleLetterLibrary)
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary").Value
             End Get
             Set
                 CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleProcurementType", "YleLetterLibrary").Value = value

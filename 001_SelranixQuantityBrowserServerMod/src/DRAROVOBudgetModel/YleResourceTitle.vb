@@ -129,7 +129,7 @@ Namespace TCMBudgetModel
             Get
                 ' Reads Nothing when the library is not set or not loaded. Assigning Nothing
                 ' through the setter removes this title from the library's YleResourceTitles.
-                Return CType(CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary").Value,YleLetterLibrary)
+                Return CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary").Value
             End Get
             Set
                 CType(Me,IEntityWithRelationships).RelationshipManager.GetRelatedReference(Of YleLetterLibrary)("TCMBudgetModel.YleLetterLibraryYleResourceTitle", "YleLetterLibrary").Value = value
