@@ -94,7 +94,7 @@ Public Class BuildingElementBasic
                     If TotalCost IsNot Nothing Then
                         ' For example, a TotalCost of 1200 over a Quantity of 40 gives 30 per
                         ' unit.
-                        Return CDbl(CType(TotalCost, Double) / CType(Quantity, Double))
+                        Return CType(TotalCost, Double) / CType(Quantity, Double)
                     End If
                 End If
                 ' With no usable quantity, the total itself is returned as the per-unit figure,
@@ -131,7 +131,7 @@ Public Class BuildingElementBasic
                 If Quantity IsNot Nothing AndAlso Quantity <> 0 Then
                     If TotalHours IsNot Nothing Then
                         ' For example, 96 hours over a Quantity of 40 gives 2.4 hours per unit.
-                        Return CDbl(CType(TotalHours, Double) / CType(Quantity, Double))
+                        Return CType(TotalHours, Double) / CType(Quantity, Double)
                     End If
                 End If
                 ' As in CostPerUnit, the unscaled total is returned when the quantity is missing

@@ -79,7 +79,7 @@ Public Class ComponentBasic
                 If Quantity IsNot Nothing AndAlso Quantity <> 0 Then
                     If TotalCost IsNot Nothing Then
                         ' For example, a TotalCost of 500 over a Quantity of 20 gives 25 per unit.
-                        Return CDbl(CType(TotalCost, Double) / CType(Quantity, Double))
+                        Return CType(TotalCost, Double) / CType(Quantity, Double)
                     End If
                 End If
                 ' With no usable quantity, the total itself is returned as the per-unit figure,
@@ -116,7 +116,7 @@ Public Class ComponentBasic
                 If Quantity IsNot Nothing AndAlso Quantity <> 0 Then
                     If TotalHours IsNot Nothing Then
                         ' For example, 30 hours over a Quantity of 20 gives 1.5 hours per unit.
-                        Return CDbl(CType(TotalHours, Double) / CType(Quantity, Double))
+                        Return CType(TotalHours, Double) / CType(Quantity, Double)
                     End If
                 End If
                 ' As in CostPerUnit, the unscaled total is returned when the quantity is missing
