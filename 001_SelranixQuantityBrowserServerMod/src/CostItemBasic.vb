@@ -35,16 +35,16 @@ Public Class CostItemBasic
 	<Display(order:=12)>
 	Public Property ChangeDate As Nullable(Of DateTime)
 		Get
-			Dim a As Nullable(Of DateTime)
+			Dim utcChangeDate As Nullable(Of DateTime)
 			If _ChangeDate.HasValue Then
 				' Only the Kind is changed to UTC and the clock value is kept, so a local time
 				' passed to the setter comes back mislabeled rather than converted. An empty value
 				' stays Nothing.
-				a = New Nullable(Of DateTime)(DateTime.SpecifyKind(_ChangeDate.Value, DateTimeKind.Utc))
+				utcChangeDate = New Nullable(Of DateTime)(DateTime.SpecifyKind(_ChangeDate.Value, DateTimeKind.Utc))
 			Else
-				a = Nothing
+				utcChangeDate = Nothing
 			End If
-			Return a
+			Return utcChangeDate
 		End Get
 		Set(value As Nullable(Of DateTime))
 			_ChangeDate = value

@@ -44,15 +44,15 @@ Public Class ScheduleComponentLocation
 	<Display(order:=16)>
 	Public Property ChangeDate As Nullable(Of DateTime)
 		Get
-			Dim a As Nullable(Of DateTime)
+			Dim utcChangeDate As Nullable(Of DateTime)
 			If _ChangeDate.HasValue Then
 				' SpecifyKind only relabels the value as UTC and does not shift it, so a stored
 				' 10:00 is returned as 10:00 UTC. The setter must therefore be given UTC.
-				a = New Nullable(Of DateTime)(DateTime.SpecifyKind(_ChangeDate.Value, DateTimeKind.Utc))
+				utcChangeDate = New Nullable(Of DateTime)(DateTime.SpecifyKind(_ChangeDate.Value, DateTimeKind.Utc))
 			Else
-				a = Nothing
+				utcChangeDate = Nothing
 			End If
-			Return a
+			Return utcChangeDate
 		End Get
 		Set(value As Nullable(Of DateTime))
 			_ChangeDate = value

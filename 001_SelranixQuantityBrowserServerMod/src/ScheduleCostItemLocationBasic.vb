@@ -39,15 +39,15 @@ Public Class ScheduleCostItemLocationBasic
     <Display(order:=12)>
     Public Property ChangeDate As Nullable(Of DateTime)
 		Get
-			Dim a As Nullable(Of DateTime)
+			Dim utcChangeDate As Nullable(Of DateTime)
 			If _ChangeDate.HasValue Then
 				' The value is relabeled as UTC without conversion, so the stored value must
 				' already be UTC.
-				a = New Nullable(Of DateTime)(DateTime.SpecifyKind(_ChangeDate.Value, DateTimeKind.Utc))
+				utcChangeDate = New Nullable(Of DateTime)(DateTime.SpecifyKind(_ChangeDate.Value, DateTimeKind.Utc))
 			Else
-				a = Nothing
+				utcChangeDate = Nothing
 			End If
-			Return a
+			Return utcChangeDate
 		End Get
 		Set(value As Nullable(Of DateTime))
 			_ChangeDate = value

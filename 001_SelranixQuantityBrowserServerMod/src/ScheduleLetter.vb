@@ -42,15 +42,15 @@ Public Class ScheduleLetter
 	<Display(Order:=13)>
 	Public Property ChangeDate As Nullable(Of DateTime)
 		Get
-			Dim a As Nullable(Of DateTime)
+			Dim utcChangeDate As Nullable(Of DateTime)
 			If _ChangeDate.HasValue Then
 				' The stored time is marked as UTC without being shifted, so a value set in local
 				' time comes back with the wrong offset. An empty value stays Nothing.
-				a = New Nullable(Of DateTime)(DateTime.SpecifyKind(_ChangeDate.Value, DateTimeKind.Utc))
+				utcChangeDate = New Nullable(Of DateTime)(DateTime.SpecifyKind(_ChangeDate.Value, DateTimeKind.Utc))
 			Else
-				a = Nothing
+				utcChangeDate = Nothing
 			End If
-			Return a
+			Return utcChangeDate
 		End Get
 		Set(value As Nullable(Of DateTime))
 			_ChangeDate = value
