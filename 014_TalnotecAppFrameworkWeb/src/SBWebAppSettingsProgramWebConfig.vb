@@ -13,7 +13,7 @@ Public Class SBWebAppSettingsProgramWebConfig
     ''' <summary>
     ''' This field backs LogFilePathPrefix.
     ''' </summary>
-    Private _CurrentLogFileName As String = Nothing
+    Private _LogFilePathPrefix As String = Nothing
     Private _LogFilePath As String = Nothing
 
     ''' <summary>
@@ -87,13 +87,13 @@ Public Class SBWebAppSettingsProgramWebConfig
 
     Public Overrides Property LogFilePathPrefix As String
         Get
-            If IsNothing(_CurrentLogFileName) Then
-                _CurrentLogFileName = RecoToBus_S(System.Configuration.ConfigurationManager.AppSettings("LogFilePathPrefix"))
+            If IsNothing(_LogFilePathPrefix) Then
+                _LogFilePathPrefix = RecoToBus_S(System.Configuration.ConfigurationManager.AppSettings("LogFilePathPrefix"))
             End If
-            Return _CurrentLogFileName
+            Return _LogFilePathPrefix
         End Get
         Set(value As String)
-            _CurrentLogFileName = value
+            _LogFilePathPrefix = value
         End Set
     End Property
 
