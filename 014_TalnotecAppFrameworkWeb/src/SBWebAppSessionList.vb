@@ -152,7 +152,7 @@ Public MustInherit Class SBWebAppSessionList(Of MyBAppType As SBWebAppBus)
     Public Function KillSession(ByVal vSessionID As String, ByVal voCurrentHTTPContext As System.Web.HttpContext) As Boolean
         _WebProgramSettings.WriteLogIF("KillSession_Start:", vSessionID, "")
         If IsSession(vSessionID, voCurrentHTTPContext IsNot Nothing AndAlso voCurrentHTTPContext.Request.IsSecureConnection) Then
-            Dim rBApp As SBWebAppBus = CType(GetBAppBySessionID(vSessionID), SBWebAppBus)
+            Dim rBApp As SBWebAppBus = GetBAppBySessionID(vSessionID)
             If Not IsNothing(rBApp) Then
                 rBApp.TerminateBApp()
                 rBApp = Nothing
@@ -162,7 +162,7 @@ Public MustInherit Class SBWebAppSessionList(Of MyBAppType As SBWebAppBus)
             ' it after IsSession released the lock.
             SyncLock CType(pucSessions, ICollection).SyncRoot
                 If pucSessions.ContainsKey(vSessionID) Then
-                    pucSessions.Remove(vSessionID.ToString)
+                    pucSessions.Remove(vSessionID)
                 End If
             End SyncLock
             _WebProgramSettings.WriteLogIF("KillSession_End:", "True", "")
