@@ -43,8 +43,7 @@ Public MustInherit Class SBWebAppSessionList(Of MyBAppType As SBWebAppBus)
                 If Not ret.HasError Then
                     Using rBApp As SBFunctionResult(Of MyBAppType) = CreateBApp(rCustomerSettings, rAuthDBProp)
                         If Not rBApp.HasError Then
-                            Dim rSession As New SBWebAppSession(Of MyBAppType)(rBApp.ReturnValue)
-                            ret.ReturnValue = rSession
+                            ret.ReturnValue = New SBWebAppSession(Of MyBAppType)(rBApp.ReturnValue)
                         Else
                             ret.SBErr.SetError(-999999, "Yhteysistuntoa ei saatu muodostettua. (Bus)")
                         End If
