@@ -231,8 +231,8 @@ Public MustInherit Class SBWebAppSessionList(Of MyBAppType As SBWebAppBus)
                             rKillList.Add(riSessionItem.BApp.SessionID.ToString)
                         End If
                     Next
-                    For Each rPair In rKillList
-                        pucSessions.Remove(rPair)
+                    For Each rSessionID In rKillList
+                        pucSessions.Remove(rSessionID)
                     Next
                     prKillSessionsProsessing = False
                     ' Only a completed sweep moves this time forward, so after an exception
