@@ -26,7 +26,7 @@ Public Class SBAppDataDB
         Catch ex As Exception
             loResult.SBErr.SetError(ex)
             If loResult.SBErr.ErrorNumber = 0 Then
-                loResult.SBErr.SetError(-999999, ex.Message, ex.ToString)
+                loResult.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, ex.Message, ex.ToString)
             End If
         End Try
         Return loResult

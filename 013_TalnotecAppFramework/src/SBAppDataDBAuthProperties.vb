@@ -95,7 +95,7 @@ Public Class SBAppDataDBAuthProperties
         Dim loReply As New SBFunctionErrorResult
         If AuthMode = SBDBAuthMode.USER AndAlso UserIDStart.Length > 0 AndAlso
            Not UserID.StartsWith(UserIDStart, StringComparison.OrdinalIgnoreCase) Then
-            loReply.SBErr.SetError(-999999, "Invalid user ID.")
+            loReply.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, "Invalid user ID.")
             Return loReply
         End If
         Try
@@ -121,7 +121,7 @@ Public Class SBAppDataDBAuthProperties
         End Try
         ' A failed sign-in can come back from SqlClient with number 0, which would read as no error.
         If loReply.SBErr.ErrorNumber = 0 AndAlso loReply.SBErr.ErrorText <> "" Then
-            loReply.SBErr.SetError(-999999, loReply.SBErr.ErrorText, loReply.SBErr.ErrorInfo)
+            loReply.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, loReply.SBErr.ErrorText, loReply.SBErr.ErrorInfo)
         End If
         Return loReply
     End Function
