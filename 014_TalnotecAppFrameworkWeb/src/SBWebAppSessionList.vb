@@ -37,7 +37,7 @@ Public MustInherit Class SBWebAppSessionList(Of MyBAppType As SBWebAppBus)
                                                                      rCustomerSettings.UserIDStart, vAuthMode, rCustomerSettings.SBDBUser, rCustomerSettings.SBDBUserPW)
                 Using rInit As SBFunctionErrorResult = rAuthDBProp.InitializeUserName()
                     If rInit.HasError Then
-                        ret.SBErr.SetError(-999999, "Yhteysistuntoa ei saatu muodostettua (DB).")
+                        ret.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, "Yhteysistuntoa ei saatu muodostettua (DB).")
                     End If
                 End Using
                 If Not ret.HasError Then
@@ -45,15 +45,15 @@ Public MustInherit Class SBWebAppSessionList(Of MyBAppType As SBWebAppBus)
                         If Not rBApp.HasError Then
                             ret.ReturnValue = New SBWebAppSession(Of MyBAppType)(rBApp.ReturnValue)
                         Else
-                            ret.SBErr.SetError(-999999, "Yhteysistuntoa ei saatu muodostettua. (Bus)")
+                            ret.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, "Yhteysistuntoa ei saatu muodostettua. (Bus)")
                         End If
                     End Using
                 End If
             Else
-                ret.SBErr.SetError(-999999, "Yhteysistuntoa ei saatu muodostettua (Authentication).")
+                ret.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, "Yhteysistuntoa ei saatu muodostettua (Authentication).")
             End If
         Else
-            ret.SBErr.SetError(-999999, "Yhteysistuntoa ei saatu muodostettua (Customer).")
+            ret.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, "Yhteysistuntoa ei saatu muodostettua (Customer).")
         End If
         Return ret
     End Function
@@ -88,12 +88,12 @@ Public MustInherit Class SBWebAppSessionList(Of MyBAppType As SBWebAppBus)
             If IsSSLIfNeeded(voRequest.IsSecureConnection) Then
                 rInterfaceOk = True
             Else
-                ret.SBErr.SetError(-999999, "SSL yhteys vaaditaan.")
+                ret.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, "SSL yhteys vaaditaan.")
                 rInterfaceOk = False
             End If
         Else
             rInterfaceOk = False
-            ret.SBErr.SetError(-999999, "Virheellinen rajapintaversio.")
+            ret.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, "Virheellinen rajapintaversio.")
         End If
         If rInterfaceOk Then
             Using rSession As SBFunctionResult(Of SBWebAppSession(Of MyBAppType)) = CreateSessionItem(voProgramSettings, vWebAppAuthProperties, vAuthMode)
