@@ -12,19 +12,16 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 
 		public string Crypt(string vText, string vKey)
 		{
-			string str = this.LaskeOmaKoodi(vText, vKey);
-			return str;
+			return this.LaskeOmaKoodi(vText, vKey);
 		}
 
 		public string DeCrypt(string vText, string vKey)
 		{
-			string str = this.PuraOmaKoodi(vText, vKey);
-			return str;
+			return this.PuraOmaKoodi(vText, vKey);
 		}
 
 		private string LaskeOmaKoodi(string vSalasana, string vKaannosAvain)
 		{
-			string str;
 			string str1;
 			string str2 = "";
 			vSalasana = vKaannosAvain + vSalasana;
@@ -47,13 +44,11 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 			}
 			str2 = str2 + str3;
 			str2 = this.KaannaMerkkiJono(str2);
-			str = str2;
-			return str;
+			return str2;
 		}
 
 		private string PuraOmaKoodi(string vKoodi, string vKaannosAvain)
 		{
-			string str;
 			string chrW;
 			string str1 = "";
 			string str2 = this.KaannaMerkkiJono(vKoodi);
@@ -72,13 +67,11 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 			{
 				str1 = "";
 			}
-			str = str1;
-			return str;
+			return str1;
 		}
 
 		private string KaannaMerkkiJono(string vTeksti)
 		{
-			string str;
 			string mid = "";
 			int num = Strings.Len(vTeksti);
 			int num1 = 1;
@@ -87,8 +80,7 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 				mid = string.Concat(Strings.Mid(vTeksti, num1, 1), mid);
 				num1 = checked(num1 + 1);
 			}
-			str = mid;
-			return str;
+			return mid;
 		}
 	}
 }
