@@ -22,65 +22,65 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common
 
 		private string LaskeOmaKoodi(string vSalasana, string vKaannosAvain)
 		{
-			string str1;
-			string str2 = "";
+			string charCode;
+			string code = "";
 			vSalasana = vKaannosAvain + vSalasana;
-			string str3 = Conversions.ToString(Strings.Len(vSalasana));
-			int num = Strings.Len(vSalasana);
-			int num1 = 1;
-			while (num1 <= num)
+			string lengthText = Conversions.ToString(Strings.Len(vSalasana));
+			int length = Strings.Len(vSalasana);
+			int position = 1;
+			while (position <= length)
 			{
-				str1 = Conversions.ToString(Strings.AscW(Strings.Mid(vSalasana, num1, 1)));
-				while (Strings.Len(Strings.Trim(str1)) < 3)
+				charCode = Conversions.ToString(Strings.AscW(Strings.Mid(vSalasana, position, 1)));
+				while (Strings.Len(Strings.Trim(charCode)) < 3)
 				{
-					str1 = string.Concat("0", str1);
+					charCode = string.Concat("0", charCode);
 				}
-				str2 = string.Concat(str2, str1);
-				num1 = checked(num1 + 1);
+				code = string.Concat(code, charCode);
+				position = checked(position + 1);
 			}
-			if (Strings.Len(Strings.Trim(str3)) < 2)
+			if (Strings.Len(Strings.Trim(lengthText)) < 2)
 			{
-				str3 = string.Concat("0", str3);
+				lengthText = string.Concat("0", lengthText);
 			}
-			str2 = str2 + str3;
-			str2 = this.KaannaMerkkiJono(str2);
-			return str2;
+			code = code + lengthText;
+			code = this.KaannaMerkkiJono(code);
+			return code;
 		}
 
 		private string PuraOmaKoodi(string vKoodi, string vKaannosAvain)
 		{
-			string chrW;
-			string str1 = "";
-			string str2 = this.KaannaMerkkiJono(vKoodi);
-			str2 = Strings.Left(str2, checked(Strings.Len(str2) - 2));
-			int num = checked(Strings.Len(vKoodi) - 2);
-			for (int i = 1; i < num; i = checked(i + 3))
+			string character;
+			string text = "";
+			string digits = this.KaannaMerkkiJono(vKoodi);
+			digits = Strings.Left(digits, checked(Strings.Len(digits) - 2));
+			int end = checked(Strings.Len(vKoodi) - 2);
+			for (int i = 1; i < end; i = checked(i + 3))
 			{
-				chrW = Conversions.ToString(Strings.ChrW(Conversions.ToInteger(Strings.Mid(str2, i, 3))));
-				str1 = str1 + chrW;
+				character = Conversions.ToString(Strings.ChrW(Conversions.ToInteger(Strings.Mid(digits, i, 3))));
+				text = text + character;
 			}
-			if (Operators.CompareString(Strings.Left(str1, Strings.Len(vKaannosAvain)), vKaannosAvain, false) == 0)
+			if (Operators.CompareString(Strings.Left(text, Strings.Len(vKaannosAvain)), vKaannosAvain, false) == 0)
 			{
-				str1 = Strings.Right(str1, checked(Strings.Len(str1) - Strings.Len(vKaannosAvain)));
+				text = Strings.Right(text, checked(Strings.Len(text) - Strings.Len(vKaannosAvain)));
 			}
 			else
 			{
-				str1 = "";
+				text = "";
 			}
-			return str1;
+			return text;
 		}
 
 		private string KaannaMerkkiJono(string vTeksti)
 		{
-			string mid = "";
-			int num = Strings.Len(vTeksti);
-			int num1 = 1;
-			while (num1 <= num)
+			string reversed = "";
+			int length = Strings.Len(vTeksti);
+			int position = 1;
+			while (position <= length)
 			{
-				mid = string.Concat(Strings.Mid(vTeksti, num1, 1), mid);
-				num1 = checked(num1 + 1);
+				reversed = string.Concat(Strings.Mid(vTeksti, position, 1), reversed);
+				position = checked(position + 1);
 			}
-			return mid;
+			return reversed;
 		}
 	}
 }
