@@ -15,17 +15,17 @@ namespace Selranix.QuantityBrowser.Server.Bus.Common.LogWriter
 
 		public override void TerminateLogWriter()
 		{
-			string str = this._EventLogWriter.ReadLog();
+			string logText = this._EventLogWriter.ReadLog();
 			try
 			{
 				this._EventLogWriter.Dispose();
 				this._EventLogWriter = null;
-				this._TextFileWriter.Append(str);
+				this._TextFileWriter.Append(logText);
 			}
 			catch (Exception exception)
 			{
 				ProjectData.SetProjectError(exception);
-				this._TextFileWriter.Append(str);
+				this._TextFileWriter.Append(logText);
 				ProjectData.ClearProjectError();
 			}
 			finally
