@@ -336,7 +336,7 @@ Public Class SBDBUser
         SQLExecute = New SBSQLClientFunctionResult
         Try
             ''vaihdetaan sqlit Oraclen mukaisiksi, jos dba on oracle, muussa tapauksessa ei muutoksia
-            vSQL = SBDBSQL.DBDAOSQLToADO(vSQL, CType(1, SBConst.SBADODatabaseType))
+            vSQL = SBDBSQL.DBDAOSQLToADO(vSQL, SBConst.SBADODatabaseType.SqlServer2000)
             Using loDBCommand = New SqlClient.SqlCommand(vSQL, voConnection)
                 ' SqlClient rejects a command on a connection that has a pending local transaction
                 ' unless the command's Transaction is set. Callers working inside a transaction
