@@ -251,15 +251,12 @@ Public Class SBDBUser
         Try
             If vLoginType = pnuLoginType.pniSQLServer Then
                 If userLevel = UserLevel.Server Then
-                    Dim sql As String = "EXEC sp_addlogin " & SBFormat.BusToSQL_S_DB(vLogin) & ", " & SBFormat.BusToSQL_S_DB(vPassword) & ", " & SBFormat.BusToSQL_S_DB(vDefaultDatabase)
-                    loSQL = sql
+                    loSQL = "EXEC sp_addlogin " & SBFormat.BusToSQL_S_DB(vLogin) & ", " & SBFormat.BusToSQL_S_DB(vPassword) & ", " & SBFormat.BusToSQL_S_DB(vDefaultDatabase)
                 ElseIf userLevel = UserLevel.Contained Then
                     If String.IsNullOrEmpty(vPassword) Then
-                        Dim sql As String = "CREATE USER " & SBDBSQL.SQLFormatLogin(vLogin, True)
-                        loSQL = sql
+                        loSQL = "CREATE USER " & SBDBSQL.SQLFormatLogin(vLogin, True)
                     Else
-                        Dim sql As String = "CREATE USER " & SBDBSQL.SQLFormatLogin(vLogin, True) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(vPassword)
-                        loSQL = sql
+                        loSQL = "CREATE USER " & SBDBSQL.SQLFormatLogin(vLogin, True) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(vPassword)
                     End If
                 Else
                     ' This exception is caught by the generic Catch below and recorded in SBErr,
@@ -267,8 +264,7 @@ Public Class SBDBUser
                     Throw New ArgumentException("Invalid UserLevel", "userLevel")
                 End If
             Else
-                Dim sql As String = "sp_grantlogin " & SBFormat.BusToSQL_S_DB(vLogin)
-                loSQL = sql
+                loSQL = "sp_grantlogin " & SBFormat.BusToSQL_S_DB(vLogin)
             End If
             Using lrDBData = SBDB.SQLExecute(loSQL, voConnection)
                 If Not lrDBData.HasError() Then
