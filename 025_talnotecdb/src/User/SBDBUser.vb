@@ -548,8 +548,7 @@ Public Class SBDBUser
     End Function
 
     Private Shared Function GetDropUserSqlContained(user As String) As String
-        Dim sql As String = "DROP USER " & SBDBSQL.SQLFormatLogin(user, True)
-        Return sql
+        Return "DROP USER " & SBDBSQL.SQLFormatLogin(user, True)
     End Function
 
     ''<param name="vLogin">Loginnimi</param>
@@ -726,8 +725,7 @@ Public Class SBDBUser
     End Function
 
     Private Shared Function GetAlterUserSqlContained(user As String, password As String) As String
-        Dim sql As String = "ALTER USER " & SBDBSQL.SQLFormatLogin(user, True) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(password)
-        Return sql
+        Return "ALTER USER " & SBDBSQL.SQLFormatLogin(user, True) & " WITH PASSWORD=" & SBFormat.BusToSQL_S_DB(password)
     End Function
 
     ''<summary>Vaihter uuden loginin salasanan tietokantapalvelimelle.</summary>
