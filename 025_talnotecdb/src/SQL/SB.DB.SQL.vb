@@ -732,9 +732,9 @@ Namespace SQL
         Public Shared Function SQLPalautaTKTyypinNumeroTekstina(ByVal vTietoKantaTyyppi As Integer) As String
             Dim vInteger As String = ""
             Select Case vTietoKantaTyyppi
-                Case 0
+                Case SBConst.SBADODatabaseType.Access
                     vInteger = "ACCESS"
-                Case 1
+                Case SBConst.SBADODatabaseType.SQLServer
                     vInteger = "SQLSERVER"
             End Select
             Return vInteger
