@@ -730,14 +730,14 @@ Namespace SQL
         ''' <returns>target-tietokantaohjelmaviite</returns>
         ''' <remarks></remarks>
         Public Shared Function SQLPalautaTKTyypinNumeroTekstina(ByVal vTietoKantaTyyppi As Integer) As String
-            Dim vInteger As String = ""
+            Dim vTyyppiTeksti As String = ""
             Select Case vTietoKantaTyyppi
                 Case SBConst.SBADODatabaseType.Access
-                    vInteger = "ACCESS"
+                    vTyyppiTeksti = "ACCESS"
                 Case SBConst.SBADODatabaseType.SQLServer
-                    vInteger = "SQLSERVER"
+                    vTyyppiTeksti = "SQLSERVER"
             End Select
-            Return vInteger
+            Return vTyyppiTeksti
         End Function
 
         ''' <summary>
