@@ -249,7 +249,7 @@ Public Class clsBProject
 
             theReturn = LisaaMuutaProjekti(voConnection, vTapa, vProjectID, voProject, vGetNewVersion, lvStandardiAlkohdeID, lvKopioiStandardiAlkohdeHinta)
             If Not theReturn.HasError AndAlso theReturn.ReturnValue <> 0 Then
-                lvProjektiID = CInt(theReturn.ReturnValue)
+                lvProjektiID = theReturn.ReturnValue
                 vProjectID = lvProjektiID
 
                 If vTapa = clsBTyypit.pnuEditointiTila.pniEditointiTilaLisays Then
