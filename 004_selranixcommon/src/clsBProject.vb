@@ -370,9 +370,7 @@ Public Class clsBProject
     End Function
 
     Public Shared Function MuodostaProjektinTunnisteTiedot(ByVal vProjektiTunnus As String, ByVal vProjektiVersio As String, ByVal vProjektiNimi As String) As String
-        Dim theReturn As String
-        theReturn = YLEYhdistaMJ(vProjektiTunnus & " (Ver " & vProjektiVersio & ")", vProjektiNimi, " ")
-        Return theReturn
+        Return YLEYhdistaMJ(vProjektiTunnus & " (Ver " & vProjektiVersio & ")", vProjektiNimi, " ")
     End Function
 
     Protected Shared Function LisaaProjekti(ByVal voConnection As SqlConnection, ByVal vProjectID As Integer, ByVal voProject As dsProject.ProjektiRow, ByRef vGetNewVersion As Boolean, ByVal vProjektiOhjelmanTyyppi As clsBTyypit.enuProjektiOhjelmaTyyppi, ByRef vKopioiStandardiAlakohdeHinta As Boolean, ByVal vStandardiAlkohde As Integer) As SBFunctionResult(Of Integer)
