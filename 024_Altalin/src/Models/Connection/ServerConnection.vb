@@ -195,13 +195,13 @@ Namespace Models.Connection
 					flags = 256S ' SECURITY_FLAG_IGNORE_UNKNOWN_CA
 				End If
 				If SSLFlag2 Then
-					flags = CShort(flags + 512S) ' SECURITY_FLAG_IGNORE_WRONG_USAGE
+					flags = flags + 512S ' SECURITY_FLAG_IGNORE_WRONG_USAGE
 				End If
 				If SSLFlag3 Then
-					flags = CShort(flags + 4096S) ' SECURITY_FLAG_IGNORE_CERT_CN_INVALID
+					flags = flags + 4096S ' SECURITY_FLAG_IGNORE_CERT_CN_INVALID
 				End If
 				If SSLFlag4 Then
-					flags = CShort(flags + 8192S) ' SECURITY_FLAG_IGNORE_CERT_DATE_INVALID
+					flags = flags + 8192S ' SECURITY_FLAG_IGNORE_CERT_DATE_INVALID
 				End If
 				Return flags
 			End Get
