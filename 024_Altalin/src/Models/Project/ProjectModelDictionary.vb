@@ -78,7 +78,7 @@ Namespace Models.Project
             Me.iNextID += 1
             Model.SetKey(Me.iNextID.ToString)
 
-            Me.Dictionary.Add(CStr(Model.Key), Model)
+            Me.Dictionary.Add(Model.Key, Model)
             Model.ParentDictionary = Me
             If Not oParentModelManager Is Nothing Then
                 Model.SetModelManager(oParentModelManager)
