@@ -25,9 +25,7 @@ Public Class EncryptedItem
             If sValue Is Nothing Then
                 Return ""
             End If
-            Dim ToReturn As String
-            ToReturn = Crypto.Encrypt_SHA1_256_UserSpecific(sValue, "")
-            Return ToReturn
+            Return Crypto.Encrypt_SHA1_256_UserSpecific(sValue, "")
         End Get
         Set(ByVal Value As String)
             sValue = Crypto.Decrypt_SHA1_256_UserSpecific(Value, "")

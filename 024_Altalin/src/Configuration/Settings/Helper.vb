@@ -422,9 +422,7 @@ Namespace Configuration.Settings
 
             If SettingsBlock < Enumerations.SettingsBlockType.AnyBlock Or SettingsBlock > Enumerations.SettingsBlockType.LocalMachineBlock Then : Return Nothing : End If
 
-            Dim vConnectionSection As Section = Root.Create.GetBlock(SettingsBlock).GetSection(INI_SECTION_CONNECTIONS)
-
-            Return vConnectionSection
+            Return Root.Create.GetBlock(SettingsBlock).GetSection(INI_SECTION_CONNECTIONS)
 
         End Function
 

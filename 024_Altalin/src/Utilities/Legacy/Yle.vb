@@ -220,11 +220,9 @@ Friend Class Yle
 	
 	'PALAUTA WINDOWS EROTIN
 	Friend Shared Function YLEPalautaWindowsErotin() As String
-		Dim sErotin As String
 		' 1.2 in the current culture is "1.2" or "1,2"; the character at index 1 is the separator
 		' YLEFormatN converts to.
-		sErotin = (1.2).ToString.Substring(1, 1)
-		Return sErotin
+		Return (1.2).ToString.Substring(1, 1)
 	End Function
 	'-------------------------------------------------------------------------------------------
 	'Funktio täyttää annetun merkkijonon toisella merkkijonolla (yleensä numero tai kirjain)
@@ -256,11 +254,9 @@ Friend Class Yle
 	End Function
     'Muunnetaan päivämäärä ddMMyyyy -merkkijonoksi
     Friend Shared Function DateToSettingString(ByVal vDate As Date) As String
-        Dim ret As String
         ' Each part is zero-padded, so day 5 and month 3 give "0503". Date years run 1 to 9999, so
         ' the result is always eight characters, which SettingStringToDate reads back.
-        ret = YLETaytaMerkillaVasemmalta(vDate.Day.ToString, "0", 2) & YLETaytaMerkillaVasemmalta(vDate.Month.ToString, "0", 2) & YLETaytaMerkillaVasemmalta(vDate.Year.ToString, "0", 4)
-        Return ret
+        Return YLETaytaMerkillaVasemmalta(vDate.Day.ToString, "0", 2) & YLETaytaMerkillaVasemmalta(vDate.Month.ToString, "0", 2) & YLETaytaMerkillaVasemmalta(vDate.Year.ToString, "0", 4)
     End Function
     'Muutetaan rekisterissä oleva päivämäärä (ddMMyyyy) päivämääräksi
     Friend Shared Function SettingStringToDate(ByVal vString As String) As Date
