@@ -17,8 +17,6 @@ Public Class JydacomFileBuilder
     ''' The row is always 68 characters: 4 + 4 + 60, with the holder name cut to 60 characters.
     ''' </summary>
     Private Function WriteCompanyRow(licenseHolder As String) As String
-        Dim result As String
-
 
         Dim row As String = ""
 
@@ -27,23 +25,17 @@ Public Class JydacomFileBuilder
                YLETaytaMerkillaOikealta("068", " ", 4) &
                YLETaytaMerkillaOikealta(Left(licenseHolder, 60), " ", 60)
 
-        result = row
-
-        Return result
+        Return row
     End Function
 
     ''' <summary>
     ''' Has no final pad, so the row is 7 characters: the tag plus the currency cut or padded to 3.
     ''' </summary>
     Private Function WriteCurrencyRow(calculationCurrency As String) As String
-        Dim result As String
-
         Dim row As String = ""
         row = YLETaytaMerkillaOikealta("TY2", " ", 4) &
             YLETaytaMerkillaOikealta(Left(calculationCurrency, 3), " ", 3)
-        result = row
-
-        Return result
+        Return row
     End Function
 
     ''' <summary>
@@ -51,8 +43,6 @@ Public Class JydacomFileBuilder
     ''' address is appended unpadded, and the final pad to 299 fixes the row length.
     ''' </summary>
     Private Function WriteProjectRow(projectNumber As String, name As String, address As String) As String
-        Dim result As String
-
 
         Dim row As String = ""
         row = YLETaytaMerkillaOikealta("T00", " ", 4)
@@ -71,9 +61,7 @@ Public Class JydacomFileBuilder
         ' The same figure as the "299" field written above.
         row = YLETaytaMerkillaOikealta(row, " ", 299)
 
-        result = row
-
-        Return result
+        Return row
     End Function
 
     ''' <summary>
@@ -81,8 +69,6 @@ Public Class JydacomFileBuilder
     ''' the row is spaces after the 19-character prefix.
     ''' </summary>
     Private Function WriteEmployerExpencePercentRow(costGroups As Library.CostGroupCollection) As String
-        Dim result As String
-
         Dim row As String = ""
         row = YLETaytaMerkillaOikealta("T02", " ", 4)
         row &= YLETaytaMerkillaOikealta("029", " ", 15)
@@ -101,9 +87,7 @@ Public Class JydacomFileBuilder
         ' cut off.
         row = YLETaytaMerkillaOikealta(row, " ", 29)
 
-        result = row
-
-        Return result
+        Return row
     End Function
 
     Private Function WriteBudgetTaskRows(fileWriter As StreamWriter, projectModel As ProjectModel) As Result
