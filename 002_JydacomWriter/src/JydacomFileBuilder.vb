@@ -245,44 +245,44 @@ Public Class JydacomFileBuilder
             ' component's T40 rows.
             For Each childComponentInstance As ComponentInstance In budgetTask.ChildComponentInstances.Values
 
-                Dim row2 As String
+                Dim componentRow As String
 
-                row2 = YLETaytaMerkillaOikealta("T30", " ", 4)
+                componentRow = YLETaytaMerkillaOikealta("T30", " ", 4)
                 Dim templateCode As String = Left(childComponentInstance.Template.Code, 10)
 
-                row2 &= YLETaytaMerkillaOikealta("438", " ", 4)
+                componentRow &= YLETaytaMerkillaOikealta("438", " ", 4)
 
-                row2 &= YLETaytaMerkillaOikealta(templateCode, " ", 11)
+                componentRow &= YLETaytaMerkillaOikealta(templateCode, " ", 11)
                 ' The CRLF pairs in the name become spaces so that a multi-line name cannot split
                 ' the record. A lone CR or LF is left as it is.
-                Dim name2 As String = Left((VaihdaMerkit(childComponentInstance.Template.Name, vbCrLf, " ", False)), 50)
+                Dim componentName As String = Left((VaihdaMerkit(childComponentInstance.Template.Name, vbCrLf, " ", False)), 50)
                 ' The name is padded to 304 characters, far beyond its 50, which places the unit
                 ' and number fields at fixed offsets.
-                row2 &= YLETaytaMerkillaOikealta(name2, " ", 304)
-                row2 &= YLETaytaMerkillaOikealta(Left(childComponentInstance.Template.UnitDefinition.UnitCode, 7), " ", 8)
-                Dim quantity2 As Double = childComponentInstance.Quantity
+                componentRow &= YLETaytaMerkillaOikealta(componentName, " ", 304)
+                componentRow &= YLETaytaMerkillaOikealta(Left(childComponentInstance.Template.UnitDefinition.UnitCode, 7), " ", 8)
+                Dim componentQuantity As Double = childComponentInstance.Quantity
 
-                row2 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(quantity2, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 16)
+                componentRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(componentQuantity, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 16)
 
-                row2 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(childComponentInstance.Template.UnitCost.CostPerUnit, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                componentRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(childComponentInstance.Template.UnitCost.CostPerUnit, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
                 ' Total is the template cost per unit times the instance quantity, for example
                 ' 12.5 * 4 = 50.00.
-                row2 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(childComponentInstance.Template.UnitCost.CostPerUnit * childComponentInstance.Quantity, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                componentRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(childComponentInstance.Template.UnitCost.CostPerUnit * childComponentInstance.Quantity, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                 ' The fields add up to 381 characters, and the pad brings the row to 438, the same
                 ' figure as the "438" field.
-                row2 = YLETaytaMerkillaOikealta(row2, " ", 438)
+                componentRow = YLETaytaMerkillaOikealta(componentRow, " ", 438)
 
-                WriteLine(fileWriter, row2)
+                WriteLine(fileWriter, componentRow)
 
                 ' All cost groups are checked here, not just the first five. A group gets a T40
                 ' row only when at least one of the component's items belongs to it.
                 For Each costGroup As CostGroup In projectModel.DefaultLibrary.CostGroupDictionary.Values
-                    Dim quantity3 As Double
+                    Dim itemQuantity As Double
                     Dim totalCost As Double
                     Dim isPricedByItems As Boolean
 
-                    If GetItemRowInfoByCostGroupCode(childComponentInstance.ChildItemInstances.Values, costGroup.Code, quantity3, totalCost, isPricedByItems) Then
+                    If GetItemRowInfoByCostGroupCode(childComponentInstance.ChildItemInstances.Values, costGroup.Code, itemQuantity, totalCost, isPricedByItems) Then
 
                         Dim pricing As Boolean = costGroup.Time
                         Dim employerExpensePercent As Double = costGroup.EmployerExpensePercent
@@ -293,27 +293,27 @@ Public Class JydacomFileBuilder
                             totalCost = totalCost / (100 + employerExpensePercent) * 100
                         End If
 
-                        Dim row3 As String = YLETaytaMerkillaOikealta("T40", " ", 4)
-                        row3 &= YLETaytaMerkillaOikealta("208", " ", 4)
-                        row3 &= YLETaytaMerkillaOikealta(templateCode, " ", 11)
-                        row3 &= YLETaytaMerkillaOikealta(costGroup.Code, " ", 11)
-                        row3 &= YLETaytaMerkillaOikealta(budgetTaskCode, " ", 11)
+                        Dim costGroupRow As String = YLETaytaMerkillaOikealta("T40", " ", 4)
+                        costGroupRow &= YLETaytaMerkillaOikealta("208", " ", 4)
+                        costGroupRow &= YLETaytaMerkillaOikealta(templateCode, " ", 11)
+                        costGroupRow &= YLETaytaMerkillaOikealta(costGroup.Code, " ", 11)
+                        costGroupRow &= YLETaytaMerkillaOikealta(budgetTaskCode, " ", 11)
 
                         Dim tmpdbl As Double = 1
 
                         If pricing Then
                             'SU
-                            tmpdbl = quantity3 / quantity2
+                            tmpdbl = itemQuantity / componentQuantity
                         End If
 
                         'SuhdeAikaMinPerYks
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 16)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 16)
 
 
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(1, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(1, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'SuhdeMaaraYksikkoon
-                        Dim tmpdbl2 As Double = quantity3
+                        Dim tmpdbl2 As Double = itemQuantity
                         ' For groups without Time this field is a flag: 1 when the matching items
                         ' are priced with resources, otherwise 0. Time groups get the summed item
                         ' quantity.
@@ -324,61 +324,61 @@ Public Class JydacomFileBuilder
                                 tmpdbl2 = 0
                             End If
                         End If
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl2, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl2, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'HinnoitteluAikaMinPerYks
                         Dim tmpdbl3 As Double = 1
                         If pricing Then
-                            If quantity3 <> 0 Then
-                                ' Guarded because quantity3 is zero when the matching items all
+                            If itemQuantity <> 0 Then
+                                ' Guarded because itemQuantity is zero when the matching items all
                                 ' have zero quantity.
-                                tmpdbl3 = totalCost / quantity3
+                                tmpdbl3 = totalCost / itemQuantity
                             Else
                                 tmpdbl3 = 0
                             End If
                         End If
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl3, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl3, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
                         'HinnoitteluAikaMinKaikki
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(0, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(0, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'HinnoitteluEurYks
                         Dim tmpdbl4 As Double = 0
                         ' Cost per component unit, for example 200 / 4 = 50. It is 0 when the
                         ' component quantity is zero.
-                        If quantity2 <> 0 Then
-                            tmpdbl4 = totalCost / quantity2
+                        If componentQuantity <> 0 Then
+                            tmpdbl4 = totalCost / componentQuantity
                         End If
 
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl4, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl4, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
                         'HinnoitteluEurKaikki
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(totalCost, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(totalCost, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'Kiintio
-                        row3 &= " "
+                        costGroupRow &= " "
 
                         'KiintioKerroinEur
-                        row3 &= YLETaytaMerkillaOikealta("E", " ", 2)
+                        costGroupRow &= YLETaytaMerkillaOikealta("E", " ", 2)
 
                         'Kiintioaika_min
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(0, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 10)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(0, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 10)
 
 
                         'Kiintioaika_EUR
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl4, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl4, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'Kiintoikertoimet
-                        row3 &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl2, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl2, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'SuoriteOsuus
-                        row3 &= " "
+                        costGroupRow &= " "
 
                         'SuoriteValuutta
-                        row3 &= "K"
+                        costGroupRow &= "K"
 
                         ' This row has no final pad. Its fields add up to exactly 208 characters,
                         ' the same figure as the "208" field, so changing any width here changes
                         ' the row length.
-                        WriteLine(fileWriter, row3)
+                        WriteLine(fileWriter, costGroupRow)
                     End If
                 Next
             Next
@@ -424,8 +424,8 @@ Public Class JydacomFileBuilder
         Dim companyRow As String = WriteCompanyRow(licenseHolder)
         WriteLine(fileWriter, companyRow)
 
-        Dim stringrow As String = WriteCurrencyRow(projectModel.ServerConnection.Project.CalculationCurrency.ToString)
-        WriteLine(fileWriter, stringrow)
+        Dim currencyRow As String = WriteCurrencyRow(projectModel.ServerConnection.Project.CalculationCurrency.ToString)
+        WriteLine(fileWriter, currencyRow)
 
         Dim projectRow As String = WriteProjectRow(projectModel.ServerConnection.Project.Number,
                                                    projectModel.ServerConnection.Project.Name,
