@@ -299,57 +299,57 @@ Public Class JydacomFileBuilder
                         costGroupRow &= YLETaytaMerkillaOikealta(costGroup.Code, " ", 11)
                         costGroupRow &= YLETaytaMerkillaOikealta(budgetTaskCode, " ", 11)
 
-                        Dim tmpdbl As Double = 1
+                        Dim suhdeAikaMinPerYks As Double = 1
 
                         If pricing Then
                             'SU
-                            tmpdbl = itemQuantity / componentQuantity
+                            suhdeAikaMinPerYks = itemQuantity / componentQuantity
                         End If
 
                         'SuhdeAikaMinPerYks
-                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 16)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(suhdeAikaMinPerYks, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 16)
 
 
                         costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(1, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'SuhdeMaaraYksikkoon
-                        Dim tmpdbl2 As Double = itemQuantity
+                        Dim suhdeMaaraYksikkoon As Double = itemQuantity
                         ' For groups without Time this field is a flag: 1 when the matching items
                         ' are priced with resources, otherwise 0. Time groups get the summed item
                         ' quantity.
                         If Not pricing Then
                             If isPricedByItems Then
-                                tmpdbl2 = 1
+                                suhdeMaaraYksikkoon = 1
                             Else
-                                tmpdbl2 = 0
+                                suhdeMaaraYksikkoon = 0
                             End If
                         End If
-                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl2, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(suhdeMaaraYksikkoon, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'HinnoitteluAikaMinPerYks
-                        Dim tmpdbl3 As Double = 1
+                        Dim hinnoitteluAikaMinPerYks As Double = 1
                         If pricing Then
                             If itemQuantity <> 0 Then
                                 ' Guarded because itemQuantity is zero when the matching items all
                                 ' have zero quantity.
-                                tmpdbl3 = totalCost / itemQuantity
+                                hinnoitteluAikaMinPerYks = totalCost / itemQuantity
                             Else
-                                tmpdbl3 = 0
+                                hinnoitteluAikaMinPerYks = 0
                             End If
                         End If
-                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl3, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(hinnoitteluAikaMinPerYks, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
                         'HinnoitteluAikaMinKaikki
                         costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(0, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'HinnoitteluEurYks
-                        Dim tmpdbl4 As Double = 0
+                        Dim hinnoitteluEurYks As Double = 0
                         ' Cost per component unit, for example 200 / 4 = 50. It is 0 when the
                         ' component quantity is zero.
                         If componentQuantity <> 0 Then
-                            tmpdbl4 = totalCost / componentQuantity
+                            hinnoitteluEurYks = totalCost / componentQuantity
                         End If
 
-                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl4, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(hinnoitteluEurYks, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
                         'HinnoitteluEurKaikki
                         costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(totalCost, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
@@ -364,10 +364,10 @@ Public Class JydacomFileBuilder
 
 
                         'Kiintioaika_EUR
-                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl4, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(hinnoitteluEurYks, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'Kiintoikertoimet
-                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(tmpdbl2, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
+                        costGroupRow &= YLETaytaMerkillaVasemmalta(talnotec.Common.Bus.SBFormat.RecoToUi_Dbl(suhdeMaaraYksikkoon, 2, False, False, True).Replace(talnotec.Common.Bus.SBFormat.YLEPalautaWindowsErotin(), "."), " ", 17)
 
                         'SuoriteOsuus
                         costGroupRow &= " "
