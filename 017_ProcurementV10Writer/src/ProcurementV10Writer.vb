@@ -83,12 +83,12 @@ Public Class ProcurementV10Writer
         Dim oResult As New TestConnectionResult
         ' This reuses Connect, so testing a connection also sets the file name that a later
         ' Write will use.
-        Dim oFecth As ConnectionResult = Connect(TheConnection)
-        oResult.ResultType = oFecth.ResultType
-        oResult.ErrorDescription = oFecth.ErrorDescription
-        oResult.ErrorDetails = oFecth.ErrorDetails
-        oResult.ErrorNumber = oFecth.ErrorNumber
-        oResult.ErrorSource = oFecth.ErrorSource
+        Dim oConnectResult As ConnectionResult = Connect(TheConnection)
+        oResult.ResultType = oConnectResult.ResultType
+        oResult.ErrorDescription = oConnectResult.ErrorDescription
+        oResult.ErrorDetails = oConnectResult.ErrorDetails
+        oResult.ErrorNumber = oConnectResult.ErrorNumber
+        oResult.ErrorSource = oConnectResult.ErrorSource
         Return oResult
     End Function
 
