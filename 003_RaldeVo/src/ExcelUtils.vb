@@ -87,8 +87,8 @@ Public Class ExcelUtils
     Public Shared Function AddWorksheet(Workbook As Workbook, Name As String) As Worksheet
         Dim oWorksheet As Worksheet = Nothing
         If Not WorksheetExists(Workbook, Name) Then
-            Dim InputStringIndex As Integer = Workbook.Worksheets.Add()
-            oWorksheet = Workbook.Worksheets.Item(InputStringIndex)
+            Dim NewSheetIndex As Integer = Workbook.Worksheets.Add()
+            oWorksheet = Workbook.Worksheets.Item(NewSheetIndex)
             oWorksheet.Name = GetValidWorksheetName(Name)
         Else
             oWorksheet = Workbook.Worksheets.Item(Name)
