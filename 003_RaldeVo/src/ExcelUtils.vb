@@ -432,8 +432,8 @@ Public Class ExcelUtils
         ' Comments.Add takes zero-based row and column, so the one-based RowIndex is shifted down
         ' by one and ColIndex is passed as is.
         Dim vIndex As Integer = Worksheet.Comments.Add(RowIndex - 1, ColIndex)
-        Dim Comments As Comment = Worksheet.Comments(vIndex)
-        Comments.Note = Comment
+        Dim vComment As Comment = Worksheet.Comments(vIndex)
+        vComment.Note = Comment
     End Sub
 
 
