@@ -958,7 +958,7 @@ Namespace Utilities
 
             ' Casts the integers 1 through 7 to MeasureUnitType, so a type whose value lies
             ' outside that range is never listed.
-            For intIndex As Integer = 1 To 7
+            For intIndex As Integer = MeasureUnitType.Min To MeasureUnitType.Max
 
                 oFamilySymbolList = GetUnitSymbolFamily(CType(intIndex, MeasureUnitType))
 
