@@ -12,7 +12,7 @@ Public Class Block
 
     Public Sub New(ByVal Type As Altalin.Enumerations.SettingsBlockType)
         ' Types outside 1 to 6 become Invalid rather than throwing.
-        If Type < 1 Or Type > 6 Then
+        If Type < Enumerations.SettingsBlockType.Min Or Type > Enumerations.SettingsBlockType.Max Then
             eType = Enumerations.SettingsBlockType.Invalid
         Else
             eType = Type

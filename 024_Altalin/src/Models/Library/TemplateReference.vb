@@ -157,9 +157,9 @@ Namespace Models.Library
         Public ReadOnly Property IsValid() As Boolean
             Get
                 'Check all mandatory values for an invalid template reference
-                If Me.eType = 0 Then
+                If Me.eType = TemplateType.Unknown Then
                     Return False
-                ElseIf Me.eType < 1 Or Me.eType > 8 Then
+                ElseIf Me.eType < TemplateType.Min Or Me.eType > TemplateType.Max Then
                     Return False
                 ElseIf Me.TemplateCode = "" And Me.TemplateID = "" Then
                     Return False
@@ -245,7 +245,7 @@ Namespace Models.Library
             Set(ByVal value As TemplateType)
                 ' Values outside 1 to 8 are ignored and the previous type is kept. This setter
                 ' does not check IsReadOnly.
-                If value < 1 Or value > 8 Then Exit Property
+                If value < TemplateType.Min Or value > TemplateType.Max Then Exit Property
                 'Set value
                 Me.eType = value
             End Set
@@ -446,7 +446,7 @@ Namespace Models.Library
             If TypeOf obj Is TemplateReference = False Then Return False
 
             'Check if a valid comparison mode is used
-            If ComparisonType < 1 Or ComparisonType > 3 Then Return False
+            If ComparisonType < TemplateComparisonType.Min Or ComparisonType > TemplateComparisonType.Max Then Return False
 
             'Cast object to template reference
             Dim CompareWith As TemplateReference = DirectCast(obj, TemplateReference)
