@@ -418,8 +418,8 @@ Namespace Configuration.Settings
                 If BlockType <> Enumerations.SettingsBlockType.LicenseBlock AndAlso
                     TypeOf (oProvider) Is Configuration.SettingsProviders.TSXFile.Provider Then
 
-                    Dim IO As Configuration.SettingsProviders.TSXFile.Provider = oProvider
-                    Dim sCurrFileName As String = IO.FileName
+                    Dim oTSXProvider As Configuration.SettingsProviders.TSXFile.Provider = oProvider
+                    Dim sCurrFileName As String = oTSXProvider.FileName
                     Try
                         ' Folder and file name are lower-cased because every AlreadyImported
                         ' lookup uses lower-case keys. Example: "C:\Data\User.tsx" gives folder
@@ -437,9 +437,9 @@ Namespace Configuration.Settings
                         ' Otherwise only the merge path is scanned, and the other files next to
                         ' the main file are not merged.
                         If sMergePath = "" Or sMergePath = sBlockPath Then
-                            MergeBlocksFromFolder(sBlockPath, ReadBlock, IO, ImportedBlocks, True)
+                            MergeBlocksFromFolder(sBlockPath, ReadBlock, oTSXProvider, ImportedBlocks, True)
                         Else
-                            MergeBlocksFromFolder(sMergePath, ReadBlock, IO, ImportedBlocks, False)
+                            MergeBlocksFromFolder(sMergePath, ReadBlock, oTSXProvider, ImportedBlocks, False)
                         End If
                     Catch ex As Exception
 
@@ -448,7 +448,7 @@ Namespace Configuration.Settings
                     ' so the main file name is put back here. Without it, a later WriteBlock or
                     ' ReadBlock for this block would use the last merged file. It sits outside the
                     ' Try so it runs even when the merge throws.
-                    IO.FileName = sCurrFileName
+                    oTSXProvider.FileName = sCurrFileName
                 End If
             End If
 
