@@ -36,7 +36,7 @@ Namespace Models.Library
       Dim oClone As New GroupReferenceHandler
 
       For Each okvp As KeyValuePair(Of String, GroupReference) In oGroupReferences
-        oClone.GroupReferenceDictionary2.Add(okvp.Key, New GroupReference(okvp.Value.GroupCategoryCode, okvp.Value.GroupCode, okvp.Value.GroupDescription))
+        oClone.GroupReferenceDictionary.Add(okvp.Key, New GroupReference(okvp.Value.GroupCategoryCode, okvp.Value.GroupCode, okvp.Value.GroupDescription))
       Next okvp
 
       Return oClone
@@ -57,7 +57,7 @@ Namespace Models.Library
     ''' Returns the live dictionary itself, so whatever a caller adds or removes here changes this
     ''' handler directly.
     ''' </summary>
-    Friend ReadOnly Property GroupReferenceDictionary2() As Dictionary(Of String, GroupReference) ' 2.0.401
+    Friend ReadOnly Property GroupReferenceDictionary() As Dictionary(Of String, GroupReference) ' 2.0.401
       Get
         Return oGroupReferences
       End Get
