@@ -200,7 +200,7 @@ Namespace Common.Bus
             End If
 
             'Set error and store it to error object
-            SetError(-999998, lcText, voSoapEx.GetBaseException.ToString)
+            SetError(TalnotecErrors.enuSoapError, lcText, voSoapEx.GetBaseException.ToString)
 
         End Sub
 
@@ -224,7 +224,7 @@ Namespace Common.Bus
 
             Else
                 'Call general error
-                SetError(-999999, voEx.Message, voEx.GetBaseException.ToString)
+                SetError(TalnotecErrors.enuGeneralError, voEx.Message, voEx.GetBaseException.ToString)
 
             End If
 
@@ -244,19 +244,19 @@ Namespace Common.Bus
         End Sub
         Public Sub SetError(ByVal voEx As InvalidOperationException)
 
-            SetError(-999999, voEx.Message, voEx.GetBaseException.ToString)
+            SetError(TalnotecErrors.enuGeneralError, voEx.Message, voEx.GetBaseException.ToString)
 
         End Sub
 
         Public Sub SetError(ByVal voEx As IOException)
 
-            SetError(-999999, voEx.Message, voEx.GetBaseException.ToString)
+            SetError(TalnotecErrors.enuGeneralError, voEx.Message, voEx.GetBaseException.ToString)
 
         End Sub
 
         Public Sub SetError(ByVal voEx As DataException)
 
-            SetError(-999999, voEx.Message, voEx.GetBaseException.ToString)
+            SetError(TalnotecErrors.enuGeneralError, voEx.Message, voEx.GetBaseException.ToString)
 
         End Sub
 
