@@ -95,7 +95,7 @@ Public Class SBFile
                 vro.ReturnValue = Directory.GetFiles(vPathOrFileName)
 
             Else
-                vro.SBErr.SetError(-999997, My.Resources.UIString.String9)
+                vro.SBErr.SetError(SBErr.TalnotecErrors.enuFileNotExist, My.Resources.UIString.String9)
             End If
 
         Catch ex As Exception
@@ -460,7 +460,7 @@ Public Class SBFile
                     System.IO.Directory.CreateDirectory(vPolku & vKansio)
                 Catch ex As Exception
                     vRetVal = False
-                    SBErr.SetError(-999999, ex.Message)
+                    SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, ex.Message)
 
                 End Try
             End If
@@ -627,11 +627,11 @@ Public Class SBFile
                         Dim vDummy As String = Path.GetFullPath(vFileName)
 
                     Catch ex As PathTooLongException
-                        SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameTooLong, vFileName))
+                        SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNameTooLong, vFileName))
                         vRetVal = False
 
                     Catch ex As ArgumentException
-                        SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameIllegal, vFileName))
+                        SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNameIllegal, vFileName))
                         vRetVal = False
 
                     Catch ex As Exception
@@ -648,16 +648,16 @@ Public Class SBFile
                         ' named.
                         If (vStr.Length = 0) Then
                             'This is an excepion
-                            SBErr.SetError(-999999, My.Resources.UIString.SString1)
+                            SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, My.Resources.UIString.SString1)
                             vRetVal = False
                         End If
 
                     Catch ex As PathTooLongException
-                        SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameTooLong, vFileName))
+                        SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNameTooLong, vFileName))
                         vRetVal = False
 
                     Catch ex As ArgumentException
-                        SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameIllegal, vFileName))
+                        SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNameIllegal, vFileName))
                         vRetVal = False
 
                     Catch ex As Exception
@@ -670,7 +670,7 @@ Public Class SBFile
             End If
 
         Else
-            SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameEmpty, vFileName))
+            SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNameEmpty, vFileName))
             vRetVal = False
         End If
 
@@ -698,11 +698,11 @@ Public Class SBFile
                 Dim vDummy As String = Path.GetFullPath(vDirectoryName)
 
             Catch ex As PathTooLongException
-                SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameTooLong, vDirectoryName))
+                SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNameTooLong, vDirectoryName))
                 vRetVal = False
 
             Catch ex As ArgumentException
-                SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameIllegal, vDirectoryName))
+                SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNameIllegal, vDirectoryName))
                 vRetVal = False
 
             Catch ex As Exception
@@ -712,7 +712,7 @@ Public Class SBFile
             End Try
 
         Else
-            SBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNameEmpty, vDirectoryName))
+            SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNameEmpty, vDirectoryName))
             vRetVal = False
         End If
 
@@ -740,12 +740,12 @@ Public Class SBFile
 
         Catch ex As IOException
 
-            vReturn.SBErr.SetError(-999999, ex.Message)
+            vReturn.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, ex.Message)
             vReturn.ReturnValue = False
 
         Catch ex As Exception
 
-            vReturn.SBErr.SetError(-999999, ex.Message)
+            vReturn.SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, ex.Message)
             vReturn.ReturnValue = False
 
         End Try

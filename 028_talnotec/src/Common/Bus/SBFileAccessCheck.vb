@@ -51,9 +51,9 @@ Public Class SBFileAccessCheck
 				Case lSBFileAccess.HasError
 					vSBErr.SetError(lSBFileAccess.SBErr)
 				Case Not lSBFileAccess.HasFile()
-					vSBErr.SetError(-999997, String.Format(My.Resources.UIString.FileNotExist, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuFileNotExist, String.Format(My.Resources.UIString.FileNotExist, vPath))
 				Case Else
-					vSBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNoAccessRights, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNoAccessRights, vPath))
 			End Select
 
 			lSBFileAccess = Nothing
@@ -75,9 +75,9 @@ Public Class SBFileAccessCheck
 				Case lSBFileAccess.HasError
 					vSBErr.SetError(lSBFileAccess.SBErr)
 				Case Not lSBFileAccess.HasFile()
-					vSBErr.SetError(-999997, String.Format(My.Resources.UIString.FileNotExist, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuFileNotExist, String.Format(My.Resources.UIString.FileNotExist, vPath))
 				Case Else
-					vSBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNoAccessRights, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNoAccessRights, vPath))
 			End Select
 
 			lSBFileAccess = Nothing
@@ -103,7 +103,7 @@ Public Class SBFileAccessCheck
 				Case lSBFileAccess.HasError
 					vSBErr.SetError(lSBFileAccess.SBErr)
 				Case Else
-					vSBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNoAccessRights, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNoAccessRights, vPath))
 			End Select
 
 			lSBFileAccess = Nothing
@@ -126,9 +126,9 @@ Public Class SBFileAccessCheck
 				Case lSBFileAccess.HasError
 					vSBErr.SetError(lSBFileAccess.SBErr)
 				Case Not lSBFileAccess.HasFile()
-					vSBErr.SetError(-999997, String.Format(My.Resources.UIString.FileNotExist, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuFileNotExist, String.Format(My.Resources.UIString.FileNotExist, vPath))
 				Case Else
-					vSBErr.SetError(-999999, String.Format(My.Resources.UIString.FileNoAccessRights, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.FileNoAccessRights, vPath))
 			End Select
 
 			lSBFileAccess = Nothing
@@ -153,9 +153,9 @@ Public Class SBFileAccessCheck
 				Case lSBFileAccess.HasError
 					vSBErr.SetError(lSBFileAccess.SBErr)
 				Case Not lSBFileAccess.HasFile()
-					vSBErr.SetError(-999997, String.Format(My.Resources.UIString.DirectoryNotExist, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuFileNotExist, String.Format(My.Resources.UIString.DirectoryNotExist, vPath))
 				Case Else
-					vSBErr.SetError(-999999, String.Format(My.Resources.UIString.DirectoryNoAccessRights, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.DirectoryNoAccessRights, vPath))
 			End Select
 
 			lSBFileAccess = Nothing
@@ -179,7 +179,7 @@ Public Class SBFileAccessCheck
 				Case lSBFileAccess.HasError
 					vSBErr.SetError(lSBFileAccess.SBErr)
 				Case Else
-					vSBErr.SetError(-999999, String.Format(My.Resources.UIString.DirectoryNoAccessRights, vPath))
+					vSBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, String.Format(My.Resources.UIString.DirectoryNoAccessRights, vPath))
 			End Select
 
 			lSBFileAccess = Nothing

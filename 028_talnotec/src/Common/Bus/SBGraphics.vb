@@ -161,7 +161,7 @@ Public Class SBGraphics
 
             Catch oEx As IO.FileNotFoundException
                 mbSuccess = False
-                SBErr.SetError(-999999, oEx.ToString)
+                SBErr.SetError(SBErr.TalnotecErrors.enuGeneralError, oEx.ToString)
             Catch ex As Exception
                 mbSuccess = False
                 SBErr.SetError(ex)
