@@ -43,7 +43,7 @@ Public MustInherit Class SBAppDataWS(Of MyServiceType)
         Me.SourceProperties = voWSProperties
 
         If Not Me.SourceProperties.IsValidServerAddress() Then
-            loResult.SBErr.SetError(-999999, "Palvelinpolku virheellinen.", "", "Palvelinpolku virheellinen.")
+            loResult.SBErr.SetError(Bus.SBErr.TalnotecErrors.enuGeneralError, "Palvelinpolku virheellinen.", "", "Palvelinpolku virheellinen.")
         End If
 
         ' CheckConnection is only called for a valid address. An invalid one returns only the
