@@ -69,7 +69,7 @@ Public Module FilterOperandCollectionExtensions
     Public Sub SBRemoveFilterOperandsNotSupportedByDDS(operands As FilterOperandCollection)
         'The DDS does not support CONTAINS,DOES_NOT_CONTAIN,ENDS_WITH,DOES_NOT_END_WITH,MATCHES and DOES_NOT_MATCH 
         'operators so these must be removed
-        Dim operandsToRemove = (From s As FilterOperand In operands Where (s.ComparisonOperatorValue() = CType(11, ComparisonOperator) OrElse s.ComparisonOperatorValue() = CType(9, ComparisonOperator) OrElse s.ComparisonOperatorValue() = CType(7, ComparisonOperator))).ToArray()
+        Dim operandsToRemove = (From s As FilterOperand In operands Where (s.ComparisonOperatorValue() = ComparisonOperator.DoesNotContain OrElse s.ComparisonOperatorValue() = ComparisonOperator.DoesNotEndWith OrElse s.ComparisonOperatorValue() = ComparisonOperator.DoesNotStartWith)).ToArray()
 
         For Each operand As FilterOperand In operandsToRemove
             operands.Remove(operand)
