@@ -125,7 +125,7 @@ Public MustInherit Class SBLogWriterBase
         If CounterCollection.ContainsKey(vItemKey) Then
             Return CType(CounterCollection.Item(vItemKey), MyType)
         Else
-            Return CType(CType(Nothing, MyType), MyType)
+            Return CType(Nothing, MyType)
         End If
 
     End Function

@@ -190,7 +190,7 @@ Public Class SBConvert
                     vMSstream.Read(vBuffer, 0, 4)
                     vMSstream.Position = 0
 
-                    Dim vLengthRaw As Integer = CInt(BitConverter.ToInt32(vBuffer, 0))
+                    Dim vLengthRaw As Integer = BitConverter.ToInt32(vBuffer, 0)
 
                     Dim vBufferRaw(vLengthRaw + 100) As Byte
 
@@ -244,7 +244,7 @@ Public Class SBConvert
             vMSstream.Read(vBuffer, 0, 4)
             vMSstream.Position = 0
 
-            Dim vLengthRaw As Integer = CInt(BitConverter.ToInt32(vBuffer, 0))
+            Dim vLengthRaw As Integer = BitConverter.ToInt32(vBuffer, 0)
 
             Dim vBufferRaw(vLengthRaw + 100) As Byte
 
