@@ -206,8 +206,6 @@ Public Class SBNumericEditorEquals(Of T)
     End Function
 
     Protected Overrides Function GetIcon() As System.Windows.DataTemplate
-        Dim template As XElement
-
         Dim xaml = <DataTemplate xmlns="http://schemas.microsoft.com/client/2007" xmlns:x="http://schemas.microsoft.com/winfx/2006/xaml">
                        <StackPanel>
                            <StackPanel.Resources>
@@ -226,11 +224,8 @@ Public Class SBNumericEditorEquals(Of T)
                        </StackPanel>
                    </DataTemplate>
 
-
-        template = CType(xaml, XElement)
-
         ' The XAML is converted to text and parsed again, so every call creates a new template.
-        Return CType(System.Windows.Markup.XamlReader.Parse(template.ToString), DataTemplate)
+        Return CType(System.Windows.Markup.XamlReader.Parse(xaml.ToString), DataTemplate)
 
     End Function
 #End Region
