@@ -2587,7 +2587,7 @@ Public Class SBFormat
 
         Dim returnStr As String = str
 
-        Dim rows As String
+        Dim timeStampText As String
         Dim timeStamp As DateTime
         ' Local time, read once, so every tag in the string gets the same stamp. Two calls within
         ' the same millisecond give the same text.
@@ -2595,11 +2595,11 @@ Public Class SBFormat
         ' The stamp is year, then month, day, hour, minute and second padded to two digits each,
         ' then the milliseconds unpadded. It is 15 to 17 digits long depending on the milliseconds
         ' (5, 50 or 500), so stamps do not always sort as text.
-        rows = CType(timeStamp.Year, String) + timeStamp.Month.ToString().PadLeft(2, "0"c) + timeStamp.Day.ToString().PadLeft(2, "0"c) + timeStamp.Hour.ToString().PadLeft(2, "0"c) + timeStamp.Minute.ToString().PadLeft(2, "0"c) + timeStamp.Second.ToString().PadLeft(2, "0"c) + timeStamp.Millisecond.ToString()
+        timeStampText = CType(timeStamp.Year, String) + timeStamp.Month.ToString().PadLeft(2, "0"c) + timeStamp.Day.ToString().PadLeft(2, "0"c) + timeStamp.Hour.ToString().PadLeft(2, "0"c) + timeStamp.Minute.ToString().PadLeft(2, "0"c) + timeStamp.Second.ToString().PadLeft(2, "0"c) + timeStamp.Millisecond.ToString()
 
         ' Replace is case-sensitive, so only the exact "{timestamp}" form is replaced, and every
         ' occurrence is.
-        returnStr = returnStr.Replace(TAG_TIMESTAMP, rows)
+        returnStr = returnStr.Replace(TAG_TIMESTAMP, timeStampText)
 
         Return returnStr
 
