@@ -125,7 +125,7 @@ Public Class SBGraphics
 
         Dim mi1 As Image = Nothing
         Dim mi2 As Image = Nothing
-        Dim iug As Image = Nothing
+        Dim miDest As Image = Nothing
         miSG = Nothing
         Try
 
@@ -138,15 +138,15 @@ Public Class SBGraphics
                     ' Graphics.FromImage cannot draw on these formats, so a new 16bpp RGB555
                     ' bitmap of the same size is used as the surface.
                     Case Imaging.PixelFormat.Format1bppIndexed, Imaging.PixelFormat.Format4bppIndexed, Imaging.PixelFormat.Format8bppIndexed, Imaging.PixelFormat.Undefined, Imaging.PixelFormat.Undefined, Imaging.PixelFormat.Format16bppGrayScale, Imaging.PixelFormat.Format16bppArgb1555
-                        iug = New Bitmap(mi1.Width, mi1.Height, System.Drawing.Imaging.PixelFormat.Format16bppRgb555)
+                        miDest = New Bitmap(mi1.Width, mi1.Height, System.Drawing.Imaging.PixelFormat.Format16bppRgb555)
                     Case Else
                         ' A second copy of image 1 becomes the drawing surface, which leaves mi1
                         ' untouched for drawing and for RawFormat.
-                        iug = System.Drawing.Image.FromFile(vSourceImage1)
+                        miDest = System.Drawing.Image.FromFile(vSourceImage1)
                 End Select
-                miSG = System.Drawing.Graphics.FromImage(iug)
-                mnWidth = iug.Width
-                mnHeight = iug.Height
+                miSG = System.Drawing.Graphics.FromImage(miDest)
+                mnWidth = miDest.Width
+                mnHeight = miDest.Height
                 ' On the new-bitmap path, this draw is what carries image 1's pixels onto the
                 ' surface.
                 miSG.DrawImage(mi1, 0, 0, mnWidth, mnHeight)
@@ -154,8 +154,8 @@ Public Class SBGraphics
                 miSG.Save()
                 ' vDestImage must differ from both source paths, because GDI+ still holds both
                 ' files open through FromFile at this point.
-                iug.Save(vDestImage, mi1.RawFormat)
-                iug.Dispose()
+                miDest.Save(vDestImage, mi1.RawFormat)
+                miDest.Dispose()
                 mi1.Dispose()
                 mi2.Dispose()
 
@@ -168,12 +168,12 @@ Public Class SBGraphics
             End Try
         Finally
             If miSG IsNot Nothing Then miSG.Dispose()
-            If iug IsNot Nothing Then iug.Dispose()
+            If miDest IsNot Nothing Then miDest.Dispose()
             If mi1 IsNot Nothing Then mi1.Dispose()
             If mi2 IsNot Nothing Then mi2.Dispose()
         End Try
 
-        iug = Nothing
+        miDest = Nothing
         mi1 = Nothing
         mi2 = Nothing
 
