@@ -117,7 +117,7 @@ Public Class SBSettingsXMLIO
     ''' </summary>
     Private Function SettingsRecoFill(ByRef voDataset As DataSet) As Boolean
         Dim blFileExists As Boolean
-        Dim Ety As SBFile = New SBFile
+        Dim loSBFile As SBFile = New SBFile
 
         If SBFile.FileExists(prFileName) Then
             voDataset.ReadXml(prFileName)
@@ -132,7 +132,7 @@ Public Class SBSettingsXMLIO
                 blFileExists = False
             End Try
         Else
-            SBErr.SetError(Ety.SBErr)
+            SBErr.SetError(loSBFile.SBErr)
             blFileExists = False
         End If
 
