@@ -43,12 +43,12 @@ Public Class SBDate
     ''' <returns>Integer, Iso8601 Week</returns>
     ''' <remarks></remarks>
     Public Shared Function GetIso8601WeekOfYear(ByVal vDate As DateTime, ByRef vYear As Integer) As SBFunctionResult(Of Integer)
-        Dim lo As Calendar = CultureInfo.InvariantCulture.Calendar
+        Dim loCalendar As Calendar = CultureInfo.InvariantCulture.Calendar
         Dim loResult As New SBFunctionResult(Of Integer)
         Dim loDay As DayOfWeek
 
         ' Get weekday
-        loDay = lo.GetDayOfWeek(vDate)
+        loDay = loCalendar.GetDayOfWeek(vDate)
 
         Try
             ' Move date three days forward if weekday is Monday, Tuesday or Wednesday
@@ -58,7 +58,7 @@ Public Class SBDate
 
             ' Return Year and Week of year
             vYear = vDate.Year
-            loResult.ReturnValue = lo.GetWeekOfYear(vDate, CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
+            loResult.ReturnValue = loCalendar.GetWeekOfYear(vDate, CalendarWeekRule.FirstFourDayWeek, DayOfWeek.Monday)
 
             ' If Week 52 or 53 is the first week of the year then it belongs to the year before
             If loResult.ReturnValue >= 52 And vDate.Month < 12 = True Then
