@@ -18,12 +18,9 @@ Public Class SBUtils
    End Function
 
    Public Shared Function IsNumeric(ByVal vValue As Object) As Boolean
-      Dim vResult As Boolean
-
       Dim n As Double
       ' Parses with the current culture, so its decimal separator applies; Nothing returns False.
-      vResult = Double.TryParse(vValue, n)
-      Return vResult
+      Return Double.TryParse(vValue, n)
 
    End Function
 

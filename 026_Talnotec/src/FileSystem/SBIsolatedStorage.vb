@@ -123,15 +123,13 @@ Public Class SBIsolatedStorage
    End Function
 
    Public Overridable Function IncreaseIsolatedStorageQuota(ByVal vAddedBytes As Long) As Boolean
-      Dim vResult As Boolean = False
       Dim vNewDSQuota As Long = Nothing
 
       ' New quota is the current quota plus needed bytes plus QuotaIncrementPlus; e.g. a 1 MB
       ' quota, 200 KB of data and no extra asks for 1,253,376 bytes. Silverlight asks the user,
       ' and the increase succeeds only from a user-initiated event.
       vNewDSQuota = Me.ISFile.Quota + vAddedBytes + Me.QuotaIncrementPlus
-      vResult = Me.ISFile.IncreaseQuotaTo(vNewDSQuota)
-      Return vResult
+      Return Me.ISFile.IncreaseQuotaTo(vNewDSQuota)
    End Function
 
    Public Overridable Function DeleteFile() As SBFunctionErrorResult Implements ISBSilverlightFileSystem.DeleteFile

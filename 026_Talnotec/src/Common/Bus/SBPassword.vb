@@ -96,22 +96,17 @@ Public Class SBPassword
    Private Shared Function InsertTextToRandomPoint(ByVal vText As String, ByVal vTextToAdd As String, Optional ByVal vStartingPoint As Integer = 0) As String
       'Lisää merkkejä tekstiin satunnaiseen kohtaan ja palauttaa tuloksen
       Dim vNumber As Integer
-      Dim vNewText As String
       ' Position runs from vStartingPoint to Length - 1. With two or more characters, the addition
       ' never lands at the very end, and with start 1 never first.
       vNumber = ReturnRandomNumber(vStartingPoint, vText.Length - 1)
-      vNewText = vText.Insert(vNumber, vTextToAdd)
-      Return vNewText
+      Return vText.Insert(vNumber, vTextToAdd)
    End Function
 
    Private Shared Function ReturnRandomNumber(ByVal vLowest As Integer, ByVal vHighest As Integer) As Integer
       'Palauttaa satunnaisen kokonaisluvun
-      Dim oRandom As Integer
-
       ' Maps [0, 1) onto whole numbers vLowest..vHighest inclusive; e.g. 2 to 9: Int(8 * 0 + 2) =
       ' 2, Int(8 * 0.99 + 2) = 9.
-      oRandom = CInt(Int((vHighest - vLowest + 1) * NextRandomDouble() + vLowest))
-      Return oRandom
+      Return CInt(Int((vHighest - vLowest + 1) * NextRandomDouble() + vLowest))
    End Function
 
    Private Shared Function NextRandomDouble() As Double

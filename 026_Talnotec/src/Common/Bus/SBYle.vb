@@ -97,14 +97,10 @@ Public NotInheritable Class SBYle
    ''' <param name="vMaxValue"></param>
    ''' <returns>Integer and value is between minValue and maxValue (including the values itself)</returns>
    Public Shared Function RandomInteger(ByVal vMinValue As Integer, ByVal vMaxValue As Integer) As Integer
-      Dim oTempInt As Integer
-
       Randomize()
       ' Result range is vMinValue..vMaxValue inclusive; e.g. 1 to 6 gives Int(6 * Rnd() + 1), so 1
       ' through 6.
-      oTempInt = CInt(Int((vMaxValue + 1 - vMinValue) * Rnd() + vMinValue))
-
-      Return oTempInt
+      Return CInt(Int((vMaxValue + 1 - vMinValue) * Rnd() + vMinValue))
    End Function
 
    ''' <summary>
