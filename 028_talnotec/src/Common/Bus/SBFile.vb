@@ -383,8 +383,7 @@ Public Class SBFile
 
     Public Shared Function GetFilesFromDirectory(vFileDirectory As String, filePattern As String) As FileInfo()
         Dim vInfo As New DirectoryInfo(vFileDirectory)
-        Dim vFiles As FileInfo() = vInfo.GetFiles(filePattern)
-        Return vFiles
+        Return vInfo.GetFiles(filePattern)
     End Function
 
     ''' <summary>

@@ -2073,11 +2073,9 @@ Public Class SBFormat
                 ' Unlike RecoToBus_Guid, bad input gives Nothing here, not Guid.Empty.
                 If TypeOf (vValue) Is Byte() Then
                     'Binääridata muodostetaan Guidiksi tavuista.
-                    Dim value As Guid = New Guid(DirectCast(vValue, Byte()))
-                    Return value
+                    Return New Guid(DirectCast(vValue, Byte()))
                 Else
-                    Dim value As Guid = New Guid(vValue.ToString)
-                    Return value
+                    Return New Guid(vValue.ToString)
                 End If
             Catch ex As Exception
                 Return Nothing
@@ -2299,8 +2297,7 @@ Public Class SBFormat
     Public Overloads Shared Function RecoToSQL_Guid(ByVal vValue As Object) As String
         ' The nullable reader turns DBNull and invalid Guids into Nothing, so both are written as
         ' Null.
-        Dim vTemp As Guid? = RecoToBus_NullableGuid(vValue)
-        Return BusToSQL_Guid(vTemp)
+        Return BusToSQL_Guid(RecoToBus_NullableGuid(vValue))
     End Function
 
     '''<summary>Konvertoidaan tietokannasta listattu arvo SQL-muodoksi.</summary>

@@ -218,8 +218,7 @@ Namespace Common.Bus
       ' Rnd is in [0, 1), so the result covers vMinValue to vMaxValue inclusive: 1 and 6 give 6 *
       ' Rnd + 1, truncated to 1..6. vMaxValue must be below Integer.MaxValue, since vMaxValue + 1
       ' is Integer arithmetic.
-      Dim lnRetValue As Integer = Int((vMaxValue + 1 - vMinValue) * Rnd() + vMinValue)
-      Return lnRetValue
+      Return Int((vMaxValue + 1 - vMinValue) * Rnd() + vMinValue)
     End Function
 
     '--------------------------------------
@@ -592,8 +591,7 @@ Namespace Common.Bus
     ''' An unknown name gives index -1, so Remove returns False.
     ''' </summary>
     Public Function Remove(ByVal pName As String) As Boolean
-      Dim lnIndex As Integer = FindIndexByName(pName)
-      Return Remove(lnIndex)
+      Return Remove(FindIndexByName(pName))
     End Function
 
   End Class
