@@ -62,20 +62,17 @@ Namespace Common.Bus
 
         Public Shared Function UiToSQL_Guid(ByVal vValue As String) As String
             ' Blank text gives Null, while invalid non-blank text gives the quoted empty GUID.
-            Dim lvGuid As Guid? = UiToBus_NullableGuid(vValue)
-            Return BusToSQL_Guid(lvGuid)
+            Return BusToSQL_Guid(UiToBus_NullableGuid(vValue))
         End Function
 
         Public Shared Function UiToSQL_S(ByVal vValue As String) As String
-            Dim lvS As String = UiToBus_S(vValue)
-            Return BusToSQL_S(lvS)
+            Return BusToSQL_S(UiToBus_S(vValue))
         End Function
 
         Public Shared Function UiToSQL_Date(ByVal vValue As String, ByVal vReturnTime As Boolean, ByVal vDatabasetype As enuFormatDatabasetype) As String
             ' UiToBus_NullableDate gives Nothing for blank text, which BusToSQL_Date writes as
             ' Null. Unparseable non-blank text still gives Date's default value as a date literal.
-            Dim lvDate As Date? = UiToBus_NullableDate(vValue)
-            Return BusToSQL_Date(lvDate, vReturnTime, vDatabasetype)
+            Return BusToSQL_Date(UiToBus_NullableDate(vValue), vReturnTime, vDatabasetype)
         End Function
 
         '****************************************************************************************
@@ -463,32 +460,17 @@ Namespace Common.Bus
         '                      RecoToUi
         '
         Public Shared Function RecoToUi_Guid(ByVal vValue As Object) As String
-            Dim lvReturnValue As String
-
-            Dim lvGuid As Guid? = RecoToBus_NullableGuid(vValue)
-            lvReturnValue = BusToUi_Guid(lvGuid)
-
-            Return lvReturnValue
+            Return BusToUi_Guid(RecoToBus_NullableGuid(vValue))
         End Function
 
         Public Shared Function RecoToUi_S(ByVal vValue As Object) As String
-            Dim lvReturnValue As String
-
-            Dim lvS As String = RecoToBus_S(vValue)
-            lvReturnValue = BusToUi_S(lvS)
-
-            Return lvReturnValue
+            Return BusToUi_S(RecoToBus_S(vValue))
         End Function
 
         Public Shared Function RecoToUi_Date(ByVal vValue As Object) As String
-            Dim lvReturnValue As String
-
             ' An empty or DBNull field gives Nothing and shows "", while an invalid non-empty
             ' field still shows the default date text.
-            Dim lvDate As Date? = RecoToBus_NullableDate(vValue)
-            lvReturnValue = BusToUi_Date(lvDate)
-
-            Return lvReturnValue
+            Return BusToUi_Date(RecoToBus_NullableDate(vValue))
         End Function
 
         '****************************************************************************************
@@ -885,26 +867,16 @@ Namespace Common.Bus
         '                      RecoToSQL
         '
         Public Shared Function RecoToSQL_S(ByVal vValue As Object) As String
-            Dim lvReturnValue As String
             ' True keeps Nothing as Nothing, so BusToSQL_S receives it instead of an empty string.
-            Dim lvS As String = RecoToBus_S(vValue, True)
-            lvReturnValue = BusToSQL_S(lvS)
-            Return lvReturnValue
+            Return BusToSQL_S(RecoToBus_S(vValue, True))
         End Function
 
         Public Shared Function RecoToSQL_Guid(ByVal vValue As Object) As String
-            Dim lvReturnValue As String
-            Dim lvGuid As Guid? = RecoToBus_NullableGuid(vValue)
-            lvReturnValue = BusToSQL_Guid(lvGuid)
-            Return lvReturnValue
+            Return BusToSQL_Guid(RecoToBus_NullableGuid(vValue))
         End Function
 
         Public Shared Function RecoToSQL_Date(ByVal vValue As Object, ByVal vReturnTime As Boolean, ByVal vDatabasetype As enuFormatDatabasetype) As String
-            Dim lvReturnValue As String
-            Dim lvDate As Date?
-            lvDate = RecoToBus_NullableDate(vValue)
-            lvReturnValue = BusToSQL_Date(lvDate, vReturnTime, vDatabasetype)
-            Return lvReturnValue
+            Return BusToSQL_Date(RecoToBus_NullableDate(vValue), vReturnTime, vDatabasetype)
         End Function
 
         Public Shared Function YLEPalautaWindowsErotin() As String
