@@ -318,10 +318,9 @@ Public Class SBFormat
     ''' <returns>SQL-muodollinen Guid.</returns>
     ''' <remarks></remarks>
     Public Overloads Shared Function UiToSQL_Guid(ByVal vValue As String) As String
-        Dim lvBusValue As Guid? = UiToBus_NullableGuid(vValue)
         ' Blank text gives the keyword Null. Text that is not a valid Guid is written as quoted
         ' Guid.Empty.
-        Return BusToSQL_Guid(lvBusValue)
+        Return BusToSQL_Guid(UiToBus_NullableGuid(vValue))
     End Function
 
     ''' <summary>Konvertoi hallitusti Long tyyppiset data datasta. Tietokantaan ja openXml:aään mennessä vielä sql-muoto. Jos tyhjä niin nollaksi.</summary>
@@ -330,9 +329,7 @@ Public Class SBFormat
     ''' <remarks></remarks>
     Public Overloads Shared Function UiToSQL_Long(ByVal vValue As String) As String
         ' Blank text gives "0", not Null, because UiToBus_Long is not nullable.
-        Dim vReturnValue As Long = UiToBus_Long(vValue)
-
-        Return BusToSQL_Long(vReturnValue)
+        Return BusToSQL_Long(UiToBus_Long(vValue))
     End Function
 
     ''' <summary>Konvertoi hallitusti Integer tyyppiset data datasta. Tietokantaan ja openXml:aään mennessä vielä sql-muoto. Jos tyhjä niin nollaksi.</summary>
@@ -341,9 +338,7 @@ Public Class SBFormat
     ''' <remarks></remarks>
     Public Overloads Shared Function UiToSQL_Int(ByVal vValue As String) As String
         ' Blank text gives "0", not Null.
-        Dim vReturnValue As Integer = UiToBus_Int(vValue)
-
-        Return BusToSQL_Int(vReturnValue)
+        Return BusToSQL_Int(UiToBus_Int(vValue))
     End Function
 
     ''' <summary>Konvertoi hallitusti Double tyyppiset data datasta. Tietokantaan ja openXml:aään mennessä vielä sql-muoto. Jos tyhjä niin nollaksi.</summary>
@@ -352,9 +347,7 @@ Public Class SBFormat
     ''' <remarks></remarks>
     Public Overloads Shared Function UiToSQL_Dbl(ByVal vValue As String) As String
         ' Blank text gives "0", not Null. The literal always uses '.' as the decimal point.
-        Dim vReturnValue As Double = UiToBus_Dbl(vValue)
-
-        Return BusToSQL_Dbl(vReturnValue)
+        Return BusToSQL_Dbl(UiToBus_Dbl(vValue))
     End Function
 
     '''<summary>Konvertoidaan UI arvo SQL-muodoksi. Datatablen kautta tulevalle datalle. </summary>
@@ -393,9 +386,7 @@ Public Class SBFormat
     Public Overloads Shared Function UiToSQL_S_DB(ByVal vValue As String, vTreatAsUnicodeString As Boolean) As String
         ' UiToBus_S is called without the blank-as-Nothing flag, so whitespace-only text is quoted
         ' as it is instead of becoming Null.
-        Dim vReturnValue As String = UiToBus_S(vValue)
-
-        Return BusToSQL_S_DB(vReturnValue, Nothing, vTreatAsUnicodeString)
+        Return BusToSQL_S_DB(UiToBus_S(vValue), Nothing, vTreatAsUnicodeString)
     End Function
 
     '''<summary>Konvertoidaan UI arvo SQL-muodoksi.</summary>
@@ -404,9 +395,7 @@ Public Class SBFormat
     ''' <remarks></remarks>
     Public Overloads Shared Function UiToSQL_TF(ByVal vValue As String) As String
         ' UiToBus_TF is not nullable, so the result is always "-1" or "0", never Null.
-        Dim vReturnValue As Boolean = UiToBus_TF(vValue)
-
-        Return BusToSQL_TF(vReturnValue)
+        Return BusToSQL_TF(UiToBus_TF(vValue))
     End Function
 
     ''' <summary>Konvertoidaan UI arvo SQL-muodoksi.</summary>
@@ -419,9 +408,7 @@ Public Class SBFormat
                                   ByVal vDatabasetype As enuFormatDatabasetype) As String
         ' Blank text gives Nothing and so Null; unreadable non-blank text reaches BusToSQL_Date
         ' as Date.MinValue.
-        Dim vReturnValue As DateTime? = UiToBus_NullableDate(vValue)
-
-        Return BusToSQL_Date(vReturnValue, vReturnTime, vDatabasetype)
+        Return BusToSQL_Date(UiToBus_NullableDate(vValue), vReturnTime, vDatabasetype)
     End Function
 
     ''' <summary>Konvertoidaan Bus Long arvoksi käyttöliittymää varten. 
