@@ -5,7 +5,7 @@ Namespace Common.Bus
         ''' Stays VariantType.Empty unless the three-argument constructor sets it; it is never
         ''' derived from Value.
         ''' </summary>
-        Public VarType_Renamed As VariantType
+        Public VarType As VariantType
         Public Value As Object
 
         Public Sub New()
@@ -23,7 +23,7 @@ Namespace Common.Bus
         Public Sub New(ByVal vName As String, ByVal vValue As Object, ByVal vVarType As VariantType)
             Name = vName
             Me.Value = vValue
-            VarType_Renamed = vVarType
+            VarType = vVarType
         End Sub
     End Class
 End Namespace
