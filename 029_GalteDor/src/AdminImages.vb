@@ -181,7 +181,7 @@ Public Class ctfProductionLibrary
            Dim EditParams As New Admin.clsUIParameters.clsUIEditProductionLibrary
 
            EditParams.EditState = Admin.SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationUpdate
-           EditParams.EditNumericID = CInt(vID)
+           EditParams.EditNumericID = vID
            EditParams.ProductionLibraryType = priParams.ProductionLibraryType
            proApp.UIS.puCTFParameters.ParametriSivuAseta(69, EditParams, 0)
 

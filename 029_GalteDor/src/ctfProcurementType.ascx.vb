@@ -123,7 +123,7 @@ Public Class ctfProcurementType
     Private Sub dgProcurementType_ItemCreated(sender As Object, e As DataGridItemEventArgs) Handles dgProcurementType.ItemCreated
 
         ' ItemIndex is -1 for header and footer rows, which have no delete button.
-        If (CBool(e.Item.ItemIndex > -1)) Then
+        If (e.Item.ItemIndex > -1) Then
             ' Tarkastetaan datat
             If Not (IsNothing(e.Item.DataItem)) Then
                 Dim zImageButtonDelete As ImageButton = DirectCast(e.Item.FindControl("imgDelete"), Global.System.Web.UI.WebControls.ImageButton)
@@ -139,7 +139,7 @@ Public Class ctfProcurementType
         End If
     End Sub
     Private Sub dgProcurementType_ItemCommand(ByVal source As Object, ByVal e As DataGridCommandEventArgs) Handles dgProcurementType.ItemCommand
-        Dim zDataSetIndex As Integer = CType(e, DataGridCommandEventArgs).Item.ItemIndex
+        Dim zDataSetIndex As Integer = e.Item.ItemIndex
         ' Commands from non-data rows have ItemIndex -1 and are ignored.
         If (zDataSetIndex <> -1) Then
             ' DataKeys is indexed by the same item index as the grid row.

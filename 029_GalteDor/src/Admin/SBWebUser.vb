@@ -1612,7 +1612,7 @@ Inherits SBWebErr
       vmyQuery = "EXEC sp_droprolemember @rolename = " & YLEFormatSQLS(vRole, True) & ", @membername =" & YLEFormatSQLS(vLogin, True)
       ' Results below -1 count as failure, and so does a -1 result when error text was recorded.
       Db.SBErr.AsetaVirhe(0, Nothing)
-      Dim vmyTulos As Long = CLng(Db.SQLExecute(vmyQuery))
+      Dim vmyTulos As Long = Db.SQLExecute(vmyQuery)
       If vmyTulos < -1 OrElse (vmyTulos = -1 AndAlso Not IsNothing(Db.SBErr.Virheteksti)) Then
          vmyOK = False
          Me.AsetaVirhe(Db.SBErr.VirheNro, Db.SBErr.Virheteksti)

@@ -293,8 +293,8 @@ Public Class ctfEditBuildingType
             If priParametrisivu.Edit_EditointiTila = pnuDataBaseOperation.pniDataBaseOperationUpdate Then
                 ' Changing the code or the description changes the ID, so projects that point to
                 ' the old ID are relinked. The result of the relink becomes the save result.
-                If CStr(p_Tunnus) <> CStr(priParametrisivu.Edit_Editoitavan_ID) Then
-                    Tallenna = objBOther.UpdateYleRakennustyyppiToProjects(CStr(p_Tunnus), CStr(priParametrisivu.Edit_Editoitavan_ID))
+                If p_Tunnus <> CStr(priParametrisivu.Edit_Editoitavan_ID) Then
+                    Tallenna = objBOther.UpdateYleRakennustyyppiToProjects(p_Tunnus, CStr(priParametrisivu.Edit_Editoitavan_ID))
                 End If
             End If
         Else

@@ -173,7 +173,7 @@ Public Class ctfEditLibraryType
             ' Duplicates are checked only on insert, because in edit mode the ID box is disabled
             ' and cannot change.
             If Me.priParametrisivu.Edit_EditointiTila = SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationInsert Then
-                If prLibraryType.DoesLibraryTypeExist(CStr(txtLibraryType.Text)) Then
+                If prLibraryType.DoesLibraryTypeExist(txtLibraryType.Text) Then
                     TarkistaTiedot = False
                     proApp.UIS.puMainForm.VirheKirjoita(-999997, SBWebLanguage.FormatLanguageString(Resources.Resource.VIE00036, "Library type already exists.", "", "", ""))
                 End If

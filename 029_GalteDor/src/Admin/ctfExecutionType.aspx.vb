@@ -162,7 +162,7 @@ Public Class ctfExecutionType
         Dim mstrDataGridKeyID As String
         Dim mstrSender As String
 
-        mstrDataGridKeyID = SBWebYle.YLEFormatS(dgExecutionType.DataKeys(CInt(e.Item.ItemIndex)))
+        mstrDataGridKeyID = SBWebYle.YLEFormatS(dgExecutionType.DataKeys(e.Item.ItemIndex))
         mstrSender = e.CommandName
 
         Select Case mstrSender

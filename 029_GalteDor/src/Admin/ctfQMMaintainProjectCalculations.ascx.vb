@@ -206,7 +206,7 @@ Partial Class ctfQMMaintainProjectCalculations
             ' In edit mode the edited calculation's ID is passed along with the code. When adding,
             ' Nothing is passed because no ID exists yet.
             If priParametrisivu.EditointiTila = clsBtyypit.pnuEditointiTila.pniEditointiTilaMuutos Then
-                lnuCalculation_ID = CInt(priParametrisivu.Sub_ID)
+                lnuCalculation_ID = priParametrisivu.Sub_ID
             Else
                 lnuCalculation_ID = Nothing
             End If
