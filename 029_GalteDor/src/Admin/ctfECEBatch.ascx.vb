@@ -22,7 +22,7 @@ Partial Public Class ctfECEBatch
         'Parametrisivun hakeminen yms.
         If IsNothing(Me.ViewState("VMY_VS_PARAM_ASETETTU")) Then
             'Parametrisivu tyhjä --> asetetaan automaattisesti
-            priParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(47, 0)
+            priParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniECEBatch, 0)
 
             ' With no stored parameter page, a fresh object is used so later property reads do not
             ' hit Nothing.
@@ -198,7 +198,7 @@ Partial Public Class ctfECEBatch
         myResultParam.YleNimikkeisto_ID = priParametrisivu.YleNimikkeisto_ID
         myResultParam.Edit_Editoitavan_ID = vID
         ' Parameter page 48 must be stored before PageLataa so the loaded page can read it.
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(48, myResultParam, 0)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuKontrolliLomakeTyyppi.eniSelectECEBatch, myResultParam, 0)
 
         proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniSelectECEBatch)
 
@@ -237,7 +237,7 @@ Partial Public Class ctfECEBatch
         ' Passes -1 instead of a group ID, unlike EditBatchRules, which passes the ID of the
         ' clicked row.
         myResultParam.Edit_Editoitavan_ID = -1
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(48, myResultParam, 0)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuKontrolliLomakeTyyppi.eniSelectECEBatch, myResultParam, 0)
 
         proApp.UIS.puLoadPage.PageLataa(Me, clsBtyypit.enuKontrolliLomakeTyyppi.eniSelectECEBatch)
 

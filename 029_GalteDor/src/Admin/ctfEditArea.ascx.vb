@@ -16,7 +16,7 @@ Partial Public Class ctfEditArea
         ' Parameters are fetched once per page instance and kept in ViewState, so postbacks keep
         ' the same edit mode and record ID; the constructor default is replaced either way.
         If IsNothing(ViewState("VMY_VS_PARAM_ASETETTU")) Then
-            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(38, 0), clsUIParameters.clsUIParamEditPage)
+            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniEditArea, 0), clsUIParameters.clsUIParamEditPage)
             ' With no stored parameters, the empty default is used.
             If IsNothing(priParametrisivu) Then
                 priParametrisivu = New clsUIParameters.clsUIParamEditPage

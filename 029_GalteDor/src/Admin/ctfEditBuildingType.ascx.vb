@@ -11,7 +11,7 @@ Public Class ctfEditBuildingType
         ' The flag marks that the page parameters were already fetched. Only the first load reads
         ' them; every postback restores them from ViewState instead.
         If IsNothing(Me.ViewState("VMY_VS_PARAM_ASETETTU")) Then
-            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(28, 0), clsUIParameters.clsUIEditBuildingType)
+            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniEditBuildingType, 0), clsUIParameters.clsUIEditBuildingType)
             If IsNothing(priParametrisivu) Then
                 priParametrisivu = New clsUIParameters.clsUIEditBuildingType
             End If

@@ -15,7 +15,7 @@ Public Class ctfEditCostType
         ' ViewState marks them as stored, and every postback reloads them from ViewState instead.
         If IsNothing(Me.ViewState.Item("VMY_VS_PARAM_ASETETTU")) Then
             'Page REQUEST : Tiedot haetaan page requestistä ja talletetaan viewstateen
-            priParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(17, 0)
+            priParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniEditCostType, 0)
             ' With no stored parameters, an empty default object is used so the members read below
             ' still work.
             If IsNothing(priParametrisivu) Then

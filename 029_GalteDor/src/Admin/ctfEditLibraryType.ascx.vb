@@ -19,7 +19,7 @@ Public Class ctfEditLibraryType
         If IsNothing(ViewState.Item("VMY_VS_PARAM_ASETETTU")) Then
             ' Runs only the first time this control loads. The parameters are then copied into
             ' ViewState so that postbacks restore them from there instead of fetching them again.
-            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(14, 0), clsUIParameters.clsUIEditLibraryType) 'Editoitava ja editointitila
+            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniEditLibraryType, 0), clsUIParameters.clsUIEditLibraryType) 'Editoitava ja editointitila
             If IsNothing(priParametrisivu) Then
                 priParametrisivu = New clsUIParameters.clsUIEditLibraryType 'Täytöt default bean-oliolla
             End If

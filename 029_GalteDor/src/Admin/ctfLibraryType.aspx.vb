@@ -35,7 +35,7 @@ Public Class ctfLibraryType
         If Not (IsNothing(ViewState("VMY_VS_PARAM_ASETETTU"))) Then
             priParametrisivu.LueViewStatesta(ViewState)
         Else
-            priParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(13, 0)
+            priParametrisivu = proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniLibraryType, 0)
             ' If the store has nothing saved for this page, the page starts with default
             ' parameters.
             If IsNothing(priParametrisivu) Then

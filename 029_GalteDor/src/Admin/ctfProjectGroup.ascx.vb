@@ -44,7 +44,7 @@ Namespace Admin
             ' --- Lataa sivun tila
             If IsNothing(ViewState("VMY_VS_PARAM_ASETETTU")) Then
                 ' --- Ensimmäinen kerta, hae parametrisivu
-                priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(12, 0), clsUIParameters.clsUIProjectGroup)
+                priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniProjectGroup, 0), clsUIParameters.clsUIProjectGroup)
                 ' --- Jos toisen ctf lomakkeen parametrit olivat edellä, palauttaa Nothing
                 If IsNothing(priParametrisivu) Then priParametrisivu = New clsUIParameters.clsUIProjectGroup
                 ' --- Aseta uusi tila 

@@ -41,7 +41,7 @@ Namespace Admin
             ' --- Lataa sivun tila
             If IsNothing(ViewState("VMY_VS_PARAM_ASETETTU")) Then
                 ' --- Ensimmäinen kerta, hae parametrisivu
-                priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(6, 0), clsUIParameters.clsUIProjectType)
+                priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniProjectType, 0), clsUIParameters.clsUIProjectType)
                 ' --- Jos toisen ctf lomakkeen parametrit olivat edellä, palauttaa Nothing
                 If IsNothing(priParametrisivu) Then priParametrisivu = New clsUIParameters.clsUIProjectType
                 ' --- Aseta uusi tila 

@@ -17,7 +17,7 @@ Public Class ctfSelectECEBatch
     ' into ViewState. Later postbacks read them back from ViewState, so the flag must be set after
     ' AsetaViewStateen.
     If (IsNothing(ViewState("VMY_VS_PARAM_ASETETTU"))) Then
-      priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(48, 0), clsUIParameters.clsUISelectECEBatch)
+      priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniSelectECEBatch, 0), clsUIParameters.clsUISelectECEBatch)
       priParametrisivu.AsetaViewStateen(ViewState)
       ViewState("VMY_VS_PARAM_ASETETTU") = -1
     Else

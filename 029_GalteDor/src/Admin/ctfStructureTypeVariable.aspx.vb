@@ -24,7 +24,7 @@ Public Class ctfStructureTypeVariable
         ' The field is recreated on every request, so the first request loads the parameters and
         ' stores them in ViewState, and later postbacks read them back from there.
         If IsNothing(ViewState("VMY_VS_PARAM_ASETETTU")) Then
-            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(2, 0), clsUIParameters.clsUIParamUpdateOther)
+            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniUpdateOther, 0), clsUIParameters.clsUIParamUpdateOther)
             If IsNothing(priParametrisivu) Then
                 priParametrisivu = New clsUIParameters.clsUIParamUpdateOther
             End If

@@ -7,7 +7,7 @@ Public Class ctfUploadFile
 	Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 		'TOITUTUSTEN HAKU NÄKYMÄTILASTA
 		If IsNothing(Me.ViewState("VMY_VS_PARAM_ASETETTU")) Then
-			priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(33, 0), clsUIParameters.clsUIMaintenanceBackUp)
+			priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniSelectBackUpFile, 0), clsUIParameters.clsUIMaintenanceBackUp)
 			If IsNothing(priParametrisivu) Then
 				' With no stored parameters, defaults are used so later steps never see Nothing.
 				priParametrisivu = New clsUIParameters.clsUIMaintenanceBackUp

@@ -47,7 +47,7 @@ Partial Class ctfYleReportHeading
             '  Note  When you create custom controls and custom pages, you have to write your own save and load methods for control state. 
             '---------------------------------------------------------------
 
-            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(39, 0), clsUIParameters.clsUIYleReportHeading)
+            priParametrisivu = CType(proApp.UIS.puCTFParameters.ParametrisivuPalauta(clsBtyypit.enuKontrolliLomakeTyyppi.eniYleReportHeading, 0), clsUIParameters.clsUIYleReportHeading)
             ' If no saved parameters are returned, an empty parameter object is used, so
             ' YleNimikkeisto_ID starts empty.
             If IsNothing(priParametrisivu) Then
