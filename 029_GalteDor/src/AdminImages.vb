@@ -183,7 +183,7 @@ Public Class ctfProductionLibrary
            EditParams.EditState = Admin.SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationUpdate
            EditParams.EditNumericID = vID
            EditParams.ProductionLibraryType = priParams.ProductionLibraryType
-           proApp.UIS.puCTFParameters.ParametriSivuAseta(69, EditParams, 0)
+           proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionLibrary, EditParams, 0)
 
            proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionLibrary)
 
@@ -199,7 +199,7 @@ Public Class ctfProductionLibrary
            EditParams.ProductionLibraryType = priParams.ProductionLibraryType
 
 
-           proApp.UIS.puCTFParameters.ParametriSivuAseta(69, EditParams, 0)
+           proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionLibrary, EditParams, 0)
 
            proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditProductionLibrary)
 

@@ -125,7 +125,7 @@ Public Class ctfEditWorkingGroup
         Dim loWorkingGroupParams As New Admin.clsUIParameters.clsUIWorkingGroup()
         loWorkingGroupParams.SelectedProductionLibraryID = priParams.ProductionLibraryID
 
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(65, loWorkingGroupParams, 0)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniScheduleWorkingGroup, loWorkingGroupParams, 0)
 
         proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniScheduleWorkingGroup)
 

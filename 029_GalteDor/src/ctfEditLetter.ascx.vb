@@ -191,7 +191,7 @@ Virhe_Exit:
         vP.SelectedProductionLibraryID = priParams.ProductionLibraryID
 
 
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(62, vP, 0)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(enuKontrolliLomakeTyyppi.eniProductionLetter, vP, 0)
         proApp.UIS.puLoadPage.PageLataa(Me, enuKontrolliLomakeTyyppi.eniProductionLetter)
 
     End Sub

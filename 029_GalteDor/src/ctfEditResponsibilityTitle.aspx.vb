@@ -100,7 +100,7 @@ Public Class ctfEditResponsibilityTitle
             ' Passes the library ID back so the list reopens on the same library.
             .SelectedProcurementLibraryID = [priParams].ProductionLibraryID
         End With
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(68, parameters, 0)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniResponsibilityTitle, parameters, 0)
         proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniResponsibilityTitle)
     End Sub
 

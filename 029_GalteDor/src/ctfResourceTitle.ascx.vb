@@ -182,7 +182,7 @@ Partial Public Class ctfResourceTitle
         uiParam.EditGuidID = vID
         uiParam.ProductionLibraryID = vLibraryID
 
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(72, uiParam, 0)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleResource, uiParam, 0)
         proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleResource)
     End Sub
 
@@ -190,7 +190,7 @@ Partial Public Class ctfResourceTitle
         Dim uiParam As New clsUIEditScheduleResource
         uiParam.EditState = SBWebYleTyypit.pnuDataBaseOperation.pniDataBaseOperationInsert
         uiParam.ProductionLibraryID = vLibraryID
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(72, uiParam, 0)
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleResource, uiParam, 0)
 
         proApp.UIS.puLoadPage.PageLataa(Me, Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniEditScheduleResource)
     End Sub

@@ -90,7 +90,7 @@ Public Class ctfShiftHours
 
         lobjClass.State = Admin.clsUIParameters.clsUIStartPage.StartPageStateEnum.Production
 
-        proApp.UIS.puCTFParameters.ParametriSivuAseta(1, lobjClass, 0)     'Nollataan parametrisivun asetukset
+        proApp.UIS.puCTFParameters.ParametriSivuAseta(Admin.clsBtyypit.enuKontrolliLomakeTyyppi.eniStartPage, lobjClass, 0)     'Nollataan parametrisivun asetukset
 
         '---------------------------------------------------------------------------------------------------------------
         'Käydään lataamassa optiot
