@@ -727,7 +727,7 @@ Inherits SBWebErr
          If vmyOKToAddLogin Then
             ' Type 2 is pniSQLServer: a SQL Server login with a password and a default database.
             ' Any other type is granted as a Windows user or group.
-            If vLoginType = 2 Then
+            If vLoginType = pnuLoginType.pniSQLServer Then
                vmyQuery = "EXEC sp_addlogin " & YLEFormatSQLS(vLogin, True) & ", " & YLEFormatSQLS(vPassword, True) & ", " & YLEFormatSQLS(vDefaultDatabase, True)
             Else
                vmyQuery = "sp_grantlogin " & YLEFormatSQLS(vLogin, True)
@@ -1736,11 +1736,11 @@ Inherits SBWebErr
                            ' The Type codes 0, 1 and 2 are the same as pnuLoginType: Windows user,
                            ' Windows group, SQL Server login.
                            If YLEFormatTF(vmyReader1.Item("IsNTUser")) Then
-                              vmyIsNtGroup = 0
+                              vmyIsNtGroup = pnuLoginType.pniNTLogin
                            ElseIf YLEFormatTF(vmyReader1.Item("IsNTGroup")) Then
-                              vmyIsNtGroup = 1
+                              vmyIsNtGroup = pnuLoginType.pniNTGroup
                            Else
-                              vmyIsNtGroup = 2
+                              vmyIsNtGroup = pnuLoginType.pniSQLServer
                            End If
                            vmyItem.Fields("Login").value = vmyUserLogin
                            vmyItem.Fields("Name").value = vmyUserName
@@ -1751,7 +1751,7 @@ Inherits SBWebErr
                            vmyItem.Fields("IsUserInDB").value = -1
                            vmyCollection.Add(vmyItem)
                            vmyItem = Nothing
-                           If vShowNTGroupMembers AndAlso vmyIsNtGroup = 1 Then
+                           If vShowNTGroupMembers AndAlso vmyIsNtGroup = pnuLoginType.pniNTGroup Then
                               vmyNTGroup.Add(vmyUserLogin)
                            End If
                         End If
@@ -1808,11 +1808,11 @@ Inherits SBWebErr
                         vmyItem = New CISBItem
                         vmyItem.Initialize("Name", "Type")
                         If YLEFormatTF(vmyReader1.Item("IsNTUser")) Then
-                           vmyIsNtGroup = 0
+                           vmyIsNtGroup = pnuLoginType.pniNTLogin
                         ElseIf YLEFormatTF(vmyReader1.Item("IsNTGroup")) Then
-                           vmyIsNtGroup = 1
+                           vmyIsNtGroup = pnuLoginType.pniNTGroup
                         Else
-                           vmyIsNtGroup = 2
+                           vmyIsNtGroup = pnuLoginType.pniSQLServer
                         End If
                         vmyItem.Fields("Name").value = vmyUserName
                         vmyItem.Fields("Type").value = vmyIsNtGroup
@@ -1836,11 +1836,11 @@ Inherits SBWebErr
                   vmyItem.Initialize("Name", "Type")
                   vmyUserName = YLEFormatS(vmyReader1.Item("LoginName"))
                   If YLEFormatTF(vmyReader1.Item("IsNTUser")) Then
-                     vmyIsNtGroup = 0
+                     vmyIsNtGroup = pnuLoginType.pniNTLogin
                   ElseIf YLEFormatTF(vmyReader1.Item("IsNTGroup")) Then
-                     vmyIsNtGroup = 1
+                     vmyIsNtGroup = pnuLoginType.pniNTGroup
                   Else
-                     vmyIsNtGroup = 2
+                     vmyIsNtGroup = pnuLoginType.pniSQLServer
                   End If
                   vmyItem.Fields("Name").value = vmyUserName
                   vmyItem.Fields("Type").value = vmyIsNtGroup
@@ -1944,11 +1944,11 @@ Inherits SBWebErr
 
                      vmyGuid = Guid.NewGuid
                      If YLEFormatTF(vmyDr.Item("IsNTUser")) Then
-                        vmyLoginType = 0
+                        vmyLoginType = pnuLoginType.pniNTLogin
                      ElseIf YLEFormatTF(vmyDr.Item("IsNTGroup")) Then
-                        vmyLoginType = 1
+                        vmyLoginType = pnuLoginType.pniNTGroup
                      Else
-                        vmyLoginType = 2
+                        vmyLoginType = pnuLoginType.pniSQLServer
                      End If
 
                      If Len(Trim(vReturnOnlyThisLogin)) Then
