@@ -1676,7 +1676,7 @@ Inherits SBWebErr
    Dim vmyQuery As String
    Dim vmyReader1 As SqlDataReader
    Dim vmyReader2 As SqlDataReader
-   Dim vmyIsNtGroup As Integer
+   Dim vmyLoginType As Integer
    Dim vmyNTGroupCollection As Collection
    Dim vmyNTGroup As New Collection
    Dim vmyI1 As Integer
@@ -1736,22 +1736,22 @@ Inherits SBWebErr
                            ' The Type codes 0, 1 and 2 are the same as pnuLoginType: Windows user,
                            ' Windows group, SQL Server login.
                            If YLEFormatTF(vmyReader1.Item("IsNTUser")) Then
-                              vmyIsNtGroup = pnuLoginType.pniNTLogin
+                              vmyLoginType = pnuLoginType.pniNTLogin
                            ElseIf YLEFormatTF(vmyReader1.Item("IsNTGroup")) Then
-                              vmyIsNtGroup = pnuLoginType.pniNTGroup
+                              vmyLoginType = pnuLoginType.pniNTGroup
                            Else
-                              vmyIsNtGroup = pnuLoginType.pniSQLServer
+                              vmyLoginType = pnuLoginType.pniSQLServer
                            End If
                            vmyItem.Fields("Login").value = vmyUserLogin
                            vmyItem.Fields("Name").value = vmyUserName
-                           vmyItem.Fields("Type").value = vmyIsNtGroup
+                           vmyItem.Fields("Type").value = vmyLoginType
                            vmyItem.Fields("Groups").value = ""
                            ' IsUserInDB is -1 for real database users and 0 for members that
                            ' appear only through a Windows group.
                            vmyItem.Fields("IsUserInDB").value = -1
                            vmyCollection.Add(vmyItem)
                            vmyItem = Nothing
-                           If vShowNTGroupMembers AndAlso vmyIsNtGroup = pnuLoginType.pniNTGroup Then
+                           If vShowNTGroupMembers AndAlso vmyLoginType = pnuLoginType.pniNTGroup Then
                               vmyNTGroup.Add(vmyUserLogin)
                            End If
                         End If
@@ -1808,14 +1808,14 @@ Inherits SBWebErr
                         vmyItem = New CISBItem
                         vmyItem.Initialize("Name", "Type")
                         If YLEFormatTF(vmyReader1.Item("IsNTUser")) Then
-                           vmyIsNtGroup = pnuLoginType.pniNTLogin
+                           vmyLoginType = pnuLoginType.pniNTLogin
                         ElseIf YLEFormatTF(vmyReader1.Item("IsNTGroup")) Then
-                           vmyIsNtGroup = pnuLoginType.pniNTGroup
+                           vmyLoginType = pnuLoginType.pniNTGroup
                         Else
-                           vmyIsNtGroup = pnuLoginType.pniSQLServer
+                           vmyLoginType = pnuLoginType.pniSQLServer
                         End If
                         vmyItem.Fields("Name").value = vmyUserName
-                        vmyItem.Fields("Type").value = vmyIsNtGroup
+                        vmyItem.Fields("Type").value = vmyLoginType
                         ' The collection is keyed by login name so callers can fetch an item by
                         ' name.
                         vmyCollection.Add(vmyItem, vmyUserName)
@@ -1836,14 +1836,14 @@ Inherits SBWebErr
                   vmyItem.Initialize("Name", "Type")
                   vmyUserName = YLEFormatS(vmyReader1.Item("LoginName"))
                   If YLEFormatTF(vmyReader1.Item("IsNTUser")) Then
-                     vmyIsNtGroup = pnuLoginType.pniNTLogin
+                     vmyLoginType = pnuLoginType.pniNTLogin
                   ElseIf YLEFormatTF(vmyReader1.Item("IsNTGroup")) Then
-                     vmyIsNtGroup = pnuLoginType.pniNTGroup
+                     vmyLoginType = pnuLoginType.pniNTGroup
                   Else
-                     vmyIsNtGroup = pnuLoginType.pniSQLServer
+                     vmyLoginType = pnuLoginType.pniSQLServer
                   End If
                   vmyItem.Fields("Name").value = vmyUserName
-                  vmyItem.Fields("Type").value = vmyIsNtGroup
+                  vmyItem.Fields("Type").value = vmyLoginType
                   vmyCollection.Add(vmyItem)
                   vmyItem = Nothing
                End While
