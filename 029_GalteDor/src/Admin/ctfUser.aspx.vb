@@ -744,14 +744,12 @@ Public Class ctfUser
     ''' they are joined into the text.
     ''' </summary>
     Private Function DeleteProjectRightsFromUserAndGroup(ByVal vLogin As String, ByVal vYleProjectGroup_ID As String, ByVal voConnection As SqlClient.SqlConnection) As SBFunctionErrorResult
-        Dim loRet As New SBFunctionErrorResult
         Dim pcFilter As New System.Text.StringBuilder
         pcFilter.Append(" ProjektiSuojaus.YleSAKayttajat_ID = " & BusToSQL_S_DB(vLogin))
         pcFilter.Append(" AND ProjektiSuojaus.Projekti_ID IN(")
         pcFilter.Append("SELECT ID FROM Projekti WHERE Projekti.ID = ProjektiSuojaus.Projekti_ID ")
         pcFilter.Append(" AND Projekti.YleProjektiRyhma_ID = " & BusToSQL_S_DB(vYleProjectGroup_ID) & ")")
-        loRet = clsBUser.DeleteProjektiSuojaus(pcFilter.ToString, voConnection)
-        Return loRet
+        Return clsBUser.DeleteProjektiSuojaus(pcFilter.ToString, voConnection)
     End Function
 
     Private Sub cmdCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
