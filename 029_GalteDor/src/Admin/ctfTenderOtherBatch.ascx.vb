@@ -207,11 +207,11 @@ Public Class ctfTenderOtherBatch
     Public Function PalautaTyyppiTekstina(vType As Integer) As String
 
         Select Case vType
-            Case 0
+            Case clsBtyypit.pnuMuutErat.eniEiKayteta
                 Return (SBWebLanguage.FormatLanguageString(GalteDor.Resources.Resource.VIE00320, "Ei käytetä", "", "", ""))
-            Case 1
+            Case clsBtyypit.pnuMuutErat.eniLuku
                 Return (SBWebLanguage.FormatLanguageString(GalteDor.Resources.Resource.VIE00321, "Luku", "", "", ""))
-            Case 2
+            Case clsBtyypit.pnuMuutErat.eniProsenttiluku
                 Return (SBWebLanguage.FormatLanguageString(GalteDor.Resources.Resource.VIE00322, "Prosenttiluku", "", "", ""))
             ' Types other than 0, 1 and 2 have no caption.
             Case Else
