@@ -39,15 +39,15 @@ Public Class ctfLetter
             ' Library types 1 to 3 select their own texts. Any other value leaves the labels as
             ' the markup defines them.
             Select Case PriParams.ProductionLibraryType
-                Case 1
+                Case Admin.clsBtyypit.LetterLibraryType.Scheduling
                     lblHeading2.Text = Me.GetLocalResourceObject("VIE00004").ToString
                     lblHelp.Text = Me.GetLocalResourceObject("VIE00007").ToString
                     lblValiOtsikko.Text = Me.GetLocalResourceObject("VIE00012").ToString
-                Case 2
+                Case Admin.clsBtyypit.LetterLibraryType.Procurement
                     lblHeading2.Text = Me.GetLocalResourceObject("VIE00005").ToString
                     lblHelp.Text = Me.GetLocalResourceObject("VIE00008").ToString
                     lblValiOtsikko.Text = Me.GetLocalResourceObject("VIE00013").ToString
-                Case 3
+                Case Admin.clsBtyypit.LetterLibraryType.Budget
                     lblHeading2.Text = Me.GetLocalResourceObject("VIE00006").ToString
                     lblHelp.Text = Me.GetLocalResourceObject("VIE00009").ToString
                     lblValiOtsikko.Text = Me.GetLocalResourceObject("VIE00014").ToString
@@ -107,11 +107,11 @@ Public Class ctfLetter
 
                     Dim lHeaderText As String = ""
                     Select Case PriParams.ProductionLibraryType
-                        Case 1
+                        Case Admin.clsBtyypit.LetterLibraryType.Scheduling
                             lHeaderText = Me.GetLocalResourceObject("VIE00003").ToString
-                        Case 2
+                        Case Admin.clsBtyypit.LetterLibraryType.Procurement
                             lHeaderText = Me.GetLocalResourceObject("VIE00010").ToString
-                        Case 3
+                        Case Admin.clsBtyypit.LetterLibraryType.Budget
                             lHeaderText = Me.GetLocalResourceObject("VIE00011").ToString
                     End Select
 
