@@ -192,9 +192,9 @@ Public Class ctfLogins
         Dim lstrTypeText As String = ""
 
         Select Case vType
-            Case 1 : lstrTypeText = "Windows Group"
-            Case 0 : lstrTypeText = "Windows User"
-            Case 2 : lstrTypeText = "SQL Authentication"
+            Case SBWebUser.pnuLoginType.pniNTGroup : lstrTypeText = "Windows Group"
+            Case SBWebUser.pnuLoginType.pniNTUser : lstrTypeText = "Windows User"
+            Case SBWebUser.pnuLoginType.pniSQLServer : lstrTypeText = "SQL Authentication"
         End Select
 
         Return lstrTypeText

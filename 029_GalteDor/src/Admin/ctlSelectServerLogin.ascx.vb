@@ -64,11 +64,11 @@ Public Class ctlSelectServerLogin
     Public Function GridGetTypeText(ByVal vType As Int16) As String
         Dim vTypeText As String = ""
         Select Case vType
-            Case 1
+            Case SBWebUser.pnuLoginType.pniNTGroup
                 vTypeText = "Windows Group"
-            Case 0
+            Case SBWebUser.pnuLoginType.pniNTUser
                 vTypeText = "Windows User"
-            Case 2
+            Case SBWebUser.pnuLoginType.pniSQLServer
                 vTypeText = "SQL Authentication"
         End Select
         Return vTypeText

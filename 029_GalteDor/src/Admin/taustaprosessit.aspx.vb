@@ -55,11 +55,11 @@ Partial Class ctfSelectLogin
                     ' rivi(0). Codes: 0 NTUser, 1 NTGroup, 2 SQL Server, anything else Unknown.
                     prvType = nimet.Item(num).fields("Type").value
                     Select Case prvType
-                        Case 1
+                        Case SBWebUser.pnuLoginType.pniNTGroup
                             prvString = "NTGroup"
-                        Case 0
+                        Case SBWebUser.pnuLoginType.pniNTUser
                             prvString = "NTUser"
-                        Case 2
+                        Case SBWebUser.pnuLoginType.pniSQLServer
                             prvString = "SQL Server"
                         Case Else
                             prvString = "Unknown"
