@@ -27,7 +27,7 @@ Namespace RIA
 
             If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
-                    Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
+                    Dim QBWebAppBus As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SBSessionID)
                     If AppMain.HasRightsToProjectInHeader(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, QBWebAppBus, False) Then
                         Using BudgetQuery As BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
                             Dim LetterLibraryType As Misc.CommonType.LetterLibraryType = CType(BudgetQuery.ReturnProjectLetterLibraryType(ProjectLetterLibraryID), Misc.CommonType.LetterLibraryType)
@@ -137,7 +137,7 @@ Namespace RIA
 
             If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
-                    Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
+                    Dim QBWebAppBus As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SBSessionID)
                     Using BudgetQuery As BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
                         YList = BudgetQuery.ReturnYleRuleLibraries(ProjectLetterLibraryID)
                     End Using
@@ -156,7 +156,7 @@ Namespace RIA
 
             If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
-                    Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
+                    Dim QBWebAppBus As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SBSessionID)
                     Using BudgetQuery As BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
                         YList = BudgetQuery.ReturnYleRules(YleRuleLibraryID)
                     End Using
@@ -175,7 +175,7 @@ Namespace RIA
 
             If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
-                    Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
+                    Dim QBWebAppBus As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SBSessionID)
                     If AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, QBWebAppBus, False) Then
                         Using BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
                             BudgetQuery.ApplyLetterConnectRulesToProject(ProjectID, ProjectLetterLibraryID, ReplaceLitteraConnect, RuleList, QBWebAppBus.DataDB.SourceProperties.UserID)
@@ -199,7 +199,7 @@ Namespace RIA
 
             If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
-                    Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
+                    Dim QBWebAppBus As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SBSessionID)
                     Using ProjectQuery = New ProjectQuery(QBWebAppBus.DataDB)
                         vProjects = ProjectQuery.ReturnProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, QBWebAppBus.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString(), QBWebAppBus.TCMDBRoles.IsGalteDoristrator, 4, ProjectID, Misc.CommonType.LetterLibraryType.Scheduling)
                     End Using
@@ -219,7 +219,7 @@ Namespace RIA
 
             If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
-                    Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
+                    Dim QBWebAppBus As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SBSessionID)
                     Using ProjectQuery = New ProjectQuery(QBWebAppBus.DataDB)
                         vProjects = ProjectQuery.ReturnProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, QBWebAppBus.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString(), QBWebAppBus.TCMDBRoles.IsGalteDoristrator, 4, ProjectID, Misc.CommonType.LetterLibraryType.Procurement)
                     End Using
@@ -239,7 +239,7 @@ Namespace RIA
 
             If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
-                    Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
+                    Dim QBWebAppBus As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SBSessionID)
                     Using ProjectQuery = New ProjectQuery(QBWebAppBus.DataDB)
                         vProjects = ProjectQuery.ReturnProjectBasicDataQuery(TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, QBWebAppBus.TCMDBRoles.ReturnUserAndNTGroupsAsXMLString(), QBWebAppBus.TCMDBRoles.IsGalteDoristrator, 4, ProjectID, Misc.CommonType.LetterLibraryType.Budget)
                     End Using
@@ -261,7 +261,7 @@ Namespace RIA
 
             If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SBSessionID, MethodBase.GetCurrentMethod().Name) Then
                 Try
-                    Dim QBWebAppBus As QBWebAppBus = CType(AppMain.SessionList, SBWebAppSessionList(Of QBWebAppBus)).GetBAppBySessionID(SBSessionID)
+                    Dim QBWebAppBus As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SBSessionID)
                     If AppMain.HasRightsToProject(DestProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, QBWebAppBus, False) AndAlso AppMain.HasRightsToProject(SourceProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, QBWebAppBus, False) Then
                         Using BudgetQuery As BudgetQuery = New BudgetQuery(QBWebAppBus.DataDB)
                             Dim SourceLetterLibraryType As Short = BudgetQuery.ReturnProjectLetterLibraryType(SourceProjectLetterLibraryID)
