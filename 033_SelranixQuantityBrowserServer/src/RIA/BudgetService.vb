@@ -140,7 +140,7 @@ Namespace RIA
             Dim serverLogDir = talnotec.Common.Bus.SBFormat.RecoToBus_S(ConfigurationManager.AppSettings("DebugLogDir"))
             ' This is logged before the session check, so it is written for every call, valid or
             ' not.
-            Common.Helper.WriteToDebugLog("LoadAddons starting", System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, CType(16, talnotec.logwriter.SBLogWriterBase.LogTextLevel))
+            Common.Helper.WriteToDebugLog("LoadAddons starting", System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, talnotec.logwriter.SBLogWriterBase.LogTextLevel.Info)
 
             If AppMain.IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), sessionID, System.Reflection.MethodBase.GetCurrentMethod.Name) Then
                 Try
@@ -151,14 +151,14 @@ Namespace RIA
                     If letterLibraryType = LetterLibraryType.Budget Or letterLibraryType = LetterLibraryType.Procurement Then
                         Dim addonDirs As New Specialized.StringCollection
                         addonDirs.Add(talnotec.Common.Bus.SBFormat.RecoToBus_S(ConfigurationManager.AppSettings("AddOnDir")))
-                        Common.Helper.WriteToDebugLog("AddOnDir : " & ConfigurationManager.AppSettings("AddOnDir"), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, CType(16, talnotec.logwriter.SBLogWriterBase.LogTextLevel))
+                        Common.Helper.WriteToDebugLog("AddOnDir : " & ConfigurationManager.AppSettings("AddOnDir"), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, talnotec.logwriter.SBLogWriterBase.LogTextLevel.Info)
                         Dim addons = bApp.TCMEngine.Addons(addonDirs, letterLibraryType)
                         ' Writers can be Nothing when no add-ons load from the directory. The
                         ' result is then an empty list.
                         If Not IsNothing(addons.Writers) Then
-                            Common.Helper.WriteToDebugLog("Writers count: " & addons.Writers.Count.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, CType(16, talnotec.logwriter.SBLogWriterBase.LogTextLevel))
+                            Common.Helper.WriteToDebugLog("Writers count: " & addons.Writers.Count.ToString, System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, talnotec.logwriter.SBLogWriterBase.LogTextLevel.Info)
                             For Each w As Altalin.Interfaces.IWriter In addons.Writers
-                                Common.Helper.WriteToDebugLog("Writer found " & w.Name(language), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, CType(16, talnotec.logwriter.SBLogWriterBase.LogTextLevel))
+                                Common.Helper.WriteToDebugLog("Writer found " & w.Name(language), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, talnotec.logwriter.SBLogWriterBase.LogTextLevel.Info)
 
                                 Select Case letterLibraryType
                                     Case LetterLibraryType.Budget
@@ -168,19 +168,19 @@ Namespace RIA
                                         If TypeOf w Is Altalin.WriterAdapter.Interfaces.Configuration.IBudgetTaskWriter Or TypeOf w Is Altalin.WriterAdapter.Interfaces.Configuration.IGenericTaskAssignmentWriter Then
                                             Dim tq = CType(w, Altalin.Interfaces.IFileWriter)
                                             returnList.Add(New AddOnInfo(w.GUID, w.Name(language), True, False, tq.FileDefaultExtension, tq.FileTypeFilter(language)))
-                                            Common.Helper.WriteToDebugLog("Budget writer to return " & w.Name(language), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, CType(16, talnotec.logwriter.SBLogWriterBase.LogTextLevel))
+                                            Common.Helper.WriteToDebugLog("Budget writer to return " & w.Name(language), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, talnotec.logwriter.SBLogWriterBase.LogTextLevel.Info)
                                         End If
                                     Case LetterLibraryType.Procurement
                                         If TypeOf w Is Altalin.WriterAdapter.Interfaces.Configuration.IProcurementPackageWriter Or TypeOf w Is Altalin.WriterAdapter.Interfaces.Configuration.IGenericTaskAssignmentWriter Then
                                             Dim tq = CType(w, Altalin.Interfaces.IFileWriter)
                                             returnList.Add(New AddOnInfo(w.GUID, w.Name(language), True, False, tq.FileDefaultExtension, tq.FileTypeFilter(language)))
-                                            Common.Helper.WriteToDebugLog("Procurement writer to return " & w.Name(language), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, CType(16, talnotec.logwriter.SBLogWriterBase.LogTextLevel))
+                                            Common.Helper.WriteToDebugLog("Procurement writer to return " & w.Name(language), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, talnotec.logwriter.SBLogWriterBase.LogTextLevel.Info)
                                         End If
                                 End Select
 
                             Next
                         Else
-                            Common.Helper.WriteToDebugLog("Writers not found", System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, CType(16, talnotec.logwriter.SBLogWriterBase.LogTextLevel))
+                            Common.Helper.WriteToDebugLog("Writers not found", System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, talnotec.logwriter.SBLogWriterBase.LogTextLevel.Info)
                         End If
 
                     End If
