@@ -78,7 +78,7 @@ Public Class ReportQuery
             Dim nuQuantitySumLevel As Short = GetProjectLetterLibraryQuantitySumLevel(voApp, niProjectLetterLibraryID)
 
             ' One connection is shared by the letter query and the class-sum query.
-            Using loConn As SqlClient.SqlConnection = CType(voApp.DataDB, Talnotec.AppFramework.SBAppDataDB).CreateConnection(True)
+            Using loConn As SqlClient.SqlConnection = voApp.DataDB.CreateConnection(True)
 
                 Dim loFinalResult As New List(Of ProcurementLetterWithDetails)
 
@@ -351,7 +351,7 @@ Public Class ReportQuery
             Dim nbHideCost As Boolean = GetReportCriteriaValueBool(criteriaList, CidHideCost)
             Dim niProjectletterLibraryID As Integer = GetReportCriteriaValue(criteriaList, CidLetterLibraryID)
 
-            Using loConn As SqlClient.SqlConnection = CType(voApp.DataDB, Talnotec.AppFramework.SBAppDataDB).CreateConnection(True)
+            Using loConn As SqlClient.SqlConnection = voApp.DataDB.CreateConnection(True)
 
                 Dim loFinalResult As New List(Of ReportCostItem)
                 Dim lsSql As String = ""
@@ -631,7 +631,7 @@ Public Class ReportQuery
             Dim nsLetterCode As String = GetReportCriteriaValue(criteriaList, CidLetterCode)
             Dim nuQuantitySumLevel As Short = GetProjectLetterLibraryQuantitySumLevel(voApp, niProjectletterLibraryID)
 
-            Using loConn As SqlClient.SqlConnection = CType(voApp.DataDB, Talnotec.AppFramework.SBAppDataDB).CreateConnection(True)
+            Using loConn As SqlClient.SqlConnection = voApp.DataDB.CreateConnection(True)
 
                 Dim loFinalResult As New List(Of ReportCostItem)
 
@@ -791,7 +791,7 @@ Public Class ReportQuery
 
             Dim niProjectletterLibraryID As Integer = GetReportCriteriaValue(criteriaList, CidLetterLibraryID)
 
-            Using loConn As SqlClient.SqlConnection = CType(voApp.DataDB, Talnotec.AppFramework.SBAppDataDB).CreateConnection(True)
+            Using loConn As SqlClient.SqlConnection = voApp.DataDB.CreateConnection(True)
                 Dim loFinalResult As New List(Of PrecursivePlanBasic)
                 Dim lsSql As String = "Select p.PrecursivePlan_ID, p.LitteraRivi_ID, p.PrecursivePlanDate, p.UserName, p.Name, p.Quantity, p.Unit, p.Price FROM PrecursivePlan p INNER JOIN Litterarivi l On p.Litterarivi_ID = l.ID "
                 lsSql &= "WHERE l.ProjektiLitteraNimikkeisto_ID = " & SBFormat.BusToSQL_Long(niProjectletterLibraryID)
@@ -863,7 +863,7 @@ Public Class ReportQuery
             Dim nbHideCost As Boolean = GetReportCriteriaValue(criteriaList, CidHideCost)
             Dim nuQuantitySumLevel As Short = GetProjectLetterLibraryQuantitySumLevel(voApp, niProjectLetterLibraryID)
 
-            Using loConn As SqlClient.SqlConnection = CType(voApp.DataDB, Talnotec.AppFramework.SBAppDataDB).CreateConnection(True)
+            Using loConn As SqlClient.SqlConnection = voApp.DataDB.CreateConnection(True)
 
                 Dim loFinalResult As New List(Of BudgetLetterWithClassificationSystem)
 
@@ -1142,7 +1142,7 @@ Public Class ReportQuery
 
             nsEmployerExpensesCostGroupCode = voApp.Settings.TcmDbSettings.GetV10EmployerExpenseCostGroupCodeSetting.ToString()
 
-            Using loConn As SqlClient.SqlConnection = CType(voApp.DataDB, Talnotec.AppFramework.SBAppDataDB).CreateConnection(True)
+            Using loConn As SqlClient.SqlConnection = voApp.DataDB.CreateConnection(True)
 
                 Dim loFinalResult As New List(Of LetterComponent)
 
@@ -1728,7 +1728,7 @@ Public Class ReportQuery
         Try
             Dim projectId As Integer = GetReportCriteriaValue(criteriaList, CidProjectID)
 
-            Using sbconn As SqlClient.SqlConnection = CType(voapp.DataDB, Talnotec.AppFramework.SBAppDataDB).CreateConnection(True)
+            Using sbconn As SqlClient.SqlConnection = voapp.DataDB.CreateConnection(True)
                 Dim sql As String = "SELECT LaskentaValuutta FROM Projekti WHERE ID = " & SBFormat.BusToSQL_Long(projectId)
 
                 Dim loFunResDBCurrency As SBFunctionResult(Of Object) = SBDB.ReadOneValueFromDBWithQuery(sql, sbconn)
@@ -1770,7 +1770,7 @@ Public Class ReportQuery
         Try
             Dim niProjectLetterLibraryID As Integer = GetReportCriteriaValue(criteriaList, CidLetterLibraryID)
 
-            Using loConn As SqlClient.SqlConnection = CType(voApp.DataDB, Talnotec.AppFramework.SBAppDataDB).CreateConnection(True)
+            Using loConn As SqlClient.SqlConnection = voApp.DataDB.CreateConnection(True)
                 ' The newest LitteraConnect.CreateTime in the library is taken as the date of
                 ' the last change.
                 Dim loResTable As SBFunctionResult(Of Object) = SBDB.ReadOneValueFromDBWithQuery("SELECT TOP 1 L.CreateTime AS BudgetDate FROM LitteraConnect L WHERE L.ProjektiLitteraNimikkeisto_ID = " & SBFormat.BusToSQL_Long(niProjectLetterLibraryID) & " ORDER BY L.CreateTime DESC", loConn)
