@@ -217,9 +217,9 @@ Public Class QBAppDataWS
                      ByVal voCallback As Action(Of InvokeOperation(Of CreateSessionResult)))
 
         GetAuthenticationServiceReference().CreateSession( _
-            CType(SourceProperties, SBAppBusAuthProperties).UserID, _
-            CType(SourceProperties, SBAppBusAuthProperties).Password, _
-            CType(SourceProperties, SBAppBusAuthProperties).CustomerCode, _
+            SourceProperties.UserID, _
+            SourceProperties.Password, _
+            SourceProperties.CustomerCode, _
             vProgramCode, _
             1, _
             vAuthMode, _
