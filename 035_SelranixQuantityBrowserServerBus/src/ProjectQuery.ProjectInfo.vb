@@ -70,7 +70,7 @@ Partial Public Class ProjectQuery
             End If
 
             ' UCase makes the owner and user ID comparison case-insensitive.
-            If UCase(ReturnQBrowserProjectOwner(ProjectID)) = UCase(CType(_DataDB.SourceProperties, SBAppBusAuthProperties).UserID) Then
+            If UCase(ReturnQBrowserProjectOwner(ProjectID)) = UCase(_DataDB.SourceProperties.UserID) Then
                 ReturnProjectInfo.IsOwner = True
             End If
         End If
