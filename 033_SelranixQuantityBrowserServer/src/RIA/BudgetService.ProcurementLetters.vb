@@ -304,22 +304,22 @@ Partial Public Class BudgetService
         Catch dex As DomainException   'The given domain exception is rethrown to the presentation tier without logging
             Throw dex
 
-        Catch xx As DataException
-            If TypeOf xx.InnerException Is SqlException Then
-                Dim sex As SqlException = DirectCast(xx.InnerException, SqlException)
+        Catch dataEx As DataException
+            If TypeOf dataEx.InnerException Is SqlException Then
+                Dim sqlEx As SqlException = DirectCast(dataEx.InnerException, SqlException)
                 ' 2601 is SQL Server's duplicate key on a unique index. 50000 is the number every
                 ' RAISERROR with plain message text gets, so the message text is what separates
                 ' this case from other raised errors. Or and And evaluate both sides, so Message
                 ' is read even when the number does not match.
-                If sex.Number = 2601 Or (sex.Number = 50000 And sex.Message.Contains("ProjektiIDTunnusLitteraNimikkeisto")) Then
+                If sqlEx.Number = 2601 Or (sqlEx.Number = 50000 And sqlEx.Message.Contains("ProjektiIDTunnusLitteraNimikkeisto")) Then
                     ' This is thrown from inside a Catch, so the Exception clause of the same Try
                     ' never sees it, and it reaches the client as the duplicate-code error.
                     SBDomainException.ThrowDuplicateIDError()
                 Else
-                    AppMain.HandleError(xx, System.Reflection.MethodInfo.GetCurrentMethod.Name, True)
+                    AppMain.HandleError(dataEx, System.Reflection.MethodInfo.GetCurrentMethod.Name, True)
                 End If
             Else
-                AppMain.HandleError(xx, System.Reflection.MethodInfo.GetCurrentMethod.Name, True)
+                AppMain.HandleError(dataEx, System.Reflection.MethodInfo.GetCurrentMethod.Name, True)
             End If
 
         Catch ex As Exception
@@ -353,16 +353,16 @@ Partial Public Class BudgetService
         Catch dex As DomainException   'The given domain exception is rethrown to the presentation tier without logging
             Throw dex
 
-        Catch xx As UpdateException
-            If TypeOf xx.InnerException Is SqlException Then
-                Dim sex As SqlException = DirectCast(xx.InnerException, SqlException)
-                If sex.Number = 2601 Or (sex.Number = 50000 And sex.Message.Contains("ProjektiIDTunnusLitteraNimikkeisto")) Then
+        Catch updateEx As UpdateException
+            If TypeOf updateEx.InnerException Is SqlException Then
+                Dim sqlEx As SqlException = DirectCast(updateEx.InnerException, SqlException)
+                If sqlEx.Number = 2601 Or (sqlEx.Number = 50000 And sqlEx.Message.Contains("ProjektiIDTunnusLitteraNimikkeisto")) Then
                     SBDomainException.ThrowDuplicateIDError()
                 Else
-                    AppMain.HandleError(xx, System.Reflection.MethodInfo.GetCurrentMethod.Name, True)
+                    AppMain.HandleError(updateEx, System.Reflection.MethodInfo.GetCurrentMethod.Name, True)
                 End If
             Else
-                AppMain.HandleError(xx, System.Reflection.MethodInfo.GetCurrentMethod.Name, True)
+                AppMain.HandleError(updateEx, System.Reflection.MethodInfo.GetCurrentMethod.Name, True)
             End If
 
         Catch ex As Exception
