@@ -166,14 +166,14 @@ Namespace RIA
                                         ' IFileWriter. Otherwise the cast below throws and the
                                         ' Catch takes over.
                                         If TypeOf w Is Altalin.WriterAdapter.Interfaces.Configuration.IBudgetTaskWriter Or TypeOf w Is Altalin.WriterAdapter.Interfaces.Configuration.IGenericTaskAssignmentWriter Then
-                                            Dim tq = CType(w, Altalin.Interfaces.IFileWriter)
-                                            returnList.Add(New AddOnInfo(w.GUID, w.Name(language), True, False, tq.FileDefaultExtension, tq.FileTypeFilter(language)))
+                                            Dim fileWriter = CType(w, Altalin.Interfaces.IFileWriter)
+                                            returnList.Add(New AddOnInfo(w.GUID, w.Name(language), True, False, fileWriter.FileDefaultExtension, fileWriter.FileTypeFilter(language)))
                                             Common.Helper.WriteToDebugLog("Budget writer to return " & w.Name(language), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, talnotec.logwriter.SBLogWriterBase.LogTextLevel.Info)
                                         End If
                                     Case LetterLibraryType.Procurement
                                         If TypeOf w Is Altalin.WriterAdapter.Interfaces.Configuration.IProcurementPackageWriter Or TypeOf w Is Altalin.WriterAdapter.Interfaces.Configuration.IGenericTaskAssignmentWriter Then
-                                            Dim tq = CType(w, Altalin.Interfaces.IFileWriter)
-                                            returnList.Add(New AddOnInfo(w.GUID, w.Name(language), True, False, tq.FileDefaultExtension, tq.FileTypeFilter(language)))
+                                            Dim fileWriter = CType(w, Altalin.Interfaces.IFileWriter)
+                                            returnList.Add(New AddOnInfo(w.GUID, w.Name(language), True, False, fileWriter.FileDefaultExtension, fileWriter.FileTypeFilter(language)))
                                             Common.Helper.WriteToDebugLog("Procurement writer to return " & w.Name(language), System.Reflection.MethodBase.GetCurrentMethod.Name, serverLogDir, talnotec.logwriter.SBLogWriterBase.LogTextLevel.Info)
                                         End If
                                 End Select
