@@ -69,20 +69,15 @@ Public Class ServerReaderBase
     Private Const SOURCE As String = "Selranix QuantityBrowser Server Reader"
 
     Public Function GetChildComponentTemplateList(voApp As QBWebAppBus, projectID As System.Int32, parentTemplateBuildingElement As TemplateReference) As TemplateListResult
-        Dim oResult As New TemplateListResult
-
-        Return oResult
+        Return New TemplateListResult
     End Function
 
     Public Function GetBuildingElementTemplateList(voApp As QBWebAppBus, projectID As System.Int32) As TemplateListResult
-        Dim oResult As New TemplateListResult
-
-        Return oResult
+        Return New TemplateListResult
     End Function
 
     Public Function GetChildItemTemplateList(voApp As QBWebAppBus, projectID As System.Int32, parentTemplateComponent As TemplateReference) As TemplateListResult
-        Dim oResult As New TemplateListResult
-        Return oResult
+        Return New TemplateListResult
     End Function
     ''' <summary>
     ''' Returns all defined resources that are assigned to budgettasks in the passed letter
@@ -159,13 +154,10 @@ Public Class ServerReaderBase
     ''' <param name="projectID"></param>
     ''' <returns></returns>
     Public Function GetItemTemplateList(voApp As QBWebAppBus, projectID As System.Int32) As TemplateListResult
-        Dim oResult As New TemplateListResult
-
-        Return oResult
+        Return New TemplateListResult
     End Function
     Public Function GetGroupList(voApp As QBWebAppBus, projectID As System.Int32) As GroupListResult
-        Dim oResult As New GroupListResult
-        Return oResult
+        Return New GroupListResult
     End Function
 
     ''' <summary>
@@ -224,27 +216,23 @@ Public Class ServerReaderBase
     End Function
 
     Public Function getLocationList(voApp As QBWebAppBus, projectID As System.Int32) As Altalin.Models.Project.LocationListResult
-        Dim oResult As New Altalin.Models.Project.LocationListResult
-        Return oResult
+        Return New Altalin.Models.Project.LocationListResult
     End Function
 
 
 #End Region
     'use from pluginoptions
     Public Function getBuildingElementInstanceList(projectID As System.Int32, childComponents As Boolean, byLocation As Boolean, voApp As QBWebAppBus) As Altalin.Models.Project.InstanceListResult
-        Dim oResult As New Altalin.Models.Project.InstanceListResult
-        Return oResult
+        Return New Altalin.Models.Project.InstanceListResult
     End Function
 
 
     'use from pluginoptions
     Public Function getComponentInstanceList(projectID As System.Int32, childItems As Boolean, byLocation As Boolean, voApp As QBWebAppBus) As Altalin.Models.Project.InstanceListResult
-        Dim oResult As New Altalin.Models.Project.InstanceListResult
-        Return oResult
+        Return New Altalin.Models.Project.InstanceListResult
     End Function
     Public Function GetItemInstanceList(projectID As System.Int32, voApp As QBWebAppBus) As Altalin.Models.Project.InstanceListResult
-        Dim oResult As New Altalin.Models.Project.InstanceListResult
-        Return oResult
+        Return New Altalin.Models.Project.InstanceListResult
     End Function
 #Region "Instances"
     Public Function GetGenericTaskAssignmentList(voapp As QBWebAppBus, projectID As System.Int32) As Altalin.Models.Project.InstanceListResult
