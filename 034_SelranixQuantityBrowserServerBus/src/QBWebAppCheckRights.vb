@@ -7,9 +7,7 @@ Public Class QBWebAppCheckRights
     End Function
 
     Public Shared Function CheckProjectRights(vProjectID As Integer, voTCMDBRoles As TCMDBRoles) As SBFunctionResult(Of Boolean)
-        Dim returnValue As New SBFunctionResult(Of Boolean)
-
-        Return returnValue
+        Return New SBFunctionResult(Of Boolean)
     End Function
 
     Public Shared Function CheckTemporaryUserAndGetProjectID(voAppBus As QBWebAppBus, vProgramCode As String, vUserID As String, vPassword As String) As Integer?
