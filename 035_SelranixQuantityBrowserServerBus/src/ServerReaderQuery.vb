@@ -95,10 +95,7 @@ Partial Public Class ServerReaderQuery
 
     Public Function ReturnComponentTemplateList(ByVal projectID As Integer, ByVal costReaderIsActive As Boolean, ByVal costBreakdownReaderIsActive As Boolean, ByVal laborReaderIsActive As Boolean, ByVal groupReaderIsActive As Boolean) As List(Of TLIB.ComponentTemplate)
 
-        Dim loComponentTemplateList As List(Of TLIB.ComponentTemplate) = New List(Of TLIB.ComponentTemplate)
-
-
-        Return loComponentTemplateList
+        Return New List(Of TLIB.ComponentTemplate)
     End Function
 
 
