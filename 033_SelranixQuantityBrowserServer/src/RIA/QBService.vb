@@ -182,11 +182,11 @@ Namespace RIA
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
+                        Dim returnPricesAndHours As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectBuildingElementBasicData(
                                 ProjectID,
-                                ReadOnly1,
+                                returnPricesAndHours,
                                 vReturnCostClassLabor, returnCostClassAll)
                         End Using
                     Else
@@ -211,11 +211,11 @@ Namespace RIA
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
+                        Dim returnPricesAndHours As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
                             Results = PQuery.ReturnProjectBuildingElementDetailedData(
                                 ProjectID,
-                                ReadOnly1,
+                                returnPricesAndHours,
                                 vReturnCostClassLabor, returnCostClassAll,
                                 vReturnSpace, vReturnProductionLetter)
                         End Using
@@ -239,9 +239,9 @@ Namespace RIA
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
+                        Dim returnPricesAndHours As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
-                            Results = PQuery.ReturnProjectComponentBasicData(ProjectID, ReadOnly1, vReturnCostClassLabor, returnCostClassAll)
+                            Results = PQuery.ReturnProjectComponentBasicData(ProjectID, returnPricesAndHours, vReturnCostClassLabor, returnCostClassAll)
                         End Using
                     Else
                         SBDomainException.ThrowServerError()
@@ -263,9 +263,9 @@ Namespace RIA
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
+                        Dim returnPricesAndHours As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
-                            Results = PQuery.ReturnProjectComponentDetailedData(ProjectID, ReadOnly1, vReturnCostClassLabor, returnCostClassAll, vReturnSpace, vReturnProductionLetter)
+                            Results = PQuery.ReturnProjectComponentDetailedData(ProjectID, returnPricesAndHours, vReturnCostClassLabor, returnCostClassAll, vReturnSpace, vReturnProductionLetter)
                         End Using
                     Else
                         SBDomainException.ThrowServerError()
@@ -310,9 +310,9 @@ Namespace RIA
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
+                        Dim returnPricesAndHours As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
-                            Results = PQuery.ReturnProjectResourceBasicData(ProjectID, ReadOnly1)
+                            Results = PQuery.ReturnProjectResourceBasicData(ProjectID, returnPricesAndHours)
                         End Using
                     Else
                         SBDomainException.ThrowServerError()
@@ -334,9 +334,9 @@ Namespace RIA
                     'Daten abholen
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
-                        Dim ReadOnly1 As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
+                        Dim returnPricesAndHours As Boolean = Not (BApp.BRights.UserRole = QBWebAppRights.UserRoleEnum.TemporaryUser)
                         Using PQuery As New ProjectQuery(BApp.DataDB)
-                            Results = PQuery.ReturnProjectResourceDetailedData(ProjectID, ReadOnly1, vReturnSpace, vReturnProductionLetter)
+                            Results = PQuery.ReturnProjectResourceDetailedData(ProjectID, returnPricesAndHours, vReturnSpace, vReturnProductionLetter)
                         End Using
                     Else
                         SBDomainException.ThrowServerError()
