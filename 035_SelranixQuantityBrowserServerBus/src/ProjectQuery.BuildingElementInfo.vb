@@ -12,11 +12,11 @@ Partial Public Class ProjectQuery
     ''' the schedule fields, type 2 procurement and type 3 budget. Other types are ignored.
     ''' </summary>
     Private Sub FillResouceProductionLetter(ProjectID As Integer, voResources As List(Of ResourceDetailed))
-        Dim otmpdata = _ObjectContext.fntbResourceProductionData(ProjectID).ToList()
+        Dim oProductionData = _ObjectContext.fntbResourceProductionData(ProjectID).ToList()
         ' With no rows, every resource keeps the values it came in with.
-        If otmpdata.Count > 0 Then
+        If oProductionData.Count > 0 Then
             For Each resource As ResourceDetailed In voResources
-                Dim oAdd = otmpdata.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi = 1).Select(Function(c) c)
+                Dim oAdd = oProductionData.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi = 1).Select(Function(c) c)
                 If oAdd.Count > 0 Then
 
                     ' Codes are de-duplicated before joining. For example, rows with codes A, B, A
@@ -52,7 +52,7 @@ Partial Public Class ProjectQuery
 
                 ' This runs even when no schedule rows matched. Procurement and budget links are
                 ' filled independently of schedule links.
-                Dim oFirst = otmpdata.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi <> 1)
+                Dim oFirst = oProductionData.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi <> 1)
 
                 If oFirst.Count > 0 Then
 
