@@ -27,7 +27,7 @@ Namespace RIA
             Dim objC As TCMBudgetEntities = MyBase.CreateObjectContext
             ' 3600 seconds gives every query through this service up to one hour before it times
             ' out. Long report and budget queries depend on this.
-            objC.CommandTimeout = 3600
+            objC.CommandTimeout = Timeout.BUDGET_QUERY_COMMAND_TIMEOUT
             Return objC
 
         End Function
