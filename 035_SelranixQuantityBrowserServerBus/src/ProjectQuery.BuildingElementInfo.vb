@@ -16,7 +16,7 @@ Partial Public Class ProjectQuery
         ' With no rows, every resource keeps the values it came in with.
         If oProductionData.Count > 0 Then
             For Each resource As ResourceDetailed In voResources
-                Dim oAdd = oProductionData.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi = 1).Select(Function(c) c)
+                Dim oAdd = oProductionData.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi = CommonType.LetterLibraryType.Scheduling).Select(Function(c) c)
                 If oAdd.Count > 0 Then
 
                     ' Codes are de-duplicated before joining. For example, rows with codes A, B, A
@@ -52,11 +52,11 @@ Partial Public Class ProjectQuery
 
                 ' This runs even when no schedule rows matched. Procurement and budget links are
                 ' filled independently of schedule links.
-                Dim oFirst = oProductionData.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi <> 1)
+                Dim oFirst = oProductionData.Where(Function(c) c.MRPanos_ID = resource.Resource_ID AndAlso c.NimikkeistoTyyppi <> CommonType.LetterLibraryType.Scheduling)
 
                 If oFirst.Count > 0 Then
 
-                    Dim oConnector = oFirst.Where(Function(c) c.NimikkeistoTyyppi = 2).Select(Function(c) c)
+                    Dim oConnector = oFirst.Where(Function(c) c.NimikkeistoTyyppi = CommonType.LetterLibraryType.Procurement).Select(Function(c) c)
                     If oConnector.Count > 0 Then
                         Dim oListCodes = oConnector.Select(Function(c) c.Tunnus).Distinct()
                         resource.ProcurementCode = String.Join(";", oListCodes)
@@ -70,7 +70,7 @@ Partial Public Class ProjectQuery
                         resource.ProcurementName = String.Join(";", olistnames)
                     End If
 
-                    Dim oBudget = oFirst.Where(Function(c) c.NimikkeistoTyyppi = 3).Select(Function(c) c)
+                    Dim oBudget = oFirst.Where(Function(c) c.NimikkeistoTyyppi = CommonType.LetterLibraryType.Budget).Select(Function(c) c)
                     If oBudget.Count > 0 Then
 
                         Dim oListCodes = oBudget.Select(Function(c) c.Tunnus).Distinct()

@@ -27,7 +27,7 @@ Partial Public Class ProjectQuery
 
                     'Schedules
                     Dim vSched = (From re In vOrig
-                                  Where re.NimikkeistoTyyppi = 1
+                                  Where re.NimikkeistoTyyppi = CommonType.LetterLibraryType.Scheduling
                                   Select re)
                     If vSched.Count > 0 Then
                         ' Duplicate codes are collapsed before joining; for example, A, A, B
@@ -61,7 +61,7 @@ Partial Public Class ProjectQuery
 
                     'Procurement
                     Dim vProc = (From re In vOrig
-                                 Where re.NimikkeistoTyyppi = 2
+                                 Where re.NimikkeistoTyyppi = CommonType.LetterLibraryType.Procurement
                                  Select re)
                     If vProc.Count > 0 Then
                         Dim vCodes = (From re In vProc Select re.Tunnus).Distinct
@@ -75,7 +75,7 @@ Partial Public Class ProjectQuery
 
                     'Budgeting
                     Dim vBudg = (From re In vOrig
-                                 Where re.NimikkeistoTyyppi = 3
+                                 Where re.NimikkeistoTyyppi = CommonType.LetterLibraryType.Budget
                                  Select re)
                     If vBudg.Count > 0 Then
                         Dim vCodes = (From re In vBudg Select re.Tunnus).Distinct

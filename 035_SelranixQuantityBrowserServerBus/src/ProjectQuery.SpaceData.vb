@@ -16,7 +16,7 @@ Partial Public Class ProjectQuery
                 If loScheduleQueryResult.Count > 0 Then
                     ' Rows with type 1 fill the schedule fields, type 2 the procurement fields and
                     ' type 3 the budget fields.
-                    Dim loScheduleResult = loScheduleQueryResult.Where(Function(lc) lc.NimikkeistoTyyppi = 1).Select(Function(lc) lc)
+                    Dim loScheduleResult = loScheduleQueryResult.Where(Function(lc) lc.NimikkeistoTyyppi = CommonType.LetterLibraryType.Scheduling).Select(Function(lc) lc)
                     If loScheduleResult.Count > 0 Then
                         ' Duplicate codes collapse: codes A, B, A give "A;B" and set the flag. The
                         ' flag is only ever set to True, never reset.
@@ -41,7 +41,7 @@ Partial Public Class ProjectQuery
                             loObject.ScheduleEndDate = loDates.Value.Date
                         End If
                     End If
-                    Dim loProcurementResult = loScheduleQueryResult.Where(Function(lc) lc.NimikkeistoTyyppi = 2).Select(Function(lc) lc)
+                    Dim loProcurementResult = loScheduleQueryResult.Where(Function(lc) lc.NimikkeistoTyyppi = CommonType.LetterLibraryType.Procurement).Select(Function(lc) lc)
                     If loProcurementResult.Count > 0 Then
                         Dim loCodes = loProcurementResult.Select(Function(lc) lc.Tunnus).Distinct
                         loObject.ProcurementCode = String.Join(";", loCodes)
@@ -51,7 +51,7 @@ Partial Public Class ProjectQuery
                         Dim loNames = loProcurementResult.Select(Function(lc) lc.Selite).Distinct
                         loObject.ProcurementName = String.Join(";", loNames)
                     End If
-                    Dim loBudgetResult = loScheduleQueryResult.Where(Function(lc) lc.NimikkeistoTyyppi = 3).Select(Function(lc) lc)
+                    Dim loBudgetResult = loScheduleQueryResult.Where(Function(lc) lc.NimikkeistoTyyppi = CommonType.LetterLibraryType.Budget).Select(Function(lc) lc)
                     If loBudgetResult.Count > 0 Then
                         Dim loCodes = loBudgetResult.Select(Function(lc) lc.Tunnus).Distinct
                         loObject.BudgetCode = String.Join(";", loCodes)
