@@ -155,10 +155,10 @@ Public Class QBWebAppBus
 
         Try
             Using lConnection = DataDB.CreateConnection(True)
-                Dim lDBOldBuildResult = SBDB.ReadOneValueFromDBWithQuery("SELECT compatibility_level FROM sys.databases WHERE name = " & SBFormat.BusToSQL_S_DB(lConnection.Database), lConnection)
+                Dim lCompatibilityLevelResult = SBDB.ReadOneValueFromDBWithQuery("SELECT compatibility_level FROM sys.databases WHERE name = " & SBFormat.BusToSQL_S_DB(lConnection.Database), lConnection)
 
-                If lDBOldBuildResult.HasError(returnValue.SBErr) = False Then
-                    If CInt(lDBOldBuildResult.ReturnValue) < 90 Then
+                If lCompatibilityLevelResult.HasError(returnValue.SBErr) = False Then
+                    If CInt(lCompatibilityLevelResult.ReturnValue) < 90 Then
                         returnValue.SBErr.SetError(-100012, "Incorrect Database Compatibility Level. Minimum SQL Server 2005 required.")
 
                     End If
