@@ -64,11 +64,11 @@ Partial Public Class ProjectQuery
     ''' </summary>
     Public Sub SetCustomerFieldBooleanValue(ByVal vProjectID As Integer, ByVal vValue As Boolean, ByVal vKey As String, ByVal voContext As Model.TCMEntities)
         ' True is stored as -1 and False as 0, so a finished project has ArvoN = -1.
-        Dim lionValue As Int16
+        Dim liValue As Int16
         If vValue Then
-            lionValue = -1
+            liValue = -1
         Else
-            lionValue = 0
+            liValue = 0
         End If
         'Check is row existing, if not to create one.
         Dim r = (From AK In voContext.Asiakaskenttas
@@ -77,12 +77,12 @@ Partial Public Class ProjectQuery
 
         If Not IsNothing(r) Then
             ' Returns before SaveChanges, so an unchanged value writes nothing.
-            If r.ArvoN = lionValue Then Return 'no change
-            r.ArvoN = lionValue
+            If r.ArvoN = liValue Then Return 'no change
+            r.ArvoN = liValue
             voContext.SaveChanges()
         Else
             'new row 
-            voContext.spAsiakaskentta_InsertAll(vProjectID, Nothing, vKey, 11, Nothing, lionValue, Nothing).FirstOrDefault()
+            voContext.spAsiakaskentta_InsertAll(vProjectID, Nothing, vKey, 11, Nothing, liValue, Nothing).FirstOrDefault()
         End If
     End Sub
 
