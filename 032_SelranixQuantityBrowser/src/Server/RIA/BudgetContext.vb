@@ -19,13 +19,13 @@ Namespace Server.RIA
             ' any subclass, though, and any other kind makes this cast throw InvalidCastException
             ' while the context is still being built, before any query or operation can run.
             Dim client As System.ServiceModel.DomainServices.Client.WebDomainClient(Of BudgetContext.IBudgetServiceContract) = CType(Me.DomainClient,System.ServiceModel.DomainServices.Client.WebDomainClient(Of BudgetContext.IBudgetServiceContract))
-            Dim methodArguments As ContextFlowEndpointBehavior = New ContextFlowEndpointBehavior
+            Dim behavior As ContextFlowEndpointBehavior = New ContextFlowEndpointBehavior
             ' Endpoint behaviors take effect when WCF opens the channel factory, which happens on
             ' the first query or operation. Adding the behavior here, during construction, puts it
             ' in place before that first call; a behavior added after the factory has opened would
             ' not apply to it. Every constructor calls OnCreated once, so each context adds one
             ' behavior instance.
-            Call client.ChannelFactory.Endpoint.Behaviors.Add(methodArguments)
+            Call client.ChannelFactory.Endpoint.Behaviors.Add(behavior)
         End Sub
         
         '''<summary>
