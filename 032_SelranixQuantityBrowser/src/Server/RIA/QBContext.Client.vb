@@ -18,14 +18,14 @@ Public NotInheritable Class QBContext
     Private Sub OnCreated()
         ' Ensure that that automatic context flow is turned on for this client
         Dim factory = CType(Me.DomainClient, System.ServiceModel.DomainServices.Client.WebDomainClient(Of IQBServiceContract))
-        Dim endpoint = New ContextFlowEndpointBehavior()
+        Dim behavior = New ContextFlowEndpointBehavior()
         ' Endpoint behaviors must be in place before the channel factory opens, and WCF opens it
         ' on the first request. Adding the behavior here in the constructor puts it ahead of any
         ' query or invoke this context can issue. Endpoint.Behaviors is keyed by type, so adding a
         ' second behavior of the same type to the same endpoint throws ArgumentException. For that
         ' reason one WebDomainClient must not be handed to two QBContext instances through the
         ' third constructor.
-        factory.ChannelFactory.Endpoint.Behaviors.Add(endpoint)
+        factory.ChannelFactory.Endpoint.Behaviors.Add(behavior)
     End Sub
 
 
