@@ -24,11 +24,11 @@ Partial Public Class BudgetService
     <Invoke>
     Public Function DeleteUnlinkedBudgetLetters(projectLetterLibraryId As Integer) As Boolean
 
-        Dim Info As String = String.Empty
+        Dim SessionID As String = String.Empty
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 Dim ProjectID As Integer
 
@@ -55,11 +55,11 @@ Partial Public Class BudgetService
     <Invoke>
     Public Function DeleteProjectLetterLibrary(projectLetterLibraryID As Integer) As Boolean
 
-        Dim Info As String = String.Empty
+        Dim SessionID As String = String.Empty
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 Dim ProjectID As Integer
 
@@ -86,10 +86,10 @@ Partial Public Class BudgetService
     Public Function GetYleLetterLibrariesBasic(YleLetterLibraryType As LetterLibraryType, YleLibraryID As String) As IEnumerable(Of YleLetterLibraryBasic)
 
         Dim ReturnValue As IEnumerable(Of YleLetterLibraryBasic) = Nothing
-        Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        Dim SessionID As String = ""
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 Using Query As New BudgetQuery(BApp.DataDB)
                     ReturnValue = Query.ReturYleLetterLibrariesBasic(YleLetterLibraryType, YleLibraryID)
@@ -108,10 +108,10 @@ Partial Public Class BudgetService
     <Query()>
     Public Function GetYleLettersBasic(YleLetterLibraryID As Integer) As IQueryable(Of LetterBasic)
         Dim ReturnValue As IQueryable(Of LetterBasic) = Nothing
-        Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        Dim SessionID As String = ""
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 Using Query As New BudgetQuery(BApp.DataDB)
                     ReturnValue = Query.ReturYleLetterBasic(YleLetterLibraryID)
@@ -129,10 +129,10 @@ Partial Public Class BudgetService
 
     Public Function GetProjectLocations(ProjectID As Integer) As IEnumerable(Of ProjectLocationBasic)
         Dim ReturnValue As IEnumerable(Of ProjectLocationBasic) = Nothing
-        Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        Dim SessionID As String = ""
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                     Using Query As New BudgetQuery(BApp.DataDB)
@@ -154,10 +154,10 @@ Partial Public Class BudgetService
 
     <Update()>
     Public Sub UpdateProjectLocation(projectLocation As ProjectLocationBasic)
-        Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        Dim SessionID As String = ""
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 Dim ProjectID As Integer
 
@@ -180,10 +180,10 @@ Partial Public Class BudgetService
     <Invoke>
     Public Function PublishToTCMCostControl(ProjectID As Integer, ProjectLetterLibraryID As Integer, Publish As Boolean, ReplaceForecast As Boolean) As Boolean
 
-        Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        Dim SessionID As String = ""
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
                     Dim TCMHasEditBudgetRightsInCC As Boolean = BApp.Settings.TCMDBSettings.GetPublishToCCWithAddRights
@@ -217,10 +217,10 @@ Partial Public Class BudgetService
     <Invoke>
     Public Function GetPublishToTCMCostControlState(ProjectID As Integer) As ProjectPublishToTCMCostControlState
 
-        Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        Dim SessionID As String = ""
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
 
@@ -244,10 +244,10 @@ Partial Public Class BudgetService
     <Invoke>
     Public Function PublishToPlanner(ProjectID As Integer, Publish As Boolean) As Boolean
 
-        Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        Dim SessionID As String = ""
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTWRITE, BApp, False) Then
 
@@ -268,10 +268,10 @@ Partial Public Class BudgetService
 
     <Invoke>
     Public Function GetPublishedToPlanner(projectID As Integer) As Boolean
-        Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        Dim SessionID As String = ""
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 If HasRightsToProject(projectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
 
@@ -292,10 +292,10 @@ Partial Public Class BudgetService
 
     <Invoke>
     Public Function GetPlannerDataDate(ProjectID As Integer, ProjectLetterLibraryID As Integer) As Date?
-        Dim Info As String = ""
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        Dim SessionID As String = ""
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
 
@@ -317,11 +317,11 @@ Partial Public Class BudgetService
 
     <Invoke>
     Public Function GetProjectTotalSum(ProjectID As Integer) As Double
-        Dim Info As String = ""
+        Dim SessionID As String = ""
         Dim ReturnValue As Double = 0
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                     Using Query As New BudgetQuery(BApp.DataDB)
@@ -342,11 +342,11 @@ Partial Public Class BudgetService
 
     <Invoke>
     Public Function GetProjectLetterLibraryNotLinkedTotalSum(ProjectID As Integer, ProjectLetterLibraryID As Integer) As Double
-        Dim Info As String = ""
+        Dim SessionID As String = ""
         Dim ReturnValue As Double = 0
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 If HasRightsToProject(ProjectID, TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                     Using Query As New BudgetQuery(BApp.DataDB)
@@ -367,12 +367,12 @@ Partial Public Class BudgetService
 
     Public Function GetProjectLetterLibrary(ProjectLetterLibraryID As Integer) As ProjectLetterLibraryBasic
 
-        Dim Info As String = ""
+        Dim SessionID As String = ""
         Dim ReturnValue As ProjectLetterLibraryBasic = Nothing
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 Dim ProjectID As Integer
 
@@ -399,12 +399,12 @@ Partial Public Class BudgetService
 
     Public Function GetProjectLetterLibraryQuantitySumLevel(ProjectLetterLibraryID As Integer) As LetterQuantitySumLevel
 
-        Dim Info As String = ""
+        Dim SessionID As String = ""
         Dim ReturnValue As LetterQuantitySumLevel
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 Dim ProjectID As Integer
 
@@ -431,11 +431,11 @@ Partial Public Class BudgetService
     <Invoke>
     Public Sub UpdateProjectLetterLibraryQuantitySumLevel(ProjectLetterLibraryID As Integer, QuantitySumLevel As LetterQuantitySumLevel)
 
-        Dim Info As String = ""
+        Dim SessionID As String = ""
 
-        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), Info, Reflection.MethodBase.GetCurrentMethod.Name) Then
+        If IsSession(QBWebAppRights.GetRolesByMinimumRequired(QBWebAppRights.UserRoleEnum.RestrictedUser), SessionID, Reflection.MethodBase.GetCurrentMethod.Name) Then
             Try
-                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(Info)
+                Dim BApp As QBWebAppBus = AppMain.SessionList.GetBAppBySessionID(SessionID)
 
                 Dim ProjectID As Integer
 
