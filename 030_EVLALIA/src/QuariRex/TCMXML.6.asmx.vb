@@ -89,7 +89,7 @@ Partial Public Class drarovoXML
                                         ' counts as success: RetVal is returned and no fault is
                                         ' raised. Unlike the quantity methods, -100012 is not
                                         ' accepted here and becomes a fault.
-                                        If oAssembly.SBErr.VirheNro = 0 Or oAssembly.SBErr.VirheNro = -100008 Then
+                                        If oAssembly.SBErr.VirheNro = 0 Or oAssembly.SBErr.VirheNro = MY_DETAILERR_INVALIDASSEMBLYTEMPLATE Then
                                             oWriteLog.WriteLog("setAssemblyTemplateList", "OK", "", "")
                                         Else
                                             oWriteLog.WriteLog("setAssemblyTemplateList Error: ", oAssembly.SBErr.VirheNro.ToString, oAssembly.SBErr.Virheteksti.ToString, "")
@@ -100,37 +100,37 @@ Partial Public Class drarovoXML
                                         ' errors. Unexpected exceptions use "Client.Unexpected"
                                         ' instead.
                                         Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                                        oErr.AsetaVirhe(-100005, "Missing project calculation", oTulkki, "The request context is invalid", False)
+                                        oErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", oTulkki, "The request context is invalid", False)
                                     End If
                                 End If
 
                             Else
                                 Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                                oErr.AsetaVirhe(-100006, "Invalid project ID", oTulkki, "The request context is invalid", False)
+                                oErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", oTulkki, "The request context is invalid", False)
                             End If
                             oDBP = Nothing
                             oYLE = Nothing
                         Else
                             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                            oErr.AsetaVirhe(-100004, "Missing project", oTulkki, "The request context is invalid", False)
+                            oErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", oTulkki, "The request context is invalid", False)
                         End If
 
                     Else
                         Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                        oErr.AsetaVirhe(-100019, "Missing context", oTulkki, "The request context is invalid", False)
+                        oErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", oTulkki, "The request context is invalid", False)
                     End If
 
                 End If
             Else
                 Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                oErr.AsetaVirhe(-100018, "Missing assembly template list", oTulkki, "The request context is invalid", False)
+                oErr.AsetaVirhe(MY_DETAILERR_MISSINGASSEMBLYTEMPLATELIST, "Missing assembly template list", oTulkki, "The request context is invalid", False)
             End If
         Catch ex As Exception
             oWriteLog.WriteLog("setAssemblyTemplateList exception", ex.GetBaseException.ToString, "", "")
             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Unexpected")
             ' Only ex.Message reaches the client in the fault. The full base exception text goes
             ' only to the log written just above.
-            oErr.AsetaVirhe(-100001, ex.Message, oTulkki, "An unexpected exception occured on the server", False)
+            oErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, oTulkki, "An unexpected exception occured on the server", False)
         Finally
             oAssembly = Nothing
             oWriteLog = Nothing
@@ -206,7 +206,7 @@ Partial Public Class drarovoXML
                                             ' count as success alongside 0. Any other code is
                                             ' copied into oErr and becomes a fault, even though
                                             ' RetVal already holds the call's result.
-                                            If oAssembly.SBErr.VirheNro = 0 Or oAssembly.SBErr.VirheNro = -100008 Or oAssembly.SBErr.VirheNro = -100012 Then
+                                            If oAssembly.SBErr.VirheNro = 0 Or oAssembly.SBErr.VirheNro = MY_DETAILERR_INVALIDASSEMBLYTEMPLATE Or oAssembly.SBErr.VirheNro = MY_DETAILERR_LOCATIONSOLVE Then
                                                 oWriteLog.WriteLog("setAssemblyQuantityList", "OK", "", "")
                                             Else
                                                 oWriteLog.WriteLog("setAssemblyQuantityList", "Error in updating quantities.", oAssembly.SBErr.VirheNro.ToString, oAssembly.SBErr.Virheteksti.ToString)
@@ -215,40 +215,40 @@ Partial Public Class drarovoXML
                                         Else
                                             oWriteLog.WriteLog("setsAssemblyQuantityListByLocation", "Trying to specify child assemblies for components.", (-100015L).ToString, "")
                                             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                                            oErr.AsetaVirhe(-100015, "Trying to specify child assemblies for components", oTulkki, "The request context is invalid", False)
+                                            oErr.AsetaVirhe(MY_DETAILERR_INVALIDCHILDASSEMBLY, "Trying to specify child assemblies for components", oTulkki, "The request context is invalid", False)
                                         End If
 
                                     Else
                                         Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                                        oErr.AsetaVirhe(-100005, "Missing project calculation", oTulkki, "The request context is invalid", False)
+                                        oErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", oTulkki, "The request context is invalid", False)
                                     End If
                                 End If
 
                             Else
                                 Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                                oErr.AsetaVirhe(-100006, "Invalid project ID", oTulkki, "The request context is invalid", False)
+                                oErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", oTulkki, "The request context is invalid", False)
                             End If
                             oDBP = Nothing
                             oYLE = Nothing
                         Else
                             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                            oErr.AsetaVirhe(-100004, "Missing project", oTulkki, "The request context is invalid", False)
+                            oErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", oTulkki, "The request context is invalid", False)
                         End If
 
                     Else
                         Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                        oErr.AsetaVirhe(-100019, "Missing context", oTulkki, "The request context is invalid", False)
+                        oErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", oTulkki, "The request context is invalid", False)
                     End If
 
                 End If
             Else
                 Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                oErr.AsetaVirhe(-100018, "Missing assembly template list", oTulkki, "The request context is invalid", False)
+                oErr.AsetaVirhe(MY_DETAILERR_MISSINGASSEMBLYTEMPLATELIST, "Missing assembly template list", oTulkki, "The request context is invalid", False)
             End If
         Catch ex As Exception
             oWriteLog.WriteLog("setAssemblyQuantityList exception", ex.GetBaseException.ToString, "", "")
             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Unexpected")
-            oErr.AsetaVirhe(-100001, ex.Message, oTulkki, "An unexpected exception occured on the server", False)
+            oErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, oTulkki, "An unexpected exception occured on the server", False)
         Finally
             oAssembly = Nothing
             oWriteLog = Nothing
@@ -312,7 +312,7 @@ Partial Public Class drarovoXML
                                             ' layer together with the list. This method does
                                             ' nothing else with it.
                                             RetVal = oAssembly.SetAssemblyQuantityListByLocation(SourceName, puoSessions.pucSessions.Item(sSession), AssemblyType, AssemblyInstanceList, ClearQuantities, nCalculation, nNro, oWriteLog)
-                                            If oAssembly.SBErr.VirheNro = 0 Or oAssembly.SBErr.VirheNro = -100008 Or oAssembly.SBErr.VirheNro = -100012 Then
+                                            If oAssembly.SBErr.VirheNro = 0 Or oAssembly.SBErr.VirheNro = MY_DETAILERR_INVALIDASSEMBLYTEMPLATE Or oAssembly.SBErr.VirheNro = MY_DETAILERR_LOCATIONSOLVE Then
                                                 oWriteLog.WriteLog("setAssemblyQuantityListByLocation", "OK", "", "")
                                             Else
                                                 oWriteLog.WriteLog("setAssemblyQuantityListByLocation", "Error in updating quantities.", oAssembly.SBErr.VirheNro.ToString, oAssembly.SBErr.Virheteksti.ToString)
@@ -322,39 +322,39 @@ Partial Public Class drarovoXML
                                         Else
                                             oWriteLog.WriteLog("setAssemblyQuantityListByLocation", "Trying to specify child assemblies for components.", (-100015L).ToString, "")
                                             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                                            oErr.AsetaVirhe(-100015, "Trying to specify child assemblies for components", oTulkki, "The request context is invalid", False)
+                                            oErr.AsetaVirhe(MY_DETAILERR_INVALIDCHILDASSEMBLY, "Trying to specify child assemblies for components", oTulkki, "The request context is invalid", False)
                                         End If
                                     Else
                                         Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                                        oErr.AsetaVirhe(-100005, "Missing project calculation", oTulkki, "The request context is invalid", False)
+                                        oErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", oTulkki, "The request context is invalid", False)
                                     End If
                                 End If
 
                             Else
                                 Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                                oErr.AsetaVirhe(-100006, "Invalid project ID", oTulkki, "The request context is invalid", False)
+                                oErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", oTulkki, "The request context is invalid", False)
                             End If
                             oDBP = Nothing
                             oYLE = Nothing
                         Else
                             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                            oErr.AsetaVirhe(-100004, "Missing project", oTulkki, "The request context is invalid", False)
+                            oErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", oTulkki, "The request context is invalid", False)
                         End If
 
                     Else
                         Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                        oErr.AsetaVirhe(-100019, "Missing context", oTulkki, "The request context is invalid", False)
+                        oErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", oTulkki, "The request context is invalid", False)
                     End If
 
                 End If
             Else
                 Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                oErr.AsetaVirhe(-100018, "Missing assembly template list", oTulkki, "The request context is invalid", False)
+                oErr.AsetaVirhe(MY_DETAILERR_MISSINGASSEMBLYTEMPLATELIST, "Missing assembly template list", oTulkki, "The request context is invalid", False)
             End If
         Catch ex As Exception
             oWriteLog.WriteLog("setAssemblyQuantityListByLocation exception", ex.GetBaseException.ToString, "", "")
             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Unexpected")
-            oErr.AsetaVirhe(-100001, ex.Message, oTulkki, "An unexpected exception occured on the server", False)
+            oErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, oTulkki, "An unexpected exception occured on the server", False)
         Finally
             oAssembly = Nothing
             oWriteLog = Nothing
@@ -424,23 +424,23 @@ Partial Public Class drarovoXML
                                     End If
                                 Else
                                     Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                                    oErr.AsetaVirhe(-100005, "Missing project calculation", oTulkki, "The request context is invalid", False)
+                                    oErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", oTulkki, "The request context is invalid", False)
                                 End If
                             End If
                         Else
                             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                            oErr.AsetaVirhe(-100006, "Invalid project ID", oTulkki, "The request context is invalid", False)
+                            oErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", oTulkki, "The request context is invalid", False)
                         End If
                         oDBP = Nothing
                         oYLE = Nothing
                     Else
                         Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                        oErr.AsetaVirhe(-100004, "Missing project", oTulkki, "The request context is invalid", False)
+                        oErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", oTulkki, "The request context is invalid", False)
                     End If
 
                 Else
                     Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Context")
-                    oErr.AsetaVirhe(-100019, "Missing context", oTulkki, "The request context is invalid", False)
+                    oErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", oTulkki, "The request context is invalid", False)
                 End If
 
             End If
@@ -449,7 +449,7 @@ Partial Public Class drarovoXML
             ' This log entry also holds the message and stack trace, not only the base exception.
             oWriteLog.WriteLog("deleteQuantities exception", ex.GetBaseException.ToString, ex.Message, ex.StackTrace)
             Dim oTulkki As New System.Xml.XmlQualifiedName("Client.Unexpected")
-            oErr.AsetaVirhe(-100001, ex.Message, oTulkki, "An unexpected exception occured on the server", False)
+            oErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, oTulkki, "An unexpected exception occured on the server", False)
         Finally
             oAssembly = Nothing
             oWriteLog = Nothing

@@ -69,7 +69,7 @@ Partial Public Class drarovoXML
                                 errWeb.AsetaVirheO(prBAssembly.SBErr)
                             End If
                         Else
-                            errWeb.AsetaVirhe(-100006,
+                            errWeb.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT,
                                         "Invalid project ID",
                                         New XmlQualifiedName("Client.Context"),
                                         "The request context is invalid", False)
@@ -77,13 +77,13 @@ Partial Public Class drarovoXML
 
                         ogDBPort = Nothing
                     Else
-                        errWeb.AsetaVirhe(-100004,
+                        errWeb.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT,
                                                 "Missing project",
                                                 New XmlQualifiedName("Client.Context"),
                                                 "The request context is invalid", False)
                     End If
                 Else
-                    errWeb.AsetaVirhe(-100019,
+                    errWeb.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT,
                             "Missing context",
                             New XmlQualifiedName("Client.Context"),
                             "The request context is invalid", False)
@@ -99,7 +99,7 @@ Partial Public Class drarovoXML
             tcmLog.WriteLog("getGroupList exception", ex.GetBaseException.ToString, "", "")
             ' Any unexpected exception becomes fault -100001 with ex.Message sent to the client.
             ' The full base exception goes only to the log.
-            errWeb.AsetaVirhe(-100001,
+            errWeb.AsetaVirhe(MY_DETAILERR_SERVERERROR,
                               ex.Message,
                               New XmlQualifiedName("Client.Unexpected"),
                               "An unexpected exception occured on the server", False)
@@ -225,13 +225,13 @@ Partial Public Class drarovoXML
                                         errWeb.AsetaVirheO(prBAssembly.SBErr)
                                     End If
                                 Else
-                                    errWeb.AsetaVirhe(-100005,
+                                    errWeb.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION,
                                                     "Missing project calculation",
                                                     New XmlQualifiedName("Client.Context"),
                                                     "The request context is invalid", False)
                                 End If
                             Else
-                                errWeb.AsetaVirhe(-100006,
+                                errWeb.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT,
                                                 "Invalid project ID",
                                                 New XmlQualifiedName("Client.Context"),
                                                 "The request context is invalid", False)
@@ -240,20 +240,20 @@ Partial Public Class drarovoXML
                             ogDBPort = Nothing
                             yleBase = Nothing
                         Else
-                            errWeb.AsetaVirhe(-100004,
+                            errWeb.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT,
                                    "Missing project",
                                    New XmlQualifiedName("Client.Context"),
                                    "The request context is invalid", False)
                         End If
                     Else
-                        errWeb.AsetaVirhe(-100019,
+                        errWeb.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT,
                          "Missing context",
                          New XmlQualifiedName("Client.Context"),
                          "The request context is invalid", False)
                     End If
                 End If
             Else
-                errWeb.AsetaVirhe(-100011,
+                errWeb.AsetaVirhe(MY_DETAILERR_INVALIDASSEMBLYTEMPLATETYPE,
                                   "Invalid assembly template type",
                                   New XmlQualifiedName("Client.Context"),
                                   "The request context is invalid", False)
@@ -264,7 +264,7 @@ Partial Public Class drarovoXML
 
         Catch ex As Exception
             tcmLog.WriteLog("getAssemblyQuantityTemplateList exception", ex.GetBaseException.ToString, "", "")
-            errWeb.AsetaVirhe(-100001,
+            errWeb.AsetaVirhe(MY_DETAILERR_SERVERERROR,
                               ex.Message,
                               New XmlQualifiedName("Client.Unexpected"),
                               "An unexpected exception occured on the server", False)
@@ -363,13 +363,13 @@ Partial Public Class drarovoXML
                                         errWeb.AsetaVirheO(prBAssembly.SBErr)
                                     End If
                                 Else
-                                    errWeb.AsetaVirhe(-100005,
+                                    errWeb.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION,
                                          "Missing project calculation",
                                          New XmlQualifiedName("Client.Context"),
                                          "The request context is invalid", False)
                                 End If
                             Else
-                                errWeb.AsetaVirhe(-100006,
+                                errWeb.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT,
                                                 "Invalid project ID",
                                                 New XmlQualifiedName("Client.Context"),
                                                 "The request context is invalid", False)
@@ -377,21 +377,21 @@ Partial Public Class drarovoXML
                             ogDBPort = Nothing
                             yleBase = Nothing
                         Else
-                            errWeb.AsetaVirhe(-100004,
+                            errWeb.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT,
                                               "Missing project",
                                                 New XmlQualifiedName("Client.Context"),
                                                 "The request context is invalid", False)
 
                         End If
                     Else
-                        errWeb.AsetaVirhe(-100019,
+                        errWeb.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT,
                                                 "Missing context",
                                                 New XmlQualifiedName("Client.Context"),
                                                 "The request context is invalid", False)
                     End If
                 End If
             Else
-                errWeb.AsetaVirhe(-100011,
+                errWeb.AsetaVirhe(MY_DETAILERR_INVALIDASSEMBLYTEMPLATETYPE,
                                           "Invalid assembly template type",
                                           New XmlQualifiedName("Client.Context"),
                                           "The request context is invalid", False)
@@ -402,7 +402,7 @@ Partial Public Class drarovoXML
 
         Catch ex As Exception
             tcmLog.WriteLog("getChildAssemblyQuantityTemplateList exception", ex.GetBaseException.ToString, "", "")
-            errWeb.AsetaVirhe(-100001,
+            errWeb.AsetaVirhe(MY_DETAILERR_SERVERERROR,
                               ex.Message,
                               New XmlQualifiedName("Client.Unexpected"),
                               "An unexpected exception occured on the server", False)
@@ -525,19 +525,19 @@ Partial Public Class drarovoXML
                                         errWeb.AsetaVirheO(prBAssembly.SBErr)
                                     End If
                                 Else
-                                    errWeb.AsetaVirhe(-100021,
+                                    errWeb.AsetaVirhe(MY_DETAILERR_INVALIDPARENTASSEMBLYTEMPLATETYPE,
                                                     "Invalid parent assembly template type",
                                                     New XmlQualifiedName("Client.RequestParameter"),
                                                     "One or more request parameters are missing or have invalid values", False)
                                 End If
                             ElseIf prBProject.CheckProjectCalculationID(puoSessions.pucSessions(strSessionID), lngStartTime) Then
                                 '' Project calculation exists, user doesn't have writing permission (access denied)
-                                errWeb.AsetaVirhe(-100020,
+                                errWeb.AsetaVirhe(MY_DETAILERR_NOWRITEACCESS,
                                                     "No write access",
                                                     New XmlQualifiedName("Client.Permission"),
                                                     "The user has insufficient rights for the operation", False)
                             Else
-                                errWeb.AsetaVirhe(-100007,
+                                errWeb.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTCALCULATION,
                                                 "Invalid project calculation ID",
                                                 New XmlQualifiedName("Client.Context"),
                                                 "The request context is invalid", False)
@@ -547,13 +547,13 @@ Partial Public Class drarovoXML
                             prBProject = Nothing
                             prBAssembly = Nothing
                         Else
-                            errWeb.AsetaVirhe(-100004,
+                            errWeb.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT,
                                                   "Missing project",
                                                   New XmlQualifiedName("Client.Context"),
                                                   "The request context is invalid", False)
                         End If
                     Else
-                        errWeb.AsetaVirhe(-100005,
+                        errWeb.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION,
                                             "Missing project calculation",
                                             New XmlQualifiedName("Client.Context"),
                                             "The request context is invalid", False)
@@ -561,7 +561,7 @@ Partial Public Class drarovoXML
                 End If
 
             Else
-                errWeb.AsetaVirhe(-100019,
+                errWeb.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT,
                                         "Missing context",
                                         New XmlQualifiedName("Client.Header"),
                                         "The request header is missing or invalid", True)
@@ -569,7 +569,7 @@ Partial Public Class drarovoXML
 
         Catch ex As Exception
             tcmLog.WriteLog("getChildAssemblyQuantityList exception", ex.GetBaseException.ToString, "", "")
-            errWeb.AsetaVirhe(-100001,
+            errWeb.AsetaVirhe(MY_DETAILERR_SERVERERROR,
                               ex.Message,
                               New XmlQualifiedName("Client.Unexpected"),
                               "An unexpected exception occured on the server", False)

@@ -123,7 +123,7 @@ Partial Public Class drarovoXML
                                 End If
                             Else
                                 aoException = New XmlQualifiedName("Client.Context")
-                                aoSBWebErr.AsetaVirhe(-100006, "Invalid project ID", aoException, "The request context is invalid")
+                                aoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", aoException, "The request context is invalid")
                             End If
                         Else
                             aoSBWebErr.AsetaVirheO(aoBAssembly.SBErr)
@@ -131,12 +131,12 @@ Partial Public Class drarovoXML
 
                     Else
                         aoException = New XmlQualifiedName("Client.Context")
-                        aoSBWebErr.AsetaVirhe(-100004, "Missing project", aoException, "The request context is invalid")
+                        aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", aoException, "The request context is invalid")
                     End If
 
                 Else
                     aoException = New XmlQualifiedName("Client.Context")
-                    aoSBWebErr.AsetaVirhe(-100019, "Missing context", aoException, "The request context is invalid")
+                    aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", aoException, "The request context is invalid")
                 End If
 
                 aoSBWebDBPort = Nothing
@@ -152,7 +152,7 @@ Partial Public Class drarovoXML
             ' -100001.
             voLogiWriter.WriteLog("getBuildingElementAssemblyInstance exception", ex.GetBaseException.ToString)
             aoException = New XmlQualifiedName("Client.Unexpected")
-            aoSBWebErr.AsetaVirhe(-100001, ex.Message, aoException, "An unexpected exception occured on the server")
+            aoSBWebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, aoException, "An unexpected exception occured on the server")
 
         Finally
             aoDSAI = Nothing
@@ -262,26 +262,26 @@ Partial Public Class drarovoXML
                                 End If
                             Else
                                 aoException = New XmlQualifiedName("Client.Context")
-                                aoSBWebErr.AsetaVirhe(-100006, "Invalid project ID", aoException, "The request context is invalid")
+                                aoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", aoException, "The request context is invalid")
                             End If
 
                             aoSBWebDBPort = Nothing
                             aoBYle = Nothing
                         Else
                             aoException = New XmlQualifiedName("Client.Context")
-                            aoSBWebErr.AsetaVirhe(-100004, "Missing project", aoException, "The request context is invalid")
+                            aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", aoException, "The request context is invalid")
                         End If
 
                     Else
                         aoException = New XmlQualifiedName("Client.Context")
-                        aoSBWebErr.AsetaVirhe(-100019, "Missing context", aoException, "The request context is invalid")
+                        aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", aoException, "The request context is invalid")
                     End If
 
                 End If
 
             Else
                 aoException = New XmlQualifiedName("Client.Context")
-                aoSBWebErr.AsetaVirhe(-100011, "Invalid assembly template type", aoException, "The request context is invalid")
+                aoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDASSEMBLYTEMPLATETYPE, "Invalid assembly template type", aoException, "The request context is invalid")
             End If
 
             If SBWebYle.YLEIsObjValid(aoDSAIT) Then aoDSAIT.Dispose()
@@ -289,7 +289,7 @@ Partial Public Class drarovoXML
         Catch ex As Exception
             aoBWriteLog.WriteLog("getChildItemQuantityList exception", ex.GetBaseException.ToString)
             aoException = New XmlQualifiedName("Client.Unexpected")
-            aoSBWebErr.AsetaVirhe(-100001, ex.Message, aoException, "An unexpected exception occured on the server")
+            aoSBWebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, aoException, "An unexpected exception occured on the server")
 
         Finally
             aoBItemTemplate = Nothing
@@ -392,27 +392,27 @@ Partial Public Class drarovoXML
                             If SBWebYle.YLEIsObjValid(aoDSAIT) Then aoDSAIT.Dispose()
                         Else
                             aoException = New XmlQualifiedName("Client.Context")
-                            aoSBWebErr.AsetaVirhe(-100005, "Missing project calculation", aoException, "The request context is invalid")
+                            aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", aoException, "The request context is invalid")
                         End If
                     Else
                         aoException = New XmlQualifiedName("Client.Context")
-                        aoSBWebErr.AsetaVirhe(-100006, "Invalid project ID", aoException, "The request context is invalid")
+                        aoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", aoException, "The request context is invalid")
                     End If
                     aoSBWebDBPort = Nothing
                     aoBYle = Nothing
                 Else
                     aoException = New XmlQualifiedName("Client.Context")
-                    aoSBWebErr.AsetaVirhe(-100004, "Missing project", aoException, "The request context is invalid")
+                    aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", aoException, "The request context is invalid")
                 End If
             Else
                 aoException = New XmlQualifiedName("Client.Context")
-                aoSBWebErr.AsetaVirhe(-100019, "Missing context", aoException, "The request context is invalid")
+                aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", aoException, "The request context is invalid")
             End If
 
         Catch ex As Exception
             aoBWriteLog.WriteLog("getChildItemQuantityTemplateList exception", ex.GetBaseException.ToString)
             aoException = New XmlQualifiedName("Client.Unexpected")
-            aoSBWebErr.AsetaVirhe(-100001, ex.Message, aoException, "An unexpected exception occured on the server")
+            aoSBWebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, aoException, "An unexpected exception occured on the server")
 
         Finally
             aoBItemTemplate = Nothing
@@ -512,29 +512,29 @@ tcmXML_End:
                             If SBWebYle.YLEIsObjValid(aoDSIQT) Then aoDSIQT.Dispose()
                         Else
                             aoException = New XmlQualifiedName("Client.Context")
-                            aoSBWebErr.AsetaVirhe(-100005, "Missing project calculation", aoException, "The request context is invalid")
+                            aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", aoException, "The request context is invalid")
                         End If
                     Else
                         aoException = New XmlQualifiedName("Client.Context")
-                        aoSBWebErr.AsetaVirhe(-100006, "Invalid project ID", aoException, "The request context is invalid")
+                        aoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", aoException, "The request context is invalid")
                     End If
 
                     aoSBWebDBPort = Nothing
                     aoBYle = Nothing
                 Else
                     aoException = New XmlQualifiedName("Client.Context")
-                    aoSBWebErr.AsetaVirhe(-100004, "Missing project", aoException, "The request context is invalid")
+                    aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", aoException, "The request context is invalid")
                 End If
 
             Else
                 aoException = New XmlQualifiedName("Client.Context")
-                aoSBWebErr.AsetaVirhe(-100019, "Missing context", aoException, "The request context is invalid")
+                aoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", aoException, "The request context is invalid")
             End If
 
         Catch ex As Exception
             aoBWriteLog.WriteLog("getItemQuantityTemplateList exception", ex.GetBaseException.ToString)
             aoException = New XmlQualifiedName("Client.Unexpected")
-            aoSBWebErr.AsetaVirhe(-100001, ex.Message, aoException, "An unexpected exception occured on the server")
+            aoSBWebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, aoException, "An unexpected exception occured on the server")
 
         Finally
             aoBItemTemplate = Nothing

@@ -79,19 +79,19 @@ Partial Public Class drarovoXML
                                     uoSBWebErr.AsetaVirheO(proBProject.SBErr)
                                 End If
                             Else
-                                uoSBWebErr.AsetaVirhe(-100005, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                uoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                             End If
                         Else
                             ' A missing view right is reported with the same code and text as an
                             ' unknown project id.
-                            uoSBWebErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            uoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                         End If
                         uoDBPort = Nothing
                     Else
-                        uoSBWebErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                        uoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                     End If
                 Else
-                    uoSBWebErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                    uoSBWebErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                 End If
             End If
             ' This dispose runs only on the normal path. When an exception is raised, Finally just
@@ -101,7 +101,7 @@ Partial Public Class drarovoXML
             End If
         Catch ex As Exception
             proBWriteLog.WriteLog("getItemList exception", ex.GetBaseException.ToString, "", "")
-            uoSBWebErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            uoSBWebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             proBProject = Nothing
             proItemTemplate = Nothing
@@ -223,7 +223,7 @@ Partial Public Class drarovoXML
                                 If nuResult.HasError Then
                                     uoSBErr.SBErr = nuResult.SBErr
                                     proBWriteLog.WriteLog("setExternalData exception", uoSBErr.SBErr.ErrorNumber, uoSBErr.SBErr.ErrorText, "")
-                                    uoSBWebErr.AsetaVirhe(-100001, uoSBErr.SBErr.ErrorText, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+                                    uoSBWebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, uoSBErr.SBErr.ErrorText, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
                                 End If
                                 nuResult = Nothing
                                 If Not (uoSBErr.HasError) Then
@@ -245,7 +245,7 @@ Partial Public Class drarovoXML
                             End Using
                             uoSBErr = Nothing
                         Else
-                            uoSBWebErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            uoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                             proBWriteLog.WriteLog("setExternalData", "CheckUserPermissionForProject", "No permission", "")
                         End If
                     End If
@@ -258,7 +258,7 @@ Partial Public Class drarovoXML
 
         Catch ex As Exception
             proBWriteLog.WriteLog("setExternalData exception", ex.GetBaseException.ToString, "", "")
-            uoSBWebErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            uoSBWebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             proBProject = Nothing
             If uoSBWebErr.VirheNro <> 0 Then
@@ -355,7 +355,7 @@ Partial Public Class drarovoXML
                                 If nuResult.HasError Then
                                     uoSBErr.SBErr = nuResult.SBErr
                                     proBWriteLog.WriteLog("getExternalData exception", uoSBErr.SBErr.ErrorNumber, uoSBErr.SBErr.ErrorText, "")
-                                    uoSBWebErr.AsetaVirhe(-100001, uoSBErr.SBErr.ErrorText, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+                                    uoSBWebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, uoSBErr.SBErr.ErrorText, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
                                 End If
                                 nuResult = Nothing
                                 If Not (uoSBErr.HasError) Then
@@ -374,7 +374,7 @@ Partial Public Class drarovoXML
                             End Using
                             uoSBErr = Nothing
                         Else
-                            uoSBWebErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            uoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                         End If
                     End If
                 End If
@@ -382,7 +382,7 @@ Partial Public Class drarovoXML
 
         Catch ex As Exception
             proBWriteLog.WriteLog("getExternalData exception", ex.GetBaseException.ToString, "", "")
-            uoSBWebErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            uoSBWebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             proBProject = Nothing
             proBWriteLog = Nothing
@@ -427,7 +427,7 @@ Partial Public Class drarovoXML
                         ' this call records in it.
                         clsBTask.clearScheduleLock(puoSessions.pucSessions(strSession), Project, proBWriteLog, uoSBWebErr)
                     Else
-                        uoSBWebErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                        uoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                     End If
 
                 End If
@@ -518,7 +518,7 @@ Partial Public Class drarovoXML
                     If (clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(strSession), Project, uoPnuProjectPermission, False)) Then
                         response = clsBTask.getScheduleResourceLibraryList(puoSessions.pucSessions(strSession), Project, proBWriteLog, uoSBWebErr)
                     Else
-                        uoSBWebErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                        uoSBWebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                     End If
                 End If
             End If

@@ -58,7 +58,7 @@ Partial Public Class drarovoXML
                                                         TaskType, _
                                                         WebErr)
                     Else
-                        WebErr.AsetaVirhe(-100006, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        WebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
                     End If
                 End If
 
@@ -125,7 +125,7 @@ Partial Public Class drarovoXML
                         TaskListByLocationREsult = tempTaskListByLocationResult
 
                     Else
-                        WebErr.AsetaVirhe(-100006, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        WebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
                     End If
                 End If
 
@@ -183,7 +183,7 @@ Partial Public Class drarovoXML
                                                                                                     WebErr)
 
                     Else
-                        WebErr.AsetaVirhe(-100006, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        WebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
                     End If
                 End If
             End If   '<- OnLogin
@@ -246,7 +246,7 @@ Partial Public Class drarovoXML
                         End If
 
                     Else
-                        WebErr.AsetaVirhe(-100006, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        WebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
                     End If
                 End If
             End If   '<- OnLogin
@@ -402,7 +402,7 @@ Partial Public Class drarovoXML
                 boCheckUserPermissionForProjectCalculation = clsBProject.CheckUserPermissionForProject(modtcmXML.puoSessions.pucSessions(strSessionID), lngProjectID, pnuProjectPermission)
 
                 If Not boCheckUserPermissionForProjectCalculation = True Then
-                    WebErr.AsetaVirhe(-100006, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    WebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
                     Exit Try
                 End If
 
@@ -413,7 +413,7 @@ Partial Public Class drarovoXML
                     ' This is a single-line If, so all three colon-separated statements run only
                     ' when opening fails. Copying SBErr into MyError is what keeps the data call
                     ' below from running on a connection that did not open.
-                    If OpenResult.HasError() Then MyError.SBErr = OpenResult.SBErr : wsLog.WriteLog("getExternalDataList exception", MyError.SBErr.ErrorNumber, MyError.SBErr.ErrorText) : WebErr.AsetaVirhe(-100001, MyError.SBErr.ErrorText, New System.Xml.XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+                    If OpenResult.HasError() Then MyError.SBErr = OpenResult.SBErr : wsLog.WriteLog("getExternalDataList exception", MyError.SBErr.ErrorNumber, MyError.SBErr.ErrorText) : WebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, MyError.SBErr.ErrorText, New System.Xml.XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
                     OpenResult = Nothing
                     ' The external data call runs only when the connection opened.
                     If (Not MyError.HasError()) Then
@@ -446,7 +446,7 @@ Partial Public Class drarovoXML
         Catch ex As Exception
             wsLog.WriteLog("getExternalDataList exception", ex.GetBaseException.ToString)
             ' The client gets ex.Message, while the log above records the full base exception.
-            WebErr.AsetaVirhe(-100001, ex.Message, New System.Xml.XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+            WebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New System.Xml.XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
         Finally
             ' clsProjectObject is still Nothing if execution left before the version block.
             ' Setting it to Nothing again is harmless.
@@ -545,7 +545,7 @@ Partial Public Class drarovoXML
                 boCheckUserPermissionForProjectCalculation = clsBProject.CheckUserPermissionForProject(modtcmXML.puoSessions.pucSessions(strSessionID), lngProjectID, pnuProjectPermission)
 
                 If Not boCheckUserPermissionForProjectCalculation = True Then
-                    WebErr.AsetaVirhe(-100006, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    WebErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New System.Xml.XmlQualifiedName("Client.Context"), "The request context is invalid")
                     Exit Try
                 End If
 
@@ -555,7 +555,7 @@ Partial Public Class drarovoXML
                     Dim OpenResult = talnotec.db.SBDB.OpenConnection(conSQLClientConnection, modtcmXML.puoSessions.pucSessions(strSessionID).puoDBSettings.ReturnSQLClientConnectionString)
                     ' This is a single-line If, so the log entry, the error and the MyError copy
                     ' all happen only when opening fails. The delete is then skipped.
-                    If OpenResult.HasError() Then MyError.SBErr = OpenResult.SBErr : wsLog.WriteLog("deleteExternalData exception", MyError.SBErr.ErrorNumber, MyError.SBErr.ErrorText) : WebErr.AsetaVirhe(-100001, MyError.SBErr.ErrorText, New System.Xml.XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+                    If OpenResult.HasError() Then MyError.SBErr = OpenResult.SBErr : wsLog.WriteLog("deleteExternalData exception", MyError.SBErr.ErrorNumber, MyError.SBErr.ErrorText) : WebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, MyError.SBErr.ErrorText, New System.Xml.XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
                     OpenResult = Nothing
                     If (Not MyError.HasError()) Then
                         Dim ReturnValue As clsBExternalData.DeleteExternalDataResult = clsBExternalData.deleteExternalData(
@@ -587,7 +587,7 @@ Partial Public Class drarovoXML
         Catch ex As Exception
             wsLog.WriteLog("deleteExternalData exception", ex.GetBaseException.ToString)
             ' The client receives ex.Message, while the log keeps the full base exception.
-            WebErr.AsetaVirhe(-100001, ex.Message, New System.Xml.XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+            WebErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New System.Xml.XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
         Finally
             ' clsProjectObject may never have been assigned when an early Exit Try was taken.
             clsProjectObject = Nothing

@@ -78,20 +78,20 @@ Partial Public Class drarovoXML
                                         ' here, just like 0. It is logged as OK and not copied to
                                         ' voSBErr, so the client gets voResp and no fault. Any
                                         ' other nonzero number is copied and becomes a SOAP fault.
-                                        If voAssembly.SBErr.VirheNro = 0 Or voAssembly.SBErr.VirheNro = -100008 Then
+                                        If voAssembly.SBErr.VirheNro = 0 Or voAssembly.SBErr.VirheNro = MY_DETAILERR_INVALIDASSEMBLYTEMPLATE Then
                                             voLogiWriter.WriteLog("addAssemblyTemplateList2", "OK", "", "")
                                         Else
                                             voLogiWriter.WriteLog("addAssemblyTemplateList2", "Error in saving assemblies.", voAssembly.SBErr.VirheNro.ToString, voAssembly.SBErr.Virheteksti.ToString)
                                             voSBErr.AsetaVirheO(voAssembly.SBErr)
                                         End If
                                     Else
-                                        voSBErr.AsetaVirhe(-100005, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                                        voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                                     End If
                                 End If
                             Else
                                 ' Reached when the user lacks MYSA_PROJECTMODIFY on the project,
                                 ' reported the same way as in the other methods.
-                                voSBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                                voSBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                             End If
                             ' Releases the local references. The connection string came from the
                             ' session, so the session settings are not affected.
@@ -99,21 +99,21 @@ Partial Public Class drarovoXML
                             voIconY = Nothing
 
                         Else
-                            voSBErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                            voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                         End If
                     Else
-                        voSBErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Header"), "The request header is missing or invalid", True)
+                        voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Header"), "The request header is missing or invalid", True)
                     End If
                 End If
             Else
-                voSBErr.AsetaVirhe(-100018, "Missing assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", )
+                voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGASSEMBLYTEMPLATELIST, "Missing assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", )
             End If
 
         Catch ex As Exception
             ' Unlike the other methods, every exception here becomes the fixed -100001 server
             ' fault. The exception detail goes only to the log.
             voLogiWriter.WriteLog("addAssemblyTemplateList2 exception", ex.GetBaseException.ToString, "", "")
-            voSBErr.AsetaVirhe(-100001, "Server error", New XmlQualifiedName("Server"), "An unexpected exception occured on the server")
+            voSBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", New XmlQualifiedName("Server"), "An unexpected exception occured on the server")
         Finally
             ' Cleared before the fault is thrown, because nothing after ThrowException runs on the
             ' error path.
@@ -176,7 +176,7 @@ Partial Public Class drarovoXML
                         Call clsBAssembly.deleteAssemblyTemplates(puoSessions.pucSessions.Item(vSessionID), vnProjectCalculationID, AssemblyType, voSBErr)
                     End If
                 Else
-                    voSBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    voSBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                 End If
 
             End If
@@ -280,7 +280,7 @@ Partial Public Class drarovoXML
                                                      voLogiWriter,
                                                      voSBErr)
                 Else
-                    voSBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    voSBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                 End If
 
             End If
@@ -333,7 +333,7 @@ Partial Public Class drarovoXML
                     ' gets a fault instead of this value.
                     voResp = clsBProjectData.GetProjectTagNames(puoSessions.pucSessions.Item(vSessionID), vnProjectID, AssemblyType, voLogiWriter, voSBErr)
                 Else
-                    voSBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    voSBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                 End If
 
             End If
@@ -379,7 +379,7 @@ Partial Public Class drarovoXML
                     ' Any failure is reported through voSBErr and turns into a fault in Finally.
                     clsBProjectData.AddProjectTagNames(puoSessions.pucSessions.Item(vSessionID), vnProjectID, AssemblyType, ProjectTagNames, voLogiWriter, voSBErr)
                 Else
-                    voSBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    voSBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                 End If
 
             End If
@@ -422,7 +422,7 @@ Partial Public Class drarovoXML
                 If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions.Item(vSessionID), vnProjectID, clsBProject.pnuProjectPermission.MYSA_PROJECTMODIFY) Then
                     clsBProjectData.DeleteProjectTagNames(puoSessions.pucSessions.Item(vSessionID), vnProjectID, AssemblyType, voLogiWriter, voSBErr)
                 Else
-                    voSBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    voSBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                 End If
 
             End If
@@ -521,7 +521,7 @@ Partial Public Class drarovoXML
                         clsBProject.DeleteProject(puoSessions.pucSessions.Item(vSessionID), vnProjectID, voSBErr)
                     End If
                 Else
-                    voSBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    voSBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                 End If
 
             End If
@@ -573,7 +573,7 @@ Partial Public Class drarovoXML
                         clsBProject.deleteProjectLocations(puoSessions.pucSessions.Item(vSessionID), vnProjectID, voSBErr)
                     End If
                 Else
-                    voSBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    voSBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                 End If
 
             End If

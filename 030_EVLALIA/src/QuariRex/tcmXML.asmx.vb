@@ -70,9 +70,9 @@ Namespace QuariRex
                         ' The header is checked before Project is read. Reading Project on a
                         ' missing header would raise an exception, and the caller would get the
                         ' generic -100001 fault instead of -100019.
-                        SBErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     ElseIf IsNothing(tcmXMLHeaderRequest.Project) Then
-                        SBErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         projectBTCM = New clsBProject(DBTCMPort)
@@ -85,7 +85,7 @@ Namespace QuariRex
                             Logi.WriteLog("getProjectUnits", "Ei katseluoikeuksia projektille tai projektia ei ole olemassa")
                             ' The caller gets this one fault code whatever made the permission
                             ' check fail.
-                            SBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                            SBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                         Else
                             ' This is the only method here that opens the connection itself. Its
                             ' result is a SqlDataReader, which needs the connection open until
@@ -117,7 +117,7 @@ Namespace QuariRex
                 Logi.WriteLog("getProjectUnits exception", ex.GetBaseException.ToString)
                 ' The Catch handles every exception, so the throw in Finally is the only way an
                 ' error reaches the caller.
-                SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
             Finally
                 If Not IsNothing(rst) AndAlso Not rst.IsClosed Then
                     rst.Close()
@@ -175,10 +175,10 @@ Namespace QuariRex
                     'Muuttujien tarkastukset
                     If IsNothing(tcmXMLHeaderRequest) Then
                         Logi.WriteLog("GPCL VIRHE tcmXMLHeaderRequest täytyy saada")
-                        SBErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     ElseIf IsNothing(tcmXMLHeaderRequest.Project) Then
                         Logi.WriteLog("GPCL VIRHE projekti täytyy saada")
-                        SBErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         projectBTCM = New clsBProject(DBTCMPort)
@@ -187,7 +187,7 @@ Namespace QuariRex
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
                             Logi.WriteLog("GPCL VIRHE ei oikeuksia projektille")
-                            SBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                            SBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                         Else
                             ' An empty string means no extra condition. Only when the header names
                             ' a ProjectCalculation is the result limited to that ID, and the value
@@ -226,7 +226,7 @@ Namespace QuariRex
                 End If
             Catch ex As Exception
                 Logi.WriteLog("getProjectCalculationList exception", ex.GetBaseException.ToString)
-                SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
             Finally
                 rst = Nothing
                 projectBTCM = Nothing
@@ -270,10 +270,10 @@ Namespace QuariRex
                     'Muuttujien tarkastukset
                     If IsNothing(tcmXMLHeaderRequest) Then
                         Logi.WriteLog("getCostGroupList VIRHE tcmXMLHeaderRequest täytyy saada")
-                        SBErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     ElseIf IsNothing(tcmXMLHeaderRequest.Project) Then
                         Logi.WriteLog("getCostGroupList VIRHE projekti täytyy saada")
-                        SBErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         projectBTCM = New clsBProject(DBTCMPort)
@@ -282,7 +282,7 @@ Namespace QuariRex
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
                             Logi.WriteLog("getCostGroupList VIRHE ei oikeuksia projektille")
-                            SBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                            SBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                         Else
                             'Haetaan tietokannasta
                             rst = projectBTCM.GetCostGroupList(puoSessions.pucSessions(sessionID), iProjectID)
@@ -301,7 +301,7 @@ Namespace QuariRex
                 End If
             Catch ex As Exception
                 Logi.WriteLog("getCostGroupList exception", ex.GetBaseException.ToString)
-                SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
             Finally
                 rst = Nothing
                 projectBTCM = Nothing
@@ -342,9 +342,9 @@ Namespace QuariRex
 
                     'Muuttujien tarkastukset
                     If IsNothing(tcmXMLHeaderRequest) Then
-                        SBErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     ElseIf IsNothing(tcmXMLHeaderRequest.Project) Then
-                        SBErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         projectBTCM = New clsBProject(DBTCMPort)
@@ -352,7 +352,7 @@ Namespace QuariRex
                         rekPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
-                            SBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                            SBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                         Else
                             ' Bit 1 alone decides the format. For example, ElementFilter 1 or 3
                             ' gives the long list, and 0 or 2 gives the short one.
@@ -379,7 +379,7 @@ Namespace QuariRex
                 End If
             Catch ex As Exception
                 Logi.WriteLog("getLocationList exception", ex.GetBaseException.ToString)
-                SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
             Finally
                 projectBTCM = Nothing
                 Logi = Nothing
@@ -418,9 +418,9 @@ Namespace QuariRex
 
                     'Muuttujien tarkastukset
                     If IsNothing(tcmXMLHeaderRequest) Then
-                        SBErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     ElseIf IsNothing(tcmXMLHeaderRequest.Project) Then
-                        SBErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         ' projectBTCM is local to this branch, so unlike in the other methods,
@@ -430,7 +430,7 @@ Namespace QuariRex
                         rekPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
-                            SBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                            SBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                         Else
                             'Haetaan tietokannasta
                             Dim rst As System.Data.DataTable = projectBTCM.GetLocationList(puoSessions.pucSessions(sessionID), iProjectID, True, "Code")
@@ -446,7 +446,7 @@ Namespace QuariRex
                 End If
             Catch ex As Exception
                 Logi.WriteLog("getLocationList exception", ex.GetBaseException.ToString)
-                SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
             Finally
                 Logi = Nothing
                 If SBErr.VirheNro <> 0 Then
@@ -491,9 +491,9 @@ Namespace QuariRex
 
                     'Muuttujien tarkastukset
                     If IsNothing(tcmXMLHeaderRequest) Then
-                        SBErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     ElseIf IsNothing(tcmXMLHeaderRequest.Project) Then
-                        SBErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        SBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         projectBTCM = New clsBProject(DBTCMPort)
@@ -501,7 +501,7 @@ Namespace QuariRex
                         rekPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
-                            SBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                            SBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                         Else
                             ' For example, ElementFilter 3 gives the long format grouped by areas,
                             ' 2 gives grouping in the short format, 1 gives the long format
@@ -534,7 +534,7 @@ Namespace QuariRex
             Catch ex As Exception
                 Logi.WriteLog("getSpaceList exception", ex.GetBaseException.ToString)
 
-                SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server")
             Finally
                 ' Only the reference is dropped here. The DataSet is not disposed on any path of
                 ' this method.
