@@ -85,12 +85,12 @@ Partial Public Class drarovoXML
                                     End If
 
                                 Else
-                                    webErr.AsetaVirhe(-100005, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                    webErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                                 End If
 
                             End If
                         Else
-                            webErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            webErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                         End If
 
                         proBDBX = Nothing
@@ -98,10 +98,10 @@ Partial Public Class drarovoXML
 
 
                     Else
-                        webErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                        webErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                     End If
                 Else
-                    webErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                    webErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                 End If
 
             End If
@@ -110,7 +110,7 @@ Partial Public Class drarovoXML
             NewErr.WriteLog("clearExistingQuantities exception", aoException.GetBaseException.ToString, aoException.Message, aoException.StackTrace)
             ' This method puts the exception message into the fault text. The add and set methods
             ' send the fixed text "Server error" instead.
-            webErr.AsetaVirhe(-100001, aoException.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, aoException.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             proBAssembly = Nothing
             NewErr = Nothing
@@ -185,16 +185,16 @@ Partial Public Class drarovoXML
                                 End If
 
                             Else
-                                webErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                webErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                             End If
 
                             proBDBX = Nothing
 
                         Else
-                            webErr.AsetaVirhe(-100005, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            webErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                         End If
                     Else
-                        webErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                        webErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                     End If
                 End If
 
@@ -207,7 +207,7 @@ Partial Public Class drarovoXML
 
         Catch aoException As Exception
             NewErr.WriteLog("getSourceList exception", aoException.GetBaseException.ToString, "", "")
-            webErr.AsetaVirhe(-100001, aoException.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, aoException.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             NewDataSet = Nothing
             proBProject = Nothing
@@ -283,10 +283,10 @@ Partial Public Class drarovoXML
                                                 If ChildAssemblyTemplateList.GetLength(0) > 0 Then
                                                     addChildAssemblyTemplateList = proBAssembly.AddChildAssemblyTemplateList(modtcmXML.puoSessions.pucSessions(SesID), ParentAssemblyTemplateType, CInt(ParentAssemblyTemplateID), ChildAssemblyTemplateList, NewProjectCalculationID, NewProjectID, NewErr)
                                                 Else
-                                                    webErr.AsetaVirhe(-100023, "Empty child assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                                                    webErr.AsetaVirhe(MY_DETAILERR_EMPTYCHILDASSEMBLYTEMPLATELIST, "Empty child assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                                                 End If
                                             Else
-                                                webErr.AsetaVirhe(-100022, "Missing child assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                                                webErr.AsetaVirhe(MY_DETAILERR_MISSINGCHILDASSEMBLYTEMPLATELIST, "Missing child assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                                             End If
                                         Else
                                             ' The parent failed validation, so the fault carries
@@ -294,7 +294,7 @@ Partial Public Class drarovoXML
                                             webErr.AsetaVirheO(proBAssembly.SBErr)
                                         End If
                                     Else
-                                        webErr.AsetaVirhe(-100021, "Invalid parent assembly template type", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                                        webErr.AsetaVirhe(MY_DETAILERR_INVALIDPARENTASSEMBLYTEMPLATETYPE, "Invalid parent assembly template type", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                                     End If
                                 End If
                             Else
@@ -302,9 +302,9 @@ Partial Public Class drarovoXML
                                 ' whether the calculation ID exists. If it exists, the user lacks
                                 ' rights (-100020). Otherwise the ID itself is invalid (-100007).
                                 If proBProject.CheckProjectCalculationID(modtcmXML.puoSessions.pucSessions(SesID), NewProjectCalculationID) Then
-                                    webErr.AsetaVirhe(-100020, "No write access", New XmlQualifiedName("Client.Permission"), "The user has insufficient rights for the operation", False)
+                                    webErr.AsetaVirhe(MY_DETAILERR_NOWRITEACCESS, "No write access", New XmlQualifiedName("Client.Permission"), "The user has insufficient rights for the operation", False)
                                 Else
-                                    webErr.AsetaVirhe(-100007, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                    webErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTCALCULATION, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                                 End If
                             End If
 
@@ -313,20 +313,20 @@ Partial Public Class drarovoXML
                             proBProject = Nothing
                             proBAssembly = Nothing
                         Else
-                            webErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            webErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                         End If
                     Else
-                        webErr.AsetaVirhe(-100005, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                        webErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                     End If
 
                 End If
             Else
-                webErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Header"), "The request header is missing or invalid", True)
+                webErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Header"), "The request header is missing or invalid", True)
             End If
 
         Catch aoException As Exception
             NewErr.WriteLog("addAssemblyTemplateList exception", aoException.GetBaseException.ToString, "", "")
-            webErr.AsetaVirhe(-100001, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             NewErr = Nothing
             If webErr.VirheNro <> 0 Then clsBSoapException.ThrowException(webErr.HeaderException, webErr.SoapFaultString, webErr.SoapFaultCode, Context.Request.Url.AbsoluteUri, Me.GetType.Assembly.GetName.Version.Major, Me.GetType.Assembly.GetName.Version.Minor, Me.GetType.Assembly.GetName.Version.Build, webErr.VirheNro, webErr.Virheteksti)
@@ -395,13 +395,13 @@ Partial Public Class drarovoXML
                                     If YLEIsObjValid(ChildAssemblyTemplateList) Then
                                         setChildAssemblyTemplateList = proBassembly.SetChildAssemblyTemplateList(modtcmXML.puoSessions.pucSessions(SesID), ParentAssemblyTemplateType, CInt(ParentAssemblyTemplateID), ChildAssemblyTemplateList, NewProjectCalculationID, NewProjectID, NewErr)
                                     Else
-                                        webErr.AsetaVirhe(-100022, "Missing child assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                                        webErr.AsetaVirhe(MY_DETAILERR_MISSINGCHILDASSEMBLYTEMPLATELIST, "Missing child assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                                     End If
                                 Else
                                     webErr.AsetaVirheO(proBassembly.SBErr)
                                 End If
                             Else
-                                webErr.AsetaVirhe(-100021, "Invalid parent assembly template type", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                                webErr.AsetaVirhe(MY_DETAILERR_INVALIDPARENTASSEMBLYTEMPLATETYPE, "Invalid parent assembly template type", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                             End If
                         End If
                     Else
@@ -409,9 +409,9 @@ Partial Public Class drarovoXML
                         ' ID means missing rights (-100020), and an unknown one means an invalid
                         ' ID (-100007).
                         If proBProject.CheckProjectCalculationID(modtcmXML.puoSessions.pucSessions(SesID), NewProjectCalculationID) Then
-                            webErr.AsetaVirhe(-100020, "No write access", New XmlQualifiedName("Client.Permission"), "The user has insufficient rights for the operation", False)
+                            webErr.AsetaVirhe(MY_DETAILERR_NOWRITEACCESS, "No write access", New XmlQualifiedName("Client.Permission"), "The user has insufficient rights for the operation", False)
                         Else
-                            webErr.AsetaVirhe(-100007, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            webErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTCALCULATION, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                         End If
                     End If
                     proBDBX = Nothing
@@ -424,7 +424,7 @@ Partial Public Class drarovoXML
 
         Catch aoException As Exception
             NewErr.WriteLog("setAssemblyTemplateList exception", aoException.GetBaseException.ToString, "", "")
-            webErr.AsetaVirhe(-100001, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             NewErr = Nothing
             If webErr.VirheNro <> 0 Then clsBSoapException.ThrowException(webErr.HeaderException, webErr.SoapFaultString, webErr.SoapFaultCode, Context.Request.Url.AbsoluteUri, Me.GetType.Assembly.GetName.Version.Major, Me.GetType.Assembly.GetName.Version.Minor, Me.GetType.Assembly.GetName.Version.Build, webErr.VirheNro, webErr.Virheteksti)
@@ -496,14 +496,14 @@ Partial Public Class drarovoXML
                                         ' with no fault. Any other nonzero code raises a fault
                                         ' from Finally, and the response already built is then not
                                         ' returned.
-                                        If proBAssembly.SBErr.VirheNro = 0 Or proBAssembly.SBErr.VirheNro = -100008 Then
+                                        If proBAssembly.SBErr.VirheNro = 0 Or proBAssembly.SBErr.VirheNro = MY_DETAILERR_INVALIDASSEMBLYTEMPLATE Then
                                             NewErr.WriteLog("addAssemblyTemplateList", "OK", "", "")
                                         Else
                                             NewErr.WriteLog("addAssemblyTemplateList", "Error in saving assemblies.", proBAssembly.SBErr.VirheNro.ToString, proBAssembly.SBErr.Virheteksti.ToString)
                                             webErr.AsetaVirheO(proBAssembly.SBErr)
                                         End If
                                     Else
-                                        webErr.AsetaVirhe(-100005, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                        webErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                                     End If
 
                                 End If
@@ -512,9 +512,9 @@ Partial Public Class drarovoXML
                                 ' child-template methods, an existing calculation ID means missing
                                 ' rights (-100020), otherwise the ID is invalid (-100007).
                                 If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) AndAlso proBProject.CheckProjectCalculationID(modtcmXML.puoSessions.pucSessions(SesID), YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)) Then
-                                    webErr.AsetaVirhe(-100020, "No write access", New XmlQualifiedName("Client.Permission"), "The user has insufficient rights for the operation", False)
+                                    webErr.AsetaVirhe(MY_DETAILERR_NOWRITEACCESS, "No write access", New XmlQualifiedName("Client.Permission"), "The user has insufficient rights for the operation", False)
                                 Else
-                                    webErr.AsetaVirhe(-100007, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                    webErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTCALCULATION, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                                 End If
                             End If
 
@@ -522,21 +522,21 @@ Partial Public Class drarovoXML
                             myproSy = Nothing
 
                         Else
-                            webErr.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            webErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                         End If
                     Else
-                        webErr.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Header"), "The request header is missing or invalid", True)
+                        webErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Header"), "The request header is missing or invalid", True)
                     End If
                 End If
             Else
-                webErr.AsetaVirhe(-100018, "Missing assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                webErr.AsetaVirhe(MY_DETAILERR_MISSINGASSEMBLYTEMPLATELIST, "Missing assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
             End If
 
         Catch aoException As Exception
             NewErr.WriteLog("addAssemblyTemplateList exception", aoException.GetBaseException.ToString, "", "")
             ' Here the fault code is "Server". The other methods use "Client.Unexpected" for
             ' unexpected exceptions.
-            webErr.AsetaVirhe(-100001, "Server error", New XmlQualifiedName("Server"), "An unexpected exception occured on the server", False)
+            webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", New XmlQualifiedName("Server"), "An unexpected exception occured on the server", False)
         Finally
             proBAssembly = Nothing
             NewErr = Nothing

@@ -74,7 +74,7 @@ Partial Public Class drarovoXML
         Else
             oWriteLog.WriteLog("CreateSession_Result:", "Authentication failed", "", "")
             oVirhe = New XmlQualifiedName("Client.Authentication")
-            ErrH.AsetaVirhe(-100000, "Invalid username or password", oVirhe, "Authentication failed", False)
+            ErrH.AsetaVirhe(MY_DETAILERR_AUTHENTICATION_USER, "Invalid username or password", oVirhe, "Authentication failed", False)
             clsBSoapException.ThrowException(ErrH.HeaderException,
                                              ErrH.SoapFaultString,
                                              ErrH.SoapFaultCode,
@@ -135,18 +135,18 @@ Partial Public Class drarovoXML
                     Case -2147217843
                         oWriteLog.WriteLog("CreateSession_Result:", "Authentication failed", "", "")
                         oVirhe = New XmlQualifiedName("Client.Authentication")
-                        ErrH.AsetaVirhe(-100000, "Invalid username or password", oVirhe, "Authentication failed", False)
+                        ErrH.AsetaVirhe(MY_DETAILERR_AUTHENTICATION_USER, "Invalid username or password", oVirhe, "Authentication failed", False)
                     Case Else
                         oWriteLog.WriteLog("CreateSession_Result:", "Server error", puoSessions.SBErr.VirheNro & ", " & puoSessions.SBErr.Virheteksti, "")
                         oVirhe = New XmlQualifiedName("Client.Unexpected")
-                        ErrH.AsetaVirhe(-100001, "Server error", oVirhe, "An unexpected exception occured on the server", False)
+                        ErrH.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", oVirhe, "An unexpected exception occured on the server", False)
                 End Select
             End If
 
         Catch ex As Exception
             oWriteLog.WriteLog("CreateSession exception", ex.GetBaseException.ToString, "", "")
             oVirhe = New XmlQualifiedName("Client.Unexpected")
-            ErrH.AsetaVirhe(-100001, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
+            ErrH.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
         Finally
             ' Errors set on either path, the session-store result or the Catch block, are turned
             ' into a SOAP fault here. A new error path only needs to set ErrH.
@@ -223,7 +223,7 @@ Partial Public Class drarovoXML
         Catch ex As Exception
             oWriteLog.WriteLog("KillSession exception", ex.GetBaseException.ToString, "", "")
             oVirhe = New XmlQualifiedName("Client.Unexpected")
-            ErrH.AsetaVirhe(-100001, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
+            ErrH.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
         Finally
             oWriteLog = Nothing
             If ErrH.VirheNro <> 0 Then
@@ -307,7 +307,7 @@ Partial Public Class drarovoXML
                         Else
                             oWriteLog.WriteLog("getProjectList", "Ei katseluoikeuksia projektille tai projektia ei ole olemassa", "", "")
                             Dim oVirhe As Object = New XmlQualifiedName("Client.Context")
-                            ErrH.AsetaVirhe(-100006, "Invalid project ID", oVirhe, "The request context is invalid", False)
+                            ErrH.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", oVirhe, "The request context is invalid", False)
                             proRetVal = False
                         End If
                     End If
@@ -350,7 +350,7 @@ Partial Public Class drarovoXML
         Catch ex As Exception
             oWriteLog.WriteLog("getProjectList exception", ex.GetBaseException.ToString, "", "")
             Dim oVirhe As Object = New XmlQualifiedName("Client.Unexpected")
-            ErrH.AsetaVirhe(-100001, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
+            ErrH.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
         Finally
             puoBProject = Nothing
             oWriteLog = Nothing
@@ -431,7 +431,7 @@ Partial Public Class drarovoXML
                         Else
                             oWriteLog.WriteLog("getProjectList2", "Ei katseluoikeuksia projektille tai projektia ei ole olemassa", "", "")
                             Dim oVirhe As Object = New XmlQualifiedName("Client.Context")
-                            ErrH.AsetaVirhe(-100006, "Invalid project ID", oVirhe, "The request context is invalid", False)
+                            ErrH.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", oVirhe, "The request context is invalid", False)
                             proRetVal = False
                         End If
                     End If
@@ -470,7 +470,7 @@ Partial Public Class drarovoXML
         Catch ex As Exception
             oWriteLog.WriteLog("getProjectList2 exception", ex.GetBaseException.ToString, "", "")
             Dim oVirhe As Object = New XmlQualifiedName("Client.Unexpected")
-            ErrH.AsetaVirhe(-100001, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
+            ErrH.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
         Finally
             puoBProject = Nothing
             oWriteLog = Nothing
@@ -517,7 +517,7 @@ Partial Public Class drarovoXML
                         Else
                             oWriteLog.WriteLog("getProjectList3", "Ei katseluoikeuksia projektille tai projektia ei ole olemassa", "", "")
                             Dim oVirhe As Object = New XmlQualifiedName("Client.Context")
-                            ErrH.AsetaVirhe(-100006, "Invalid project ID", oVirhe, "The request context is invalid", False)
+                            ErrH.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", oVirhe, "The request context is invalid", False)
                             proRetVal = False
                         End If
                     End If
@@ -557,7 +557,7 @@ Partial Public Class drarovoXML
         Catch ex As Exception
             oWriteLog.WriteLog("getProjectList3 exception", ex.GetBaseException.ToString, "", "")
             Dim oVirhe As Object = New XmlQualifiedName("Client.Unexpected")
-            ErrH.AsetaVirhe(-100001, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
+            ErrH.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, oVirhe, "An unexpected exception occured on the server", False)
         Finally
             oWriteLog = Nothing
             If ErrH.VirheNro <> 0 Then

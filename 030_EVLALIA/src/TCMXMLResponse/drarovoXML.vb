@@ -629,7 +629,7 @@ Namespace QuariRex
                     If vRequiredOptions And pniHeaderRequiredOptions.eniProject Then
                         If IsNothing(drarovoXMLHeaderRequest.Project) Then
                             CheckHeader = False
-                            voSBErr.AsetaVirhe(-100004,
+                            voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT,
                                                "Missing project", _
                                                New XmlQualifiedName("Client.Context"), _
                                                "The request context is invalid", _
@@ -642,7 +642,7 @@ Namespace QuariRex
                     If CheckHeader And (vRequiredOptions And pniHeaderRequiredOptions.eniCalculation) Then
                         If IsNothing(drarovoXMLHeaderRequest.ProjectCalculation) Then
                             CheckHeader = False
-                            voSBErr.AsetaVirhe(-100005,
+                            voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION,
                                                "Missing project calculation", _
                                                New XmlQualifiedName("Client.Context"), _
                                                "The request context is invalid", _
@@ -652,7 +652,7 @@ Namespace QuariRex
                     End If
                 Else
                     CheckHeader = False
-                    voSBErr.AsetaVirhe(-100019, _
+                    voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, _
                                        "Missing context", _
                                        New XmlQualifiedName("Client.Context"), _
                                        "The request context is invalid", _
@@ -693,7 +693,7 @@ Namespace QuariRex
                         lcSessionID = ""
                         ' This error is provisional; it is cleared below if the ASP.NET session
                         ' supplies an ID.
-                        voSBErr.AsetaVirhe(-100016, _
+                        voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGSESSIONID, _
                                            "Missing session ID", _
                                            New XmlQualifiedName("Client.Context"), _
                                            "The request context is invalid", _
@@ -701,7 +701,7 @@ Namespace QuariRex
                     End If
                 Else
                     lcSessionID = ""
-                    voSBErr.AsetaVirhe(-100019, _
+                    voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, _
                                        "Missing context", _
                                        New XmlQualifiedName("Client.Context"), _
                                        "The request context is invalid", _
@@ -758,7 +758,7 @@ Namespace QuariRex
                                         ' itself is invalid. It is reported as a server error, not
                                         ' a client context error.
                                         lcSessionID = ""
-                                        voSBErr.AsetaVirhe(-100001, _
+                                        voSBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, _
                                                            "Server error", _
                                                            New XmlQualifiedName("Client.Unexpected"), _
                                                            "An unexpected exception occured on the server", _
@@ -769,7 +769,7 @@ Namespace QuariRex
                                 Else
                                     ' The session ID is still returned here, alongside the -100005
                                     ' error.
-                                    voSBErr.AsetaVirhe(-100005, _
+                                    voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, _
                                                        "Missing project calculation", _
                                                        New XmlQualifiedName("Client.Context"), _
                                                        "The request context is invalid", _
@@ -780,7 +780,7 @@ Namespace QuariRex
                             ' This branch is reachable when the ID came from the ASP.NET session
                             ' but no header was sent. The error is set after ClearError, so it is
                             ' the one that stands.
-                            voSBErr.AsetaVirhe(-100019, _
+                            voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, _
                                                "Missing context", _
                                                New XmlQualifiedName("Client.Context"), _
                                                "The request context is invalid", _
@@ -793,7 +793,7 @@ Namespace QuariRex
                 ' Any exception discards the session ID and is reported only as a generic server
                 ' error; the exception detail is not passed on.
                 lcSessionID = ""
-                voSBErr.AsetaVirhe(-100001, _
+                voSBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, _
                                    "Server error", _
                                    New XmlQualifiedName("Client.Unexpected"), _
                                    "An unexpected exception occured on the server", _
