@@ -110,22 +110,22 @@ Partial Public Class drarovoXML
                                         Err.AsetaVirheO(pro.Sberr)
                                     End If
                                 Else
-                                    Err.AsetaVirhe(-100005, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                    Err.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                                 End If
                             Else
-                                Err.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                Err.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                             End If
                             proDb = Nothing
                             proYle = Nothing
                         Else
-                            Err.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            Err.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                         End If
                     Else
-                        Err.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                        Err.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                     End If
                 End If
             Else
-                Err.AsetaVirhe(-100010, "Invalid assembly type", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                Err.AsetaVirhe(MY_DETAILERR_INVALIDASSEMBLYTYPE, "Invalid assembly type", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
             End If
 
             ' The DataSet is disposed only on the normal path. The Finally block just releases the
@@ -134,7 +134,7 @@ Partial Public Class drarovoXML
 
         Catch ex As Exception
             proWriteLog.WriteLog("getAssemblyQuantityList exception", ex.GetBaseException.ToString, "", "")
-            Err.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            Err.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             dsResultInstanceSet = Nothing
             pro = Nothing
@@ -223,29 +223,29 @@ Partial Public Class drarovoXML
                                         Err.AsetaVirheO(pro.Sberr)
                                     End If
                                 Else
-                                    Err.AsetaVirhe(-100005, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                    Err.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                                 End If
                             Else
-                                Err.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                Err.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                             End If
                             proDb = Nothing
                             proYle = Nothing
                         Else
-                            Err.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                            Err.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                         End If
                     Else
-                        Err.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                        Err.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                     End If
                 End If
             Else
-                Err.AsetaVirhe(-100011, "Invalid assembly template type", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                Err.AsetaVirhe(MY_DETAILERR_INVALIDASSEMBLYTEMPLATETYPE, "Invalid assembly template type", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
             End If
 
             If SBWebYle.YLEIsObjValid(dsResultinstanceSet) Then dsResultInstanceSet.Dispose()
 
         Catch ex As Exception
             proWriteLog.WriteLog("getAssemblyInstanceList exception", ex.GetBaseException.ToString, "", "")
-            Err.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            Err.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             dsResultInstanceSet = Nothing
             pro = Nothing
@@ -341,7 +341,7 @@ Partial Public Class drarovoXML
                                         Err.AsetaVirheO(pro.Sberr)
                                     End If
                                 Else
-                                    Err.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                                    Err.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                                 End If
                             Else
                                 Err.AsetaVirheO(pro.Sberr)
@@ -350,10 +350,10 @@ Partial Public Class drarovoXML
                             Err.AsetaVirheO(pro.Sberr)
                         End If
                     Else
-                        Err.AsetaVirhe(-100004, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                        Err.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                     End If
                 Else
-                    Err.AsetaVirhe(-100019, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
+                    Err.AsetaVirhe(MY_DETAILERR_MISSINGCONTEXT, "Missing context", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                 End If
                 proDb = Nothing
                 proYle = Nothing
@@ -362,7 +362,7 @@ Partial Public Class drarovoXML
             If SBWebYle.YLEIsObjValid(dsResultinstanceSet) Then dsResultInstanceSet.Dispose()
         Catch ex As Exception
             voLogiWriter.WriteLog("getComponentAssemblyInstance exception", ex.GetBaseException.ToString, "", "")
-            Err.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            Err.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             dsResultInstanceSet = Nothing
             pro = Nothing
