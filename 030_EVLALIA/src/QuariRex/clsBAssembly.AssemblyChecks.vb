@@ -373,7 +373,7 @@ Partial Public Class clsBAssembly
             voLogiWriter.WriteLog("ClearExistingQuantities   Exception ", ex.Message.ToString, ex.GetBaseException, "")
             vlSuccess = False
             Dim vlFaultCode As New XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message.ToString, vlFaultCode, "An unexpected exception occured on the server")
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message.ToString, vlFaultCode, "An unexpected exception occured on the server")
         Finally
             vlSQL = Nothing
             vlAddFilter = Nothing
@@ -438,7 +438,7 @@ Partial Public Class clsBAssembly
                         CheckAssemblyLocation = False
                         Dim vlFaultCode As New XmlQualifiedName("Client.RequestParameter")
                         ' A location with no row for this assembly gets fault -100014.
-                        SBErr.AsetaVirhe(-100014, "Invalid location", vlFaultCode, "One or more request parameters are missing or have invalid values")
+                        SBErr.AsetaVirhe(MY_DETAILERR_INVALIDLOCATION, "Invalid location", vlFaultCode, "One or more request parameters are missing or have invalid values")
                     End If
                 End If
                 If YLEIsObjValid(vlDs) Then
@@ -632,12 +632,12 @@ Partial Public Class clsBAssembly
                 ' Parent IDs get -100009, other IDs get -100008.
                 If vParentAssembly Then
                     If vSetError Then
-                        SBErr.AsetaVirhe(-100009, "Invalid parent assembly template ID", vlFaultCode, "One or more request parameters are missing or have invalid values")
+                        SBErr.AsetaVirhe(MY_DETAILERR_INVALIDPARENTASSEMBLYTEMPLATE, "Invalid parent assembly template ID", vlFaultCode, "One or more request parameters are missing or have invalid values")
                     End If
 
                 Else
                     If vSetError Then
-                        SBErr.AsetaVirhe(-100008, "Invalid assembly template", vlFaultCode, "One or more request parameters are missing or have invalid values")
+                        SBErr.AsetaVirhe(MY_DETAILERR_INVALIDASSEMBLYTEMPLATE, "Invalid assembly template", vlFaultCode, "One or more request parameters are missing or have invalid values")
                     End If
                 End If
             End If

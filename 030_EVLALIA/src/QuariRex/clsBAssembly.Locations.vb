@@ -41,7 +41,7 @@ Partial Public Class clsBAssembly
 
         Catch ex As Exception
             UpdateBuildingElementComponentFactorWithWhere = False
-            SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("UpdateBuildingElementComponentFactorWithWhere", _
                                   "Error in updating buildingelement component factor", _
                                   ex.Message.ToString, _
@@ -71,7 +71,7 @@ Partial Public Class clsBAssembly
 
         Catch ex As Exception
             DeleteBuildingElementComponent = False
-            SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("DeleteBuildingElementComponent exception:", _
                                   "Error in deleting buildingelement component:", _
                                   ex.Message.ToString, _
@@ -153,7 +153,7 @@ Partial Public Class clsBAssembly
                 Else
                     visLoadSuccess = False
                     visValid = False
-                    SBErr.AsetaVirhe(-100001, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+                    SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
                 End If
             Else
                 SBErr.AsetaVirheO(proDBPort.SBErr)
@@ -227,7 +227,7 @@ Partial Public Class clsBAssembly
                             visLoadSuccess = True
                             visValid = True
                         Else
-                            SBErr.AsetaVirhe(-100001, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+                            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
                             visLoadSuccess = False
                             visValid = False
                         End If
@@ -450,7 +450,7 @@ Partial Public Class clsBAssembly
 
         Catch ex As System.Exception
             visValid = False
-            SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("RakenneSijainnitRatkaise exception", ex.Message, ex.GetBaseException.ToString, "")
         End Try
 
@@ -578,7 +578,7 @@ Partial Public Class clsBAssembly
             vRaErittelyKaavaEiSisallaMaaraa = visKaavaEiSisallaMaaraa
         Catch ex As Exception
             visValid = False
-            SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("RakenneSijaintiRatkaise exception", ex.Message, ex.GetBaseException.ToString, "")
         End Try
 
@@ -629,7 +629,7 @@ Partial Public Class clsBAssembly
 
         Catch ex As Exception
             visValid = False
-            SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         End Try
 
         sSQL = Nothing

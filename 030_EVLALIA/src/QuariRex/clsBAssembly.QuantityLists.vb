@@ -69,7 +69,7 @@ Namespace QuariRex
                 Dim loVirhe As New XmlQualifiedName("Client.Unexpected")
                 'voi sitten hakea palvelimen resurssivirheistä
 
-                SBErr.AsetaVirhe(-100001, "Server error", loVirhe, "An unexpected exception occured on the server", False)
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", loVirhe, "An unexpected exception occured on the server", False)
                 voLogiWriter.WriteLog("clsBAssembly_GetBuildingElementComponentConsumption", oException.Message, oException.Source, "")
             Finally
                 loStringBuilder = Nothing
@@ -120,7 +120,7 @@ Namespace QuariRex
                 GetBuildingElementComponentConsumption = False
                 Dim loVirhe As New XmlQualifiedName("Client.Unexpected")
 
-                SBErr.AsetaVirhe(-100001, "Server error", loVirhe, "An unexpected exception occured on the server", False)
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", loVirhe, "An unexpected exception occured on the server", False)
                 voLogiWriter.WriteLog("clsBAssembly_GetBuildingElementComponentConsumption", oException.Message, oException.Source, "")
             Finally
                 loStringBuilder = Nothing
@@ -160,7 +160,7 @@ Namespace QuariRex
                 Dim loVirhe As New XmlQualifiedName("Client.Unexpected")
                 'voi sitten hakea palvelimen resurssivirheistä
 
-                SBErr.AsetaVirhe(-100001, "Server error", loVirhe, "An unexpected exception occured on the server", False)
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", loVirhe, "An unexpected exception occured on the server", False)
                 voLogiWriter.WriteLog("GetBuildingElementQuantityByLocationsDS", oException.Message, oException.Source, "")
 
                 Return Nothing
@@ -660,7 +660,7 @@ Namespace QuariRex
                                 ' A failure marks the whole result with -100001 but does not stop
                                 ' processing of the remaining children.
                                 If Not lbOK Then
-                                    SetBuildingElementComponentQuantityByLocation.SBErr.SetError(-100001, "Server error")
+                                    SetBuildingElementComponentQuantityByLocation.SBErr.SetError(MY_DETAILERR_SERVERERROR, "Server error")
 
                                     ReDim Preserve loloRejectedElementCom(lnRejectedElementCompLen)
                                     loloRejectedElementCom(lnRejectedElementCompLen) = vAssemblyInstance.AssemblyInstanceList(llCounter)
@@ -672,7 +672,7 @@ Namespace QuariRex
                             loAssemblyInstance.AssemblyInstanceList = loloRejectedElementCom
                         Else
                             'Virhe palautetaan alkuperäinen data
-                            SetBuildingElementComponentQuantityByLocation.SBErr.SetError(-100001, "Server error")
+                            SetBuildingElementComponentQuantityByLocation.SBErr.SetError(MY_DETAILERR_SERVERERROR, "Server error")
                             loAssemblyInstance = vAssemblyInstance
                         End If
                         If SBWebYle.YLEIsObjValid(loDataSet) Then
@@ -680,7 +680,7 @@ Namespace QuariRex
                         End If
                     Else
                         loAssemblyInstance = vAssemblyInstance
-                        SetBuildingElementComponentQuantityByLocation.SBErr.SetError(-100013, "Invalid database version")
+                        SetBuildingElementComponentQuantityByLocation.SBErr.SetError(MY_DETAILERR_INVALIDDATABASEVERSION, "Invalid database version")
 
                     End If
 

@@ -200,7 +200,7 @@ Partial Public Class clsBAssembly
                             Else
                                 lbOk = False
                                 loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-                                SBErr.AsetaVirhe(-100001, "Server error", loErrCode, "An unexpected exception occured on the server", False)
+                                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", loErrCode, "An unexpected exception occured on the server", False)
                                 voLogiWriter.WriteLog("InsertBuildingElementComponentQuantity", "Error in inserting component quantity", "Dataset in not valid", "")
                             End If
                         Else
@@ -224,7 +224,7 @@ Partial Public Class clsBAssembly
 
         Catch ex As Exception
             loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("InsertBuildingElementComponentQuantity", "Error in inserting component quantity", ex.Message, ex.GetBaseException().ToString())
         End Try
 
@@ -293,7 +293,7 @@ Partial Public Class clsBAssembly
             lbOk = False
             If vSetError Then
                 loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-                SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             End If
             voLogiWriter.WriteLog("InsertBuildingElementComponent exception", "Error in inserting child assembly for buildingelement", ex.Message, ex.GetBaseException().ToString())
         End Try
@@ -377,7 +377,7 @@ Partial Public Class clsBAssembly
         Catch ex As Exception
             liResult = -1
             loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("InsertComponentQuantityFromBuildingElement exception", "Error in inserting component quantity", ex.Message, ex.GetBaseException().ToString())
         End Try
 
@@ -417,7 +417,7 @@ Partial Public Class clsBAssembly
             ElseIf liCount = 0 Then
                 lbOk = False
                 loErrCode = New System.Xml.XmlQualifiedName("Client.RequestParameter")
-                SBErr.AsetaVirhe(-100001, "Server error", loErrCode, "One or more request parameters are missing or have invalid values", False)
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", loErrCode, "One or more request parameters are missing or have invalid values", False)
                 voLogiWriter.WriteLog("UpdateBuildingElementComponentConsumption Error in updating component consumption", "Updated 0 components.", "", "")
             Else
                 lbOk = True
@@ -427,7 +427,7 @@ Partial Public Class clsBAssembly
 
         Catch ex As Exception
             loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             lbOk = False
             voLogiWriter.WriteLog("UpdateBuildingElementComponentConsumption exception", "Error in updating component consumption", ex.Message, ex.GetBaseException().ToString())
         End Try
@@ -481,7 +481,7 @@ Partial Public Class clsBAssembly
         Catch ex As Exception
             liResult = -1
             loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("UpdateComponentQuantityFromBuildingElement exception", "Error in updating component quantity", ex.Message, ex.GetBaseException().ToString())
         End Try
 
@@ -516,7 +516,7 @@ Partial Public Class clsBAssembly
         Catch ex As Exception
             lbOk = False
             loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("DeleteComponentQuantityWithWhere", "Error in deleting component quantity", ex.Message.ToString(), ex.GetBaseException().ToString())
         End Try
 
@@ -559,7 +559,7 @@ Partial Public Class clsBAssembly
         Catch ex As Exception
             lbOk = False
             loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("UpdateComponentQuantityWithWhere", "Error in updating component quantity", ex.Message.ToString(), ex.GetBaseException().ToString())
         End Try
 
@@ -594,7 +594,7 @@ Partial Public Class clsBAssembly
         Catch ex As Exception
             lbOk = False
             loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("DeleteBuildingElementQuantityWithWhere", "Error in deleting buildingelement quantity", ex.Message.ToString(), ex.GetBaseException().ToString())
         End Try
 
@@ -636,7 +636,7 @@ Partial Public Class clsBAssembly
         Catch ex As Exception
             liResult = -1
             loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("UpdateBuildingElementQuantityWithWhere", "Error in updating buildingelement quantity", ex.Message.ToString(), ex.GetBaseException().ToString())
         End Try
 
@@ -679,7 +679,7 @@ Partial Public Class clsBAssembly
         Catch ex As Exception
             lbOk = False
             loErrCode = New System.Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, loErrCode, "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("UpdateBuildingElementComponentQuantityWithWhere", "Error in updating buildingelement component quantity", ex.Message.ToString(), ex.GetBaseException().ToString())
         End Try
 

@@ -377,7 +377,7 @@ Partial Public Class clsBAssembly
             SBErr.AsetaVirheO(proDBPort.SBErr)
             voLogiWriter.WriteLog("DeleteBuildingElementQuantityWithWhere", "Error in deleting buildingelement quantity", proDBPort.SBErr.VirheNro.ToString(), proDBPort.SBErr.Virheteksti.ToString())
         Catch ex As Exception
-            SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
             voLogiWriter.WriteLog("DeleteBuildingElementQuantityWithWhere", "Error in deleting buildingelement quantity", ex.Message.ToString(), ex.GetBaseException().ToString())
         End Try
         Return False
@@ -637,7 +637,7 @@ Partial Public Class clsBAssembly
                         Return False
                     End If
                 Catch ex As Exception
-                    proDBPort.SBErr.AsetaVirhe(-100001, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
+                    proDBPort.SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
                     Return False
                 End Try
             Loop
