@@ -637,7 +637,7 @@ Namespace QuariRex
                     IsValidProject = True
                 Else
                     IsValidProject = False
-                    SBErr.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    SBErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                 End If
                 loDs.Dispose()
             Else
@@ -659,7 +659,7 @@ Namespace QuariRex
                     CheckWriteAccessIfCostEstimateReady = True
                 Else
                     CheckWriteAccessIfCostEstimateReady = False
-                    voSBErr.AsetaVirhe(-100034, "No write access, cost estimate ready", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                    voSBErr.AsetaVirhe(MY_DETAILERR_NOACCESS_COSTESTIMATEREADY, "No write access, cost estimate ready", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                 End If
                 SBDB.CloseConnection(loConnection)
             End Using
@@ -779,7 +779,7 @@ Namespace QuariRex
 
                 End Using
             Else
-                voSBError.AsetaVirhe(-100036, "Invalid project number", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                voSBError.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTNUMBER, "Invalid project number", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
             End If
 
             Return loResponse
@@ -926,11 +926,11 @@ Namespace QuariRex
                                     CheckIfUserCanAddProjectToProjectGroup = True
                                 Else
                                     CheckIfUserCanAddProjectToProjectGroup = False
-                                    voSBError.AsetaVirhe(-100037, "Invalid project group", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                                    voSBError.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTGROUP, "Invalid project group", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                                 End If
                             Else
                                 CheckIfUserCanAddProjectToProjectGroup = False
-                                voSBError.AsetaVirhe(-100037, "Invalid project group", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                                voSBError.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTGROUP, "Invalid project group", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                             End If
                         End Using
                     Else
@@ -944,7 +944,7 @@ Namespace QuariRex
                                 CheckIfUserCanAddProjectToProjectGroup = True
                             Else
                                 CheckIfUserCanAddProjectToProjectGroup = False
-                                voSBError.AsetaVirhe(-100037, "Invalid project group", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                                voSBError.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTGROUP, "Invalid project group", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                             End If
                         Else
                             voSBError.AsetaVirhe(loPermissionLevelResult.SBErr)
@@ -963,7 +963,7 @@ Namespace QuariRex
                 If Not loDefaultProjectGroupUseResult.HasError Then
                     CheckIfUserCanAddProjectToProjectGroup = Not loDefaultProjectGroupUseResult.ReturnValue
                     If CheckIfUserCanAddProjectToProjectGroup = False Then
-                        voSBError.AsetaVirhe(-100037, "Invalid project group", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
+                        voSBError.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTGROUP, "Invalid project group", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                     End If
                 Else
                     voSBError.AsetaVirhe(loDefaultProjectGroupUseResult.SBErr)
@@ -996,7 +996,7 @@ Namespace QuariRex
                             loSaveResult = Nothing
                         End Using
                     Else
-                        voSBError.AsetaVirhe(-100006, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
+                        voSBError.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid")
                     End If
                 Else
                     voSBError.AsetaVirhe(loIsUserRestricted.SBErr)
@@ -1215,7 +1215,7 @@ Namespace QuariRex
                     CheckAssemblyLocation = True
                 Else
                     CheckAssemblyLocation = False
-                    SBErr.AsetaVirhe(-100014, "Invalid location", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values")
+                    SBErr.AsetaVirhe(MY_DETAILERR_INVALIDLOCATION, "Invalid location", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values")
                 End If
                 loDs.Dispose()
             Else
@@ -1245,7 +1245,7 @@ Namespace QuariRex
                     CheckProjectLocation = True
                 Else
                     CheckProjectLocation = False
-                    SBErr.AsetaVirhe(-100014, "Invalid location", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values")
+                    SBErr.AsetaVirhe(MY_DETAILERR_INVALIDLOCATION, "Invalid location", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values")
                 End If
                 loDs.Dispose()
             Else
