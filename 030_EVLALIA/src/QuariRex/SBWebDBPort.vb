@@ -238,7 +238,7 @@ Namespace QuariRex
       Catch ex As Exception
         GetMaxID = 0
         Dim myError As New XmlQualifiedName("Client.Unexpected")
-        SBErr.AsetaVirhe(-100001, ex.Message.ToString, myError, "An unexpected exception occured on the server", False)
+        SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message.ToString, myError, "An unexpected exception occured on the server", False)
       End Try
 
     End Function
@@ -530,7 +530,7 @@ Namespace QuariRex
           End Select
         Catch ex As Exception
           Dim myError As New XmlQualifiedName("Client.Unexpected")
-          SBErr.AsetaVirhe(-100001, ex.Message, myError, "An unexpected exception occured on the server", False)
+          SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, myError, "An unexpected exception occured on the server", False)
           FillDataset = False
           vDeadLockSayac = 0
         End Try
@@ -723,7 +723,7 @@ Namespace QuariRex
         Return False
       Catch ex As Exception
         Dim myError As New XmlQualifiedName("Client.Unexpected")
-        SBErr.AsetaVirhe(-100001, ex.Message, myError, "An unexpected exception occured on the server", False)
+        SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, myError, "An unexpected exception occured on the server", False)
         DeleteRecordFromDb = False
       End Try
 

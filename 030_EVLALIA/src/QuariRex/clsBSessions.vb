@@ -85,7 +85,7 @@ Public Class clsBSessions
         Catch ex2 As Exception
 
             lxQualifiedName = New Xml.XmlQualifiedName("Client.Unexpected")
-            SBErr.AsetaVirhe(-100001, ex2.Message.ToString, lxQualifiedName, "An unexpected exception occured on the server", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex2.Message.ToString, lxQualifiedName, "An unexpected exception occured on the server", False)
             KillSession = False
 
         End Try
@@ -101,7 +101,7 @@ Public Class clsBSessions
             IsSession = False
 
             lxQualifiedName = New Xml.XmlQualifiedName("Client.Context")
-            SBErr.AsetaVirhe(-100002, "Invalid session ID", lxQualifiedName, "The request context is invalid", False)
+            SBErr.AsetaVirhe(MY_DETAILERR_INVALIDSESSION, "Invalid session ID", lxQualifiedName, "The request context is invalid", False)
 
         Else
 
@@ -111,7 +111,7 @@ Public Class clsBSessions
                 IsSession = False
 
                 lxQualifiedName = New Xml.XmlQualifiedName("Client.Context")
-                SBErr.AsetaVirhe(-100003, "Session expired", lxQualifiedName, "The request context is invalid", False)
+                SBErr.AsetaVirhe(MY_DETAILERR_SESSIONEXPIRED, "Session expired", lxQualifiedName, "The request context is invalid", False)
 
             Else 'update sessio timestamp
 
@@ -130,7 +130,7 @@ Public Class clsBSessions
 
         If Not IsSession(viSession.SessionID, voLogiWriter) Then    'se on ok
 
-            If SBErr.VirheNro = -100002 Then
+            If SBErr.VirheNro = MY_DETAILERR_INVALIDSESSION Then
                 SBErr.ClearError()
             End If
 
@@ -144,7 +144,7 @@ Public Class clsBSessions
                 voLogiWriter.WriteLog("AddSession", ex2.Message)
 
                 lxQualifiedName = New Xml.XmlQualifiedName("Client.Unexpected")
-                SBErr.AsetaVirhe(-100001, ex2.Message, lxQualifiedName, "An unexpected exception occured on the server", False)
+                SBErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex2.Message, lxQualifiedName, "An unexpected exception occured on the server", False)
 
                 AddSession = False
 

@@ -119,7 +119,7 @@ Public Class clsBYle
 
                 CheckDatabaseVersion = False
                 lxQualifiedName = New Xml.XmlQualifiedName("Client.VersionMismatch")
-                SBErr.AsetaVirhe(-100013, "Invalid database version", _
+                SBErr.AsetaVirhe(MY_DETAILERR_INVALIDDATABASEVERSION, "Invalid database version", _
                                 lxQualifiedName, "Request version doesn't match server version", False)
                 voLogiWriter.WriteLog("CheckDatabaseVersion", "Old database")
 
