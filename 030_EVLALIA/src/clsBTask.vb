@@ -233,7 +233,7 @@ Public Class clsBTask
 
                     Else
                         voLogWriter.WriteLog("clearScheduleLock error", "Käyttäjä eri kuin projektin lukitsija, lukitusta ei voitu poistaa.")
-                        voSBError.AsetaVirhe(-100030, "Unable to unlock")
+                        voSBError.AsetaVirhe(MY_DETAILERR_UNABLETOLOCK, "Unable to unlock")
                     End If
                 End If
             End If
@@ -573,7 +573,7 @@ Public Class clsBTask
                                     Else
 
                                         voLogWriter.WriteLog("setScheduleTaskByLocation", "Missing TaskComposite.TaskTemplate or TaskComposite.TaskInstance")
-                                        voSBError.AsetaVirhe(-100033, "Invalid taskcomposite")
+                                        voSBError.AsetaVirhe(MY_DETAILERR_INVALIDTASKCOMPOSITE, "Invalid taskcomposite")
 
                                         Exit For
 
@@ -625,15 +625,15 @@ Public Class clsBTask
                             End Try
                         Else
 
-                            voSBError.AsetaVirhe(-100006, "Invalid project ID")
+                            voSBError.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID")
                             voLogWriter.WriteLog("setScheduleTaskByLocation", "Project does not have schedulelibrary -> invalid project")
 
                         End If
                     Else
-                        voSBError.AsetaVirhe(-100032, "Incorrect checkout")
+                        voSBError.AsetaVirhe(MY_DETAILERR_INCORRECTCHECKOUT, "Incorrect checkout")
                     End If
                 Else
-                    voSBError.AsetaVirhe(-100031, "Incorrect lock")
+                    voSBError.AsetaVirhe(MY_DETAILERR_INCORRECTLOCK, "Incorrect lock")
                 End If
             End If
         End Using
@@ -747,7 +747,7 @@ Public Class clsBTask
                     End If
                     getScheduleTaskListByLocation = vTaskListByLocationResponse
                 Else
-                    voSBError.AsetaVirhe(-100031, "Incorrect lock")
+                    voSBError.AsetaVirhe(MY_DETAILERR_INCORRECTLOCK, "Incorrect lock")
                 End If
             End If
         End Using
@@ -1546,7 +1546,7 @@ Public Class clsBTask
 
                 Else
 
-                    voSBError.AsetaVirhe(-100006, "Invalid project ID")
+                    voSBError.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID")
 
                 End If
 
@@ -1554,7 +1554,7 @@ Public Class clsBTask
 
                 ' Any task type other than SCHEDULING is refused here, before the callers' Select
                 ' Case.
-                voSBError.AsetaVirhe(-100029, "Invalid task type")
+                voSBError.AsetaVirhe(MY_DETAILERR_INVALIDTASKTYPE, "Invalid task type")
 
         End Select
 
