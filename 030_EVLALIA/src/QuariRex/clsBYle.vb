@@ -138,10 +138,10 @@ Public Class clsBYle
         voLogiWriter.WriteLog("CheckUserRights_Start")
 
         Select Case vUserRights
-            Case 1
+            Case pnuUserRights.COSTIFORMATION
                 CheckUserRights = viSession.puoDBSettings.ReturnCostInformation
 
-            Case 2
+            Case pnuUserRights.LABORINFORMATION
                 CheckUserRights = viSession.puoDBSettings.ReturnLaborInformation
 
         End Select

@@ -85,9 +85,9 @@ Partial Public Class drarovoXML
                                     ' IIf evaluates every argument, so CheckUserRights runs on
                                     ' each call and the bit only decides whether its result is
                                     ' used.
-                                    blnNotes = IIf((TemplateElementFilter And 16) > 0, proYle.CheckUserRights(puoSessions.pucSessions(usSession), 1, proWriteLog), False)
-                                    blnResource = IIf((TemplateElementFilter And 32) > 0, proYle.CheckUserRights(puoSessions.pucSessions(usSession), 1, proWriteLog), False)
-                                    blnNumResource = IIf((TemplateElementFilter And 64) > 0, proYle.CheckUserRights(puoSessions.pucSessions(usSession), 2, proWriteLog), False)
+                                    blnNotes = IIf((TemplateElementFilter And 16) > 0, proYle.CheckUserRights(puoSessions.pucSessions(usSession), pnuUserRights.COSTIFORMATION, proWriteLog), False)
+                                    blnResource = IIf((TemplateElementFilter And 32) > 0, proYle.CheckUserRights(puoSessions.pucSessions(usSession), pnuUserRights.COSTIFORMATION, proWriteLog), False)
+                                    blnNumResource = IIf((TemplateElementFilter And 64) > 0, proYle.CheckUserRights(puoSessions.pucSessions(usSession), pnuUserRights.LABORINFORMATION, proWriteLog), False)
 
                                     ' InstanceElementFilter bits: 1 location, 2 instance notes, 4
                                     ' resource cost. For example, 5 asks for location and resource

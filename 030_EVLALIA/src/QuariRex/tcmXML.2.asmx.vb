@@ -190,9 +190,9 @@ Partial Public Class drarovoXML
                                     ' decides whether its result is used. A bit that is set
                                     ' without the right yields False, and that element is dropped
                                     ' without a fault.
-                                    blnTemplateValues = IIf(ElementFilter And 16, yleBase.CheckUserRights(puoSessions.pucSessions(strSessionID), 1, tcmLog), False)
-                                    blnUnregularType = IIf(ElementFilter And 32, yleBase.CheckUserRights(puoSessions.pucSessions(strSessionID), 1, tcmLog), False)
-                                    blnQuantityType = IIf(ElementFilter And 64, yleBase.CheckUserRights(puoSessions.pucSessions(strSessionID), 2, tcmLog), False)
+                                    blnTemplateValues = IIf(ElementFilter And 16, yleBase.CheckUserRights(puoSessions.pucSessions(strSessionID), pnuUserRights.COSTIFORMATION, tcmLog), False)
+                                    blnUnregularType = IIf(ElementFilter And 32, yleBase.CheckUserRights(puoSessions.pucSessions(strSessionID), pnuUserRights.COSTIFORMATION, tcmLog), False)
+                                    blnQuantityType = IIf(ElementFilter And 64, yleBase.CheckUserRights(puoSessions.pucSessions(strSessionID), pnuUserRights.LABORINFORMATION, tcmLog), False)
                                     Dim blnattachment = IIf(ElementFilter And 256, True, False)
                                     outDS = prBAssembly.GetAssemblyTemplateList(puoSessions.pucSessions(strSessionID), lngStartTime, tcmXMLHeaderRequest.ProjectCalculation,
                                                                                 AssemblyTemplateType,

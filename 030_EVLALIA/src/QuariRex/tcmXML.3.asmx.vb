@@ -242,7 +242,7 @@ Partial Public Class drarovoXML
                                     ' 16 and right 1. For example, a filter of 48 sets both flags
                                     ' when the right is held, while 32 sets only the location
                                     ' flag.
-                                    aly_elementItemTemplateExtendedInfoForMySa = IIf((TemplateElementFilter And 16) > 0, aoBYle.CheckUserRights(puoSessions.pucSessions(aucSession), 1, aoBWriteLog), False)
+                                    aly_elementItemTemplateExtendedInfoForMySa = IIf((TemplateElementFilter And 16) > 0, aoBYle.CheckUserRights(puoSessions.pucSessions(aucSession), pnuUserRights.COSTIFORMATION, aoBWriteLog), False)
                                     aly_elementLocationForAssemblies = IIf((TemplateElementFilter And 32) > 0, True, False)
 
                                     'Getting ItemQuantityTemplate items
@@ -372,7 +372,7 @@ Partial Public Class drarovoXML
 
                             ' IIf evaluates both arguments, so CheckUserRights is called even when
                             ' bit 16 is clear, and only the result is discarded.
-                            aly_elementItemTemplateExtendedInfoForMySa = IIf((ElementFilter And 16) > 0, aoBYle.CheckUserRights(puoSessions.pucSessions(aucSession), 1, aoBWriteLog), False)
+                            aly_elementItemTemplateExtendedInfoForMySa = IIf((ElementFilter And 16) > 0, aoBYle.CheckUserRights(puoSessions.pucSessions(aucSession), pnuUserRights.COSTIFORMATION, aoBWriteLog), False)
                             ' Bit 32 requests location data. It is passed both to the query and to
                             ' FillItemQuantityTemplateListResponse.
                             aly_elementLocationForAssemblies = IIf((ElementFilter And 32) > 0, True, False)
@@ -495,7 +495,7 @@ tcmXML_End:
 
                             ' Only bit 16 is read here. Location data is never requested, and both
                             ' the query and the fill receive False for it.
-                            aly_elementItemTemplateExtendedInfoForMySa = IIf((ElementFilter And 16) > 0, aoBYle.CheckUserRights(puoSessions.pucSessions(aucSession), 1, aoBWriteLog), False)
+                            aly_elementItemTemplateExtendedInfoForMySa = IIf((ElementFilter And 16) > 0, aoBYle.CheckUserRights(puoSessions.pucSessions(aucSession), pnuUserRights.COSTIFORMATION, aoBWriteLog), False)
 
                             'Getting QuantityTemplate list items
                             aoDSIQT = aoBItemTemplate.GetItemList(puoSessions.pucSessions(aucSession), YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, 3), "", CStr(ElementFilter), CStr(0), False, aly_elementItemTemplateExtendedInfoForMySa)
