@@ -21,7 +21,7 @@ Partial Public Class drarovoXML
     Public Function getGroupList(ByVal GroupCategory As String, ByVal ElementFilter As Integer) As TCMXMLResponse.GroupListResponse
         Dim outgroupListResponse As New TCMXMLResponse.GroupListResponse
         Dim outDS As New DataSet
-        Dim prBAssembly As clsBProject
+        Dim prBProject As clsBProject
         Dim strSessionID As String
         Dim lngStartTime As Integer
         Dim nuProjectPermission As clsBProject.pnuProjectPermission
@@ -42,7 +42,7 @@ Partial Public Class drarovoXML
                     If Not IsNothing(tcmXMLHeaderRequest.Project) Then
 
                         ogDBPort = New SBWebDBPort(puoSessions.pucSessions(strSessionID).puoDBSettings.ConnectionString())
-                        prBAssembly = New clsBProject(ogDBPort)
+                        prBProject = New clsBProject(ogDBPort)
 
                         ' lngStartTime carries the numeric project ID here and is the key for both
                         ' the permission check and the group query.
@@ -59,14 +59,14 @@ Partial Public Class drarovoXML
                             Else
                                 blnGroups = False
                             End If
-                            outDS = prBAssembly.GetGroupList(puoSessions.pucSessions(strSessionID), lngStartTime, blnGroups, "")
+                            outDS = prBProject.GetGroupList(puoSessions.pucSessions(strSessionID), lngStartTime, blnGroups, "")
                             If Not IsNothing(outDS) Then
                                 outgroupListResponse = proBXML.FillGroupListResponse(outDS, ElementFilter, GroupCategory)
                             Else
                                 ' A Nothing DataSet means the query failed. Its error is logged
                                 ' and copied into errWeb, which Finally turns into the fault.
-                                tcmLog.WriteLog("getGroupList", prBAssembly.SBErr.VirheNro.ToString, prBAssembly.SBErr.Virheteksti.ToString, "")
-                                errWeb.AsetaVirheO(prBAssembly.SBErr)
+                                tcmLog.WriteLog("getGroupList", prBProject.SBErr.VirheNro.ToString, prBProject.SBErr.Virheteksti.ToString, "")
+                                errWeb.AsetaVirheO(prBProject.SBErr)
                             End If
                         Else
                             errWeb.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT,
@@ -106,7 +106,7 @@ Partial Public Class drarovoXML
 
         Finally
             outDS = Nothing
-            prBAssembly = Nothing
+            prBProject = Nothing
             tcmLog = Nothing
             If errWeb.VirheNro Then
                 ' The fault carries this assembly's major, minor and build numbers along with the
