@@ -33,7 +33,7 @@ Partial Public Class drarovoXML
         Dim proBAssembly As clsBAssembly
 
         Dim proBDBX As SBWebDBPort
-        Dim myproSy As clsBYle
+        Dim proBYle As clsBYle
 
         Dim webErr As SBWebErr = New SBWebErr()
 
@@ -51,9 +51,9 @@ Partial Public Class drarovoXML
                     If Not IsNothing(Me.drarovoXMLHeaderRequest.Project) Then
 
                         proBDBX = New SBWebDBPort(CStr(modtcmXML.puoSessions.pucSessions(SesID).puoDBSettings.ConnectionString))
-                        myproSy = New clsBYle(proBDBX)
+                        proBYle = New clsBYle(proBDBX)
                         Dim proBProject As clsBProject = New clsBProject(proBDBX)
-                        proBAssembly = New clsBAssembly(proBDBX, myproSy)
+                        proBAssembly = New clsBAssembly(proBDBX, proBYle)
 
                         NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
 
@@ -94,7 +94,7 @@ Partial Public Class drarovoXML
                         End If
 
                         proBDBX = Nothing
-                        myproSy = Nothing
+                        proBYle = Nothing
 
 
                     Else
@@ -240,7 +240,7 @@ Partial Public Class drarovoXML
         Dim NewErr As clsBWriteLog = New clsBWriteLog()
 
         Dim proBDBX As SBWebDBPort
-        Dim myproSy As clsBYle
+        Dim proBYle As clsBYle
 
         Dim webErr As SBWebErr = New SBWebErr()
 
@@ -259,9 +259,9 @@ Partial Public Class drarovoXML
                         If Not IsNothing(Me.drarovoXMLHeaderRequest.Project) Then
 
                             proBDBX = New SBWebDBPort(CStr(modtcmXML.puoSessions.pucSessions(SesID).puoDBSettings.ConnectionString))
-                            myproSy = New clsBYle(proBDBX)
+                            proBYle = New clsBYle(proBDBX)
                             Dim proBProject As clsBProject = New clsBProject(proBDBX)
-                            Dim proBAssembly As clsBAssembly = New clsBAssembly(proBDBX, myproSy)
+                            Dim proBAssembly As clsBAssembly = New clsBAssembly(proBDBX, proBYle)
 
                             NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
                             Dim puuUserAccessLevel As clsBProject.pnuProjectPermission
@@ -309,7 +309,7 @@ Partial Public Class drarovoXML
                             End If
 
                             proBDBX = Nothing
-                            myproSy = Nothing
+                            proBYle = Nothing
                             proBProject = Nothing
                             proBAssembly = Nothing
                         Else
@@ -356,7 +356,7 @@ Partial Public Class drarovoXML
         Dim NewErr As clsBWriteLog = New clsBWriteLog()
 
         Dim proBDBX As SBWebDBPort
-        Dim myproSy As clsBYle
+        Dim proBYle As clsBYle
         Dim proBassembly As clsBAssembly
 
         Dim webErr As SBWebErr = New SBWebErr()
@@ -385,8 +385,8 @@ Partial Public Class drarovoXML
                                 ' The assembly objects are created only once the parent type is
                                 ' valid. The cleanup below still assigns Nothing to them on every
                                 ' path.
-                                myproSy = New clsBYle(proBDBX)
-                                proBassembly = New clsBAssembly(proBDBX, myproSy)
+                                proBYle = New clsBYle(proBDBX)
+                                proBassembly = New clsBAssembly(proBDBX, proBYle)
                                 ' CInt failures on ParentAssemblyTemplateID surface as -100001
                                 ' "Server error" through the Catch.
                                 If proBassembly.IsValidAssembly(modtcmXML.puoSessions.pucSessions(SesID), CInt(ParentAssemblyTemplateID), ParentAssemblyTemplateType, True, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", NewProjectCalculationID, NewProjectID), True) Then
@@ -415,7 +415,7 @@ Partial Public Class drarovoXML
                         End If
                     End If
                     proBDBX = Nothing
-                    myproSy = Nothing
+                    proBYle = Nothing
                     proBProject = Nothing
                     proBassembly = Nothing
 
@@ -453,7 +453,7 @@ Partial Public Class drarovoXML
         Dim NewErr As clsBWriteLog = New clsBWriteLog()
 
         Dim proBDBX As SBWebDBPort
-        Dim myproSy As clsBYle
+        Dim proBYle As clsBYle
 
         Dim webErr As SBWebErr = New SBWebErr()
 
@@ -470,9 +470,9 @@ Partial Public Class drarovoXML
                         If Not IsNothing(Me.drarovoXMLHeaderRequest.Project) Then
 
                             proBDBX = New SBWebDBPort(CStr(modtcmXML.puoSessions.pucSessions(SesID).puoDBSettings.ConnectionString))
-                            myproSy = New clsBYle(proBDBX)
+                            proBYle = New clsBYle(proBDBX)
                             Dim proBProject As clsBProject = New clsBProject(proBDBX)
-                            proBAssembly = New clsBAssembly(proBDBX, myproSy)
+                            proBAssembly = New clsBAssembly(proBDBX, proBYle)
 
                             NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
 
@@ -519,7 +519,7 @@ Partial Public Class drarovoXML
                             End If
 
                             proBDBX = Nothing
-                            myproSy = Nothing
+                            proBYle = Nothing
 
                         Else
                             webErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
