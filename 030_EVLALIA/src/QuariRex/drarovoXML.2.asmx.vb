@@ -29,7 +29,7 @@ Partial Public Class drarovoXML
         Dim NewProjectID As Integer
         Dim NewProjectCalculationID As Integer
 
-        Dim NewErr As clsBWriteLog = New clsBWriteLog()
+        Dim NewLogWriter As clsBWriteLog = New clsBWriteLog()
         Dim proBAssembly As clsBAssembly
 
         Dim proBDBX As SBWebDBPort
@@ -41,11 +41,11 @@ Partial Public Class drarovoXML
 
             ' The returned session ID is the key into modtcmXML.puoSessions.pucSessions for every
             ' later lookup in this call.
-            SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewErr)
+            SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewLogWriter)
 
             ' There is no Else branch. If this returns False, a fault is raised only if the call
             ' itself set webErr, which it receives.
-            If CheckExecutingConditions(webErr, SesID, NewErr, 0, 0) Then
+            If CheckExecutingConditions(webErr, SesID, NewLogWriter, 0, 0) Then
 
                 If Not IsNothing(Me.drarovoXMLHeaderRequest) Then
                     If Not IsNothing(Me.drarovoXMLHeaderRequest.Project) Then
@@ -75,9 +75,9 @@ Partial Public Class drarovoXML
 
                                     ' SourceName is passed on unchecked, so Nothing or an empty
                                     ' name reaches ClearExistingQuantities as it is.
-                                    If Not proBAssembly.ClearExistingQuantities(modtcmXML.puoSessions.pucSessions(SesID), NewProjectID, NewProjectCalculationID, SourceName, NewErr) Then
+                                    If Not proBAssembly.ClearExistingQuantities(modtcmXML.puoSessions.pucSessions(SesID), NewProjectID, NewProjectCalculationID, SourceName, NewLogWriter) Then
 
-                                        NewErr.WriteLog("clearExistingQuantities  Virhe maarien poistossa", proBAssembly.SBErr.VirheNro.ToString(), proBAssembly.SBErr.Virheteksti, modtcmXML.puoSessions.pucSessions(SesID).UserName)
+                                        NewLogWriter.WriteLog("clearExistingQuantities  Virhe maarien poistossa", proBAssembly.SBErr.VirheNro.ToString(), proBAssembly.SBErr.Virheteksti, modtcmXML.puoSessions.pucSessions(SesID).UserName)
                                         ' The business object's own error number and text become
                                         ' the fault, not a code from this service.
                                         webErr.AsetaVirheO(proBAssembly.SBErr)
@@ -107,13 +107,13 @@ Partial Public Class drarovoXML
             End If
 
         Catch aoException As Exception
-            NewErr.WriteLog("clearExistingQuantities exception", aoException.GetBaseException.ToString, aoException.Message, aoException.StackTrace)
+            NewLogWriter.WriteLog("clearExistingQuantities exception", aoException.GetBaseException.ToString, aoException.Message, aoException.StackTrace)
             ' This method puts the exception message into the fault text. The add and set methods
             ' send the fixed text "Server error" instead.
             webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, aoException.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             proBAssembly = Nothing
-            NewErr = Nothing
+            NewLogWriter = Nothing
             ' The fault is thrown from Finally, so it is raised after the catch has logged and
             ' recorded any exception. A nonzero VirheNro is the only thing that triggers it, and
             ' the fault carries this assembly's major, minor and build numbers.
@@ -142,7 +142,7 @@ Partial Public Class drarovoXML
         Dim NewProjectID As Integer
         Dim NewProjectCalculationID As Integer
 
-        Dim NewErr As clsBWriteLog = New clsBWriteLog()
+        Dim NewLogWriter As clsBWriteLog = New clsBWriteLog()
 
         Dim proBDBX As SBWebDBPort
 
@@ -150,9 +150,9 @@ Partial Public Class drarovoXML
 
         Try
 
-            SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewErr)
+            SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewLogWriter)
 
-            If CheckExecutingConditions(webErr, SesID, NewErr, 0, 0) Then
+            If CheckExecutingConditions(webErr, SesID, NewLogWriter, 0, 0) Then
 
                 ' Below database version 400000 nothing is set on webErr. The client then gets an
                 ' empty SourceListResponse and no fault.
@@ -180,7 +180,7 @@ Partial Public Class drarovoXML
                                     getSourceList = proBXML.FillSourceListResponse(NewDataSet)
 
                                 Else
-                                    NewErr.WriteLog("getSourceList", proBProject.SBErr.VirheNro.ToString, proBProject.SBErr.Virheteksti.ToString, "")
+                                    NewLogWriter.WriteLog("getSourceList", proBProject.SBErr.VirheNro.ToString, proBProject.SBErr.Virheteksti.ToString, "")
                                     webErr.AsetaVirheO(proBProject.SBErr)
                                 End If
 
@@ -206,12 +206,12 @@ Partial Public Class drarovoXML
             If YLEIsObjValid(NewDataSet) Then NewDataSet.Dispose()
 
         Catch aoException As Exception
-            NewErr.WriteLog("getSourceList exception", aoException.GetBaseException.ToString, "", "")
+            NewLogWriter.WriteLog("getSourceList exception", aoException.GetBaseException.ToString, "", "")
             webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, aoException.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             NewDataSet = Nothing
             proBProject = Nothing
-            NewErr = Nothing
+            NewLogWriter = Nothing
             If webErr.VirheNro <> 0 Then clsBSoapException.ThrowException(webErr.HeaderException, webErr.SoapFaultString, webErr.SoapFaultCode, Context.Request.Url.AbsoluteUri, Me.GetType.Assembly.GetName.Version.Major, Me.GetType.Assembly.GetName.Version.Minor, Me.GetType.Assembly.GetName.Version.Build, webErr.VirheNro, webErr.Virheteksti)
             webErr = Nothing
         End Try
@@ -237,7 +237,7 @@ Partial Public Class drarovoXML
         Dim NewProjectID As Integer
         Dim NewProjectCalculationID As Integer
 
-        Dim NewErr As clsBWriteLog = New clsBWriteLog()
+        Dim NewLogWriter As clsBWriteLog = New clsBWriteLog()
 
         Dim proBDBX As SBWebDBPort
         Dim proBYle As clsBYle
@@ -251,9 +251,9 @@ Partial Public Class drarovoXML
             ' as Client.Context.
             If Not IsNothing(Me.drarovoXMLHeaderRequest) Then
 
-                SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewErr)
+                SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewLogWriter)
 
-                If CheckExecutingConditions(webErr, SesID, NewErr, 0, 0) Then
+                If CheckExecutingConditions(webErr, SesID, NewLogWriter, 0, 0) Then
                     If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) Then
                         NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
                         If Not IsNothing(Me.drarovoXMLHeaderRequest.Project) Then
@@ -281,7 +281,7 @@ Partial Public Class drarovoXML
                                                 ' An empty array is refused here with -100023.
                                                 ' setChildAssemblyTemplateList accepts one.
                                                 If ChildAssemblyTemplateList.GetLength(0) > 0 Then
-                                                    addChildAssemblyTemplateList = proBAssembly.AddChildAssemblyTemplateList(modtcmXML.puoSessions.pucSessions(SesID), ParentAssemblyTemplateType, CInt(ParentAssemblyTemplateID), ChildAssemblyTemplateList, NewProjectCalculationID, NewProjectID, NewErr)
+                                                    addChildAssemblyTemplateList = proBAssembly.AddChildAssemblyTemplateList(modtcmXML.puoSessions.pucSessions(SesID), ParentAssemblyTemplateType, CInt(ParentAssemblyTemplateID), ChildAssemblyTemplateList, NewProjectCalculationID, NewProjectID, NewLogWriter)
                                                 Else
                                                     webErr.AsetaVirhe(MY_DETAILERR_EMPTYCHILDASSEMBLYTEMPLATELIST, "Empty child assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                                                 End If
@@ -325,10 +325,10 @@ Partial Public Class drarovoXML
             End If
 
         Catch aoException As Exception
-            NewErr.WriteLog("addAssemblyTemplateList exception", aoException.GetBaseException.ToString, "", "")
+            NewLogWriter.WriteLog("addAssemblyTemplateList exception", aoException.GetBaseException.ToString, "", "")
             webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
-            NewErr = Nothing
+            NewLogWriter = Nothing
             If webErr.VirheNro <> 0 Then clsBSoapException.ThrowException(webErr.HeaderException, webErr.SoapFaultString, webErr.SoapFaultCode, Context.Request.Url.AbsoluteUri, Me.GetType.Assembly.GetName.Version.Major, Me.GetType.Assembly.GetName.Version.Minor, Me.GetType.Assembly.GetName.Version.Build, webErr.VirheNro, webErr.Virheteksti)
             webErr = Nothing
         End Try
@@ -353,7 +353,7 @@ Partial Public Class drarovoXML
         Dim NewProjectID As Integer
         Dim NewProjectCalculationID As Integer
 
-        Dim NewErr As clsBWriteLog = New clsBWriteLog()
+        Dim NewLogWriter As clsBWriteLog = New clsBWriteLog()
 
         Dim proBDBX As SBWebDBPort
         Dim proBYle As clsBYle
@@ -363,7 +363,7 @@ Partial Public Class drarovoXML
 
         Try
 
-            SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewErr)
+            SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewLogWriter)
 
             ' Project and ProjectCalculation are read below without their own Nothing checks.
             ' Whatever CheckHeader(3, ...) accepts is what reaches YLEFormatN.
@@ -373,7 +373,7 @@ Partial Public Class drarovoXML
 
                 ' There is no Else branch. If this returns False, a fault is raised only if the
                 ' call set webErr.
-                If CheckExecutingConditions(webErr, SesID, NewErr, 0, 0) Then
+                If CheckExecutingConditions(webErr, SesID, NewLogWriter, 0, 0) Then
                     proBDBX = New SBWebDBPort(CStr(modtcmXML.puoSessions.pucSessions(SesID).puoDBSettings.ConnectionString))
                     Dim proBProject As clsBProject = New clsBProject(proBDBX)
 
@@ -393,7 +393,7 @@ Partial Public Class drarovoXML
                                     ' Only Nothing is rejected. An empty array passes through to
                                     ' SetChildAssemblyTemplateList.
                                     If YLEIsObjValid(ChildAssemblyTemplateList) Then
-                                        setChildAssemblyTemplateList = proBassembly.SetChildAssemblyTemplateList(modtcmXML.puoSessions.pucSessions(SesID), ParentAssemblyTemplateType, CInt(ParentAssemblyTemplateID), ChildAssemblyTemplateList, NewProjectCalculationID, NewProjectID, NewErr)
+                                        setChildAssemblyTemplateList = proBassembly.SetChildAssemblyTemplateList(modtcmXML.puoSessions.pucSessions(SesID), ParentAssemblyTemplateType, CInt(ParentAssemblyTemplateID), ChildAssemblyTemplateList, NewProjectCalculationID, NewProjectID, NewLogWriter)
                                     Else
                                         webErr.AsetaVirhe(MY_DETAILERR_MISSINGCHILDASSEMBLYTEMPLATELIST, "Missing child assembly template list", New XmlQualifiedName("Client.RequestParameter"), "One or more request parameters are missing or have invalid values", False)
                                     End If
@@ -423,10 +423,10 @@ Partial Public Class drarovoXML
             End If
 
         Catch aoException As Exception
-            NewErr.WriteLog("setAssemblyTemplateList exception", aoException.GetBaseException.ToString, "", "")
+            NewLogWriter.WriteLog("setAssemblyTemplateList exception", aoException.GetBaseException.ToString, "", "")
             webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
-            NewErr = Nothing
+            NewLogWriter = Nothing
             If webErr.VirheNro <> 0 Then clsBSoapException.ThrowException(webErr.HeaderException, webErr.SoapFaultString, webErr.SoapFaultCode, Context.Request.Url.AbsoluteUri, Me.GetType.Assembly.GetName.Version.Major, Me.GetType.Assembly.GetName.Version.Minor, Me.GetType.Assembly.GetName.Version.Build, webErr.VirheNro, webErr.Virheteksti)
             webErr = Nothing
         End Try
@@ -450,7 +450,7 @@ Partial Public Class drarovoXML
         Dim NewProjectCalculationID As Integer
 
         Dim proBAssembly As clsBAssembly
-        Dim NewErr As clsBWriteLog = New clsBWriteLog()
+        Dim NewLogWriter As clsBWriteLog = New clsBWriteLog()
 
         Dim proBDBX As SBWebDBPort
         Dim proBYle As clsBYle
@@ -458,14 +458,14 @@ Partial Public Class drarovoXML
         Dim webErr As SBWebErr = New SBWebErr()
 
         Try
-            SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewErr)
-            NewErr.WriteLog("addAssemblyTemplateList start", "", "", "")
+            SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewLogWriter)
+            NewLogWriter.WriteLog("addAssemblyTemplateList start", "", "", "")
 
             ' The list is checked before the session and header. A missing list gives -100018 even
             ' when the session or header is also invalid.
             If YLEIsObjValid(AssemblyTemplateList) Then
 
-                If CheckExecutingConditions(webErr, SesID, NewErr, 0, 0) Then
+                If CheckExecutingConditions(webErr, SesID, NewLogWriter, 0, 0) Then
                     If Not IsNothing(Me.drarovoXMLHeaderRequest) Then
                         If Not IsNothing(Me.drarovoXMLHeaderRequest.Project) Then
 
@@ -484,22 +484,22 @@ Partial Public Class drarovoXML
                                 ' set the webErr it receives.
                                 If clsBProject.CheckWriteAccessIfCostEstimateReady(modtcmXML.puoSessions.pucSessions(SesID), NewProjectID, webErr) Then
 
-                                    NewErr.WriteLog("addAssemblyTemplateList", "User permission OK", "", "")
+                                    NewLogWriter.WriteLog("addAssemblyTemplateList", "User permission OK", "", "")
 
                                     ' As in clearExistingQuantities, the calculation is checked
                                     ' only after the rights checks pass.
                                     If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) Then
                                         NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
-                                        addAssemblyTemplateList = proBAssembly.AddAssemblyTemplateList(modtcmXML.puoSessions.pucSessions(SesID), AssemblyType, AssemblyTemplateList, NewProjectCalculationID, NewProjectID, False, NewErr)
+                                        addAssemblyTemplateList = proBAssembly.AddAssemblyTemplateList(modtcmXML.puoSessions.pucSessions(SesID), AssemblyType, AssemblyTemplateList, NewProjectCalculationID, NewProjectID, False, NewLogWriter)
                                         ' Error -100008 from AddAssemblyTemplateList counts as
                                         ' success. It is logged as OK and the response goes back
                                         ' with no fault. Any other nonzero code raises a fault
                                         ' from Finally, and the response already built is then not
                                         ' returned.
                                         If proBAssembly.SBErr.VirheNro = 0 Or proBAssembly.SBErr.VirheNro = MY_DETAILERR_INVALIDASSEMBLYTEMPLATE Then
-                                            NewErr.WriteLog("addAssemblyTemplateList", "OK", "", "")
+                                            NewLogWriter.WriteLog("addAssemblyTemplateList", "OK", "", "")
                                         Else
-                                            NewErr.WriteLog("addAssemblyTemplateList", "Error in saving assemblies.", proBAssembly.SBErr.VirheNro.ToString, proBAssembly.SBErr.Virheteksti.ToString)
+                                            NewLogWriter.WriteLog("addAssemblyTemplateList", "Error in saving assemblies.", proBAssembly.SBErr.VirheNro.ToString, proBAssembly.SBErr.Virheteksti.ToString)
                                             webErr.AsetaVirheO(proBAssembly.SBErr)
                                         End If
                                     Else
@@ -533,13 +533,13 @@ Partial Public Class drarovoXML
             End If
 
         Catch aoException As Exception
-            NewErr.WriteLog("addAssemblyTemplateList exception", aoException.GetBaseException.ToString, "", "")
+            NewLogWriter.WriteLog("addAssemblyTemplateList exception", aoException.GetBaseException.ToString, "", "")
             ' Here the fault code is "Server". The other methods use "Client.Unexpected" for
             ' unexpected exceptions.
             webErr.AsetaVirhe(MY_DETAILERR_SERVERERROR, "Server error", New XmlQualifiedName("Server"), "An unexpected exception occured on the server", False)
         Finally
             proBAssembly = Nothing
-            NewErr = Nothing
+            NewLogWriter = Nothing
             If webErr.VirheNro <> 0 Then clsBSoapException.ThrowException(webErr.HeaderException, webErr.SoapFaultString, webErr.SoapFaultCode, Context.Request.Url.AbsoluteUri, Me.GetType.Assembly.GetName.Version.Major, Me.GetType.Assembly.GetName.Version.Minor, Me.GetType.Assembly.GetName.Version.Build, webErr.VirheNro, webErr.Virheteksti)
             webErr = Nothing
         End Try
