@@ -42,9 +42,9 @@ Partial Public Class drarovoXML
                     If Not IsNothing(Me.tcmXMLHeaderRequest) Then
                         If Not IsNothing(Me.tcmXMLHeaderRequest.Project) Then
                             Dim voDB As New SBWebDBPort(puoSessions.pucSessions.Item(vSessionID).puoDBSettings.ConnectionString)
-                            Dim voIconY As New clsBYle(voDB)
+                            Dim voYle As New clsBYle(voDB)
                             Dim voProject As New clsBProject(voDB)
-                            voAssembly = New clsBAssembly(voDB, voIconY)
+                            voAssembly = New clsBAssembly(voDB, voYle)
 
                             ' If the formatted value cannot be converted by CInt, it throws and
                             ' ends as the -100001 server fault in the Catch.
@@ -96,7 +96,7 @@ Partial Public Class drarovoXML
                             ' Releases the local references. The connection string came from the
                             ' session, so the session settings are not affected.
                             voDB = Nothing
-                            voIconY = Nothing
+                            voYle = Nothing
 
                         Else
                             voSBErr.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid")
