@@ -48,7 +48,7 @@ Partial Public Class drarovoXML
                         proBProject = New clsBProject(uoDBPort)
                         proItemTemplate = New clsBItemTemplate(uoDBPort)
 
-                        Dim bXMLLocation As clsBYle = New clsBYle(uoDBPort)
+                        Dim proBYle As clsBYle = New clsBYle(uoDBPort)
 
                         nuProject = SBWebYle.YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
                         uoPnuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
@@ -63,7 +63,7 @@ Partial Public Class drarovoXML
                                     ' listing. For example, 17 And 16 = 16 runs the rights check,
                                     ' while 15 And 16 = 0 gives False. The same flag is passed on
                                     ' to GetItemList and FillChildItemQuantityListResponse.
-                                    bCheckUserRights = IIf((TemplateElementFilter And 16) > 0, bXMLLocation.CheckUserRights(puoSessions.pucSessions(strSession), pnuUserRights.COSTIFORMATION, proBWriteLog), False)
+                                    bCheckUserRights = IIf((TemplateElementFilter And 16) > 0, proBYle.CheckUserRights(puoSessions.pucSessions(strSession), pnuUserRights.COSTIFORMATION, proBWriteLog), False)
 
                                     daItemList = proItemTemplate.GetItemList(puoSessions.pucSessions(strSession), SBWebYle.YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, 3, 0, 0), LocationID, CStr(TemplateElementFilter), CStr(InstanceElementFilter), False, bCheckUserRights)
 
