@@ -27,7 +27,7 @@ Partial Public Class drarovoXML
         Dim vreStructureResponse As New AssemblyQuantityListResponse
         Dim dsResultInstanceSet As New DataSet
 
-        Dim pro As clsBAssembly
+        Dim proBAssembly As clsBAssembly
         Dim usSession As String
 
         Dim blnStructure As Boolean
@@ -63,7 +63,7 @@ Partial Public Class drarovoXML
                             proDb = New SBWebDBPort(puoSessions.pucSessions(usSession).puoDBSettings.ConnectionString)
                             proYle = New clsBYle(proDb)
                             Dim proProject As New clsBProject(proDb)
-                            pro = New clsBAssembly(proDb, proYle)
+                            proBAssembly = New clsBAssembly(proDb, proYle)
                             ' Project and ProjectCalculation come from the header, not the method
                             ' arguments. The permission check below runs against this parsed ID.
                             lnuProjectID = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, 3, 0)
@@ -96,9 +96,9 @@ Partial Public Class drarovoXML
                                     blnInstanceNotes = IIf((InstanceElementFilter And 2) > 0, True, False)
                                     blnResourceCost = IIf((InstanceElementFilter And 4) > 0, True, False)
 
-                                    dsResultinstanceSet = pro.GetAssemblyList(puoSessions.pucSessions(usSession), lnuProjectID, drarovoXMLHeaderRequest.ProjectCalculation, AssemblyType, blnStructure, blnInstance, blnCost, blnArea, False, blnLocation, blnInstanceNotes, blnNotes, blnResource, blnNumResource, blnAttachment, blnResourceCost)
+                                    dsResultinstanceSet = proBAssembly.GetAssemblyList(puoSessions.pucSessions(usSession), lnuProjectID, drarovoXMLHeaderRequest.ProjectCalculation, AssemblyType, blnStructure, blnInstance, blnCost, blnArea, False, blnLocation, blnInstanceNotes, blnNotes, blnResource, blnNumResource, blnAttachment, blnResourceCost)
                                     ' A Nothing result means the query failed. The error text
-                                    ' stored on pro.SBErr becomes the fault.
+                                    ' stored on proBAssembly.SBErr becomes the fault.
                                     If Not IsNothing(dsResultInstanceSet) Then
                                         ' Both raw filters are passed on alongside the flags, so
                                         ' the response builder can tell a bit that was never
@@ -106,8 +106,8 @@ Partial Public Class drarovoXML
                                         vreStructureResponse = proBXML.FillAssemblyQuantityListResponse(dsResultinstanceSet, AssemblyType, TemplateElementFilter, InstanceElementFilter, blnNotes, blnResource, blnNumResource)
                                         proWriteLog.WriteLog("getAssemblyQuantityList", "OK", "", "")
                                     Else
-                                        proWriteLog.WriteLog("GetAssemblyQuantityList", "Virhe tietojen haussa", pro.SBErr.Virheteksti, "")
-                                        Err.AsetaVirheO(pro.Sberr)
+                                        proWriteLog.WriteLog("GetAssemblyQuantityList", "Virhe tietojen haussa", proBAssembly.SBErr.Virheteksti, "")
+                                        Err.AsetaVirheO(proBAssembly.Sberr)
                                     End If
                                 Else
                                     Err.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
@@ -137,7 +137,7 @@ Partial Public Class drarovoXML
             Err.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             dsResultInstanceSet = Nothing
-            pro = Nothing
+            proBAssembly = Nothing
             proWriteLog = Nothing
             ' The fault is thrown from Finally so it also covers exceptions caught above. Any
             ' nonzero VirheNro counts as an error. The thrown fault replaces the return value, and
@@ -162,7 +162,7 @@ Partial Public Class drarovoXML
         Dim vreStructureResponse As New AssemblyInstanceListResponse
         Dim dsResultInstanceSet As New DataSet
         Dim blnAssemblyValid As Boolean
-        Dim pro As clsBAssembly
+        Dim proBAssembly As clsBAssembly
         Dim usSession As String
         Dim blnStructure As Boolean
         Dim lnuProjectID As Integer
@@ -183,7 +183,7 @@ Partial Public Class drarovoXML
                             proDb = New SBWebDBPort(puoSessions.pucSessions(usSession).puoDBSettings.ConnectionString)
                             proYle = New clsBYle(proDb)
                             Dim proProject As New clsBProject(proDb)
-                            pro = New clsBAssembly(proDb, proYle)
+                            proBAssembly = New clsBAssembly(proDb, proYle)
                             lnuProjectID = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, 3, 0)
                             eProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                             If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(usSession), lnuProjectID, eProjectPermission) Then
@@ -193,34 +193,34 @@ Partial Public Class drarovoXML
                                     lnuProjectCalculationType = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.ProjectCalculation, 3, 0)
                                     Select Case AssemblyTemplateType
                                         Case AssemblyTemplateTypeEnum.BUILDINGELEMENT
-                                            blnAssemblyValid = pro.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT, False, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
+                                            blnAssemblyValid = proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT, False, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
                                         Case AssemblyTemplateTypeEnum.COMPONENT
-                                            blnAssemblyValid = pro.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.COMPONENT, False, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
+                                            blnAssemblyValid = proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.COMPONENT, False, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
                                             ' A parent is validated only when its ID parses above
                                             ' zero, so a component can be listed without a parent.
                                             If blnAssemblyValid AndAlso SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0) > 0 Then
-                                                blnAssemblyValid = pro.IsValidAssembly(puoSessions.pucSessions(usSession), ParentAssemblyTemplateID, AssemblyTypeEnum.BUILDINGELEMENT, True, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
+                                                blnAssemblyValid = proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), ParentAssemblyTemplateID, AssemblyTypeEnum.BUILDINGELEMENT, True, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
                                             End If
                                     End Select
 
 
                                     ' This stays False for any template type other than the two
-                                    ' handled above, and that path reports whatever pro.Sberr
+                                    ' handled above, and that path reports whatever proBAssembly.Sberr
                                     ' holds.
                                     If blnAssemblyValid Then
                                         blnStructure = IIf((ElementFilter And 1) > 0, True, False)
-                                        dsResultinstanceSet = pro.getAssemblyInstanceList(puoSessions.pucSessions(usSession), AssemblyTemplateID, AssemblyTemplateType, ParentAssemblyTemplateID, blnStructure)
+                                        dsResultinstanceSet = proBAssembly.getAssemblyInstanceList(puoSessions.pucSessions(usSession), AssemblyTemplateID, AssemblyTemplateType, ParentAssemblyTemplateID, blnStructure)
 
                                         If Not IsNothing(dsResultinstanceSet) Then
                                             vreStructureResponse = proBXML.FillAssemblyInstanceListResponse(dsResultinstanceSet, AssemblyTemplateType, ElementFilter)
                                         Else
-                                            proWriteLog.WriteLog("GetAssemblyInstanceList", "Virhe tietojen haussa", pro.SBErr.Virheteksti, "")
-                                            Err.AsetaVirheO(pro.Sberr)
+                                            proWriteLog.WriteLog("GetAssemblyInstanceList", "Virhe tietojen haussa", proBAssembly.SBErr.Virheteksti, "")
+                                            Err.AsetaVirheO(proBAssembly.Sberr)
                                         End If
                                     Else
                                         ' A validation failure reports the error that
-                                        ' IsValidAssembly left on pro.Sberr.
-                                        Err.AsetaVirheO(pro.Sberr)
+                                        ' IsValidAssembly left on proBAssembly.Sberr.
+                                        Err.AsetaVirheO(proBAssembly.Sberr)
                                     End If
                                 Else
                                     Err.AsetaVirhe(MY_DETAILERR_MISSINGPROJECTCALCULATION, "Missing project calculation", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
@@ -248,7 +248,7 @@ Partial Public Class drarovoXML
             Err.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             dsResultInstanceSet = Nothing
-            pro = Nothing
+            proBAssembly = Nothing
             proWriteLog = Nothing
             If Err.VirheNro Then clsBSoapException.ThrowException(Err.HeaderException, Err.SoapFaultString, Err.SoapFaultCode, Context.Request.Url.AbsoluteUri, Me.GetType.Assembly.GetName.Version.Major, Me.GetType.Assembly.GetName.Version.Minor, Me.GetType.Assembly.GetName.Version.Build, Err.VirheNro, Err.Virheteksti)
             Err = Nothing
@@ -290,7 +290,7 @@ Partial Public Class drarovoXML
         Dim resInstanceResponse As New AssemblyResponse
         Dim dsResultInstanceSet As New DataSet
 
-        Dim pro As clsBAssembly
+        Dim proBAssembly As clsBAssembly
         Dim usSession As String
 
         Dim blnStructure As Boolean
@@ -311,7 +311,7 @@ Partial Public Class drarovoXML
                 ' header is validated.
                 proDb = New SBWebDBPort(puoSessions.pucSessions(usSession).puoDBSettings.ConnectionString)
                 proYle = New clsBYle(proDb)
-                pro = New clsBAssembly(proDb, proYle)
+                proBAssembly = New clsBAssembly(proDb, proYle)
                 ' Only bit 1 (structure) of ElementFilter is read here. Cost and area are always
                 ' off for a single component.
                 blnStructure = IIf((ElementFilter And 1) > 0, True, False)
@@ -323,31 +323,31 @@ Partial Public Class drarovoXML
                         lnuProjectID = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, 3, 0)
                         ' The component must belong to some Alakohde row of this project. The
                         ' check runs before the permission check, so a bad ID faults with
-                        ' pro.Sberr ahead of -100006.
-                        If pro.IsValidAssembly(puoSessions.pucSessions(usSession), SBWebYle.YLEFormatN(AssemblyTemplateID, 3, 0), TCMXMLResponse.AssemblyTypeEnum.COMPONENT, False, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, 3, ) & ")") Then
+                        ' proBAssembly.Sberr ahead of -100006.
+                        If proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), SBWebYle.YLEFormatN(AssemblyTemplateID, 3, 0), TCMXMLResponse.AssemblyTypeEnum.COMPONENT, False, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, 3, ) & ")") Then
                             ' A parent ID that parses below 1 counts as no parent and passes. The
                             ' Or evaluates both sides, so the parent lookup still runs in that
                             ' case.
-                            If pro.IsValidAssembly(puoSessions.pucSessions(usSession), SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0), TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT, True, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, 3, ) & ")") Or (SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0) < 1) Then
+                            If proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0), TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT, True, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, 3, ) & ")") Or (SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0) < 1) Then
                                 eProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                                 If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(usSession), lnuProjectID, eProjectPermission) Then
                                     ' The template ID is passed as the raw string, while the
                                     ' parent ID is passed in its parsed numeric form.
-                                    dsResultInstanceSet = pro.GetComponentAssembly(puoSessions.pucSessions(usSession), lnuProjectID, AssemblyTemplateID, SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0), CostTypeEnum.NONE, CostValueTypeEnum.NONE, blnStructure, blnCost, blnArea)
+                                    dsResultInstanceSet = proBAssembly.GetComponentAssembly(puoSessions.pucSessions(usSession), lnuProjectID, AssemblyTemplateID, SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0), CostTypeEnum.NONE, CostValueTypeEnum.NONE, blnStructure, blnCost, blnArea)
                                     If Not IsNothing(dsResultInstanceSet) Then
                                         resInstanceResponse = proBXML.FillAssemblyResponse(dsResultInstanceSet, AssemblyTemplateTypeEnum.COMPONENT, ElementFilter, CostValueTypeEnum.NONE)
                                     Else
-                                        voLogiWriter.WriteLog("GetComponentAssemblyInstance", "Virhe tietojen haussa", pro.SBErr.Virheteksti, "")
-                                        Err.AsetaVirheO(pro.Sberr)
+                                        voLogiWriter.WriteLog("GetComponentAssemblyInstance", "Virhe tietojen haussa", proBAssembly.SBErr.Virheteksti, "")
+                                        Err.AsetaVirheO(proBAssembly.Sberr)
                                     End If
                                 Else
                                     Err.AsetaVirhe(MY_DETAILERR_INVALIDPROJECT, "Invalid project ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
                                 End If
                             Else
-                                Err.AsetaVirheO(pro.Sberr)
+                                Err.AsetaVirheO(proBAssembly.Sberr)
                             End If
                         Else
-                            Err.AsetaVirheO(pro.Sberr)
+                            Err.AsetaVirheO(proBAssembly.Sberr)
                         End If
                     Else
                         Err.AsetaVirhe(MY_DETAILERR_MISSINGPROJECT, "Missing project", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)
@@ -365,7 +365,7 @@ Partial Public Class drarovoXML
             Err.AsetaVirhe(MY_DETAILERR_SERVERERROR, ex.Message, New XmlQualifiedName("Client.Unexpected"), "An unexpected exception occured on the server", False)
         Finally
             dsResultInstanceSet = Nothing
-            pro = Nothing
+            proBAssembly = Nothing
             ' voLogiWriter belongs to the caller and is not released here. The SOAP fault is
             ' thrown here, inside the helper, so the dispatcher never sees a response when an
             ' error is set.
