@@ -13,27 +13,21 @@ Public Class clsBCustomerSettings
                                                        ByVal vCode As String, _
                                                        ByVal voConnection As SqlConnection, _
                                                        Optional ByVal voTransaction As SqlTransaction = Nothing) As String
-        Dim sValue As String
-        sValue = SBFormat.RecoToBus_S(GetCustomerFieldValue("ArvoS", vProjectID, vCode, voConnection, voTransaction))
-        Return sValue
+        Return SBFormat.RecoToBus_S(GetCustomerFieldValue("ArvoS", vProjectID, vCode, voConnection, voTransaction))
     End Function
 
     Public Shared Function GetCustomerFieldBooleanValue(ByVal vProjectID As Integer, _
                                                         ByVal vCode As String, _
                                                         ByVal voConnection As SqlConnection, _
                                                         Optional ByVal voTransaction As SqlTransaction = Nothing) As Boolean
-        Dim bValue As Boolean
-        bValue = SBFormat.RecoToBus_TF(GetCustomerFieldValue("ArvoN", vProjectID, vCode, voConnection, voTransaction))
-        Return bValue
+        Return SBFormat.RecoToBus_TF(GetCustomerFieldValue("ArvoN", vProjectID, vCode, voConnection, voTransaction))
     End Function
 
     Public Shared Function GetCustomerFieldDateValue(ByVal vProjectID As Integer, _
                                                      ByVal vCode As String, _
                                                      ByVal voConnection As SqlConnection, _
                                                      Optional ByVal voTransaction As SqlTransaction = Nothing) As Nullable(Of DateTime)
-        Dim dValue As Nullable(Of DateTime)
-        dValue = SBFormat.RecoToBus_NullableDate(GetCustomerFieldValue("ArvoD", vProjectID, vCode, voConnection, voTransaction))
-        Return dValue
+        Return SBFormat.RecoToBus_NullableDate(GetCustomerFieldValue("ArvoD", vProjectID, vCode, voConnection, voTransaction))
     End Function
 
     ''' <summary>
@@ -46,7 +40,6 @@ Public Class clsBCustomerSettings
                                                   ByVal voConnection As SqlConnection, _
                                                   Optional ByVal voTransaction As SqlTransaction = Nothing) As Object
         Dim sSQL As StringBuilder
-        Dim oResult As Object
 
         sSQL = New StringBuilder()
 
@@ -55,9 +48,7 @@ Public Class clsBCustomerSettings
         sSQL.Append("WHERE Tunnus = " & SBFormat.BusToSQL_S_DB(vCode))
         sSQL.Append(" AND Projekti_ID = " & SBFormat.BusToSQL_Int(vProjectID))
 
-        oResult = SBDB.ReadOneValueFromDBWithQueryExc(sSQL.ToString, voConnection, voTransaction)
-
-        Return oResult
+        Return SBDB.ReadOneValueFromDBWithQueryExc(sSQL.ToString, voConnection, voTransaction)
     End Function
 
 
@@ -169,7 +160,6 @@ Public Class clsBCustomerSettings
                                                ByVal vCode As String, _
                                                ByVal voConnection As SqlConnection) As Integer
         Dim sSQL As StringBuilder
-        Dim iRowCount As Integer
 
 
         'Delete customer field
@@ -178,8 +168,7 @@ Public Class clsBCustomerSettings
         sSQL.Append(" WHERE Projekti_ID = " & SBFormat.BusToSQL_Int(vProjectID))
         sSQL.Append(" AND Tunnus = " & SBFormat.BusToSQL_S_DB(vCode))
 
-        iRowCount = SBDB.SQLExecuteExc(sSQL.ToString, voConnection)
-        Return iRowCount
+        Return SBDB.SQLExecuteExc(sSQL.ToString, voConnection)
     End Function
 
 
