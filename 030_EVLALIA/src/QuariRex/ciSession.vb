@@ -266,12 +266,10 @@ Public Class ciSession
     '''</summary>
     '''<remarks></remarks>
     Public Function BeginTransaction(ByVal voConnection As SqlClient.SqlConnection) As SqlClient.SqlTransaction
-        Dim veTransaction As SqlClient.SqlTransaction
 
         ' The connection must already be open, and every command run inside the transaction must
         ' be given this transaction object.
-        veTransaction = voConnection.BeginTransaction(IsolationLevel.ReadCommitted)
-        Return veTransaction
+        Return voConnection.BeginTransaction(IsolationLevel.ReadCommitted)
     End Function
 
     ''' <summary>
