@@ -542,8 +542,7 @@ Partial Public Class drarovoXML
                                                         WithDetails, True, paProjectFilter, ActiveProjectsOnly, True,
                                                         True, True, True, True, True)
                     If Not fr.HasError Then
-                        Dim dtProjectList = fr.ReturnValue
-                        proResponse = proBXML.FillProjectList3Response(dtProjectList, WithDetails)
+                        proResponse = proBXML.FillProjectList3Response(fr.ReturnValue, WithDetails)
                     Else
                         oWriteLog.WriteLog("getProjectList3 projektilistan haussa: " &
                                            puoBProject.SBErr.VirheNro & " " & puoBProject.SBErr.Virheteksti, "", "", "")
