@@ -1233,10 +1233,9 @@ Public Class clsBTask
             ' CInt uses banker's rounding, so 12.5 becomes 12 and 13.5 becomes 14.
             vRes.Availability = CInt(vGWG.ParticipantPercent)
             vRes.HoursPerQuantity = vGWG.WorkingConsumption
-            Dim vResourceHours = vRes.HoursPerQuantity
             ' Adds to the ByRef total without resetting it. CreateTaskTemplate sets it to 0 first,
             ' so each letter starts from zero.
-            vResourceHoursTotal += vResourceHours
+            vResourceHoursTotal += vRes.HoursPerQuantity
 
             vResources.Add(vRes)
 
