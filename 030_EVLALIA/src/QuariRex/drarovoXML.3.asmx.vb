@@ -6,7 +6,7 @@ Partial Public Class drarovoXML
     ''' The header parts a request needs (CheckHeader): creating needs none, reading a project's
     ''' data needs the project, changing it needs the project and the calculation.
     ''' </summary>
-    Private Enum TCSARHH
+    Private Enum HeaderRequirement
         CREATE = pniHeaderRequiredOptions.eniNone
         READ = pniHeaderRequiredOptions.eniProject
         MODIFY = pniHeaderRequiredOptions.eniProject Or pniHeaderRequiredOptions.eniCalculation

@@ -161,7 +161,7 @@ Partial Public Class drarovoXML
 
             ' AndAlso keeps CheckHeader from running until the session and activation pass. The
             ' fault then reports the first failing condition.
-            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(TCSARHH.MODIFY, voSBErr) Then
+            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(HeaderRequirement.MODIFY, voSBErr) Then
 
                 Dim vnProjectId = SBFormat.RecoToBus_Int(Me.tcmXMLHeaderRequest.Project)
 
@@ -267,7 +267,7 @@ Partial Public Class drarovoXML
             ' The counts from the activation check are passed on to SetProjectActive. On a
             ' pre-400000 database both are 0. The header check asks only for READ, but the project
             ' permission enforced below is MYSA_PROJECTMODIFY.
-            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter, vnCurrentlyTotalImports, vnCurrentlyUsedImports) AndAlso CheckHeader(TCSARHH.READ, voSBErr) Then
+            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter, vnCurrentlyTotalImports, vnCurrentlyUsedImports) AndAlso CheckHeader(HeaderRequirement.READ, voSBErr) Then
 
                 Dim vnProjectID = SBFormat.RecoToBus_Int(Me.tcmXMLHeaderRequest.Project)
 
@@ -322,7 +322,7 @@ Partial Public Class drarovoXML
         Try
             Dim vSessionID = SetHeader(voSBErr, False, Me.Context.Request.Url.AbsoluteUri, voLogiWriter)
 
-            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(TCSARHH.READ, voSBErr) Then
+            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(HeaderRequirement.READ, voSBErr) Then
 
                 Dim vnProjectID = SBFormat.RecoToBus_Int(Me.tcmXMLHeaderRequest.Project)
 
@@ -371,7 +371,7 @@ Partial Public Class drarovoXML
         Try
             Dim vSessionID = SetHeader(voSBErr, False, Me.Context.Request.Url.AbsoluteUri, voLogiWriter)
 
-            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(TCSARHH.READ, voSBErr) Then
+            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(HeaderRequirement.READ, voSBErr) Then
 
                 Dim vnProjectID = SBFormat.RecoToBus_Int(Me.tcmXMLHeaderRequest.Project)
 
@@ -415,7 +415,7 @@ Partial Public Class drarovoXML
         Try
             Dim vSessionID = SetHeader(voSBErr, False, Me.Context.Request.Url.AbsoluteUri, voLogiWriter)
 
-            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(TCSARHH.READ, voSBErr) Then
+            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(HeaderRequirement.READ, voSBErr) Then
 
                 Dim vnProjectID = SBFormat.RecoToBus_Int(Me.tcmXMLHeaderRequest.Project)
 
@@ -459,7 +459,7 @@ Partial Public Class drarovoXML
         Try
             Dim vSessionID = SetHeader(voSBErr, False, Me.Context.Request.Url.AbsoluteUri, voLogiWriter)
 
-            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(TCSARHH.CREATE, voSBErr) Then
+            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(HeaderRequirement.CREATE, voSBErr) Then
                 ' Project creation has no per-project permission check here, because there is no
                 ' project yet. The header check asks for CREATE instead.
                 Resp = clsBProject.addProject(puoSessions.pucSessions.Item(vSessionID), ProjectGroup, Number, Name, voSBErr)
@@ -509,7 +509,7 @@ Partial Public Class drarovoXML
 
             ' The header check asks only for READ. The delete itself is guarded by
             ' MYSA_PROJECTMODIFY and the cost-estimate check below.
-            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(TCSARHH.READ, voSBErr) Then
+            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(HeaderRequirement.READ, voSBErr) Then
 
                 Dim vnProjectID = SBFormat.RecoToBus_Int(Me.tcmXMLHeaderRequest.Project)
 
@@ -561,7 +561,7 @@ Partial Public Class drarovoXML
         Try
             Dim vSessionID = SetHeader(voSBErr, False, Me.Context.Request.Url.AbsoluteUri, voLogiWriter)
 
-            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(TCSARHH.READ, voSBErr) Then
+            If CheckExecutingConditions(voSBErr, vSessionID, voLogiWriter) AndAlso CheckHeader(HeaderRequirement.READ, voSBErr) Then
 
                 Dim vnProjectID = SBFormat.RecoToBus_Int(Me.tcmXMLHeaderRequest.Project)
 
