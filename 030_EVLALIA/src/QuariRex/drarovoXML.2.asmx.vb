@@ -366,8 +366,8 @@ Partial Public Class drarovoXML
             SesID = SetHeader(webErr, True, Context.Request.Url.AbsoluteUri, NewLogWriter)
 
             ' Project and ProjectCalculation are read below without their own Nothing checks.
-            ' Whatever CheckHeader(3, ...) accepts is what reaches YLEFormatN.
-            If CheckHeader(3, webErr) Then
+            ' Whatever CheckHeader accepts here is what reaches YLEFormatN.
+            If CheckHeader(HeaderRequirement.MODIFY, webErr) Then
                 NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
                 NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
 

@@ -418,7 +418,7 @@ Partial Public Class drarovoXML
 
                 ' The header must carry a project (CheckHeader level 1) before a lock can be
                 ' cleared.
-                If CheckHeader(1, uoSBWebErr) Then
+                If CheckHeader(HeaderRequirement.READ, uoSBWebErr) Then
                     Dim Project As Integer = SBFormat.RecoToBus_Int(tcmXMLHeaderRequest.Project)
                     ' Clearing a schedule lock requires only view rights on the project.
                     Dim uoPnuProjectPermission As clsBProject.pnuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
@@ -512,7 +512,7 @@ Partial Public Class drarovoXML
 
                 ' SetHeader gets False as in getScheduleLockList, yet a project in the header is
                 ' still required and checked for view rights.
-                If CheckHeader(1, uoSBWebErr) Then
+                If CheckHeader(HeaderRequirement.READ, uoSBWebErr) Then
                     Dim Project As Integer = SBFormat.RecoToBus_Int(tcmXMLHeaderRequest.Project)
                     Dim uoPnuProjectPermission As clsBProject.pnuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                     If (clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(strSession), Project, uoPnuProjectPermission, False)) Then

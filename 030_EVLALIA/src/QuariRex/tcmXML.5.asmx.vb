@@ -39,7 +39,7 @@ Partial Public Class drarovoXML
             'Tarkista onko ohjelman käyttö sallittua
             If CheckExecutingConditions(WebErr, strSessionID, wsLog) Then
 
-                If CheckHeader(1, WebErr) Then
+                If CheckHeader(HeaderRequirement.READ, WebErr) Then
 
                     Dim lngProjectID = SBFormat.RecoToBus_Int(tcmXMLHeaderRequest.Project)
                     Dim boHasPermission As Boolean
@@ -103,7 +103,7 @@ Partial Public Class drarovoXML
             'Tarkista onko ohjelman käyttö sallittua
             If CheckExecutingConditions(WebErr, strSessionID, wsLog) Then
 
-                If CheckHeader(1, WebErr) Then
+                If CheckHeader(HeaderRequirement.READ, WebErr) Then
 
                     Dim lngProjectID = SBFormat.RecoToBus_Int(tcmXMLHeaderRequest.Project)
                     Dim boHasPermission As Boolean
@@ -166,7 +166,7 @@ Partial Public Class drarovoXML
             'Tarkista onko ohjelman käyttö sallittua
             If CheckExecutingConditions(WebErr, strSessionID, wsLog) Then
 
-                If CheckHeader(1, WebErr) Then
+                If CheckHeader(HeaderRequirement.READ, WebErr) Then
 
                     Dim lngProjectID = SBFormat.RecoToBus_Int(tcmXMLHeaderRequest.Project)
                     Dim boHasPermission As Boolean
@@ -226,7 +226,7 @@ Partial Public Class drarovoXML
             'Tarkista onko ohjelman käyttö sallittua
             If CheckExecutingConditions(WebErr, strSessionID, wsLog) Then
 
-                If CheckHeader(1, WebErr) Then
+                If CheckHeader(HeaderRequirement.READ, WebErr) Then
 
                     Dim lngProjectID = SBFormat.RecoToBus_Int(tcmXMLHeaderRequest.Project)
                     Dim boHasPermission As Boolean
