@@ -67,7 +67,7 @@ Partial Public Class drarovoXML
                             ' YLEFormatN turns the header's project value into the integer project
                             ' number. That number is used for both access checks and the assembly
                             ' call.
-                            nNro = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                            nNro = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                             nProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTMODIFY
                             ' The user needs MYSA_PROJECTMODIFY on the project. Any False result
                             ' is reported as -100006 "Invalid project ID", whatever the cause
@@ -82,7 +82,7 @@ Partial Public Class drarovoXML
                                         ' The calculation number is read only after both access
                                         ' checks pass. A missing ProjectCalculation is reported as
                                         ' -100005 without reaching the assembly layer.
-                                        nCalculation = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                                        nCalculation = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
 
                                         RetVal = oAssembly.SetAssemblyTemplateList(puoSessions.pucSessions.Item(sSession), AssemblyType, AssemblyTemplateList, nCalculation, nNro, oWriteLog)
                                         ' Besides 0, the code -100008 from the assembly layer
@@ -190,7 +190,7 @@ Partial Public Class drarovoXML
                             Dim oProject As New clsBProject(oDBP)
                             oAssembly = New clsBAssembly(oDBP, oYLE)
 
-                            nNro = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                            nNro = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                             nProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTMODIFY
                             If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions.Item(sSession), nNro, nProjectPermission, False) Then
                                 If clsBProject.CheckWriteAccessIfCostEstimateReady(puoSessions.pucSessions.Item(sSession), nNro, oErr) Then
@@ -200,7 +200,7 @@ Partial Public Class drarovoXML
                                         ' calculation number is read. On False, nothing is passed
                                         ' to the assembly layer and -100015 is raised.
                                         If CheckChildAssembliesForComponent(AssemblyType, AssemblyInstanceList) Then
-                                            nCalculation = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                                            nCalculation = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
                                             RetVal = oAssembly.SetAssemblyQuantityList(SourceName, puoSessions.pucSessions.Item(sSession), AssemblyType, AssemblyInstanceList, nCalculation, nNro, oWriteLog)
                                             ' Both -100008 and -100012 from the assembly layer
                                             ' count as success alongside 0. Any other code is
@@ -300,14 +300,14 @@ Partial Public Class drarovoXML
                             oYLE = New clsBYle(oDBP)
                             oAssembly = New clsBAssembly(oDBP, oYLE)
 
-                            nNro = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                            nNro = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                             nProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTMODIFY
                             If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions.Item(sSession), nNro, nProjectPermission, False) Then
                                 If clsBProject.CheckWriteAccessIfCostEstimateReady(puoSessions.pucSessions.Item(sSession), nNro, oErr) Then
                                     oWriteLog.WriteLog("setAssemblyQuantityListByLocation", "Project permission ok.", "", "")
                                     If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) Then
                                         If CheckChildAssembliesForComponent(AssemblyType, AssemblyInstanceList) Then
-                                            nCalculation = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                                            nCalculation = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
                                             ' ClearQuantities is passed unchanged to the assembly
                                             ' layer together with the list. This method does
                                             ' nothing else with it.
@@ -402,12 +402,12 @@ Partial Public Class drarovoXML
                         Dim oProject As New clsBProject(oDBP)
                         oAssembly = New clsBAssembly(oDBP, oYLE)
 
-                        nNro = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                        nNro = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         nProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTMODIFY
                         If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions.Item(sSession), nNro, nProjectPermission, False) Then
                             If clsBProject.CheckWriteAccessIfCostEstimateReady(puoSessions.pucSessions.Item(sSession), nNro, oErr) Then
                                 If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) Then
-                                    nCalculation = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                                    nCalculation = SBWebYle.YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
                                     ' DeleteQuantities reports failure through its Boolean result,
                                     ' and on False its SBErr is copied to oErr. Unlike the set
                                     ' methods, no nonzero code is tolerated here. SourceName, the

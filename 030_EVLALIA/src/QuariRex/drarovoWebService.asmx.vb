@@ -66,7 +66,7 @@ Partial Public Class drarovoXML
                             proBAssembly = New clsBAssembly(proDb, proYle)
                             ' Project and ProjectCalculation come from the header, not the method
                             ' arguments. The permission check below runs against this parsed ID.
-                            lnuProjectID = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, 3, 0)
+                            lnuProjectID = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0)
                             eProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                             If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(usSession), lnuProjectID, eProjectPermission) Then
                                 proWriteLog.WriteLog("getAssemblyQuantityList", "Project permission OK", "", "")
@@ -184,13 +184,13 @@ Partial Public Class drarovoXML
                             proYle = New clsBYle(proDb)
                             Dim proProject As New clsBProject(proDb)
                             proBAssembly = New clsBAssembly(proDb, proYle)
-                            lnuProjectID = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, 3, 0)
+                            lnuProjectID = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0)
                             eProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                             If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(usSession), lnuProjectID, eProjectPermission) Then
                                 If Not IsNothing(drarovoXMLHeaderRequest.ProjectCalculation) Then
                                     ' The calculation ID becomes an Alakohde_ID filter, so a
                                     ' template from another calculation fails validation.
-                                    lnuProjectCalculationType = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.ProjectCalculation, 3, 0)
+                                    lnuProjectCalculationType = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0)
                                     Select Case AssemblyTemplateType
                                         Case AssemblyTemplateTypeEnum.BUILDINGELEMENT
                                             blnAssemblyValid = proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT, False, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
@@ -198,7 +198,7 @@ Partial Public Class drarovoXML
                                             blnAssemblyValid = proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), AssemblyTemplateID, TCMXMLResponse.AssemblyTypeEnum.COMPONENT, False, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
                                             ' A parent is validated only when its ID parses above
                                             ' zero, so a component can be listed without a parent.
-                                            If blnAssemblyValid AndAlso SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0) > 0 Then
+                                            If blnAssemblyValid AndAlso SBWebYle.YLEFormatN(ParentAssemblyTemplateID, enuBDataType.pnuInteger, 0) > 0 Then
                                                 blnAssemblyValid = proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), ParentAssemblyTemplateID, AssemblyTypeEnum.BUILDINGELEMENT, True, clsBAssembly.CalculationOfProjectWhere("Alakohde_ID", lnuProjectCalculationType, lnuProjectID))
                                             End If
                                     End Select
@@ -320,20 +320,20 @@ Partial Public Class drarovoXML
                 If Not IsNothing(drarovoXMLHeaderRequest) Then
                     If Not IsNothing(drarovoXMLHeaderRequest.Project) Then
                         Dim proProject As New clsBProject(proDb)
-                        lnuProjectID = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, 3, 0)
+                        lnuProjectID = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0)
                         ' The component must belong to some Alakohde row of this project. The
                         ' check runs before the permission check, so a bad ID faults with
                         ' proBAssembly.Sberr ahead of -100006.
-                        If proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), SBWebYle.YLEFormatN(AssemblyTemplateID, 3, 0), TCMXMLResponse.AssemblyTypeEnum.COMPONENT, False, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, 3, ) & ")") Then
+                        If proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), SBWebYle.YLEFormatN(AssemblyTemplateID, enuBDataType.pnuInteger, 0), TCMXMLResponse.AssemblyTypeEnum.COMPONENT, False, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, enuBDataType.pnuInteger, ) & ")") Then
                             ' A parent ID that parses below 1 counts as no parent and passes. The
                             ' Or evaluates both sides, so the parent lookup still runs in that
                             ' case.
-                            If proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0), TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT, True, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, 3, ) & ")") Or (SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0) < 1) Then
+                            If proBAssembly.IsValidAssembly(puoSessions.pucSessions(usSession), SBWebYle.YLEFormatN(ParentAssemblyTemplateID, enuBDataType.pnuInteger, 0), TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT, True, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(lnuProjectID, enuBDataType.pnuInteger, ) & ")") Or (SBWebYle.YLEFormatN(ParentAssemblyTemplateID, enuBDataType.pnuInteger, 0) < 1) Then
                                 eProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                                 If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(usSession), lnuProjectID, eProjectPermission) Then
                                     ' The template ID is passed as the raw string, while the
                                     ' parent ID is passed in its parsed numeric form.
-                                    dsResultInstanceSet = proBAssembly.GetComponentAssembly(puoSessions.pucSessions(usSession), lnuProjectID, AssemblyTemplateID, SBWebYle.YLEFormatN(ParentAssemblyTemplateID, 3, 0), CostTypeEnum.NONE, CostValueTypeEnum.NONE, blnStructure, blnCost, blnArea)
+                                    dsResultInstanceSet = proBAssembly.GetComponentAssembly(puoSessions.pucSessions(usSession), lnuProjectID, AssemblyTemplateID, SBWebYle.YLEFormatN(ParentAssemblyTemplateID, enuBDataType.pnuInteger, 0), CostTypeEnum.NONE, CostValueTypeEnum.NONE, blnStructure, blnCost, blnArea)
                                     If Not IsNothing(dsResultInstanceSet) Then
                                         resInstanceResponse = proBXML.FillAssemblyResponse(dsResultInstanceSet, AssemblyTemplateTypeEnum.COMPONENT, ElementFilter, CostValueTypeEnum.NONE)
                                     Else

@@ -55,7 +55,7 @@ Partial Public Class drarovoXML
                         Dim proBProject As clsBProject = New clsBProject(proBDBX)
                         proBAssembly = New clsBAssembly(proBDBX, proBYle)
 
-                        NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                        NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
 
                         Dim puuUserAccessLevel As clsBProject.pnuProjectPermission
                         puuUserAccessLevel = clsBProject.pnuProjectPermission.MYSA_PROJECTMODIFY
@@ -71,7 +71,7 @@ Partial Public Class drarovoXML
                                 ' already have modify rights and write access.
                                 If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) Then
 
-                                    NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                                    NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
 
                                     ' SourceName is passed on unchecked, so Nothing or an empty
                                     ' name reaches ClearExistingQuantities as it is.
@@ -164,8 +164,8 @@ Partial Public Class drarovoXML
                             proBDBX = New SBWebDBPort(CStr(modtcmXML.puoSessions.pucSessions(SesID).puoDBSettings.ConnectionString))
                             proBProject = New clsBProject(proBDBX)
 
-                            NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
-                            NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                            NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
+                            NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
 
                             Dim puuUserAccessLevel As clsBProject.pnuProjectPermission
                             puuUserAccessLevel = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
@@ -255,7 +255,7 @@ Partial Public Class drarovoXML
 
                 If CheckExecutingConditions(webErr, SesID, NewLogWriter, 0, 0) Then
                     If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) Then
-                        NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                        NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
                         If Not IsNothing(Me.drarovoXMLHeaderRequest.Project) Then
 
                             proBDBX = New SBWebDBPort(CStr(modtcmXML.puoSessions.pucSessions(SesID).puoDBSettings.ConnectionString))
@@ -263,7 +263,7 @@ Partial Public Class drarovoXML
                             Dim proBProject As clsBProject = New clsBProject(proBDBX)
                             Dim proBAssembly As clsBAssembly = New clsBAssembly(proBDBX, proBYle)
 
-                            NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                            NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                             Dim puuUserAccessLevel As clsBProject.pnuProjectPermission
                             puuUserAccessLevel = clsBProject.pnuProjectPermission.MYSA_PROJECTMODIFY
                             If clsBProject.CheckUserPermissionForProject(modtcmXML.puoSessions.pucSessions(SesID), NewProjectID, puuUserAccessLevel, False) Then
@@ -368,8 +368,8 @@ Partial Public Class drarovoXML
             ' Project and ProjectCalculation are read below without their own Nothing checks.
             ' Whatever CheckHeader accepts here is what reaches YLEFormatN.
             If CheckHeader(HeaderRequirement.MODIFY, webErr) Then
-                NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
-                NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
+                NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
 
                 ' There is no Else branch. If this returns False, a fault is raised only if the
                 ' call set webErr.
@@ -474,7 +474,7 @@ Partial Public Class drarovoXML
                             Dim proBProject As clsBProject = New clsBProject(proBDBX)
                             proBAssembly = New clsBAssembly(proBDBX, proBYle)
 
-                            NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                            NewProjectID = YLEFormatN(Me.drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
 
                             Dim puuUserAccessLevel As clsBProject.pnuProjectPermission
                             puuUserAccessLevel = clsBProject.pnuProjectPermission.MYSA_PROJECTMODIFY
@@ -489,7 +489,7 @@ Partial Public Class drarovoXML
                                     ' As in clearExistingQuantities, the calculation is checked
                                     ' only after the rights checks pass.
                                     If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) Then
-                                        NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                                        NewProjectCalculationID = YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
                                         addAssemblyTemplateList = proBAssembly.AddAssemblyTemplateList(modtcmXML.puoSessions.pucSessions(SesID), AssemblyType, AssemblyTemplateList, NewProjectCalculationID, NewProjectID, False, NewLogWriter)
                                         ' Error -100008 from AddAssemblyTemplateList counts as
                                         ' success. It is logged as OK and the response goes back
@@ -511,7 +511,7 @@ Partial Public Class drarovoXML
                                 ' This branch is reached when the permission check fails. As in the
                                 ' child-template methods, an existing calculation ID means missing
                                 ' rights (-100020), otherwise the ID is invalid (-100007).
-                                If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) AndAlso proBProject.CheckProjectCalculationID(modtcmXML.puoSessions.pucSessions(SesID), YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)) Then
+                                If Not IsNothing(Me.drarovoXMLHeaderRequest.ProjectCalculation) AndAlso proBProject.CheckProjectCalculationID(modtcmXML.puoSessions.pucSessions(SesID), YLEFormatN(Me.drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)) Then
                                     webErr.AsetaVirhe(MY_DETAILERR_NOWRITEACCESS, "No write access", New XmlQualifiedName("Client.Permission"), "The user has insufficient rights for the operation", False)
                                 Else
                                     webErr.AsetaVirhe(MY_DETAILERR_INVALIDPROJECTCALCULATION, "Invalid project calculation ID", New XmlQualifiedName("Client.Context"), "The request context is invalid", False)

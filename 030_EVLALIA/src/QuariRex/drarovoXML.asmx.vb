@@ -296,14 +296,14 @@ Partial Public Class drarovoXML
                 ' In that case no project filter is applied.
                 If Not IsNothing(drarovoXMLHeaderRequest) Then
                     If Not IsNothing(drarovoXMLHeaderRequest.Project) Then
-                        Dim vProjectNro As Integer = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                        Dim vProjectNro As Integer = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         Dim enuProjectPermission As clsBProject.pnuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
 
                         ' The permission check must pass before the project ID goes into the
                         ' filter. On failure proRetVal blocks the query and the client receives
                         ' -100006.
                         If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(psSession), vProjectNro, enuProjectPermission, True) Then
-                            paProjectFilter = "Projekti.ID = " & SBWebYle.YLEFormatSQLN(drarovoXMLHeaderRequest.Project, 3, Nothing, False)
+                            paProjectFilter = "Projekti.ID = " & SBWebYle.YLEFormatSQLN(drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, Nothing, False)
                         Else
                             oWriteLog.WriteLog("getProjectList", "Ei katseluoikeuksia projektille tai projektia ei ole olemassa", "", "")
                             Dim oVirhe As Object = New XmlQualifiedName("Client.Context")
@@ -423,11 +423,11 @@ Partial Public Class drarovoXML
                 paProjectFilter = ""
                 If Not IsNothing(drarovoXMLHeaderRequest) Then
                     If Not IsNothing(drarovoXMLHeaderRequest.Project) Then
-                        Dim vProjectNro As Integer = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, 3, 0, 0)
+                        Dim vProjectNro As Integer = SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         Dim enuProjectPermission As clsBProject.pnuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
 
                         If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(psSession), vProjectNro, enuProjectPermission, True) Then
-                            paProjectFilter = "Projekti.ID = " & SBWebYle.YLEFormatSQLN(drarovoXMLHeaderRequest.Project, 3, Nothing, False)
+                            paProjectFilter = "Projekti.ID = " & SBWebYle.YLEFormatSQLN(drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, Nothing, False)
                         Else
                             oWriteLog.WriteLog("getProjectList2", "Ei katseluoikeuksia projektille tai projektia ei ole olemassa", "", "")
                             Dim oVirhe As Object = New XmlQualifiedName("Client.Context")
@@ -513,7 +513,7 @@ Partial Public Class drarovoXML
                         Dim vProjectNro As Integer = SBFormat.UiToBus_Int(drarovoXMLHeaderRequest.Project)
 
                         If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(psSession), vProjectNro, clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW, False) Then
-                            paProjectFilter = "Projekti.ID = " & SBWebYle.YLEFormatSQLN(drarovoXMLHeaderRequest.Project, 3, Nothing, False)
+                            paProjectFilter = "Projekti.ID = " & SBWebYle.YLEFormatSQLN(drarovoXMLHeaderRequest.Project, enuBDataType.pnuInteger, Nothing, False)
                         Else
                             oWriteLog.WriteLog("getProjectList3", "Ei katseluoikeuksia projektille tai projektia ei ole olemassa", "", "")
                             Dim oVirhe As Object = New XmlQualifiedName("Client.Context")

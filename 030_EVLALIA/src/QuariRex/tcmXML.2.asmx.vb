@@ -46,7 +46,7 @@ Partial Public Class drarovoXML
 
                         ' lngStartTime carries the numeric project ID here and is the key for both
                         ' the permission check and the group query.
-                        lngStartTime = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                        lngStartTime = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         nuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         ' A project the user cannot view gets the same fault, -100006 Invalid
                         ' project ID, as an unknown project.
@@ -168,7 +168,7 @@ Partial Public Class drarovoXML
                             Dim prBProject = New clsBProject(ogDBPort)
                             prBAssembly = New clsBAssembly(ogDBPort, yleBase)
 
-                            lngStartTime = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                            lngStartTime = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                             nuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                             If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(strSessionID), lngStartTime, nuProjectPermission, False) Then
                                 ' The calculation is required only after the permission check. A
@@ -332,14 +332,14 @@ Partial Public Class drarovoXML
                             Dim prBProject = New clsBProject(ogDBPort)
                             prBAssembly = New clsBAssembly(ogDBPort, yleBase)
 
-                            lngStartTime = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                            lngStartTime = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                             nuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                             If clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(strSessionID), lngStartTime, nuProjectPermission, False) Then
                                 If Not IsNothing(tcmXMLHeaderRequest.ProjectCalculation) Then
                                     ' This method converts ProjectCalculation to an integer ID
                                     ' first, while getAssemblyQuantityTemplateList passes it on
                                     ' unchanged.
-                                    lngCalculationID = YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                                    lngCalculationID = YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
 
                                     ' Bits: 1 blnChild, 2 blnSnapshot, 4 blnQuantityInstance, 8
                                     ' blnQuantityTemplate, 128 blnSetting; bits 16 to 64 are not
@@ -474,7 +474,7 @@ Partial Public Class drarovoXML
                         ' In this method lngStartTime holds the project calculation ID and
                         ' lngProjectID holds the project. The IsValidAssembly filter and the
                         ' fallback ID check both use the calculation ID.
-                        lngStartTime = YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, 3, 0, 0)
+                        lngStartTime = YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)
                         If Not IsNothing(tcmXMLHeaderRequest.Project) Then
                             ogDBPort = New SBWebDBPort(puoSessions.pucSessions(strSessionID).puoDBSettings.ConnectionString())
                             yleBase = New clsBYle(ogDBPort)
@@ -482,7 +482,7 @@ Partial Public Class drarovoXML
                             prBProject = New clsBProject(ogDBPort)
                             prBAssembly = New clsBAssembly(ogDBPort, yleBase)
 
-                            lngProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                            lngProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
 
                             nuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                             ''Tarvitaan kirjoitusoikeus projektiin, koska alakohteita haetaan
@@ -495,7 +495,7 @@ Partial Public Class drarovoXML
                                     ' failure the error recorded by prBAssembly becomes the fault
                                     ' and no log entry is written.
                                     If prBAssembly.IsValidAssembly(puoSessions.pucSessions(strSessionID), ParentAssemblyTemplateID,
-                                                               ParentAssemblyTemplateType, True, "Alakohde_ID = " & YLEFormatSQLN(lngStartTime, 3, Nothing, False), True) Then
+                                                               ParentAssemblyTemplateType, True, "Alakohde_ID = " & YLEFormatSQLN(lngStartTime, enuBDataType.pnuInteger, Nothing, False), True) Then
                                         ' TemplateElementFilter bits: 1 blnChild, 2 blnSnapshot, 4
                                         ' blnQuantityInstance, 8 blnQuantityTemplate, 128
                                         ' blnSetting; only bit 1 of InstanceElementFilter is read.

@@ -90,13 +90,13 @@ Partial Public Class drarovoXML
                         Dim lobProject As New clsBProject(aoSBWebDBPort)
                         ' The integer project ID is used for the SQL filter and the permission
                         ' check. The raw header string is passed to GetBuildingElementAssembly.
-                        anuProject = YLEFormatN(tcmXMLHeaderRequest.Project, 3)
+                        anuProject = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger)
 
                         ' The assembly is validated before the permission check. The filter only
                         ' accepts assemblies whose Alakohde_ID belongs to an Alakohde of the
                         ' header project, so an assembly of another project fails here with the
                         ' assembly's own error.
-                        If aoBAssembly.IsValidAssembly(puoSessions.pucSessions(aucSession), YLEFormatN(AssemblyTemplateID, 3), AssemblyTypeEnum.BUILDINGELEMENT, _
+                        If aoBAssembly.IsValidAssembly(puoSessions.pucSessions(aucSession), YLEFormatN(AssemblyTemplateID, enuBDataType.pnuInteger), AssemblyTypeEnum.BUILDINGELEMENT, _
                                     False, "Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & YLEFormatSQLN(anuProject) & ")") _
                         Then
                             aeProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
@@ -226,7 +226,7 @@ Partial Public Class drarovoXML
                             aoBItemTemplate = New clsBItemTemplate(aoSBWebDBPort)
 
                             'Check for user permission to Project
-                            anuProject = YLEFormatN(tcmXMLHeaderRequest.Project, 3)
+                            anuProject = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger)
                             aeProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                             ' Unlike getBuildingElementAssemblyInstance, permission is checked
                             ' here before the assembly is checked.
@@ -234,7 +234,7 @@ Partial Public Class drarovoXML
 
                                 ' A failed assembly or location check is reported with
                                 ' aoBAssembly.SBErr.
-                                If aoBAssembly.CheckAssemblyLocation(puoSessions.pucSessions(aucSession), LocationID, YLEFormatN(AssemblyTemplateID, 3), AssemblyTemplateType, anuProject, True) _
+                                If aoBAssembly.CheckAssemblyLocation(puoSessions.pucSessions(aucSession), LocationID, YLEFormatN(AssemblyTemplateID, enuBDataType.pnuInteger), AssemblyTemplateType, anuProject, True) _
                                 Then
 
                                     ' IIf evaluates both arguments, so CheckUserRights runs
@@ -356,7 +356,7 @@ Partial Public Class drarovoXML
                     aoSBWebDBPort = New SBWebDBPort(puoSessions.pucSessions(aucSession).puoDBSettings.ConnectionString)
                     aoBYle = New clsBYle(aoSBWebDBPort)
 
-                    anuProject = YLEFormatN(tcmXMLHeaderRequest.Project, 3)
+                    anuProject = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger)
                     aeProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
 
                     Dim loProject As New clsBProject(aoSBWebDBPort)
@@ -479,7 +479,7 @@ tcmXML_End:
                     aoSBWebDBPort = New SBWebDBPort(puoSessions.pucSessions(aucSession).puoDBSettings.ConnectionString)
                     aoBYle = New clsBYle(aoSBWebDBPort)
 
-                    anuProject = YLEFormatN(tcmXMLHeaderRequest.Project, 3)
+                    anuProject = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger)
                     aeProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
 
                     Dim loProject As New clsBProject(aoSBWebDBPort)
@@ -498,7 +498,7 @@ tcmXML_End:
                             aly_elementItemTemplateExtendedInfoForMySa = IIf((ElementFilter And 16) > 0, aoBYle.CheckUserRights(puoSessions.pucSessions(aucSession), pnuUserRights.COSTIFORMATION, aoBWriteLog), False)
 
                             'Getting QuantityTemplate list items
-                            aoDSIQT = aoBItemTemplate.GetItemList(puoSessions.pucSessions(aucSession), YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, 3), "", CStr(ElementFilter), CStr(0), False, aly_elementItemTemplateExtendedInfoForMySa)
+                            aoDSIQT = aoBItemTemplate.GetItemList(puoSessions.pucSessions(aucSession), YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger), "", CStr(ElementFilter), CStr(0), False, aly_elementItemTemplateExtendedInfoForMySa)
 
                             ' Nothing signals a failed lookup. The item template component's SBErr
                             ' becomes the fault.

@@ -50,14 +50,14 @@ Partial Public Class drarovoXML
 
                         Dim proBYle As clsBYle = New clsBYle(uoDBPort)
 
-                        nuProject = SBWebYle.YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                        nuProject = SBWebYle.YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         uoPnuProjectPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If (clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(strSession), nuProject, uoPnuProjectPermission, True)) Then
                             If Not (IsNothing(tcmXMLHeaderRequest.ProjectCalculation)) Then
                                 ' The location must belong to the header's calculation before any
                                 ' items are read. A mismatch reports the error held in
                                 ' proBProject.SBErr.
-                                If proBProject.CheckAssemblyLocation(puoSessions.pucSessions(strSession), SBWebYle.YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, 3, 0, 0), LocationID) Then
+                                If proBProject.CheckAssemblyLocation(puoSessions.pucSessions(strSession), SBWebYle.YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0), LocationID) Then
 
                                     ' Bit 16 of TemplateElementFilter requests rights-aware
                                     ' listing. For example, 17 And 16 = 16 runs the rights check,
@@ -65,7 +65,7 @@ Partial Public Class drarovoXML
                                     ' to GetItemList and FillChildItemQuantityListResponse.
                                     bCheckUserRights = IIf((TemplateElementFilter And 16) > 0, proBYle.CheckUserRights(puoSessions.pucSessions(strSession), pnuUserRights.COSTIFORMATION, proBWriteLog), False)
 
-                                    daItemList = proItemTemplate.GetItemList(puoSessions.pucSessions(strSession), SBWebYle.YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, 3, 0, 0), LocationID, CStr(TemplateElementFilter), CStr(InstanceElementFilter), False, bCheckUserRights)
+                                    daItemList = proItemTemplate.GetItemList(puoSessions.pucSessions(strSession), SBWebYle.YLEFormatN(tcmXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0), LocationID, CStr(TemplateElementFilter), CStr(InstanceElementFilter), False, bCheckUserRights)
 
                                     ' Nothing from GetItemList signals failure. The error text and
                                     ' number are copied from proItemTemplate.SBErr.

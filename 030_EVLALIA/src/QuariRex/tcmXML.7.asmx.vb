@@ -48,7 +48,7 @@ Partial Public Class drarovoXML
 
                             ' If the formatted value cannot be converted by CInt, it throws and
                             ' ends as the -100001 server fault in the Catch.
-                            Dim vnProjectId = CInt(YLEFormatN(Me.tcmXMLHeaderRequest.Project, 3, 0))
+                            Dim vnProjectId = CInt(YLEFormatN(Me.tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0))
                             Dim vnProjectCalculationID As Integer
                             Dim vnRequiredPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTMODIFY
 
@@ -65,7 +65,7 @@ Partial Public Class drarovoXML
                                         ' ProjectCalculation is read only after both permission
                                         ' checks succeed. A missing calculation gives -100005 only
                                         ' to users who could modify the project.
-                                        vnProjectCalculationID = CInt(YLEFormatN(Me.tcmXMLHeaderRequest.ProjectCalculation, 3, 0))
+                                        vnProjectCalculationID = CInt(YLEFormatN(Me.tcmXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0))
                                         voResp = voAssembly.AddAssemblyTemplateList(puoSessions.pucSessions.Item(vSessionID),
                                                                                AssemblyType,
                                                                                AssemblyTemplateList,

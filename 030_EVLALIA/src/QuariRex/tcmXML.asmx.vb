@@ -78,7 +78,7 @@ Namespace QuariRex
                         projectBTCM = New clsBProject(DBTCMPort)
                         ' The same integer drives both the permission check and the query, so the
                         ' rights check covers exactly the project whose rows are returned.
-                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         rekPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
@@ -182,7 +182,7 @@ Namespace QuariRex
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         projectBTCM = New clsBProject(DBTCMPort)
-                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         rekPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
@@ -194,7 +194,7 @@ Namespace QuariRex
                             ' goes through YLEFormatSQLN before it becomes part of the SQL text.
                             sWhere = ""
                             If Not IsNothing(tcmXMLHeaderRequest.ProjectCalculation) Then
-                                sWhere = "Alakohde.ID = " & YLEFormatSQLN(tcmXMLHeaderRequest.ProjectCalculation, 3, Nothing, False)
+                                sWhere = "Alakohde.ID = " & YLEFormatSQLN(tcmXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, Nothing, False)
                             End If
                             ' Masking with 1 gives 0 or 1, so the test also holds for negative
                             ' input. For example, -1 And 1 = 1 turns grouping on, and 2 And 1 = 0
@@ -277,7 +277,7 @@ Namespace QuariRex
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         projectBTCM = New clsBProject(DBTCMPort)
-                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         rekPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
@@ -348,7 +348,7 @@ Namespace QuariRex
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         projectBTCM = New clsBProject(DBTCMPort)
-                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         rekPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
@@ -426,7 +426,7 @@ Namespace QuariRex
                         ' projectBTCM is local to this branch, so unlike in the other methods,
                         ' Finally has nothing to clear.
                         Dim projectBTCM As clsBProject = New clsBProject(DBTCMPort)
-                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         rekPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa
@@ -497,7 +497,7 @@ Namespace QuariRex
                     Else
                         DBTCMPort = New SBWebDBPort(puoSessions.pucSessions(sessionID).puoDBSettings.ConnectionString)
                         projectBTCM = New clsBProject(DBTCMPort)
-                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, 3, 0, 0)
+                        iProjectID = YLEFormatN(tcmXMLHeaderRequest.Project, enuBDataType.pnuInteger, 0, 0)
                         rekPermission = clsBProject.pnuProjectPermission.MYSA_PROJECTVIEW
                         If Not clsBProject.CheckUserPermissionForProject(puoSessions.pucSessions(sessionID), iProjectID, rekPermission) Then
                             ' Logit kirjoitettu CheckUserPermissionForProjectissa

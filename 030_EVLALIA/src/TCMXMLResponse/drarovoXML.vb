@@ -743,7 +743,7 @@ Namespace QuariRex
                                             ' The resolved ID is written back into the header, so
                                             ' a later CheckHeader with eniProject in the same
                                             ' request sees a project.
-                                            drarovoXMLHeaderRequest.Project = loProject.GetProjectID(puoSessions.pucSessions(lcSessionID), SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.ProjectCalculation, 3, 0, 0)).ToString
+                                            drarovoXMLHeaderRequest.Project = loProject.GetProjectID(puoSessions.pucSessions(lcSessionID), SBWebYle.YLEFormatN(drarovoXMLHeaderRequest.ProjectCalculation, enuBDataType.pnuInteger, 0, 0)).ToString
 
                                             loDBPort = Nothing
                                         Else
