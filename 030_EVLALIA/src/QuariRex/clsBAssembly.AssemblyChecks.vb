@@ -177,7 +177,7 @@ Partial Public Class clsBAssembly
                 ' From 400000 on, digitized quantities are cleared as well. Their parent rows are
                 ' collected here, before the transaction starts.
                 If viSession.puoDBSettings.DatabaseVersion >= 400000 Then
-                    vlAddFilter.Append("RaEDigitointi.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_ILINK, 3))
+                    vlAddFilter.Append("RaEDigitointi.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_ILINK, enuBDataType.pnuInteger))
                     vlAddFilter.Append(" AND RaEDigitointi.SourceApplication = " & YLEFormatSQLS(SourceName))
                     'First get possible RaErittely_ID's 
                     vlSQL.Append("SELECT DISTINCT RaErittely.RaErittely_ID, RaErittely.Maararivi_ID, RaErittely.Rakenne_ID FROM RaEDigitointi WITH (NOLOCK) " & _
@@ -185,8 +185,8 @@ Partial Public Class clsBAssembly
                     vlSQL.Append("INNER JOIN Rakenne WITH (NOLOCK) ON RaErittely.Rakenne_ID = Rakenne.Rakenne_ID ")
                     vlSQL.Append("WHERE ")
                     vlSQL.Append(vlAddFilter)
-                    vlSQL.Append(" AND RaErittely.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_DIGITISING, 3))
-                    vlSQL.Append(" AND Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3))
+                    vlSQL.Append(" AND RaErittely.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_DIGITISING, enuBDataType.pnuInteger))
+                    vlSQL.Append(" AND Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger))
 
                     If proDBPort.FillDataset(vlRaEDS, vlSQL.ToString, "RaErittely") Then
                         vlSuccess = True
@@ -209,13 +209,13 @@ Partial Public Class clsBAssembly
                     ' clears.
                     vlSQL.Append("SELECT DISTINCT Rakenne.Rakenne_ID FROM Rakenne WITH (NOLOCK) " & _
                                 "INNER JOIN RAErittely WITH (NOLOCK) ON Rakenne.Rakenne_ID = RAErittely.Rakenne_ID  ")
-                    vlSQL.Append(" WHERE Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3))
+                    vlSQL.Append(" WHERE Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger))
                     vlSQL.Append(" AND RaErittely.Maaralahde IN (")
-                    vlSQL.Append(YLEFormatSQLN(pnuQuantitySource.QS_FORMULA, 3) & ", ")
-                    vlSQL.Append(YLEFormatSQLN(pnuQuantitySource.QS_FACTOR, 3) & ")")
+                    vlSQL.Append(YLEFormatSQLN(pnuQuantitySource.QS_FORMULA, enuBDataType.pnuInteger) & ", ")
+                    vlSQL.Append(YLEFormatSQLN(pnuQuantitySource.QS_FACTOR, enuBDataType.pnuInteger) & ")")
 
                     vlSQL.Append(" AND Rakenne.Rakenne_ID IN (SELECT RASijainti.Rakenne_ID FROM RASijainti WITH (NOLOCK) " & _
-                                    " WHERE RASijainti.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_ILINK, 3))
+                                    " WHERE RASijainti.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_ILINK, enuBDataType.pnuInteger))
                     ' Same version rule as the clearing steps, so the recalculated assemblies
                     ' match the rows that get cleared.
                     If viSession.puoDBSettings.DatabaseVersion >= 301000 Then
@@ -236,8 +236,8 @@ Partial Public Class clsBAssembly
                                     vlSQL = New StringBuilder
                                     vlSQL.Append(" RaSijainti.Rakenne_ID IN")
                                     vlSQL.Append("(SELECT Rakenne_ID FROM Rakenne WITH (ROWLOCK) WHERE Rakenne.Rakenne_ID = RASijainti.Rakenne_ID ")
-                                    vlSQL.Append(" AND Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3) & " ) ")
-                                    vlSQL.Append(" AND RASijainti.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_ILINK, 3))
+                                    vlSQL.Append(" AND Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger) & " ) ")
+                                    vlSQL.Append(" AND RASijainti.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_ILINK, enuBDataType.pnuInteger))
                                     If viSession.puoDBSettings.DatabaseVersion >= 301000 Then
                                         vlSQL.Append(" AND RASijainti.SourceApplication = " & YLEFormatSQLS(SourceName))
                                     Else
@@ -259,8 +259,8 @@ Partial Public Class clsBAssembly
                                         vlSQL.Append("UPDATE RAERittely WITH (ROWLOCK) SET Menekki = 0 WHERE ")
                                         vlSQL.Append("RAErittely.Rakenne_ID IN")
                                         vlSQL.Append("(SELECT Rakenne_ID FROM Rakenne WITH (ROWLOCK) WHERE Rakenne.Rakenne_ID = RAErittely.Rakenne_ID ")
-                                        vlSQL.Append(" AND Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3) & " ) ")
-                                        vlSQL.Append(" AND RAERittely.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_ILINK, 3))
+                                        vlSQL.Append(" AND Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger) & " ) ")
+                                        vlSQL.Append(" AND RAERittely.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_ILINK, enuBDataType.pnuInteger))
                                         If proDBPort.SQLExecute(vlSQL.ToString, proDBPort.Connection, proDBPort.Transaction) > -1 Then
                                             If viSession.puoDBSettings.DatabaseVersion >= 400000 Then
                                                 ' Starts with AND because vlAddFilter still holds
@@ -270,8 +270,8 @@ Partial Public Class clsBAssembly
                                                 vlAddFilter.Append(" AND RaEDigitointi.RaErittely_ID IN")
                                                 vlAddFilter.Append("(SELECT RaErittely_ID FROM RaErittely INNER JOIN Rakenne ON RaErittely.Rakenne_ID = Rakenne.Rakenne_ID ")
                                                 vlAddFilter.Append(" WHERE RaErittely.RaErittely_ID = RaEDigitointi.RaErittely_ID ")
-                                                vlAddFilter.Append(" AND RaErittely.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_DIGITISING, 3))
-                                                vlAddFilter.Append(" AND Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3) & ") ")
+                                                vlAddFilter.Append(" AND RaErittely.Maaralahde = " & YLEFormatSQLN(pnuQuantitySource.QS_DIGITISING, enuBDataType.pnuInteger))
+                                                vlAddFilter.Append(" AND Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger) & ") ")
                                                 vlSuccess = Me.DeleteBuildingElementComponentQuantities(viSession, vlRaEDS, vlAddFilter.ToString, voLogiWriter)
                                             End If
                                             If vlSuccess Then
@@ -281,10 +281,10 @@ Partial Public Class clsBAssembly
                                                 vlSQL = New StringBuilder
                                                 vlSQL.Append(" MRSijainti.Maararivi_ID IN")
                                                 vlSQL.Append("(SELECT Maararivi.ID FROM Maararivi WITH (ROWLOCK) WHERE Maararivi.ID = MRSijainti.Maararivi_ID AND  ")
-                                                vlSQL.Append(" Maararivi.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3) & " ) ")
+                                                vlSQL.Append(" Maararivi.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger) & " ) ")
                                                 ' Component locations use the component quantity
                                                 ' source enum, not the assembly one.
-                                                vlSQL.Append(" AND MRSijainti.Maaralahde = " & YLEFormatSQLN(pnuComponentQuantitySource.CQS_ILINK, 3))
+                                                vlSQL.Append(" AND MRSijainti.Maaralahde = " & YLEFormatSQLN(pnuComponentQuantitySource.CQS_ILINK, enuBDataType.pnuInteger))
                                                 If viSession.puoDBSettings.DatabaseVersion >= 301000 Then
                                                     vlSQL.Append(" AND MRSijainti.SourceApplication = " & YLEFormatSQLS(SourceName))
                                                 Else
@@ -301,7 +301,7 @@ Partial Public Class clsBAssembly
                                                         For vlLoop1 = 0 To vlAssemblyDS.Tables("AssemblyList").Rows.Count - 1
                                                             ' A failure on one assembly stops the loop, and the
                                                             ' whole transaction is rolled back below.
-                                                            vlRaktau_ID = YLEFormatN(vlAssemblyDS.Tables("AssemblyList").Rows(vlLoop1).Item("Rakenne_ID"), 3, 0)
+                                                            vlRaktau_ID = YLEFormatN(vlAssemblyDS.Tables("AssemblyList").Rows(vlLoop1).Item("Rakenne_ID"), enuBDataType.pnuInteger, 0)
 
                                                             If RakenneSijainnitRatkaise(viSession, vlRaktau_ID, "", vlDefaultQCode, voLogiWriter) Then
                                                                 vlSuccess = True
@@ -408,10 +408,10 @@ Partial Public Class clsBAssembly
             Select Case vAssemblyType
                 Case TCMXMLResponse.ChildItemAssemblyTemplateTypeEnum.BUILDINGELEMENT
                     vlSQL = "SELECT RASijainti.Sijainti_Tunnus FROM RASijainti WHERE RASijainti.Sijainti_Tunnus = " & YLEFormatSQLS(vLocationID)
-                    vlSQL &= " AND RASijainti.Rakenne_ID = " & YLEFormatSQLN(vAssemblyID, 3)
+                    vlSQL &= " AND RASijainti.Rakenne_ID = " & YLEFormatSQLN(vAssemblyID, enuBDataType.pnuInteger)
                 Case TCMXMLResponse.ChildItemAssemblyTemplateTypeEnum.COMPONENT
                     vlSQL = "SELECT MRSijainti.Sijainti_Tunnus FROM MRSijainti WHERE MRSijainti.Sijainti_Tunnus = " & YLEFormatSQLS(vLocationID)
-                    vlSQL &= " AND MRSijainti.Maararivi_ID = " & YLEFormatSQLN(vAssemblyID, 3)
+                    vlSQL &= " AND MRSijainti.Maararivi_ID = " & YLEFormatSQLN(vAssemblyID, enuBDataType.pnuInteger)
             End Select
 
             If proDBPort.FillDataset(vlDs, vlSQL, "Location") Then
@@ -488,11 +488,11 @@ Partial Public Class clsBAssembly
                             vlSQL = Nothing
                             vlSQL = New StringBuilder
                             ' Read again for each location that has instances.
-                            vlSQL.Append("SELECT Maararivi_ID FROM RaErittely WHERE Rakenne_ID = " & YLEFormatSQLN(vRakenne_ID, 3))
+                            vlSQL.Append("SELECT Maararivi_ID FROM RaErittely WHERE Rakenne_ID = " & YLEFormatSQLN(vRakenne_ID, enuBDataType.pnuInteger))
                             If proDBPort.FillDataset(vlDs, vlSQL.ToString, "RaErittely") Then
 
                                 For vlLoop1 = 0 To vlAssemblyLKM - 1
-                                    vlCompTempID = YLEFormatN(voLocations(vlLoop2).AssemblyInstanceList(vlLoop1).TemplateID, 3, 0)
+                                    vlCompTempID = YLEFormatN(voLocations(vlLoop2).AssemblyInstanceList(vlLoop1).TemplateID, enuBDataType.pnuInteger, 0)
 
                                     If proYle.CheckValueFromDataset(vlDs, vlCompTempID, "Maararivi_ID", "RaErittely", vlTempID) Then
                                         If vlTempID = 1 Then
@@ -550,11 +550,11 @@ Partial Public Class clsBAssembly
             vlAssemblyLKM = voAssemblyInstanceList.GetLength(0)
             If vlAssemblyLKM > 0 Then
                 vlDs = New DataSet
-                vlSQL.Append("SELECT Maararivi_ID FROM RaErittely WITH (ROWLOCK) WHERE Rakenne_ID = " & YLEFormatSQLN(vRakenne_ID, 3))
+                vlSQL.Append("SELECT Maararivi_ID FROM RaErittely WITH (ROWLOCK) WHERE Rakenne_ID = " & YLEFormatSQLN(vRakenne_ID, enuBDataType.pnuInteger))
                 If proDBPort.FillDataset(vlDs, vlSQL.ToString, "RaErittely") Then
 
                     For vlLoop1 = 0 To vlAssemblyLKM - 1
-                        vlCompTempID = YLEFormatN(voAssemblyInstanceList(vlLoop1).TemplateID, 3, 0)
+                        vlCompTempID = YLEFormatN(voAssemblyInstanceList(vlLoop1).TemplateID, enuBDataType.pnuInteger, 0)
 
                         If proYle.CheckValueFromDataset(vlDs, vlCompTempID, "Maararivi_ID", "RaErittely", vlTempID) Then
                             If vlTempID = 1 Then
@@ -612,12 +612,12 @@ Partial Public Class clsBAssembly
         Dim vlDs As New DataSet
         Select Case vAssemblyType
             Case TCMXMLResponse.AssemblyTypeEnum.BUILDINGELEMENT
-                vlSQL = "SELECT Rakenne_ID FROM Rakenne WITH (NOLOCK) WHERE Rakenne_ID = " & YLEFormatSQLN(vAssemblyID, 3)
+                vlSQL = "SELECT Rakenne_ID FROM Rakenne WITH (NOLOCK) WHERE Rakenne_ID = " & YLEFormatSQLN(vAssemblyID, enuBDataType.pnuInteger)
                 ' vAdditionalWhere is joined after " AND ", so it must be a bare condition on the
                 ' same table, without WHERE.
                 vlSQL = YLEYhdistaMJ(vlSQL, vAdditionalWhere, " AND ")
             Case TCMXMLResponse.AssemblyTypeEnum.COMPONENT
-                vlSQL = "SELECT ID FROM Maararivi WITH (NOLOCK) WHERE ID = " & YLEFormatSQLN(vAssemblyID, 3)
+                vlSQL = "SELECT ID FROM Maararivi WITH (NOLOCK) WHERE ID = " & YLEFormatSQLN(vAssemblyID, enuBDataType.pnuInteger)
                 vlSQL = YLEYhdistaMJ(vlSQL, vAdditionalWhere, " AND ")
         End Select
 

@@ -83,7 +83,7 @@ Namespace QuariRex
                     End If
 
                     If vGetCost Then
-                        lcSQL = lcSQL & ", (SELECT LaskentaValuutta FROM Projekti WHERE ID = " & YLEFormatSQLN(vProjectID, 3, Nothing, False) & " ) As CostCurrency "
+                        lcSQL = lcSQL & ", (SELECT LaskentaValuutta FROM Projekti WHERE ID = " & YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False) & " ) As CostCurrency "
                         ' SimpleCostValue is the own-currency price times the rate factor, summed
                         ' over cost lines. For example, 100 × 1.1 gives 110.
                         lcSQL = lcSQL & ", (SELECT SUM(QKustannusLaskelmaKurssilla.HintaOmallaValuutalla * "
@@ -105,7 +105,7 @@ Namespace QuariRex
                         lcWhere = CalculationOfProjectWhere("Maararivi.Alakohde_ID", vCalculationID, vProjectID)
                     Else
                         lcWhere = "Maararivi.Alakohde_ID IN (SELECT ID FROM Alakohde "
-                        lcWhere = lcWhere & "WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, 3, Nothing, False) & ")"
+                        lcWhere = lcWhere & "WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False) & ")"
                     End If
 
                     If vGetClassification Then
@@ -205,7 +205,7 @@ Namespace QuariRex
                         lcWhere = CalculationOfProjectWhere("QRakenneMaaralla.Alakohde_ID", vCalculationID, vProjectID)
                     Else
                         lcWhere = "QRakenneMaaralla.Alakohde_ID IN (SELECT ID FROM Alakohde "
-                        lcWhere = lcWhere & "WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, 3, Nothing, False) & ")"
+                        lcWhere = lcWhere & "WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False) & ")"
                     End If
 
                     ' The sort columns are qualified because the cost branch joins further tables
@@ -323,9 +323,9 @@ Namespace QuariRex
                     loSQL.Append(" FROM MRSijainti MRS")
                     loSQL.Append(" WHERE MRS.Maararivi_ID IN(SELECT M.ID FROM Maararivi M ")
                     If vCalculationID > 0 Then
-                        loSQL.Append("WHERE M.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3, Nothing, False))
+                        loSQL.Append("WHERE M.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False))
                     Else
-                        loSQL.Append("WHERE M.Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, 3, Nothing, False))
+                        loSQL.Append("WHERE M.Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False))
                         ' This closes the inner project subquery. The next Append closes the outer
                         ' IN, so both branches leave the parentheses balanced.
                         loSQL.Append(")")
@@ -345,9 +345,9 @@ Namespace QuariRex
                     loSQL.Append("Sum(Maara) As QuantityValue FROM RASijainti ")
                     loSQL.Append("WHERE Rakenne_id IN(SELECT Rakenne_id FROM Rakenne ")
                     If vCalculationID > 0 Then
-                        loSQL.Append("WHERE Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3, Nothing, False))
+                        loSQL.Append("WHERE Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False))
                     Else
-                        loSQL.Append("WHERE Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, 3, Nothing, False))
+                        loSQL.Append("WHERE Alakohde_ID IN (SELECT ID FROM Alakohde WHERE Projekti_ID = " & YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False))
                         loSQL.Append(")")
                     End If
                     loSQL.Append(")")
@@ -531,7 +531,7 @@ Namespace QuariRex
             ' nothing kept.
             For liCount = 0 To ChildAssemblyTemplateList.GetLength(0) - 1
                 loKirjausrakenneElement = ChildAssemblyTemplateList(liCount)
-                liChildAssemblyTemplateID = CInt(YLEFormatN(loKirjausrakenneElement.ID, 3, 0, 0))
+                liChildAssemblyTemplateID = CInt(YLEFormatN(loKirjausrakenneElement.ID, enuBDataType.pnuInteger, 0, 0))
 
                 ' The type is accepted either as the enum name or as its numeric value in text.
                 ' CStr of an enum yields the number, not the name.
@@ -544,7 +544,7 @@ Namespace QuariRex
                         ' the database.
                         If IsValidAssembly(viSession, liChildAssemblyTemplateID, _
                                            EVLALIA.TCMXMLResponse.AssemblyTypeEnum.COMPONENT, _
-                                           False, "Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3, Nothing, False), _
+                                           False, "Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False), _
                                            False) Then
 
                             If GetBuildingElementComponentInformation(liChildAssemblyTemplateID, _
@@ -561,7 +561,7 @@ Namespace QuariRex
                                 ' quantity 0. For example, a factor of 2.5 stores 2.5 with source
                                 ' 3.
                                 If YLEIsObjValid(loKirjausrakenneElement.QuantityTemplate) Then
-                                    If YLEFormatN(loKirjausrakenneElement.QuantityTemplate.Factor, 5, 0, 0) > 0 Then
+                                    If YLEFormatN(loKirjausrakenneElement.QuantityTemplate.Factor, enuBDataType.pnuDouble, 0, 0) > 0 Then
                                         lnQuantityValue = loKirjausrakenneElement.QuantityTemplate.Factor
                                         liConsumptionSource = 3
                                     Else
@@ -597,7 +597,7 @@ Namespace QuariRex
                                         If proDBPort.OpenConnection Then
                                             If proDBPort.BeginTransaction Then
 
-                                                lcChildAssemblyStatus = "RaErittely_ID = " & YLEFormatSQLN(liChildAssemblyID, 3, Nothing, False)
+                                                lcChildAssemblyStatus = "RaErittely_ID = " & YLEFormatSQLN(liChildAssemblyID, enuBDataType.pnuInteger, Nothing, False)
 
                                                 ' The consumption update and the location solving
                                                 ' share one transaction. If locations fail, the
@@ -611,7 +611,7 @@ Namespace QuariRex
                                                     ' transaction, once for each entry.
                                                     lcQuantityCode = GetQuantityCode(viSession, vProjectID)
 
-                                                    If RakenneSijainnitRatkaise(viSession, YLEFormatN(ParentAssemblyTemplateID, 3, 0, 0), lcChildAssemblyStatus, _
+                                                    If RakenneSijainnitRatkaise(viSession, YLEFormatN(ParentAssemblyTemplateID, enuBDataType.pnuInteger, 0, 0), lcChildAssemblyStatus, _
                                                                                 lcQuantityCode, voLogiWriter) Then
                                                         ' A successful update is committed but not added to
                                                         ' the response. Only ADDED, DELETED and failure
@@ -663,9 +663,9 @@ Namespace QuariRex
 
                                                 lcQuantityCode = GetQuantityCode(viSession, vProjectID)
 
-                                                lcChildAssemblyStatus = "RaErittely_ID = " & YLEFormatSQLN(liChildAssemblyID, 3, Nothing, False)
+                                                lcChildAssemblyStatus = "RaErittely_ID = " & YLEFormatSQLN(liChildAssemblyID, enuBDataType.pnuInteger, Nothing, False)
 
-                                                If RakenneSijainnitRatkaise(viSession, YLEFormatN(ParentAssemblyTemplateID, 3, 0, 0), lcChildAssemblyStatus, _
+                                                If RakenneSijainnitRatkaise(viSession, YLEFormatN(ParentAssemblyTemplateID, enuBDataType.pnuInteger, 0, 0), lcChildAssemblyStatus, _
                                                                              lcQuantityCode, voLogiWriter) Then
                                                     proDBPort.CommitTransaction()
 

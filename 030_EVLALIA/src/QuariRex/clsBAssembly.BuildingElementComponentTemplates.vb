@@ -28,7 +28,7 @@ Partial Public Class clsBAssembly
         For lnIndex = 0 To ChildAssemblyTemplateList.GetLength(0) - 1
 
             loAssemblyTemplate = ChildAssemblyTemplateList(lnIndex)
-            lnAssemblyTemplateID = YLEFormatN(loAssemblyTemplate.ID, 3, 0, 0)
+            lnAssemblyTemplateID = YLEFormatN(loAssemblyTemplate.ID, enuBDataType.pnuInteger, 0, 0)
             ' The type is accepted either as the enum name or as its value.
             If loAssemblyTemplate.AssemblyType = AssemblyTypeEnum.COMPONENT.ToString Or loAssemblyTemplate.AssemblyType = AssemblyTypeEnum.COMPONENT Then
 
@@ -36,7 +36,7 @@ Partial Public Class clsBAssembly
                 If lnAssemblyTemplateID > 0 Then
 
                     ' The component must belong to calculation vCalculationID.
-                    If IsValidAssembly(viSession, lnAssemblyTemplateID, AssemblyTypeEnum.COMPONENT, False, "Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3, Nothing, False), False) Then
+                    If IsValidAssembly(viSession, lnAssemblyTemplateID, AssemblyTypeEnum.COMPONENT, False, "Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False), False) Then
 
                         ' Fills code, formula and the stored quantity values; when the component
                         ' is not found in this calculation, it is reported as a server error.
@@ -47,7 +47,7 @@ Partial Public Class clsBAssembly
                             ' quantity and source read above are always replaced here, only the
                             ' formula is kept.
                             If YLEIsObjValid(loAssemblyTemplate.QuantityTemplate) Then
-                                If YLEFormatN(loAssemblyTemplate.QuantityTemplate.Factor, 5, 0, 0) > 0 Then
+                                If YLEFormatN(loAssemblyTemplate.QuantityTemplate.Factor, enuBDataType.pnuDouble, 0, 0) > 0 Then
                                     'quantity is set SPECIFIED in the template and given value is positive
                                     lnQuantity = loAssemblyTemplate.QuantityTemplate.Factor
                                     lnQuantitySource = 3
@@ -74,12 +74,12 @@ Partial Public Class clsBAssembly
                                             lcQuantityCode = GetQuantityCode(viSession, vProjectID)
 
                                             ' Limits location solving to the row just inserted.
-                                            lcWhere = "RaErittely_ID = " & YLEFormatSQLN(lnInsertID, 3, Nothing, False)
+                                            lcWhere = "RaErittely_ID = " & YLEFormatSQLN(lnInsertID, enuBDataType.pnuInteger, Nothing, False)
 
                                             ' Location solving runs inside the same transaction as
                                             ' the insert, so when it fails the new component row
                                             ' is rolled back too.
-                                            If RakenneSijainnitRatkaise(viSession, YLEFormatN(ParentAssemblyTemplateID, 3, 0, 0), lcWhere, lcQuantityCode, voLogiWriter) Then
+                                            If RakenneSijainnitRatkaise(viSession, YLEFormatN(ParentAssemblyTemplateID, enuBDataType.pnuInteger, 0, 0), lcWhere, lcQuantityCode, voLogiWriter) Then
                                                 proDBPort.CommitTransaction()
 
                                             Else
@@ -155,12 +155,12 @@ Partial Public Class clsBAssembly
         Dim loSQL As New StringBuilder
         ' Reset to 0 first, so it stays 0 when no row is found or the query fails.
         vRaErittely_ID = Nothing
-        loSQL.Append("SELECT RaErittely_ID FROM RaErittely WHERE Maararivi_ID = " & YLEFormatSQLN(vMaararivi_ID, 3, Nothing, False))
-        loSQL.Append(" AND Rakenne_ID = " & YLEFormatSQLN(vRakenne_ID, 3, Nothing, False))
+        loSQL.Append("SELECT RaErittely_ID FROM RaErittely WHERE Maararivi_ID = " & YLEFormatSQLN(vMaararivi_ID, enuBDataType.pnuInteger, Nothing, False))
+        loSQL.Append(" AND Rakenne_ID = " & YLEFormatSQLN(vRakenne_ID, enuBDataType.pnuInteger, Nothing, False))
         If proDBPort.FillDataset(loDataSet, loSQL.ToString, "Assembly") Then
             If loDataSet.Tables("Assembly").Rows.Count > 0 Then
                 CheckIfBuildingElementComponentExists = True
-                vRaErittely_ID = YLEFormatN(loDataSet.Tables("Assembly").Rows(0)("RaErittely_ID"), 3, 0, 0)
+                vRaErittely_ID = YLEFormatN(loDataSet.Tables("Assembly").Rows(0)("RaErittely_ID"), enuBDataType.pnuInteger, 0, 0)
             Else
                 CheckIfBuildingElementComponentExists = False
             End If
@@ -185,7 +185,7 @@ Partial Public Class clsBAssembly
         loSQL.Append("SELECT RaErittely_ID FROM RaErittely WHERE Maararivi_ID IN (SELECT ID FROM Maararivi WHERE Koodi = ")
         loSQL.Append(YLEFormatSQLS(vKoodi, True))
         loSQL.Append(") AND Rakenne_ID = ")
-        loSQL.Append(YLEFormatSQLN(vRakenneID, 3, Nothing, False))
+        loSQL.Append(YLEFormatSQLN(vRakenneID, enuBDataType.pnuInteger, Nothing, False))
 
         If proDBPort.FillDataset(loDataSet, loSQL.ToString, "Assembly") Then
             If loDataSet.Tables("Assembly").Rows.Count > 0 Then
@@ -219,14 +219,14 @@ Partial Public Class clsBAssembly
         ' the first is read.
         loSQL.Append("LEFT JOIN RAErittely ON MaaraRivi.ID = RAErittely.Maararivi_ID ")
         loSQL.Append("WHERE Maararivi.ID = ")
-        loSQL.Append(YLEFormatSQLN(vMaarariviID, 3, Nothing, False))
+        loSQL.Append(YLEFormatSQLN(vMaarariviID, enuBDataType.pnuInteger, Nothing, False))
         loSQL.Append(" AND Alakohde.ID = ")
-        loSQL.Append(YLEFormatSQLN(vCalculationID, 3, Nothing, False))
+        loSQL.Append(YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False))
 
         If proDBPort.FillDataset(loDataSet, loSQL.ToString, "Assembly") Then
             If loDataSet.Tables("Assembly").Rows.Count > 0 Then
                 vKoodi = CStr(loDataSet.Tables("Assembly").Rows(0)("koodi"))
-                vMenekki = YLEFormatN(loDataSet.Tables("Assembly").Rows(0)("menekki"), 5, 0, 0)
+                vMenekki = YLEFormatN(loDataSet.Tables("Assembly").Rows(0)("menekki"), enuBDataType.pnuDouble, 0, 0)
                 ' A null source gives an empty formula and source 0, whether the RAErittely row is
                 ' missing or only the value is empty.
                 If YLEOnkoArvoTyhjaTaiNull(loDataSet.Tables("Assembly").Rows(0)("maaralahde")) Then
@@ -234,7 +234,7 @@ Partial Public Class clsBAssembly
                     vMaaralahde = Nothing
                 Else
                     vKaava = YLEFormatS(loDataSet.Tables("Assembly").Rows(0)("kaava"))
-                    vMaaralahde = YLEFormatN(loDataSet.Tables("Assembly").Rows(0)("maaralahde"), 3, 0, 0)
+                    vMaaralahde = YLEFormatN(loDataSet.Tables("Assembly").Rows(0)("maaralahde"), enuBDataType.pnuInteger, 0, 0)
                 End If
                 GetBuildingElementComponentInformation = True
             Else

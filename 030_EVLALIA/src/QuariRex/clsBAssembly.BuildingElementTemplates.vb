@@ -362,7 +362,7 @@ Partial Public Class clsBAssembly
         Dim lnRetClassificationCount As Integer
 
         lnAssemblyTemplateCount = AssemblyTemplateList.GetLength(0)
-        lsWhere = "Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, 3, Nothing, False)
+        lsWhere = "Rakenne.Alakohde_ID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False)
 
         For lnAssemblyTemplate = 0 To lnAssemblyTemplateCount - 1
             loAssemblyTemplate = AssemblyTemplateList(lnAssemblyTemplate)
@@ -434,7 +434,7 @@ Partial Public Class clsBAssembly
                         ' given the table and key column. lnRetID is then used as the new
                         ' element's ID.
                         lsSQL.Append("<INSERTID> As Rakenne_ID, ")
-                        lsSQL.Append(YLEFormatSQLN(vCalculationID, 3, Nothing, False) & " As Alakohde_ID, ")
+                        lsSQL.Append(YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False) & " As Alakohde_ID, ")
                         lsSQL.Append(YLEFormatSQLS(lsXMLRetCode, True) & " As RTKoodi, ")
                         lsSQL.Append(YLEFormatSQLS(lsTalnotecCodeDescription, True) & " As RTSelite, ")
                         lsSQL.Append(YLEFormatSQLS(lsXMLRetClassificationReference, True) & " As Koodi, ")
@@ -505,8 +505,8 @@ Partial Public Class clsBAssembly
         lsSQL = New StringBuilder
         ' The values map by position, so this order must match the BuildingElementTag columns.
         lsSQL.Append("INSERT INTO BuildingElementTag SELECT ")
-        lsSQL.Append(YLEFormatSQLN(vBuildingElement_ID, 3, Nothing, False) & " As BuildingElement_ID, ")
-        lsSQL.Append(YLEFormatSQLN(vOrderNumber, 3, Nothing, False) & " As OrderNumber, ")
+        lsSQL.Append(YLEFormatSQLN(vBuildingElement_ID, enuBDataType.pnuInteger, Nothing, False) & " As BuildingElement_ID, ")
+        lsSQL.Append(YLEFormatSQLN(vOrderNumber, enuBDataType.pnuInteger, Nothing, False) & " As OrderNumber, ")
         lsSQL.Append(YLEFormatSQLS(lsTalnotecTagValue, True) & " As TagValue")
         ' Insert first; if no row is written, the existing row for this element and slot is
         ' overwritten instead. Either way the slot ends up with the new value.
@@ -516,9 +516,9 @@ Partial Public Class clsBAssembly
             lsSQL.Append("UPDATE BuildingElementTag SET TagValue = ")
             lsSQL.Append(YLEFormatSQLS(lsTalnotecTagValue, True))
             lsSQL.Append(" WHERE BuildingElement_ID = ")
-            lsSQL.Append(YLEFormatSQLN(vBuildingElement_ID, 3, Nothing, False))
+            lsSQL.Append(YLEFormatSQLN(vBuildingElement_ID, enuBDataType.pnuInteger, Nothing, False))
             lsSQL.Append(" AND OrderNumber = ")
-            lsSQL.Append(YLEFormatSQLN(vOrderNumber, 3, Nothing, False))
+            lsSQL.Append(YLEFormatSQLN(vOrderNumber, enuBDataType.pnuInteger, Nothing, False))
             ' Both writes failed, so "" is returned. The caller stores that in the template, and
             ' the response shows no tag for this slot.
             If Me.proDBPort.SQLExecute(lsSQL.ToString) <= 0 Then

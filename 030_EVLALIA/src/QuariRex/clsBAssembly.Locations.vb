@@ -138,7 +138,7 @@ Partial Public Class clsBAssembly
 
             'Haetaan relatedataseteihin rakenteen määrärivien määrien laskentaan tarvittava data
             vSELECT.Append("SELECT * FROM RaErittely WITH (ROWLOCK) WHERE RaErittely.Rakenne_ID = ")
-            vSELECT.Append(YLEFormatSQLN(vRakenneID, 3, Nothing))
+            vSELECT.Append(YLEFormatSQLN(vRakenneID, enuBDataType.pnuInteger, Nothing))
 
             'Onko mahdollisesti tehty lisärajaus
             If Len(Trim(vRAErittelyLisaWhere)) > 0 Then
@@ -174,7 +174,7 @@ Partial Public Class clsBAssembly
                                 If vRakennemittaAssembliesSELECT.Length > 0 Then
                                     vRakennemittaAssembliesSELECT.Append(", ")
                                 End If
-                                vRakennemittaAssembliesSELECT.Append(YLEFormatSQLN(vOlemassaDS.Tables("RaErittely").Rows(i).Item("RAErittely_ID"), 3, Nothing))
+                                vRakennemittaAssembliesSELECT.Append(YLEFormatSQLN(vOlemassaDS.Tables("RaErittely").Rows(i).Item("RAErittely_ID"), enuBDataType.pnuInteger, Nothing))
                             End If
                         End If
                     Next
@@ -187,7 +187,7 @@ Partial Public Class clsBAssembly
 
                 vRESTRICTIONSSELECT.Append("RAErittely_ID IN(SELECT RAErittely_ID FROM RAErittely WITH (ROWLOCK) WHERE ")
 
-                vRESTRICTIONSSELECT.Append("RaErittely.Rakenne_ID = " + YLEFormatSQLN(vRakenneID, 3, Nothing))
+                vRESTRICTIONSSELECT.Append("RaErittely.Rakenne_ID = " + YLEFormatSQLN(vRakenneID, enuBDataType.pnuInteger, Nothing))
                 vRESTRICTIONSSELECT.Append(" AND (RaErittely.MaaraLahde = ")
                 vRESTRICTIONSSELECT.Append(pnuQuantitySource.QS_FORMULA)
                 vRESTRICTIONSSELECT.Append(" OR RaErittely.MaaraLahde = ")
@@ -220,7 +220,7 @@ Partial Public Class clsBAssembly
                 If visLoadSuccess Then
                     'Haetaan relatedataseteihin rakenteen sijainnit käytäjän kohdistamiin rakenneosa-rejisteriin
                     vRELATIONSSELECT.Append("SELECT * FROM RaSijainti WITH (ROWLOCK) WHERE RaSijainti.Rakenne_ID = ")
-                    vRELATIONSSELECT.Append(YLEFormatSQLN(vRakenneID, 3, Nothing))
+                    vRELATIONSSELECT.Append(YLEFormatSQLN(vRakenneID, enuBDataType.pnuInteger, Nothing))
 
                     If Me.proDBPort.FillDataset(vMRSijainnitDS, vRELATIONSSELECT.ToString(), "RaSijainti", proDBPort.Connection, proDBPort.Transaction) = True Then
                         If YLEIsObjValid(vMRSijainnitDS) = True Then
@@ -277,7 +277,7 @@ Partial Public Class clsBAssembly
                         If vKaavaMaaraLahde = pnuQuantitySource.QS_FORMULA Then
                             'Määrälähde on kaava
                             vKaava = YLEFormatS(vOlemassaDS.Tables("RaErittely").Rows(i).Item("Kaava"))
-                            vXPrice = YLEFormatN(clsBFormula.KaavaRatkaise(voExpr, vKaava), 5)
+                            vXPrice = YLEFormatN(clsBFormula.KaavaRatkaise(voExpr, vKaava), enuBDataType.pnuDouble)
 
                             If InStr(UCase(vKaava), "X") = 0 Then
                                 'Muokattavassa määrärivin kaavassa ei käytetä X määrälähdettä
@@ -304,7 +304,7 @@ Partial Public Class clsBAssembly
                             'Muutetaan määrärivin menekki sitä vastaavaksi
                             vWhere = New System.Text.StringBuilder
                             vWhere.Append("RaErittely_ID = ")
-                            vWhere.Append(YLEFormatSQLN(vOlemassaDS.Tables("RaErittely").Rows(i).Item("RAErittely_ID"), 3, Nothing))
+                            vWhere.Append(YLEFormatSQLN(vOlemassaDS.Tables("RaErittely").Rows(i).Item("RAErittely_ID"), enuBDataType.pnuInteger, Nothing))
 
                             If UpdateBuildingElementComponentConsumption(viSession, vWhere.ToString, vKaavaMaaraLahde, vMenekki, voLogiWriter) Then
                                 visLoadSuccess = True
@@ -342,7 +342,7 @@ Partial Public Class clsBAssembly
                                     End Try
 
                                     If Not RakenneSijaintiRatkaise(viSession, _
-                                                                    YLEFormatN(vRakenneID, 3), _
+                                                                    YLEFormatN(vRakenneID, enuBDataType.pnuInteger), _
                                                                     vOlemassaDS.Tables("RaErittely").Rows(i).Item("RAErittely_ID"), _
                                                                     vOlemassaDS.Tables("RaErittely").Rows(i).Item("Maararivi_ID"), _
                                                                     vOlemassaDS.Tables("RaErittely").Rows(i).Item("Maaralahde"), _
@@ -378,7 +378,7 @@ Partial Public Class clsBAssembly
                                 End If
 
                                 If Not RakenneSijaintiRatkaise(viSession, _
-                                                                YLEFormatN(vRakenneID, 3), _
+                                                                YLEFormatN(vRakenneID, enuBDataType.pnuInteger), _
                                                                 vOlemassaDS.Tables("RaErittely").Rows(i).Item("RAErittely_ID"), _
                                                                 vOlemassaDS.Tables("RaErittely").Rows(i).Item("Maararivi_ID"), _
                                                                 vOlemassaDS.Tables("RaErittely").Rows(i).Item("Maaralahde"), _
@@ -402,12 +402,12 @@ Partial Public Class clsBAssembly
 
                                 vMRSIJAINTIWHERE = New System.Text.StringBuilder
                                 vMRSIJAINTIWHERE.Append("RaErittely_ID = ")
-                                vMRSIJAINTIWHERE.Append(YLEFormatSQLN(vOlemassaDS.Tables("RaErittely").Rows(i).Item("RAErittely_ID"), 3, Nothing))
+                                vMRSIJAINTIWHERE.Append(YLEFormatSQLN(vOlemassaDS.Tables("RaErittely").Rows(i).Item("RAErittely_ID"), enuBDataType.pnuInteger, Nothing))
                                 vMRSIJAINTIWHERE.Append(" AND MRSijainti_ID NOT IN (")
 
                                 For j = 1 To vcMRSijainnitIDt.Count
                                     If j > 1 Then vMRSIJAINTIWHERE.Append(",")
-                                    vMRSIJAINTIWHERE.Append(YLEFormatSQLN(vcMRSijainnitIDt.Item(j), 3, Nothing))
+                                    vMRSIJAINTIWHERE.Append(YLEFormatSQLN(vcMRSijainnitIDt.Item(j), enuBDataType.pnuInteger, Nothing))
                                 Next
                                 vMRSIJAINTIWHERE.Append(")")
 
@@ -552,8 +552,8 @@ Partial Public Class clsBAssembly
                 vSijaintiMaara = YLEFormatN(vRaSijaintiMaara) * YLEFormatN(vRaErittelyMenekki)
 
                 If InsertComponentQuantityFromBuildingElement(viSession, _
-                                                      YLEFormatN(vRaErittelyID, 3), _
-                                                      YLEFormatN(vRaErittelyMaaraRiviID, 3), _
+                                                      YLEFormatN(vRaErittelyID, enuBDataType.pnuInteger), _
+                                                      YLEFormatN(vRaErittelyMaaraRiviID, enuBDataType.pnuInteger), _
                                                       vSijaintiTunnus, _
                                                       vSijaintiMaara, _
                                                       vRASijaintiSourceApplication, _
@@ -571,7 +571,7 @@ Partial Public Class clsBAssembly
                 End If
 
                 'Lisätään collectioniin jotta saadaan selvitetty ja poistettua myöhemmin turhat määrärivit
-                vcKasitellytMRSijaintiIDt.Add(YLEFormatN(vRaSijaintiReturn_ID, 3), Nothing, Nothing, Nothing)
+                vcKasitellytMRSijaintiIDt.Add(YLEFormatN(vRaSijaintiReturn_ID, enuBDataType.pnuInteger), Nothing, Nothing, Nothing)
 
             End If
 
@@ -598,10 +598,10 @@ Partial Public Class clsBAssembly
             visValid = True
 
             If YLEOnkoArvoTyhjaTaiNull(vRASijaintiOsamittaID) = False Then
-                sWHERE = "Tila_ID IN(SELECT Tila_ID FROM Osamitta WHERE Osamitta_ID = " & YLEFormatSQLN(vRASijaintiOsamittaID, 3, Nothing) & ")"
+                sWHERE = "Tila_ID IN(SELECT Tila_ID FROM Osamitta WHERE Osamitta_ID = " & YLEFormatSQLN(vRASijaintiOsamittaID, enuBDataType.pnuInteger, Nothing) & ")"
             ElseIf YLEOnkoArvoTyhjaTaiNull(vRASijaintiKalusteVarusteID) = False Then
                 sWHERE = "Tila_ID IN(SELECT Tila_ID FROM KalusteetJaVarusteet "
-                sWHERE = sWHERE & " WHERE KalusteVaruste_ID = " & YLEFormatSQLN(vRASijaintiKalusteVarusteID, 3, Nothing) & ")"
+                sWHERE = sWHERE & " WHERE KalusteVaruste_ID = " & YLEFormatSQLN(vRASijaintiKalusteVarusteID, enuBDataType.pnuInteger, Nothing) & ")"
             Else
                 visValid = False
                 sWHERE = ""
@@ -612,7 +612,7 @@ Partial Public Class clsBAssembly
                 sSQL.Append(sWHERE)
                 If proDBPort.FillDataset(vDS, sSQL.ToString, "Tila", proDBPort.Connection, proDBPort.Transaction) Then
                     If vDS.Tables("Tila").Rows.Count > 0 Then
-                        vTilaID = YLEFormatN(vDS.Tables("Tila").Rows(0).Item("Tila_ID"), 3)
+                        vTilaID = YLEFormatN(vDS.Tables("Tila").Rows(0).Item("Tila_ID"), enuBDataType.pnuInteger)
                         vTilaTunnus = Left(YLEFormatS(vDS.Tables("Tila").Rows(0).Item("Tunnus")) & "_" & YLEFormatS(vDS.Tables("Tila").Rows(0).Item("Huoneisto")), 100)
                     Else
                         visValid = False

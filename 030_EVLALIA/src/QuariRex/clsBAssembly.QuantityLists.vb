@@ -38,7 +38,7 @@ Namespace QuariRex
                     ' at its default False and vMenekki keeps the value passed in.
                     If SBWebYle.YLEIsObjValid(loData) Then
                         If loData.Tables("RaSijainti").Rows.Count > 0 Then
-                            ldLocationAmount = CDbl(SBWebYle.YLEFormatN(loData.Tables("RaSijainti").Rows(0)("RakenneMaara"), 5, 0, 0))
+                            ldLocationAmount = CDbl(SBWebYle.YLEFormatN(loData.Tables("RaSijainti").Rows(0)("RakenneMaara"), enuBDataType.pnuDouble, 0, 0))
                         Else
                             ldLocationAmount = 0
                         End If
@@ -95,7 +95,7 @@ Namespace QuariRex
                 If proDBPort.FillDataset(loData, loStringBuilder.ToString, "RaSijainti", voConnection, voTransaction) Then
                     If SBWebYle.YLEIsObjValid(loData) Then
                         If loData.Tables("RaSijainti").Rows.Count > 0 Then
-                            ldLocationAmount = CDbl(SBWebYle.YLEFormatN(loData.Tables("RaSijainti").Rows(0)("RakenneMaara"), 5, 0, 0))
+                            ldLocationAmount = CDbl(SBWebYle.YLEFormatN(loData.Tables("RaSijainti").Rows(0)("RakenneMaara"), enuBDataType.pnuDouble, 0, 0))
                         Else
                             ldLocationAmount = 0
                         End If
@@ -245,7 +245,7 @@ Namespace QuariRex
                             ' Delete and insert share one transaction; if either fails, the
                             ' rollback keeps the previous quantity in place.
                             If DeleteComponentQuantity(viSession, SBWebYle.YLEFormatN(loAssemblyInstance.TemplateID), lcLocationCode, loAssemblyInstance.Locations, SourceName, voLogiWriter) Then
-                                If InsertComponentQuantity(viSession, SBWebYle.YLEFormatN(loAssemblyInstance.TemplateID), lcLocationCode, SBWebYle.YLEFormatN(loAssemblyInstance.Quantity.Value, 5), SourceName, NewRowID, voLogiWriter) Then
+                                If InsertComponentQuantity(viSession, SBWebYle.YLEFormatN(loAssemblyInstance.TemplateID), lcLocationCode, SBWebYle.YLEFormatN(loAssemblyInstance.Quantity.Value, enuBDataType.pnuDouble), SourceName, NewRowID, voLogiWriter) Then
                                     ' Here lVirheitaEsiintyi True means both steps succeeded and
                                     ' leads to a commit; in SetBuildingElementQuantityList the
                                     ' same flag means an error occurred.
@@ -360,7 +360,7 @@ Namespace QuariRex
 
                                 If proDBPort.BeginTransaction Then
                                     If DeleteBuildingElementQuantity(viSession, SBWebYle.YLEFormatN(loAssemblyInstance.TemplateID), SourceName, lcLocationCode, loAssemblyInstance.Locations, voLogiWriter) Then
-                                        If InsertBuildingElementQuantity(viSession, SBWebYle.YLEFormatN(loAssemblyInstance.TemplateID), lcLocationCode, SBWebYle.YLEFormatN(loAssemblyInstance.Quantity.Value, 5), SourceName, NewRowID, voLogiWriter) Then
+                                        If InsertBuildingElementQuantity(viSession, SBWebYle.YLEFormatN(loAssemblyInstance.TemplateID), lcLocationCode, SBWebYle.YLEFormatN(loAssemblyInstance.Quantity.Value, enuBDataType.pnuDouble), SourceName, NewRowID, voLogiWriter) Then
                                             ' Below 400000 the component quantities are written
                                             ' inside the element's transaction. From 400000 up
                                             ' they are written after that transaction ends, per

@@ -523,7 +523,7 @@ Partial Public Class clsBAssembly
             Return 1
         End If
         If loDS.Tables("MaxNo").Rows.Count = 0 Then Return 1
-        Return CInt(SBWebYle.YLEFormatN(loDS.Tables("MaxNo").Rows(0)("MaxNo"), 5)) + 1
+        Return CInt(SBWebYle.YLEFormatN(loDS.Tables("MaxNo").Rows(0)("MaxNo"), enuBDataType.pnuDouble)) + 1
     End Function
 
 #End Region

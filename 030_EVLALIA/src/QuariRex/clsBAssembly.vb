@@ -68,7 +68,7 @@ Namespace QuariRex
                   SQLParts2 = CalculationOfProjectWhere("Rakenne.Alakohde_ID", vCalculationID, vProjectID)
                Else
                   SQLParts2 = "Rakenne.Alakohde_ID IN (SELECT ID FROM Alakohde "
-                  SQLParts2 = SQLParts2 & "WHERE Projekti_ID = " + SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False) + ")"
+                  SQLParts2 = SQLParts2 & "WHERE Projekti_ID = " + SBWebYle.YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False) + ")"
                End If
                If vGetClassification = True Then
                   OrderParts = "Koodi"
@@ -116,7 +116,7 @@ Namespace QuariRex
                   SQLParts2 = CalculationOfProjectWhere("Maararivi.Alakohde_ID", vCalculationID, vProjectID)
                Else
                   SQLParts2 = "Maararivi.Alakohde_ID IN (SELECT ID FROM Alakohde "
-                  SQLParts2 = SQLParts2 & "WHERE Projekti_ID = " + SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False) + ")"
+                  SQLParts2 = SQLParts2 & "WHERE Projekti_ID = " + SBWebYle.YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False) + ")"
                End If
                If vGetClassification = True Then
                   OrderParts = "Osakoodi"
@@ -235,7 +235,7 @@ Namespace QuariRex
                      SQLParts = SQLParts & ", QKustannusLaskelmaSijaintiKurssilla.MRPKustannusLaji_Tunnus As CostGroupCode "
                   End If
                   If vGetComplexCost = True Or vGetSimpleCost = True Then
-                     SQLParts = SQLParts & ", (SELECT LaskentaValuutta FROM Projekti WHERE ID = " & SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False)
+                     SQLParts = SQLParts & ", (SELECT LaskentaValuutta FROM Projekti WHERE ID = " & SBWebYle.YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False)
                      SQLParts = SQLParts & ") As CostCurrency "
                      ' A zero MRSMaara counts as 1 and the row's RAErittely.Menekki is used as the
                      ' multiplier instead. For example, MRSMaara 0, Menekki 2.5, price 10 and rate
@@ -256,8 +256,8 @@ Namespace QuariRex
                   SQLParts = SQLParts & "RaErittely.RaErittely_ID = QKustannusLaskelmaSijaintiKurssilla.RAEID "
                   ' Unlike the template query, this has no project-wide branch. Cost rows are
                   ' filtered by vCalculationID exactly as passed.
-                  SQLParts = SQLParts & "WHERE (QRakenneMaaralla.Alakohde_ID = " & SBWebYle.YLEFormatSQLN(vCalculationID, 3, Nothing, False)
-                  SQLParts = SQLParts & ") AND (QKustannusLaskelmaSijaintiKurssilla.ProjektiID = " & SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False)
+                  SQLParts = SQLParts & "WHERE (QRakenneMaaralla.Alakohde_ID = " & SBWebYle.YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False)
+                  SQLParts = SQLParts & ") AND (QKustannusLaskelmaSijaintiKurssilla.ProjektiID = " & SBWebYle.YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False)
                   SQLParts = SQLParts & ") "
                   ' Every selected column that is not aggregated must also be grouped.
                   ' RakenteenMaara is always grouped because it is the divisor for both the cost
@@ -289,7 +289,7 @@ Namespace QuariRex
                      SQLParts = SQLParts & ", QKustannusLaskelmaKurssilla.mrpkustannuslaji_tunnus As CostGroupCode "
                   End If
                   If vGetComplexCost = True Or vGetSimpleCost = True Then
-                     SQLParts = SQLParts & ", (SELECT LaskentaValuutta FROM Projekti WHERE ID = " & SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False)
+                     SQLParts = SQLParts & ", (SELECT LaskentaValuutta FROM Projekti WHERE ID = " & SBWebYle.YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False)
                      SQLParts = SQLParts & ") As CostCurrency "
                      SQLParts = SQLParts & ", SUM(QKustannusLaskelmaKurssilla.HintaOmallaValuutalla * "
                      SQLParts = SQLParts & "QKustannusLaskelmaKurssilla.ValuuttaKurssiKerroin ) as CostPerUnit "
@@ -300,7 +300,7 @@ Namespace QuariRex
                      SQLParts = SQLParts & ", CASE WHEN QKustannusLaskelmaKurssilla.MRPHinnoiteltuPanoksilla <> 0 Then '' ELSE COALESCE(QKustannusLaskelmaKurssilla.MRPRyhma, '') END As GroupCode "
                   End If
                   SQLParts = SQLParts & "FROM QKustannusLaskelmaKurssilla "
-                  SQLParts = SQLParts & "WHERE QKustannusLaskelmaKurssilla.AlakohdeID = " & SBWebYle.YLEFormatSQLN(vCalculationID, 3, Nothing, False)
+                  SQLParts = SQLParts & "WHERE QKustannusLaskelmaKurssilla.AlakohdeID = " & SBWebYle.YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False)
                   ' Rows without a cost group code, whether null or empty, are left out of the
                   ' component cost summary.
                   SQLParts = SQLParts & " AND COALESCE(QKustannusLaskelmaKurssilla.MRPKustannuslaji_Tunnus, '') <> '' "
@@ -345,7 +345,7 @@ Namespace QuariRex
             If vGetLabor = True Then
                loSQL = loSQL & ", TyoKasittely As CostGroupLabor "
             End If
-            loSQL = loSQL & "FROM Kustannuslaji WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(vProjectID, 3, Nothing, False)
+            loSQL = loSQL & "FROM Kustannuslaji WHERE Projekti_ID = " & SBWebYle.YLEFormatSQLN(vProjectID, enuBDataType.pnuInteger, Nothing, False)
             loSQL = loSQL & " ORDER BY Tunnus"
             If proDBPort.FillDataset(loDs, loSQL.ToString, "CostGroup") = False Then
                Me.SBErr.AsetaVirheO(proDBPort.SBErr)
@@ -401,7 +401,7 @@ Namespace QuariRex
                ' that is referenced more than once from repeating in the subquery.
                SQLParts2 = CalculationOfProjectWhere("Maararivi.Alakohde_ID", vCalculationID, vProjectID)
                SQLParts2 = SQLParts2 & " AND Maararivi.ID IN "
-               SQLParts2 = SQLParts2 & "(SELECT DISTINCT Maararivi_ID FROM RaErittely WHERE RaErittely.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vParentAssemblyID, 3, Nothing, False) & ")"
+               SQLParts2 = SQLParts2 & "(SELECT DISTINCT Maararivi_ID FROM RaErittely WHERE RaErittely.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vParentAssemblyID, enuBDataType.pnuInteger, Nothing, False) & ")"
                If vGetClassification = True Then
                   loOrderBy = "Osakoodi"
                End If
@@ -442,7 +442,7 @@ Namespace QuariRex
                   ls1 = ls1 & ", SUM(RaSijainti.Maara) as QuantityValue "
                End If
                ls1 = ls1 & " FROM Rakenne INNER JOIN RASijainti ON Rakenne.Rakenne_ID = RASijainti.Rakenne_ID "
-               ls2 = "Rakenne.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vAssemblyTemplateID, 3, Nothing, False)
+               ls2 = "Rakenne.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vAssemblyTemplateID, enuBDataType.pnuInteger, Nothing, False)
                ' Yks is grouped even when it is not selected, so the grouping does not depend on
                ' vGetQuantity.
                ls3 = "Rakenne.Rakenne_ID, Rakenne.Yks, RASijainti.Sijainti_Tunnus"
@@ -454,10 +454,10 @@ Namespace QuariRex
                   ls1 = ls1 & ", SUM(MRSijainti.Maara) as QuantityValue "
                End If
                ls1 = ls1 & " FROM MaaraRivi INNER JOIN MRSijainti ON Maararivi.ID = MRSijainti.Maararivi_ID "
-               ls2 = "Maararivi.ID = " & SBWebYle.YLEFormatSQLN(vAssemblyTemplateID, 3, Nothing, False)
+               ls2 = "Maararivi.ID = " & SBWebYle.YLEFormatSQLN(vAssemblyTemplateID, enuBDataType.pnuInteger, Nothing, False)
                ' A positive parent ID limits the component's locations to quantities recorded
                ' under that building element. Zero takes all of them.
-               If vParentAssemblyTemplateID > 0 Then ls2 = ls2 + " AND MRSijainti.RaErittely_ID IN (SELECT RaErittely_ID FROM RaErittely WHERE Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vParentAssemblyTemplateID, 3, Nothing, False) & ")"
+               If vParentAssemblyTemplateID > 0 Then ls2 = ls2 + " AND MRSijainti.RaErittely_ID IN (SELECT RaErittely_ID FROM RaErittely WHERE Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vParentAssemblyTemplateID, enuBDataType.pnuInteger, Nothing, False) & ")"
                ls3 = "Maararivi.ID, Maararivi.Yksikko, MRSijainti.Sijainti_Tunnus"
                ls4 = "MRSijainti.Sijainti_Tunnus"
          End Select
@@ -513,7 +513,7 @@ Namespace QuariRex
             loSQL = loSQL & " FROM RaErittely INNER JOIN QKustannusLaskelmaSijaintiKurssilla ON "
             loSQL = loSQL & " RaErittely.RaErittely_ID = QKustannusLaskelmaSijaintiKurssilla.RAEID "
             loSQL = loSQL & " INNER JOIN QRakenneMaaralla ON RAErittely.Rakenne_ID = QRakenneMaaralla.Rakenne_ID "
-            loSQL = loSQL & " WHERE RaErittely.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vAssemblyTemplateID, 3, Nothing, False)
+            loSQL = loSQL & " WHERE RaErittely.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vAssemblyTemplateID, enuBDataType.pnuInteger, Nothing, False)
             loSQL = loSQL & ") As SimpleCostValue "
             ' Projekti is reached through AlaKohde so that CostCurrency is the currency of the
             ' project that owns the element's calculation.
@@ -522,7 +522,7 @@ Namespace QuariRex
          Else
             loSQL = loSQL & "FROM QRakenneMaaralla "
          End If
-         loSQL2 = "QRakenneMaaralla.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vAssemblyTemplateID, 3, Nothing, False)
+         loSQL2 = "QRakenneMaaralla.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vAssemblyTemplateID, enuBDataType.pnuInteger, Nothing, False)
          loSQL = SBWebYle.YLEYhdistaMJ(loSQL, loSQL2, " WHERE ")
          If proDBPort.FillDataset(loDs, loSQL, "AssemblyInstance") = False Then
             Me.SBErr.AsetaVirheO(proDBPort.SBErr)
@@ -580,7 +580,7 @@ Namespace QuariRex
                   loSQL.Append(", (SELECT SUM(Maara) FROM MRSijainti ")
                   loSQL.Append("WHERE MRSijainti.Maararivi_ID = MaaraRivi.ID AND MRSijainti.RaErittely_ID IN (")
                   loSQL.Append("SELECT RaErittely_ID FROM RaErittely WHERE Rakenne_ID = ")
-                  loSQL.Append(SBWebYle.YLEFormatSQLN(vParentAssemblyID, 3, Nothing, False))
+                  loSQL.Append(SBWebYle.YLEFormatSQLN(vParentAssemblyID, enuBDataType.pnuInteger, Nothing, False))
                   loSQL.Append(")")
                   loSQL.Append(") As QuantityValue ")
                End If
@@ -588,9 +588,9 @@ Namespace QuariRex
                   loSQL.Append(", MaaraRivi.ErittelyTunnukset As GroupCode ")
                End If
                loSQL.Append(" FROM MaaraRivi ")
-               SQLParts2 = "Maararivi.Alakohde_ID = " & SBWebYle.YLEFormatSQLN(vCalculationID, 3, Nothing, False)
+               SQLParts2 = "Maararivi.Alakohde_ID = " & SBWebYle.YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, Nothing, False)
                SQLParts2 = SQLParts2 & " AND Maararivi.ID IN "
-               SQLParts2 = SQLParts2 & "(SELECT DISTINCT Maararivi_ID FROM RaErittely WHERE RaErittely.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vParentAssemblyID, 3, Nothing, False) & ")"
+               SQLParts2 = SQLParts2 & "(SELECT DISTINCT Maararivi_ID FROM RaErittely WHERE RaErittely.Rakenne_ID = " & SBWebYle.YLEFormatSQLN(vParentAssemblyID, enuBDataType.pnuInteger, Nothing, False) & ")"
                If vGetClassification = True Then loOrderBy = "Osakoodi"
                If vGetIdentification = True Then loOrderBy = SBWebYle.YLEYhdistaMJ(loOrderBy, "Koodi", ", ")
                loOrderBy = SBWebYle.YLEYhdistaMJ(loOrderBy, "ID", ", ")
