@@ -20,7 +20,7 @@ Public Class clsBFormula
             End Using
         End Using
         For Each loRow As DataRow In loDS.Tables("RakenneMitta").Rows
-            KaavaAsetaMuuttuja(voExpr, SBWebYle.YLEFormatS(loRow("Tunnus")), SBWebYle.YLEFormatN(loRow("Arvo"), 5))
+            KaavaAsetaMuuttuja(voExpr, SBWebYle.YLEFormatS(loRow("Tunnus")), SBWebYle.YLEFormatN(loRow("Arvo"), enuBDataType.pnuDouble))
         Next
     End Sub
 

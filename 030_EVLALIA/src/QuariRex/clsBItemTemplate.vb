@@ -113,10 +113,10 @@ Public Class clsBItemTemplate
             Case ChildItemAssemblyTemplateTypeEnum.BUILDINGELEMENT
                 ' A building element is matched through the specification rows that belong to the
                 ' structure id, not through the item rows directly.
-                lsbSQL.Append(" AND RAEID IN (SELECT RaErittely_ID FROM RaErittely WHERE Rakenne_ID = " & YLEFormatSQLN(vAssemblyID, 3, , False) & ") ")
+                lsbSQL.Append(" AND RAEID IN (SELECT RaErittely_ID FROM RaErittely WHERE Rakenne_ID = " & YLEFormatSQLN(vAssemblyID, enuBDataType.pnuInteger, , False) & ") ")
             Case ChildItemAssemblyTemplateTypeEnum.COMPONENT
                 ' A component is matched directly on its own id.
-                lsbSQL.Append(" AND MRID = " & YLEFormatSQLN(vAssemblyID, 3, , False))
+                lsbSQL.Append(" AND MRID = " & YLEFormatSQLN(vAssemblyID, enuBDataType.pnuInteger, , False))
         End Select
 
         ' Every non-aggregated column in the SELECT must be listed here. Items that match on all
@@ -205,7 +205,7 @@ Public Class clsBItemTemplate
         End If
         lsbSQL.Append("FROM QKustannuslaskelmaSijaintiKurssilla ")
         lsbSQL.Append(" WHERE MRPHinnoiteltuPanoksilla = " & YLEFormatSQLB(True))
-        lsbSQL.Append(" AND RAEID IN (SELECT RaErittely_ID FROM RaErittely WHERE Rakenne_ID = " & YLEFormatSQLN(vAssemblyID, 3, , False) & ") ")
+        lsbSQL.Append(" AND RAEID IN (SELECT RaErittely_ID FROM RaErittely WHERE Rakenne_ID = " & YLEFormatSQLN(vAssemblyID, enuBDataType.pnuInteger, , False) & ") ")
         lsbSQL.Append("GROUP BY MRPNimi, MRPKustannuslaji_Tunnus, MRPYlePanosAlaRyhma_Tunnus, MRPJarjestysNro, ")
         lsbSQL.Append("MRPAlePros, MRPYlePanosAlennusRyhma_ID, MRPAlvPros, MRPIndeksi, MRPEANKoodi, MRPMuutosPvm, ")
         lsbSQL.Append("MRPVoimassa, MRPToimittajaTunnus, MRPMyyntiEranYksikko, MRPMyyntiEranNettoSisalto, MRPSopimus, ")
@@ -284,7 +284,7 @@ Public Class clsBItemTemplate
         ' all locations.
         lsSQL = lsSQL & "FROM QKustannuslaskelmaKurssilla "
         lsSQL = lsSQL & " WHERE MRPHinnoiteltuPanoksilla = " & YLEFormatSQLB(True)
-        lsSQL = lsSQL & " AND MRID = " & YLEFormatSQLN(vAssemblyID, 3, , False)
+        lsSQL = lsSQL & " AND MRID = " & YLEFormatSQLN(vAssemblyID, enuBDataType.pnuInteger, , False)
 
         lsSQL = lsSQL & "GROUP BY MRPNimi, MRPKustannuslaji_Tunnus, MRPYlePanosAlaRyhma_Tunnus, MRPJarjestysNro, "
         lsSQL = lsSQL & "MRPAlePros, MRPYlePanosAlennusRyhma_ID, MRPAlvPros, MRPIndeksi, MRPEANKoodi, MRPMuutosPvm, "
@@ -374,7 +374,7 @@ Public Class clsBItemTemplate
         End If
 
         lsSQL = lsSQL & " WHERE MRPHinnoiteltuPanoksilla = " & YLEFormatSQLB(True)
-        lsSQL = lsSQL & " AND AlakohdeID = " & YLEFormatSQLN(vCalculationID, 3, , False)
+        lsSQL = lsSQL & " AND AlakohdeID = " & YLEFormatSQLN(vCalculationID, enuBDataType.pnuInteger, , False)
 
         If Not YLEOnkoArvoTyhjaTaiNull(vLocationID) Then
             lsSQL = lsSQL & " AND MRSSijainti_Tunnus = " & YLEFormatSQLS(vLocationID, True)

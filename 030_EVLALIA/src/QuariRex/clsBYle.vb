@@ -103,7 +103,7 @@ Public Class clsBYle
 
         CheckDatabaseVersion = True
 
-        llDBVersio = CInt(SBWebYle.YLEFormatN(proDBPort.ReadOneValueFromDB("YleVersio", "Yleinen", ""), 3, 0, 0))
+        llDBVersio = CInt(SBWebYle.YLEFormatN(proDBPort.ReadOneValueFromDB("YleVersio", "Yleinen", ""), enuBDataType.pnuInteger, 0, 0))
         viSession.puoDBSettings.DatabaseVersion = llDBVersio
 
         llWSVersio = 400000
@@ -271,7 +271,7 @@ Public Class clsBYle
 
         lsKuntoo = vColumn & "=" & SBWebYle.YLEFormatSQLS(vValue, True)
         voDS.Tables(vTable).DefaultView.RowFilter = lsKuntoo
-        vFilteredRowCount = CInt(SBWebYle.YLEFormatN(voDS.Tables(vTable).DefaultView.Count, 3, 0, 0))
+        vFilteredRowCount = CInt(SBWebYle.YLEFormatN(voDS.Tables(vTable).DefaultView.Count, enuBDataType.pnuInteger, 0, 0))
 
         If vFilteredRowCount > 0 Then
             Return True
@@ -285,8 +285,8 @@ Public Class clsBYle
 
         voDS.Tables(vTable).DefaultView.RowFilter = vFilter
 
-        If SBWebYle.YLEFormatN(voDS.Tables(vTable).DefaultView.Count, 3, 0, 0) > 0 Then
-            vValue = CInt(SBWebYle.YLEFormatN(voDS.Tables(vTable).DefaultView.Item(0).Item(vColumn), 3, 0, 0))
+        If SBWebYle.YLEFormatN(voDS.Tables(vTable).DefaultView.Count, enuBDataType.pnuInteger, 0, 0) > 0 Then
+            vValue = CInt(SBWebYle.YLEFormatN(voDS.Tables(vTable).DefaultView.Item(0).Item(vColumn), enuBDataType.pnuInteger, 0, 0))
             Return True
         Else
             Return False
@@ -298,7 +298,7 @@ Public Class clsBYle
 
         voDS.Tables(vTable).DefaultView.RowFilter = vFilter
 
-        If SBWebYle.YLEFormatN(voDS.Tables(vTable).DefaultView.Count, 3, 0, 0) > 0 Then
+        If SBWebYle.YLEFormatN(voDS.Tables(vTable).DefaultView.Count, enuBDataType.pnuInteger, 0, 0) > 0 Then
             vValue = SBWebYle.YLEFormatS(voDS.Tables(vTable).DefaultView.Item(0).Item(vColumn))
             Return True
         Else
