@@ -294,7 +294,7 @@ Namespace QuariRex
                 Case TCMXMLResponse.StatusFilterEnum.SCHEDULETASKSREADY
                     lcWhere = "Projekti.ID IN(SELECT Projekti_ID FROM Asiakaskentta WHERE Asiakaskentta.Projekti_ID = Projekti.ID AND Asiakaskentta.Tunnus = " & SBFormat.BusToSQL_S_DB("enuAKPROJPublishedToPlanner") & " AND Asiakaskentta.ArvoN = -1 )"
                 Case TCMXMLResponse.StatusFilterEnum.COSTESTIMATEREADY
-                    lcWhere = "(Projekti.Ohjelmatyyppi & " & SBFormat.BusToSQL_Int(4) & ") <> 0 "
+                    lcWhere = "(Projekti.Ohjelmatyyppi & " & SBFormat.BusToSQL_Int(clsBType.ProjectProgramType.Production) & ") <> 0 "
                 Case Else
                     Throw New NotImplementedException("StatusFilter not supported!")
             End Select
@@ -655,7 +655,7 @@ Namespace QuariRex
             Using loConnection As SqlConnection = viSession.ReturnConnection
                 Dim lnProgramType As Integer = SBFormat.RecoToBus_Int(SBDB.ReadOneValueFromDBWithQueryExc("SELECT Ohjelmatyyppi FROM Projekti WHERE ID = " & SBFormat.RecoToBus_Int(vProjectID), loConnection))
 
-                If ((lnProgramType And 4) = 0) Then
+                If ((lnProgramType And clsBType.ProjectProgramType.Production) = 0) Then
                     CheckWriteAccessIfCostEstimateReady = True
                 Else
                     CheckWriteAccessIfCostEstimateReady = False

@@ -189,7 +189,7 @@ Public Class clsBXML
                 If ColB(loRow, "PublishedToPlanner") Then
                     loStatus.Add(New Status With {.Value = StatusEnum.SCHEDULETASKSREADY.ToString})
                 End If
-                If (CInt(ColD(loRow, "ProgramType")) And 4) <> 0 Then
+                If (CInt(ColD(loRow, "ProgramType")) And clsBType.ProjectProgramType.Production) <> 0 Then
                     loStatus.Add(New Status With {.Value = StatusEnum.COSTESTIMATEREADY.ToString})
                 End If
                 loProject.Status = loStatus.ToArray
