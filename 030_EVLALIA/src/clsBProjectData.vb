@@ -169,9 +169,9 @@ ExitAddress:
         Dim iTagType As Short
         Select Case vAssemblyType
             Case AssemblyTypeEnum.BUILDINGELEMENT
-                iTagType = 2
+                iTagType = clsBType.ProjectTagType.BuildingElementTag
             Case AssemblyTypeEnum.COMPONENT
-                iTagType = 1
+                iTagType = clsBType.ProjectTagType.ComponentTag
         End Select
         Using oEntities As TCMProjectDataEntities = viSession.ReturnProjectDataEntities
             Dim oTagNames = From tag In oEntities.ProjectTagName
@@ -267,9 +267,9 @@ ExitAddress:
     Private Shared Function ReturnTagType(vAssemblyType As AssemblyTypeEnum) As Short
         Select Case vAssemblyType
             Case AssemblyTypeEnum.BUILDINGELEMENT
-                Return 2
+                Return clsBType.ProjectTagType.BuildingElementTag
             Case AssemblyTypeEnum.COMPONENT
-                Return 1
+                Return clsBType.ProjectTagType.ComponentTag
         End Select
     End Function
 
