@@ -336,61 +336,61 @@ Public Class ProdManagementPage
             Case ProdManagementPage.GridNames.ScheduleManagement
                 Select Case filter.Column.Key
                     Case "Quantity"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "Capacity"
-                        rezult = CDbl(ldiapX000)
+                        rezult = ldiapX000
                     Case "Duration"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "WorkingConsumption"
-                        rezult = CDbl(ldiapX000)
+                        rezult = ldiapX000
                     Case "KuaWorkingConsumption"
-                        rezult = CDbl(ldiapX000)
+                        rezult = ldiapX000
                     Case "TotalHours"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "KuaTotalHours"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                 End Select
             Case ProdManagementPage.GridNames.ScheduleWorkingGroupResource
                 Select Case filter.Column.Key
                     Case "Duration"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "Amount"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "HoursPerUnit"
-                        rezult = CDbl(ldiapX000)
+                        rezult = ldiapX000
                     Case "TotalHours"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "ParticipantPercent"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                 End Select
             Case ProdManagementPage.GridNames.ProcurementManagement
                 Select Case filter.Column.Key
                     Case "Quantity"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "KuaTotalHours"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "KuaTotalSum"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "PreliminaryPlanTotalSum"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "DifferenceTotalSum"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                 End Select
             Case ProdManagementPage.GridNames.ProcurementPrecursivePlan
                 Select Case filter.Column.Key
                     Case "Quantity"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "Price"
-                        rezult = CDbl(ldiapX00)
+                        rezult = ldiapX00
                     Case "TotalSum"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                 End Select
             Case ProdManagementPage.GridNames.BudgetManagement
                 Select Case filter.Column.Key
                     Case "Quantity"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "KuaTotalSum"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
 
                 End Select
             ' The three cost-item grids share one set of precisions, so a column listed here is
@@ -400,19 +400,19 @@ Public Class ProdManagementPage
                 ProdManagementPage.GridNames.ProcurementCostItem
                 Select Case filter.Column.Key
                     Case "Quantity"
-                        rezult = CDbl(ldiapX0)
+                        rezult = ldiapX0
                     Case "HoursPerUnit"
-                        rezult = CDbl(ldiapX000)
+                        rezult = ldiapX000
                     Case "TotalHours"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                     Case "PricePerUnit"
-                        rezult = CDbl(ldiapX000)
+                        rezult = ldiapX000
                     Case "TotalSum"
-                        rezult = CDbl(ldiap)
+                        rezult = ldiap
                 End Select
 
         End Select
-        Return CDbl(rezult)
+        Return rezult
     End Function
 
 #End Region
