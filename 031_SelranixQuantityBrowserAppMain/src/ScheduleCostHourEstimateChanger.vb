@@ -364,8 +364,7 @@ Public Class ScheduleCostHourEstimateChanger
 
         Dim throughput = totalWorkingHoursPerTotalHours / resources.Count
 
-        Dim _capacity = letter.Quantity / throughput
-        Return _capacity
+        Return letter.Quantity / throughput
     End Function
 
     Private Sub UpdateResourcesDuration(ByVal voResources As IEnumerable(Of WorkingGroupResource), ByVal voLetter As ScheduleLetter)

@@ -238,8 +238,7 @@ Public Class vmLoginPage
 
 
     Private Function ReturnHelpFile() As String
-        Dim langStr As String = _BApp.SettingsClientSide.SelectedLanguage
-        Return _BApp.DataWS.ReturnHelpFilePath(langStr)
+        Return _BApp.DataWS.ReturnHelpFilePath(_BApp.SettingsClientSide.SelectedLanguage)
     End Function
 
     ''' <summary>

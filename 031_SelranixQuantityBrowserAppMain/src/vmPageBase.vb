@@ -54,8 +54,7 @@ Public MustInherit Class vmPageBase
     End Sub
 
     Private Function ReturnHelpFile() As String
-        Dim loNyky = _BApp.SettingsClientSide.SelectedLanguage
-        Return _BApp.DataWS.ReturnHelpFilePath(loNyky)
+        Return _BApp.DataWS.ReturnHelpFilePath(_BApp.SettingsClientSide.SelectedLanguage)
     End Function
     Public Overrides Function StartLoading() As Boolean
         ' With no session this always returns False. The message and the login page are shown only
