@@ -283,8 +283,8 @@ Partial Public Class pgProcurementManagement
         Dim VolumeSourceItem = DirectCast(Infragistics.Controls.Menus.ContextMenuService.GetManager(grid).ContextMenu.Items(quantitySourceItemIndex), XamMenuItem)
 
         ' Item 0 stands for Component and item 1 for Resource in every menu this is called for.
-        Dim CreatedVolumeItem = DirectCast((VolumeSourceItem.Items(0)), XamMenuItem)
-        Dim CalculatedVolumeItem = DirectCast((VolumeSourceItem.Items(1)), XamMenuItem)
+        Dim CreatedVolumeItem = DirectCast((VolumeSourceItem.Items(ContextSubMenuItems.Component)), XamMenuItem)
+        Dim CalculatedVolumeItem = DirectCast((VolumeSourceItem.Items(ContextSubMenuItems.Resource)), XamMenuItem)
 
         CreatedVolumeItem.IsEnabled = True
         CalculatedVolumeItem.IsEnabled = True
