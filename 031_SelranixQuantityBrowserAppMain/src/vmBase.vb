@@ -42,7 +42,7 @@ Public MustInherit Class vmBase
 
         If True = TypeOf voError Is System.ServiceModel.DomainServices.Client.DomainException Then
             Select Case CType(voError, System.ServiceModel.DomainServices.Client.DomainException).ErrorCode
-                Case -100003, -100002
+                Case Bus.CommonType.QBErrorCodes.SessionExpired, Bus.CommonType.QBErrorCodes.InvalidSession
                     liHandleNow = False
                     ' The session message is shown only once per view model, because
                     ' prDirectecToLogin stays True afterwards.

@@ -73,25 +73,25 @@ Public Class vmMain
             ' Each known error code has its own message. Any other code shows the full exception
             ' text.
             Select Case loEx.ErrorCode
-                Case -2000002
+                Case Bus.CommonType.QBErrorCodes.NoRightsToProgram
                     lsMsg = UIStrings.String1
 
-                Case -2000001
+                Case Bus.CommonType.QBErrorCodes.UserLimitExceeded
                     lsMsg = UIStrings.String3
 
-                Case -100000
+                Case Bus.CommonType.QBErrorCodes.AuthenticationFailed
                     lsMsg = UIStrings.String2
 
-                Case -100012
+                Case Bus.CommonType.QBErrorCodes.OldDatabaseCompatibilityLevel
                     lsMsg = UIStrings.String19
 
-                Case -100007
+                Case Bus.CommonType.QBErrorCodes.OldDatabaseVersion
                     lsMsg = UIStrings.String14
 
-                Case -100011
+                Case Bus.CommonType.QBErrorCodes.InvalidGalteDor
                     lsMsg = UIStrings.String18
 
-                Case -100010
+                Case Bus.CommonType.QBErrorCodes.InvalidCustomerCode
                     lsMsg = UIStrings.String16
 
                 Case Else

@@ -142,7 +142,7 @@ Public Class vmProjectSpecificUserAdd
 
                 Dim lnCode As Integer = DirectCast(voRes.Error, DomainException).ErrorCode
                 Select Case lnCode
-                    Case -2000001
+                    Case Bus.CommonType.QBErrorCodes.UserLimitExceeded
                         lcErr = My.Resources.UIStrings.String3
                 End Select
 
