@@ -79,12 +79,12 @@ Public Class vmLoginPage
             ' ShowLanguages is a "|"-separated list such as "fi|en". Only "en" and "fi" are
             ' recognised, and English is always listed before Suomi regardless of their order in
             ' the list.
-            Dim alErr As String() = clsApp.ShowLanguages.Split(CChar("|")).Select(Function(vLang As String) vLang.Trim()).ToArray()
+            Dim alLanguages As String() = clsApp.ShowLanguages.Split(CChar("|")).Select(Function(vLang As String) vLang.Trim()).ToArray()
 
-            If alErr.Contains("en") Then
+            If alLanguages.Contains("en") Then
                 Me.Languages.Add(New clsLanguage() With {.LanguageText = "English", .LanguageValue = "en"})
             End If
-            If alErr.Contains("fi") Then
+            If alLanguages.Contains("fi") Then
                 Me.Languages.Add(New clsLanguage() With {.LanguageText = "Suomi", .LanguageValue = "fi"})
             End If
             ' A list naming neither language falls back to Suomi, as when no list is configured.
