@@ -15,7 +15,7 @@ Public NotInheritable Class QBUriMapper
         {"Projects/{id}/Elements", "/pgProjectElements.xaml?id={id}"},
         {"Projects/{id}/Elements/{elementid}", "/pgProjectElement.xaml?id={id}&elementid={elementid}"},
         {"Projects/{id}/Components", "/pgProjectComponents.xaml?id={id}"},
-        {"Projects/{id}/Users", "/t.xaml?id={id}"},
+        {"Projects/{id}/Users", "/pgProjectSpecificUsers.xaml?id={id}"},
         {"Projects/{id}/Users/Add", "/pgProjectSpecificUsersAdd.xaml?id={id}"},
         {"Projects/{id}/Users/{userid}/Edit", "/pgProjectSpecificUsersEdit.xaml?id={id}&userid={userid}"},
         {"Users", "/pgNormalUsers.xaml"},

@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Partial Public Class t
+Partial Public Class pgProjectSpecificUsers
     Inherits Selranix.QuantityBrowser.AppMain.QBPage
 
     '''<summary>

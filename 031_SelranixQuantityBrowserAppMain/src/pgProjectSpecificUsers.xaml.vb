@@ -1,6 +1,6 @@
 Imports Talnotec.AppFramework.Silverlight.Command
 
-Partial Public Class t
+Partial Public Class pgProjectSpecificUsers
     Inherits QBPage
 
 
