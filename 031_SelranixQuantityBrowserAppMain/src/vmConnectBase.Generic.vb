@@ -144,7 +144,7 @@ Public MustInherit Class vmConnectBase(Of ComponentLocationType As Entity)
                                  End Sub)
     End Sub
 
-    '//#42: Added the relevant cost item sum to the options ("All cost items" and "new cost items") as implicit information
+    ' The options ("All cost items" and "new cost items") carry the relevant cost item sum as implicit information.
     Public Sub SetSelectedCostItemOptionWithSumByOptions(ByVal vOptions As CostItemOptions)
         SelectedCostItemOption = GetCostItemOptionsWithSumByOptions(vOptions)
     End Sub
