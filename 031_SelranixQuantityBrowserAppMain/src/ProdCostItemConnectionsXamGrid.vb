@@ -80,7 +80,7 @@ Public Class ProdCostItemConnectionsXamGrid
         ' The highlight appears only when the letter code is empty and the row is linked. An empty
         ' code that is linked gets the highlight, while a code of "A" that is linked stays
         ' transparent.
-        If String.IsNullOrEmpty(vLetterCode) AndAlso vLowerLevelQuantityLinked <> False Then 'CB-92. Changing clr
+        If String.IsNullOrEmpty(vLetterCode) AndAlso vLowerLevelQuantityLinked <> False Then
             vBrush = GetColorDifferent()
         Else
             vBrush = New SolidColorBrush(Colors.Transparent)
