@@ -83,9 +83,9 @@ Partial Public Class ctlReportParameterInput
 
     If Me.Report IsNot Nothing Then
       Dim i As Integer = 0
-      ' Criteria of type 1 get no row. FillUIValues applies the same filter, so both walk the
+      ' Hidden criteria get no row. FillUIValues applies the same filter, so both walk the
       ' same set.
-      For Each vCriteria In Me.Report.CriteriaList.Where(Function(c) c.CriteriaType <> 1).ToArray
+      For Each vCriteria In Me.Report.CriteriaList.Where(Function(c) c.CriteriaType <> CriteriaType.Hidden).ToArray
         Dim vStack As New StackPanel
         vStack.Orientation = Orientation.Horizontal
         vStack.Margin = New Thickness(2)
@@ -188,7 +188,7 @@ Partial Public Class ctlReportParameterInput
   ''' </summary>
   Private Sub FillUIValues()
     If Me.Report IsNot Nothing Then
-      For Each vCriteria In Me.Report.CriteriaList.Where(Function(c) c.CriteriaType <> 1).ToArray
+      For Each vCriteria In Me.Report.CriteriaList.Where(Function(c) c.CriteriaType <> CriteriaType.Hidden).ToArray
         Select Case CType(vCriteria.CriteriaType, CriteriaType)
           Case CriteriaType.CheckBox
             Dim vUIControl As CheckBox = SBVisualTreeHelper.GetChildByName(Of CheckBox)(vCriteria.ReportCriteriaID, LayoutRoot)
