@@ -394,7 +394,7 @@ Public Class vmViewSettings
 
   Protected Sub CreateNewView()
     Dim loNew As New DataViewSettings(prOwner, ShowPricesAndHours)
-    loNew.Type = 0
+    loNew.Type = DataView.enuViewType.Basic
     loNew.Name = My.Resources.QMStrings.String91
     loNew.Key = Guid.NewGuid
     loNew.IsAdded = True
