@@ -61,7 +61,7 @@ Partial Public Class Main
             ' other number falls back to Both.
             Dim vParam As Short = CShort(args.InitParams.Item("Auth"))
             Select Case vParam
-                Case 1, 2, 3
+                Case clsApp.AuthmodeEnum.Basic, clsApp.AuthmodeEnum.Windows, clsApp.AuthmodeEnum.Both
                     clsApp.AuthMode = CType(vParam, clsApp.AuthmodeEnum)
                 Case Else
                     clsApp.AuthMode = clsApp.AuthmodeEnum.Both
