@@ -15,7 +15,7 @@ Partial Public Class pgScheduleManagement
 
     Implements IMoreActionsPopupOwner
 
-#Region "QBSCHEDULE-564-Creating Print tab page required modifications in activereport-sb common library"
+#Region "Creating Print tab page required modifications in activereport-sb common library"
     Dim voReportWindow As winReportViewer = Nothing
     Dim MoreActionsManager As MoreActionsPopupManager
     Dim letterHeaderTextBlock As TextBlock = Nothing

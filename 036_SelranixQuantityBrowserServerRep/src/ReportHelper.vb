@@ -203,7 +203,7 @@ Partial Public Class ReportHelper
                         i += 1
                         If i = 2 AndAlso InitData.ShowCostClassHourUnitPrice Then
                             Dim sHourUnitPricekColumnKey As String = GetHourCostHeader(sTotalSumHeader)
-                            '2020 12 17 Add to price FRAWEB-285
+                            '2020 12 17 Add to price
                             Dim slHourUnitPridDataField As String = $"=(ComponentQuantity == System.Double(0))?System.DBNull.Value:{slSumColumnKey}/ComponentQuantity"
                             If ReportInfo.ReportID = "T100" Then
                                 slHourUnitPridDataField = $"={slSumColumnKey}/ComponentQuantity"
@@ -317,7 +317,7 @@ Partial Public Class ReportHelper
                         i += 1
                         If i = 2 AndAlso InitData.ShowCostClassHourUnitPrice Then
                             Dim sHourUnitPricekColumnKey As String = GetHourCostHeader(headerBase)
-                            '2020 12 17 Rem divide unit price by componenst quantity in group totals FRAWEB-285
+                            '2020 12 17 Rem divide unit price by componenst quantity in group totals
                             Dim slHourUnitPridDataField As String = $"=(ComponentQuantity==System.Double(0))?System.DBNull.Value:{slSumColumnKey}/ComponentQuantity"
                             If ReportInfo.ReportID = "T100" Then
                                 slHourUnitPridDataField = $"={slSumColumnKey}/ComponentQuantity"

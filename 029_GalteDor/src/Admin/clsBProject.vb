@@ -164,7 +164,6 @@ Public Class clsBProject
             lo.Append(", (FORMATS(ProjektiTunnus) + '/' + FORMATS(Versio) + '/' + FORMATS(Nimi)) AS Tunniste ")
         End If
 
-        'DRAROVO-1775
         If vReturnRightLevel Then
             lo.Append(", ")
 
@@ -482,7 +481,7 @@ Public Class clsBProject
                     End If
                 End If
 
-                'DRAROVO-1908 Must check first if the project can be updated.. Not continue if one project is in progress and cannot
+                ' Must check first if the project can be updated.. Not continue if one project is in progress and cannot
                 'be updated
                 loCanBeUpdatedFuncRes = CheckIfProjectCanBeUpdated(liProject_ID, lsNimikkeisto_ID, lsCalculationRuleErrors, loConnection)
                 If Not loCanBeUpdatedFuncRes.HasError() Then

@@ -149,7 +149,7 @@ Public Class ctfLogins
         ' The add page opens only for users with rights to change database role membership.
         ' Otherwise an error message is written and nothing is loaded.
         If proApp.USER.DoesLoggedUserHaveRoleMemberRightsToDB() = False Then
-            '24.1.2018 TCM-387 SqlServer-käyttäjän muutoshalli
+            '24.1.2018 SqlServer-käyttäjän muutoshalli
             proApp.UIS.puMainForm.VirheKirjoita(-999999, SBWebLanguage.FormatLanguageString(GalteDor.Resources.Resource.VIE00354, "Valittu toiminto edellyttää SQL Serverin käyttäjähallinnan muutosoikeutta. Si-nulla ei ole kyseistä oikeutta. Ota yhteyttä SQL Serverin ylläpitäjään.", "", "", ""))
             Exit Sub
         End If
@@ -297,7 +297,7 @@ Public Class ctfLogins
         Dim llbUser As New clsBUser
 
         If proApp.USER.DoesUserHaveRevokeDBAccessRights() = False Then
-            '24.1.2018 TCM-387 SqlServer-käyttäjän muutoshalli
+            '24.1.2018 SqlServer-käyttäjän muutoshalli
             proApp.UIS.puMainForm.VirheKirjoita(-999999, SBWebLanguage.FormatLanguageString(GalteDor.Resources.Resource.VIE00354, "Valittu toiminto edellyttää SQL Serverin käyttäjähallinnan muutosoikeutta. Si-nulla ei ole kyseistä oikeutta. Ota yhteyttä SQL Serverin ylläpitäjään.", "", "", ""))
             Exit Sub
         End If

@@ -200,7 +200,7 @@ Public Class ctfEditLogin
             ' A new SQL Server login with an empty password is refused once with a warning. The
             ' ViewState flag lets the next Save go through, for as long as the page lives.
             If Len(Trim(priParametrisivu.SelectedLogin)) = 0 AndAlso ddlType.SelectedItem.Value = talnotec.db.User.SBDBUser.pnuLoginType.SQLServerAuthentication And Len(Trim(txtPassWord.Text)) = 0 Then
-                'TCMA-1180 User can create a SQL Server Authenticated User with no password
+                ' User can create a SQL Server Authenticated User with no password
                 loResult = talnotec.db.User.SBDBUser.DoesLoginExist(txtLogin.Text, talnotec.db.User.SBDBUser.pnuLoginType.SQLServerAuthentication, voConnection)
                 If Not loResult.HasError Then
                     ' The warning applies only when the login doesn't exist yet.
