@@ -1111,7 +1111,7 @@ namespace Infragistics.WebUI.WebSpellChecker
 			// fix for plusses - reverts %252B to %2B
 			this.Text = this.Text.Replace("%252B", "%2B");        
 
-			this.UserDictionaryFile = this.Page.Request.Form.Get("UserDictionaryFile");
+			this.UserDictionaryFile = this.PathInsideApplication(this.Page.Request.Form.Get("UserDictionaryFile"));
 
 			if (this.UserDictionaryFile == null)
 				this.userDictionaryFile = "";
@@ -1152,6 +1152,25 @@ namespace Infragistics.WebUI.WebSpellChecker
 			{
 				CheckerEngine.DictFile = new DictFile(overrideDictionary);
 			}
+		}
+
+		/// <summary>
+		/// Returns a posted server file path when it lies inside the application's folder,
+		/// an empty string when it leaves it, and null when nothing was posted.
+		/// </summary>
+		private string PathInsideApplication(string postedPath)
+		{
+			if (postedPath == null || postedPath.Length == 0)
+				return postedPath;
+
+			string appFolder = Path.GetFullPath(this.Page.Request.PhysicalApplicationPath);
+			if (!appFolder.EndsWith(Path.DirectorySeparatorChar.ToString()))
+				appFolder += Path.DirectorySeparatorChar;
+
+			if (!Path.GetFullPath(postedPath).StartsWith(appFolder, StringComparison.OrdinalIgnoreCase))
+				return "";
+
+			return postedPath;
 		}
 
 
