@@ -1139,7 +1139,7 @@ namespace Infragistics.WebUI.WebSpellChecker
 
 			if (overrideDictionary == null || overrideDictionary.Length == 0)
 			{
-				overrideDictionary = this.Page.Request.Form.Get("Dictionary");
+				overrideDictionary = this.PathInsideApplication(this.Page.Request.Form.Get("Dictionary"));
 			}
 
 			if (overrideDictionary == null)
