@@ -141,7 +141,7 @@ namespace Infragistics.Controls.Menus.Primitives
         protected override void OnKeyDown(System.Windows.Input.KeyEventArgs e)
         {
             // Back and Delete are marked handled before the base call, so the routed KeyDown stops
-            // here. Other keys never reach base.OnKeyDown.
+            // here. Other keys are passed to base.OnKeyDown unchanged.
             if (e.Key == System.Windows.Input.Key.Back)
             {
                 e.Handled = true;
@@ -152,7 +152,10 @@ namespace Infragistics.Controls.Menus.Primitives
             {
                 e.Handled = true;
                 base.OnKeyDown(e);
+                return;
             }
+
+            base.OnKeyDown(e);
         } 
         #endregion // OnKeyDown
 
