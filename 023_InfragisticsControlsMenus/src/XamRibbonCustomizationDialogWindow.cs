@@ -629,9 +629,11 @@ namespace Infragistics.Controls.Menus
             // The overlay is opened before the dialog's popup.
             _elementOutofPopupContainer.IsOpen = true;
 
+            // The ribbon is stored before opening, as opening positions the dialog against it.
+            _xamRibbon = xamRibbon;
+
             this.IsOpen = true;
 
-            _xamRibbon = xamRibbon;
             _defaultView = customizationType;
 
             if (this._ribbonCustomizationControl != null)
