@@ -68,7 +68,8 @@ Public Class DomainDataSourceManager
     End Sub
 
 
-    Private prSubmitAgain As Boolean = False
+    ' The source whose save was deferred, or Nothing.
+    Private prSubmitAgain As DomainDataSource = Nothing
     ''' <summary>
     ''' Returns False when there are no changes, when a handler cancels, or when the submit cannot
     ''' claim the busy state.
@@ -92,7 +93,7 @@ Public Class DomainDataSourceManager
                                 voResult = False
                                 ' Read only in DDSSubmitChangesCallback, after a successful
                                 ' submit.
-                                prSubmitAgain = True
+                                prSubmitAgain = voDDS
                             Else
                                 voDDS.SubmitChanges()
                             End If
@@ -221,12 +222,18 @@ Public Class DomainDataSourceManager
         Dim ddsData As DDSData
 
         If e.HasError = False Then
-            ' A pending retry resubmits instead of calling the callback. The callback runs once
-            ' the retried submit succeeds.
-            If prSubmitAgain Then
-                prSubmitAgain = False
+            ' A pending retry resubmits the deferred source. When that is the source that just
+            ' completed, its callback runs once the retried submit succeeds; otherwise the
+            ' completed source's callback runs as well.
+            If prSubmitAgain Is sender Then
+                prSubmitAgain = Nothing
                 SaveChanges(CType(sender, DomainDataSource))
             Else
+                If prSubmitAgain IsNot Nothing Then
+                    dds = prSubmitAgain
+                    prSubmitAgain = Nothing
+                    SaveChanges(dds)
+                End If
                 dds = sender
                 ddsData = GetDDSDataByDomainDataSource(dds)
                 If ddsData IsNot Nothing AndAlso ddsData.SubmittedCallback IsNot Nothing Then ddsData.SubmittedCallback.Invoke(e)
