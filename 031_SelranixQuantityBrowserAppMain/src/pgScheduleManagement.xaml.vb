@@ -25,13 +25,14 @@ Partial Public Class pgScheduleManagement
     ''' <summary>
     ''' Shows a XamDialogWindow and waits on a worker task for one of the given buttons to be
     ''' clicked. It must be called on the UI thread, because the SynchronizationContext captured
-    ''' here is what marshals every window and handler call back to that thread.
+    ''' here is what marshals every window and handler call back to that thread. The returned
+    ''' task ends with True once a button is clicked; the UI thread must not block on it.
     ''' </summary>
     Class XamDialogWindowModal
-        Public Shared Function ShowDialog(ByVal xamDialogWindow As Infragistics.Controls.Interactions.XamDialogWindow, ByVal closeButtons As IEnumerable(Of Button)) As Boolean
+        Public Shared Function ShowDialog(ByVal xamDialogWindow As Infragistics.Controls.Interactions.XamDialogWindow, ByVal closeButtons As IEnumerable(Of Button)) As Task(Of Boolean)
             Dim syncContext = SynchronizationContext.Current
 
-            Task.Factory.StartNew(Function()
+            Return Task.Factory.StartNew(Function()
                                       Dim completion = New TaskCompletionSource(Of Boolean)()
                                       Dim closeHandler = New RoutedEventHandler(
                                           Sub(s, e)
@@ -70,8 +71,6 @@ Partial Public Class pgScheduleManagement
 
                                       Return completion.Task.Result
                                   End Function)
-
-            Return False
         End Function
     End Class
 #End Region
