@@ -129,6 +129,33 @@ Public Class SiteJobTests
     End Sub
 
     <Fact>
+    Public Sub ProjectGroupInUseStaysListedOnADatabaseWithoutMarketArea()
+        Dim group = AdminSession.UniqueCode("GDPG")
+        Using connection = AdminSession.OpenConnection()
+            Dim version = AdminSession.Scalar(connection, "SELECT Yleinen FROM YleVersio")
+            AdminSession.Scalar(connection, "INSERT INTO YleProjektiRyhma (ID) VALUES (@p0)", group)
+            AdminSession.Scalar(connection, "INSERT INTO Projekti (Projektitunnus, Versio, Nimi, YleProjektiRyhma_ID) VALUES (@p0, '1', 'Site test', @p0)", group)
+            Try
+                ' A database before version 400200 has no market area: the list leaves its column out.
+                AdminSession.Scalar(connection, "UPDATE YleVersio SET Yleinen = 400100")
+                Dim site = AdminSite.LogIn(Password)
+                site.Get("frmMain.aspx?FORM=12&CODE=1")
+                Dim row = Regex.Match(site.Page.Substring(site.Page.IndexOf(">" & group & "<")), "dgProjectGroup\$(ctl\d+)\$imgDelete").Groups(1).Value
+                ' A project uses the group, so its delete is refused and the list stays as it was.
+                site.ClickImage("prlProjectGroupPage$dgProjectGroup$" & row & "$imgDelete")
+                Assert.Contains("FORM=12", site.Url.Query)
+                Assert.Contains(group, site.Text)
+                Assert.DoesNotContain("Market area", site.Text)
+                Assert.Equal(1, CInt(AdminSession.Scalar(connection, "SELECT COUNT(*) FROM YleProjektiRyhma WHERE ID = @p0", group)))
+            Finally
+                AdminSession.Scalar(connection, "UPDATE YleVersio SET Yleinen = @p0", version)
+                AdminSession.Scalar(connection, "DELETE FROM Projekti WHERE Projektitunnus = @p0", group)
+                AdminSession.Scalar(connection, "DELETE FROM YleProjektiRyhma WHERE ID = @p0", group)
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LetterLibraryGetsALetter()
         Dim site = AdminSite.LogIn(Password)
         Dim lib1 = AddLetterLibrary(site, 1)

@@ -30,6 +30,21 @@ Namespace Admin
             'Do not modify it using the code editor.
             proApp = SBWebModule.GWebApp
             InitializeComponent()
+
+            ' The markup's columns are created anew on every request, so the market area column
+            ' is kept or removed here each time, before view state is loaded into the grid. It
+            ' stays only when the setting is exactly "-1" and the database version is at least
+            ' 400200. In every other case it is removed, and every column after it moves down one
+            ' index.
+            If System.Configuration.ConfigurationManager.AppSettings("ShowProjectGroupMarketArea") = "-1" Then
+                If proApp.DB.DBVersion >= 400200 Then
+                    dgProjectGroup.Columns(2).Visible = True
+                Else
+                    dgProjectGroup.Columns.Remove(dgProjectGroup.Columns(2))
+                End If
+            Else
+                dgProjectGroup.Columns.Remove(dgProjectGroup.Columns(2))
+            End If
         End Sub
 
 #End Region
@@ -58,21 +73,9 @@ Namespace Admin
 
             If Not IsPostBack Then
 
-                ' Column 1 is styled before column 2 may be removed, so its index is the same
-                ' either way.
+                ' Column 1 comes before the market area column, so its index is the same whether
+                ' that column was removed in Page_Init or not.
                 dgProjectGroup.Columns(1).ItemStyle.CssClass = "SBTableBold"
-                ' The market area column stays only when the setting is exactly "-1" and the
-                ' database version is at least 400200. In every other case it is removed, and
-                ' every column after it moves down one index.
-                If System.Configuration.ConfigurationManager.AppSettings("ShowProjectGroupMarketArea") = "-1" Then
-                    If proApp.DB.DBVersion >= 400200 Then
-                        dgProjectGroup.Columns(2).Visible = True
-                    Else
-                        dgProjectGroup.Columns.Remove(dgProjectGroup.Columns(2))
-                    End If
-                Else
-                    dgProjectGroup.Columns.Remove(dgProjectGroup.Columns(2))
-                End If
 
                 CtlFormHeader1.Paivita(clsBtyypit.pnuMainHeading.eniSystemAdministration)
 
