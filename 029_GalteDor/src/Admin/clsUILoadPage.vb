@@ -60,7 +60,7 @@ Public Class clsUILoadPage
     End Sub
 
     Public Sub QMProjectBrowserPageLataa(ByVal voSender As UserControl, ByVal viParametrisivu As clsUIParameters.clsUIParamQMProjectBrowser)
-        proUI.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuKontrolliLomakeTyyppi.enQMPBrowserUpdate, viParametrisivu, 0)
+        proUI.puCTFParameters.ParametriSivuAseta(clsBtyypit.enuKontrolliLomakeTyyppi.enQMPBrowser, viParametrisivu, 0)
         Dim vsUrl As String = "?FORM=" & clsBtyypit.enuKontrolliLomakeTyyppi.enQMPBrowser
         vsUrl = vsUrl + "&" + LomakeIDURLMuodosta()
         voSender.Response.Redirect("~/frmMain.aspx" + vsUrl)
