@@ -14,4 +14,21 @@ Public Class SBSettingsXMLIOTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AsetaAsetuksetArvo_BeforeAnyRead_KeepsTheValueAndSavesIt()
+        Dim lcFile As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".xml")
+        Try
+            Using aSettings As New SBSettingsXMLIO(lcFile, "CONF")
+                Assert.True(aSettings.AsetaAsetuksetArvo("Section", "Name", "Value"))
+                Assert.True(aSettings.SaveSettings())
+            End Using
+
+            Using aSettings As New SBSettingsXMLIO(lcFile, "CONF")
+                Assert.Equal("Value", aSettings.HaeAsetuksetArvo("Section", "Name", ""))
+            End Using
+        Finally
+            File.Delete(lcFile)
+        End Try
+    End Sub
+
 End Class

@@ -9,8 +9,8 @@ Public Class SBSettingsXMLIO
     Public SBErr As New SBErr
 
     ''' <summary>
-    ''' Loaded on first read. It is reset to Nothing after a failed load, so the next read tries the
-    ''' file again.
+    ''' Loaded on first read or write. It is reset to Nothing after a failed load, so the next call
+    ''' tries the file again.
     ''' </summary>
     Private proSettingsReco As DataSet
 
@@ -192,8 +192,19 @@ Public Class SBSettingsXMLIO
     ''' <returns></returns>
     ''' <remarks>Write data to dataset.</remarks>
     Public Function AsetaAsetuksetArvo(ByVal vSection As String, ByVal vKey As String, ByVal vValue As Object) As Boolean
-        ' proSettingsReco is loaded only by HaeAsetuksetArvo, so a read must come before the first
-        ' write.
+        ' When nothing was read yet, the file is loaded here as the first HaeAsetuksetArvo does.
+        If IsNothing(proSettingsReco) Then
+            proSettingsReco = New DataSet
+            Try
+                If Not SettingsRecoFill(proSettingsReco) Then
+                    proSettingsReco = Nothing
+                    Return False
+                End If
+            Catch
+                proSettingsReco = Nothing
+                Throw
+            End Try
+        End If
         If SettingsRecoFilter(proSettingsReco, vSection, prConfKey, vKey) Then
             Dim mySettingsData As DataTable = proSettingsReco.Tables("YleSettings")
             Dim newSettings As DataRow
@@ -244,7 +255,7 @@ Public Class SBSettingsXMLIO
     End Function
 
     ''' <summary>
-    ''' Nothing is read here; the file loads on the first HaeAsetuksetArvo call.
+    ''' Nothing is read here; the file loads on the first HaeAsetuksetArvo or AsetaAsetuksetArvo call.
     ''' </summary>
     Public Sub New(ByVal vFileName As String, ByVal vConfKey As String)
         prFileName = vFileName
