@@ -135,8 +135,9 @@ Public Class clsBAssembly
             vsSql.Append(BusToSQL_Int(vCalculationID))
             vsSql.Append(" AND ID IN (")
             vsSql.Append(vMRIDWhere)
-            ' Rows are limited to the listed IDs and also to rows that have no MRSijainti row.
-            vsSql.Append(") AND ID NOT IN (SELECT MaaraRivi_ID FROM MRSijainti WHERE MaaraRivi_ID = MaaraRivi.ID)")
+            ' Rows are limited to the listed IDs; a row that also has a quantity of its own (an
+            ' MRSijainti row not from a building element) stays.
+            vsSql.Append(") AND ID NOT IN (SELECT MaaraRivi_ID FROM MRSijainti WHERE RaErittely_ID IS NULL AND MaaraRivi_ID = MaaraRivi.ID)")
             '
             Dim voStrFunct As SBFunctionResult(Of Long) = SQLExecute(vsSql.ToString, voConnection, voTrans)
             If Not voStrFunct.HasError(voFunk.SBErr) Then

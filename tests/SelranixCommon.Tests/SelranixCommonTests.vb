@@ -115,6 +115,41 @@ Public Class SelranixCommonTests
     End Sub
 
     <Fact>
+    Public Sub ClsBAssembly_DeletesBuildingElementsWithTheComponentsOnlyTheyGaveAQuantity()
+        Using connection = OpenConnection()
+            Dim calculationID = CInt(Scalar(connection, "SELECT ISNULL(MAX(ID), 0) FROM Alakohde")) + 100000 + New Random().Next(1, 100000)
+            Dim elementID = CInt(Scalar(connection, "INSERT INTO Rakenne (Alakohde_ID, Koodi) VALUES (" & calculationID & ", 'W1'); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+            Dim componentIDs As New List(Of Integer)
+            For Each code In {"OnlyFromElement", "AlsoOwnQuantity", "NoQuantity"}
+                componentIDs.Add(CInt(Scalar(connection, "INSERT INTO MaaraRivi (Alakohde_ID, Koodi) VALUES (" & calculationID & ", '" & code & "'); SELECT CAST(SCOPE_IDENTITY() AS int)")))
+            Next
+            For Each componentID In componentIDs.Take(2)
+                Dim linkID = CInt(Scalar(connection, "INSERT INTO RaErittely (Rakenne_ID, Menekki, MaaraRivi_ID) VALUES (" & elementID & ", 1, " & componentID & "); SELECT CAST(SCOPE_IDENTITY() AS int)"))
+                Scalar(connection, "INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara, RaErittely_ID) VALUES (" & componentID & ", 'L1', 10, " & linkID & ")")
+            Next
+            Scalar(connection, "INSERT INTO MRSijainti (MaaraRivi_ID, Sijainti_Tunnus, Maara) VALUES (" & componentIDs(1) & ", 'L1', 5)")
+
+            Using transaction = connection.BeginTransaction()
+                AssertNoError(clsBAssembly.DeleteAssemblyTemplates(connection, transaction, calculationID, clsBAssembly.AssemblyTypeEnum.BUILDINGELEMENT))
+                transaction.Commit()
+            End Using
+
+            Assert.Null(Scalar(connection, "SELECT Rakenne_ID FROM Rakenne WHERE Alakohde_ID = " & calculationID))
+            ' The component whose only quantity came from the building element goes with it; a
+            ' component with a quantity of its own, and one outside the building element, stay.
+            Dim left = New List(Of String)
+            Using command As New SqlCommand("SELECT Koodi FROM MaaraRivi WHERE Alakohde_ID = " & calculationID & " ORDER BY Koodi", connection)
+                Using reader = command.ExecuteReader()
+                    While reader.Read()
+                        left.Add(reader.GetString(0))
+                    End While
+                End Using
+            End Using
+            Assert.Equal({"AlsoOwnQuantity", "NoQuantity"}, left.ToArray())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ClsBProduction_InsertsUpdatesAndDeletesALetterLibraryAndALetter()
         Using connection = OpenConnection()
             Dim library = UniqueCode("N")
