@@ -303,7 +303,13 @@ Public Class JydacomFileBuilder
 
                         If pricing Then
                             'SU
-                            suhdeAikaMinPerYks = itemQuantity / componentQuantity
+                            ' Guarded like the cost per unit below: 0 when the component quantity
+                            ' is zero.
+                            If componentQuantity <> 0 Then
+                                suhdeAikaMinPerYks = itemQuantity / componentQuantity
+                            Else
+                                suhdeAikaMinPerYks = 0
+                            End If
                         End If
 
                         'SuhdeAikaMinPerYks

@@ -71,6 +71,20 @@ Public Class JydacomWriterTests
     End Sub
 
     <Fact>
+    Public Sub AComponentOfZeroQuantityGetsZeroTimeRatioInItsTimeCostGroupRow()
+        Dim model As ProjectModel = BudgetModel()
+        model.BudgetTaskDictionary.Values.Cast(Of BudgetTask)().Single(Function(t) t.Code = "1100").ChildComponentInstances.Values(0).Quantity = 0
+        Dim writer As New JydacomWriter.JydacomWriter
+        Dim fileName As String = WriterRun.WriteToFile(writer, model, writer.FileDefaultExtension)
+
+        Dim lines As String() = IO.File.ReadAllLines(fileName, Cp1252)
+        ' The T40 row of cost group 1 (Time): the ratio field follows 4 + 4 + 11 + 11 + 11 characters.
+        Dim timeRow As String = lines.Single(Function(l) l.StartsWith("T40 208 C-10       1  "))
+        Assert.Equal("0.00", timeRow.Substring(41, 16).Trim())
+        IO.File.Delete(fileName)
+    End Sub
+
+    <Fact>
     Public Sub ConnectRefusesAConnectionThatIsNoFile()
         Dim writer As New JydacomWriter.JydacomWriter
         Dim connection As Altalin.Models.Connection.ConnectionBase = New Altalin.Models.Connection.ServerConnection
