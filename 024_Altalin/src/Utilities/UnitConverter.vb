@@ -765,8 +765,8 @@ Namespace Utilities
         End Function
 
         ''' <summary>
-        ''' Kilograms are the base weight unit; names other than Kilogram and MetricTon pass through
-        ''' unchanged.
+        ''' Kilograms are the base weight unit; names other than Kilogram, MetricTon and the US ton,
+        ''' pound and dry ounce pass through unchanged.
         ''' </summary>
         Private Shared Function NormalizeWeight(ByVal InputUnitName As MeasureUnitName, ByVal InputValue As Double) As Double
 
@@ -775,6 +775,12 @@ Namespace Utilities
                     Return InputValue
                 Case MeasureUnitName.MetricTon
                     Return METRICTON_IN_KILOGRAM * InputValue
+                Case MeasureUnitName.USTon
+                    Return USTON_IN_KILOGRAM * InputValue
+                Case MeasureUnitName.USPound
+                    Return USPOUND_IN_KILOGRAM * InputValue
+                Case MeasureUnitName.USDryOunce
+                    Return USDRYOUNCE_IN_KILOGRAM * InputValue
                 Case Else
                     Return InputValue
             End Select
@@ -824,6 +830,12 @@ Namespace Utilities
                     Return dblNormalizedValue
                 Case MeasureUnitName.MetricTon
                     Return dblNormalizedValue / METER_IN_MILLIMETERS
+                Case MeasureUnitName.USTon
+                    Return dblNormalizedValue / USTON_IN_KILOGRAM
+                Case MeasureUnitName.USPound
+                    Return dblNormalizedValue / USPOUND_IN_KILOGRAM
+                Case MeasureUnitName.USDryOunce
+                    Return dblNormalizedValue / USDRYOUNCE_IN_KILOGRAM
             End Select
 
             ' Reached when the output name has no case; returns the original input.
