@@ -633,7 +633,8 @@ Namespace Utilities
 
         ''' <summary>
         ''' Converts to square millimetres by squaring the linear factor: 1 sq ft = 304.8 * 304.8 =
-        ''' 92903.04 mm². Names with no case here return the input unchanged.
+        ''' 92903.04 mm². The acre uses its own factor, and names with no case here return the input
+        ''' unchanged.
         ''' </summary>
         Private Shared Function NormalizeArea(ByVal InputUnitName As MeasureUnitName, ByVal InputValue As Double) As Double
 
@@ -650,6 +651,10 @@ Namespace Utilities
                     Return FOOT_IN_MILLIMETERS * FOOT_IN_MILLIMETERS * InputValue
                 Case MeasureUnitName.Yard
                     Return YARD_IN_MILLIMETERS * YARD_IN_MILLIMETERS * InputValue
+                Case MeasureUnitName.Acre
+                    Return ACRE_IN_SQUAREMILLIMETERS * InputValue
+                Case MeasureUnitName.Mile
+                    Return MILE_IN_MILLIMETERS * MILE_IN_MILLIMETERS * InputValue
                 Case Else
                     Return InputValue
             End Select
@@ -678,6 +683,10 @@ Namespace Utilities
                     Return dblNormalizedValue / (FOOT_IN_MILLIMETERS * FOOT_IN_MILLIMETERS)
                 Case MeasureUnitName.Yard
                     Return dblNormalizedValue / (YARD_IN_MILLIMETERS * YARD_IN_MILLIMETERS)
+                Case MeasureUnitName.Acre
+                    Return dblNormalizedValue / ACRE_IN_SQUAREMILLIMETERS
+                Case MeasureUnitName.Mile
+                    Return dblNormalizedValue / (MILE_IN_MILLIMETERS * MILE_IN_MILLIMETERS)
                 ' An output name with no case returns the original input, not the normalized
                 ' value.
                 Case Else
@@ -704,6 +713,10 @@ Namespace Utilities
                     Return FOOT_IN_MILLIMETERS * InputValue
                 Case MeasureUnitName.Yard
                     Return YARD_IN_MILLIMETERS * InputValue
+                Case MeasureUnitName.Mil
+                    Return MIL_IN_MILLIMETERS * InputValue
+                Case MeasureUnitName.Mile
+                    Return MILE_IN_MILLIMETERS * InputValue
                 Case Else
                     Return InputValue
             End Select
@@ -731,6 +744,10 @@ Namespace Utilities
                     Return dblNormalizedValue / FOOT_IN_MILLIMETERS
                 Case MeasureUnitName.Yard
                     Return dblNormalizedValue / YARD_IN_MILLIMETERS
+                Case MeasureUnitName.Mil
+                    Return dblNormalizedValue / MIL_IN_MILLIMETERS
+                Case MeasureUnitName.Mile
+                    Return dblNormalizedValue / MILE_IN_MILLIMETERS
                 Case Else
                     Return InputValue
             End Select
@@ -738,8 +755,8 @@ Namespace Utilities
         End Function
 
         ''' <summary>
-        ''' Cubes the linear factor: 1 cu yd = 914.4³ = 764554857.984 mm³. Gallons use their own
-        ''' factor, and names with no case return the input unchanged.
+        ''' Cubes the linear factor: 1 cu yd = 914.4³ = 764554857.984 mm³. The US fluid units use
+        ''' their own factors, and names with no case return the input unchanged.
         ''' </summary>
         Private Shared Function NormalizeVolume(ByVal InputUnitName As MeasureUnitName, ByVal InputValue As Double) As Double
 
@@ -756,6 +773,12 @@ Namespace Utilities
                     Return FOOT_IN_MILLIMETERS * FOOT_IN_MILLIMETERS * FOOT_IN_MILLIMETERS * InputValue
                 Case MeasureUnitName.Yard
                     Return YARD_IN_MILLIMETERS * YARD_IN_MILLIMETERS * YARD_IN_MILLIMETERS * InputValue
+                Case MeasureUnitName.USFluidOunce
+                    Return USFLUIDOUNCE_IN_CUBICMILLIMETRE * InputValue
+                Case MeasureUnitName.USFluidPint
+                    Return USFLUIDPINT_IN_CUBICMILLIMETRE * InputValue
+                Case MeasureUnitName.USFluidQuart
+                    Return USFLUIDQUART_IN_CUBICMILLIMETRE * InputValue
                 Case MeasureUnitName.USFluidGallon
                     Return USFLUIDGALLON_IN_CUBICMILLIMETRE * InputValue
                 Case Else
@@ -808,6 +831,12 @@ Namespace Utilities
                     Return dblNormalizedValue / (FOOT_IN_MILLIMETERS * FOOT_IN_MILLIMETERS * FOOT_IN_MILLIMETERS)
                 Case MeasureUnitName.Yard
                     Return dblNormalizedValue / (YARD_IN_MILLIMETERS * YARD_IN_MILLIMETERS * YARD_IN_MILLIMETERS)
+                Case MeasureUnitName.USFluidOunce
+                    Return dblNormalizedValue / USFLUIDOUNCE_IN_CUBICMILLIMETRE
+                Case MeasureUnitName.USFluidPint
+                    Return dblNormalizedValue / USFLUIDPINT_IN_CUBICMILLIMETRE
+                Case MeasureUnitName.USFluidQuart
+                    Return dblNormalizedValue / USFLUIDQUART_IN_CUBICMILLIMETRE
                 Case MeasureUnitName.USFluidGallon
                     Return dblNormalizedValue / USFLUIDGALLON_IN_CUBICMILLIMETRE
             End Select
