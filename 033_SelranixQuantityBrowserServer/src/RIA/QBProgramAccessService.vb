@@ -140,7 +140,7 @@ Namespace RIA
             Try
                 Dim lvBApp As QBWebAppBus
                 lvBApp = AppMain.SessionList.GetBAppBySessionID(lvSessionID)
-                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, lvBApp, True) Then
+                If Not AppMain.HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTWRITE, lvBApp, True) Then
                     SBDomainException.ThrowServerError()
                     Return Nothing
                 End If
