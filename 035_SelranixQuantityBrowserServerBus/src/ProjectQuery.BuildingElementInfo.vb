@@ -88,12 +88,12 @@ Partial Public Class ProjectQuery
         End If
     End Sub
 
-    Public Function ReturnBuildingElementInfo(BuildingElementID As Integer) As BuildingElementAndChildData
+    Public Function ReturnBuildingElementInfo(ProjectID As Integer, BuildingElementID As Integer) As BuildingElementAndChildData
 
         Dim oDeadline As New List(Of Integer)
 
         ' The element's rows as the detailed element list reads them, one per location.
-        Dim oRows = (From be In _ObjectContext.QBuildingElementDetailedSummaries Where be.BuildingElement_ID = BuildingElementID
+        Dim oRows = (From be In _ObjectContext.QBuildingElementDetailedSummaries Where be.BuildingElement_ID = BuildingElementID AndAlso be.Project_ID = ProjectID
                      Order By be.LocationCode
                      Select New With {be.ClassCode, be.Code, be.Name, be.Unit, be.Quantity, be.LocationCode, be.PricePerUnit, be.HoursPerUnit}).ToList
         If oRows.Count = 0 Then Return Nothing

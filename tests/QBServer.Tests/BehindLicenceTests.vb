@@ -101,6 +101,22 @@ Public Class BehindLicenceTests
     End Sub
 
     <Fact>
+    Public Sub GetBuildingElementInfoGivesNoElementOfAnotherProject()
+        Dim calculationID As Integer
+        Dim projectID = InsertProject(calculationID)
+        ' The element belongs to a project in a group the login has no rights to.
+        Dim number = "QBSRV-" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        QBServerHost.Execute("INSERT INTO YleProjektiRyhma (ID) VALUES (@p0)", "G-" & number)
+        Dim otherProjectID = CInt(QBServerHost.Execute("INSERT INTO Projekti (Projektitunnus, Versio, Nimi, OhjelmaTyyppi, YleProjektiRyhma_ID, YleNimikkeisto_ID) VALUES (@p0, '1', @p0, 12, @p1, 'Y'); SELECT CAST(SCOPE_IDENTITY() AS int)", number, "G-" & number))
+        Dim otherCalculationID = CInt(QBServerHost.Execute("INSERT INTO Alakohde (Tunnus, Selite, Projekti_ID) VALUES ('A1', 'Calculation A1', @p0); SELECT CAST(SCOPE_IDENTITY() AS int)", otherProjectID))
+        Dim id = CInt(QBServerHost.Execute("INSERT INTO Rakenne (Alakohde_ID, Koodi, ClassName, RTKoodi, RTSelite, Yks) VALUES (@p0, '1', 'Walls', 'W-01', 'Outer wall', 'm2'); SELECT CAST(SCOPE_IDENTITY() AS int)", otherCalculationID))
+        QBServerHost.Execute("INSERT INTO RASijainti (Rakenne_ID, Sijainti_Tunnus, Maara) VALUES (@p0, 'L1', 10)", id)
+
+        Dim reply = QBServerHost.CallInProcess("QBService", "GetBuildingElementInfo", {New XElement(T + "ProjectID", projectID), New XElement(T + "BuildingElementID", id)}, Headers())
+        Assert.Empty(RootResults(reply))
+    End Sub
+
+    <Fact>
     Public Sub GetProjectInfoIsFinishedOnlyAfterSetProjectFinished()
         Dim calculationID As Integer
         Dim projectID = InsertProject(calculationID)

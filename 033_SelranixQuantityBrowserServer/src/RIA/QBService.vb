@@ -287,7 +287,7 @@ Namespace RIA
                     Dim BApp As QBWebAppBus = SessionList.GetBAppBySessionID(SessionID)
                     If HasRightsToProject(ProjectID, TCMCommonType.Rights.TCMProjectRights.pniPROJECTREAD, BApp, False) Then
                         Using PQuery As New ProjectQuery(BApp.DataDB)
-                            Result = PQuery.ReturnBuildingElementInfo(BuildingElementID)
+                            Result = PQuery.ReturnBuildingElementInfo(ProjectID, BuildingElementID)
                         End Using
                     Else
                         SBDomainException.ThrowServerError()
