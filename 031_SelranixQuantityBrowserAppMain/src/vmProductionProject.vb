@@ -295,7 +295,7 @@ Public Class vmProductionProject
 
     Private Sub NavigateToScheduleManagement(ByVal voProject As BudgetProjectInfo)
         ' A library ID must be present and above zero to open management directly. Otherwise
-        ' the user picks a schedule library first.
+        ' the user picks a schedule library first; with no project loaded yet nothing happens.
         If (voProject IsNot Nothing) AndAlso (voProject.SchedulingLetterLibrary.HasValue) AndAlso (voProject.SchedulingLetterLibrary.Value > 0) Then
             If Not StartLoading() Then Return
             Dim loContext As BudgetContext = _BApp.DataWS.CreateBudgetConnection()
@@ -321,7 +321,7 @@ Public Class vmProductionProject
                 End Sub, Nothing)
 
 
-        Else
+        ElseIf voProject IsNot Nothing Then
             'Need to pick letter
             Me.Navigator.OnShowLetterLibrarySelection(voProject.ProjectID, LetterLibraryType.Scheduling)
         End If
@@ -334,7 +334,7 @@ Public Class vmProductionProject
         vmProcurementManagement.ResetLoadedQuantitySourceTypePageParameter()
         If (voProject IsNot Nothing) AndAlso (voProject.ProcurementLetterLibrary.HasValue) AndAlso (voProject.ProcurementLetterLibrary.Value > 0) Then
             Navigator.OnShowProcurementManagement(voProject.ProjectID, voProject.ProcurementLetterLibrary.Value)
-        Else
+        ElseIf voProject IsNot Nothing Then
             'Need to pick letter
             Navigator.OnShowLetterLibrarySelection(voProject.ProjectID, LetterLibraryType.Procurement)
         End If
@@ -346,7 +346,7 @@ Public Class vmProductionProject
         'Simply navigate to the page and pass that LetterLibraryID.
         If (voProject IsNot Nothing) AndAlso (voProject.BudgetLetterLibrary.HasValue) AndAlso (voProject.BudgetLetterLibrary.Value > 0) Then
             Navigator.OnShowBudgetManagement(voProject.ProjectID, voProject.BudgetLetterLibrary.Value)
-        Else
+        ElseIf voProject IsNot Nothing Then
             'Need to pick letter
             Navigator.OnShowLetterLibrarySelection(voProject.ProjectID, LetterLibraryType.Budget)
         End If

@@ -136,4 +136,17 @@ Public Class ServerJobTests
         Assert.Equal({"Cement"}, element.Resources.Select(Function(r) r.Name).ToArray())
     End Sub
 
+    <Fact>
+    Public Sub TheScheduleButtonPressedBeforeTheProjectHasLoadedDoesNothing()
+        Dim bus = QBClientHost.StartApp(QBClientHost.StartedServer)
+        Dim page = QBClientHost.OpenPage(Of vmProductionProject)(bus, New Dictionary(Of String, String) From {{"id", "1"}})
+        Dim toSelection As Boolean
+        AddHandler bus.EServer.Navigator.ShowLetterLibrarySelection, Sub(project, type) toSelection = True
+
+        ' Where the schedule button's command (no CanExecute) ends, the page's Project still Nothing; the command itself
+        ' notifies IsLoading through WPF's Application (not under Mono).
+        GetType(vmProductionProject).GetMethod("NavigateToScheduleManagement", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(page, {page.Project})
+        Assert.False(toSelection)
+    End Sub
+
 End Class
