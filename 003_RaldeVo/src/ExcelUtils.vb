@@ -124,8 +124,8 @@ Public Class ExcelUtils
 
     ''' <summary>
     ''' Names over 30 characters keep their first 27 and end in "...", so the result is 30
-    ''' characters long. The replacements swap brackets, colon, slashes and asterisk for characters
-    ''' allowed in a sheet name.
+    ''' characters long. The replacements swap brackets, colon, slashes, asterisk and question mark
+    ''' for characters allowed in a sheet name.
     ''' </summary>
     Public Shared Function GetValidWorksheetName(Name As String) As String
         Dim ValidName As String
@@ -140,6 +140,7 @@ Public Class ExcelUtils
         ValidName = ValidName.Replace("/", "_")
         ValidName = ValidName.Replace("\", "_")
         ValidName = ValidName.Replace("*", " ")
+        ValidName = ValidName.Replace("?", "_")
         Return ValidName
     End Function
 

@@ -74,4 +74,15 @@ Public Class ProcurementV10WriterTests
         IO.File.Delete(fileName)
     End Sub
 
+    <Fact>
+    Public Sub NamesTheSheetWithoutTheQuestionMarkOfTheProjectName()
+        Dim model As ProjectModel = WriterRun.NewProjectModel()
+        model.ServerConnection.Project.Name = "Koulu? Ähtäri"
+        Dim writer As New ProcurementV10Writer.ProcurementV10Writer
+        Dim fileName As String = WriterRun.WriteToFile(writer, model, writer.FileDefaultExtension)
+
+        Assert.Equal("P-1001_Koulu_ Ähtäri", ReadSheet(fileName).SheetName)
+        IO.File.Delete(fileName)
+    End Sub
+
 End Class
