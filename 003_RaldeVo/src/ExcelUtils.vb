@@ -82,16 +82,17 @@ Public Class ExcelUtils
     End Function
 
     ''' <summary>
-    ''' If a sheet with this exact name exists, it is returned unchanged and no sheet is added.
+    ''' If a sheet with the valid form of this name exists, it is returned unchanged and no sheet is
+    ''' added.
     ''' </summary>
     Public Shared Function AddWorksheet(Workbook As Workbook, Name As String) As Worksheet
         Dim oWorksheet As Worksheet = Nothing
-        If Not WorksheetExists(Workbook, Name) Then
+        If Not WorksheetExists(Workbook, GetValidWorksheetName(Name)) Then
             Dim NewSheetIndex As Integer = Workbook.Worksheets.Add()
             oWorksheet = Workbook.Worksheets.Item(NewSheetIndex)
             oWorksheet.Name = GetValidWorksheetName(Name)
         Else
-            oWorksheet = Workbook.Worksheets.Item(Name)
+            oWorksheet = Workbook.Worksheets.Item(GetValidWorksheetName(Name))
         End If
 
         Return oWorksheet

@@ -85,4 +85,14 @@ Public Class ProcurementV10WriterTests
         IO.File.Delete(fileName)
     End Sub
 
+    <Fact>
+    Public Sub AddWorksheetTwiceWithALongNameReturnsTheSameSheet()
+        Dim workbook As Aspose.Cells.Workbook = RaldeVo.ExcelUtils.CreateWorkbook(Aspose.Cells.FileFormatType.Excel97To2003)
+        Dim name As String = "Koulu Ähtäri / piharakennus ja katos"
+        Dim first As Aspose.Cells.Worksheet = RaldeVo.ExcelUtils.AddWorksheet(workbook, name)
+
+        Assert.Same(first, RaldeVo.ExcelUtils.AddWorksheet(workbook, name))
+        Assert.Equal(2, workbook.Worksheets.Count)
+    End Sub
+
 End Class
