@@ -66,9 +66,9 @@ Namespace Common.Bus
         Public Sub New(ByVal vPath As String)
             Try
                 Me.FileNameWithPath = vPath
-                ' The attribute and rights objects are built only for an existing file and stay
-                ' Nothing otherwise. Each check tests HasFile first so they are never used.
-                If File.Exists(vPath) Then
+                ' The attribute and rights objects are built only for an existing file or folder
+                ' and stay Nothing otherwise. Each check tests HasFile first so they are never used.
+                If File.Exists(vPath) OrElse Directory.Exists(vPath) Then
                     Me.FileAccessAttributes = New SBFileAccessAttributes(vPath)
                     Me.FileAccessUserRights = New SBFileAccessUserRights(vPath)
                     Me._HasFile = True
