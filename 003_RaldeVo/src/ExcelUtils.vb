@@ -126,7 +126,8 @@ Public Class ExcelUtils
     ''' <summary>
     ''' Names over 30 characters keep their first 27 and end in "...", so the result is 30
     ''' characters long. The replacements swap brackets, colon, slashes, asterisk and question mark
-    ''' for characters allowed in a sheet name.
+    ''' for characters allowed in a sheet name. Apostrophes, which cannot begin or end one, are then
+    ''' dropped from both ends, so a name that began with one comes out shorter.
     ''' </summary>
     Public Shared Function GetValidWorksheetName(Name As String) As String
         Dim ValidName As String
@@ -142,6 +143,7 @@ Public Class ExcelUtils
         ValidName = ValidName.Replace("\", "_")
         ValidName = ValidName.Replace("*", " ")
         ValidName = ValidName.Replace("?", "_")
+        ValidName = ValidName.Trim("'"c)
         Return ValidName
     End Function
 

@@ -86,6 +86,17 @@ Public Class ProcurementV10WriterTests
     End Sub
 
     <Fact>
+    Public Sub NamesTheSheetWithoutTheEndingApostropheOfTheProjectName()
+        Dim model As ProjectModel = WriterRun.NewProjectModel()
+        model.ServerConnection.Project.Name = "Talo 'B'"
+        Dim writer As New ProcurementV10Writer.ProcurementV10Writer
+        Dim fileName As String = WriterRun.WriteToFile(writer, model, writer.FileDefaultExtension)
+
+        Assert.Equal("P-1001_Talo 'B", ReadSheet(fileName).SheetName)
+        IO.File.Delete(fileName)
+    End Sub
+
+    <Fact>
     Public Sub AddWorksheetTwiceWithALongNameReturnsTheSameSheet()
         Dim workbook As Aspose.Cells.Workbook = RaldeVo.ExcelUtils.CreateWorkbook(Aspose.Cells.FileFormatType.Excel97To2003)
         Dim name As String = "Koulu Ähtäri / piharakennus ja katos"
