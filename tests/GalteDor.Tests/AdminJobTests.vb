@@ -84,4 +84,26 @@ Public Class AdminJobTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub BackupAndRestoreOverOlderLargerFilesGiveExactlyTheFile()
+        Dim data(1499) As Byte
+        For i = 0 To data.Length - 1
+            data(i) = CByte(65 + i Mod 26)
+        Next
+        Dim source = IO.Path.GetTempFileName(), backup = IO.Path.GetTempFileName(), restored = IO.Path.GetTempFileName()
+        Try
+            IO.File.WriteAllBytes(source, data)
+            IO.File.WriteAllBytes(backup, New Byte(4999) {})
+            IO.File.WriteAllBytes(restored, New Byte(4999) {})
+            Dim abort As Boolean
+            Assert.True(New clsFile().CopyBackupFile(source, backup, "ID1"))
+            Assert.Equal(2048L + 1500, New IO.FileInfo(backup).Length)
+            Assert.True(New clsFile().CopyRestoreFile(backup, restored, "I", "D1", "", abort))
+            Assert.False(abort)
+            Assert.Equal(data, IO.File.ReadAllBytes(restored))
+        Finally
+            IO.File.Delete(source) : IO.File.Delete(backup) : IO.File.Delete(restored)
+        End Try
+    End Sub
+
 End Class

@@ -56,6 +56,7 @@ Public Class clsFile
 
         mLahdeNro = FreeFile()
         FileOpen(mLahdeNro, vLahdeNimi, OpenMode.Binary, OpenAccess.Read)
+        File.Delete(vKohdeNimi)
         mKohdeNro = FreeFile()
         FileOpen(mKohdeNro, vKohdeNimi, OpenMode.Binary, OpenAccess.Write)
         Try
@@ -101,6 +102,7 @@ Loop2:
         CopyRestoreFile = True
         mLahdeNro = FreeFile()
         FileOpen(mLahdeNro, vLahdeNimi, OpenMode.Binary, OpenAccess.Read)
+        File.Delete(vKohdeNimi)
         mKohdeNro = FreeFile()
         FileOpen(mKohdeNro, vKohdeNimi, OpenMode.Binary, OpenAccess.Write)
         Try
