@@ -37,4 +37,13 @@ Public Class ProjectModelTests
         Assert.Equal(17.0, total.d)
     End Sub
 
+    <Fact>
+    Public Sub ACostBreakdownItemOutsideALibraryLocksAndIsRemovedWithoutError()
+        Dim breakdown As New UnitCostBreakdownDictionary
+        Dim item As New UnitCostBreakdownItem With {.CostGroupCode = "1"}
+        breakdown.Add(item)
+        Assert.Null(Record.Exception(Sub() item.Lock("k")))
+        Assert.True(breakdown.Remove(item))
+    End Sub
+
 End Class

@@ -270,8 +270,8 @@ Namespace Models.Library
         Public Function Remove(ByRef Item As UnitCostBreakdownItem) As Boolean
             'validators
             If Item Is Nothing Then Return False
-            If Item.CostGroup.Code = "" Then Return False
-            Return MyBase.Remove(Item.CostGroup.Code)
+            If Item.CostGroupCode = "" Then Return False
+            Return MyBase.Remove(Item.CostGroupCode)
         End Function
 
         ''' <summary>
@@ -348,10 +348,11 @@ Namespace Models.Library
 #Region "Lock functions"
         ''' <summary>
         ''' Every child is tried even after one has refused, and the result is False if any refused.
-        ''' Children that did lock stay locked.
+        ''' Children that did lock stay locked. Without a cost group in the library there is none to
+        ''' lock.
         ''' </summary>
         Friend Overrides Function PropagateModelLock(Key As String) As Boolean
-            Dim Result As Boolean = Me.CostGroup.Lock(Key)
+            Dim Result As Boolean = Me.CostGroup Is Nothing OrElse Me.CostGroup.Lock(Key)
             If Not (Me.UnitCost.Lock(Key)) Then Result = False
             If Not (Groups.Lock(Key)) Then Result = False
             Return Result
@@ -362,7 +363,7 @@ Namespace Models.Library
         ''' them refuses.
         ''' </summary>
         Friend Overrides Function PropagateModelUnlock(Key As String) As Boolean
-            Dim Result As Boolean = Me.CostGroup.Unlock(Key)
+            Dim Result As Boolean = Me.CostGroup Is Nothing OrElse Me.CostGroup.Unlock(Key)
             If Not (Me.UnitCost.Unlock(Key)) Then Result = False
             If Not (Groups.Unlock(Key)) Then Result = False
             Return Result
