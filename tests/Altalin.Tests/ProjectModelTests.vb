@@ -46,4 +46,11 @@ Public Class ProjectModelTests
         Assert.True(breakdown.Remove(item))
     End Sub
 
+    <Fact>
+    Public Sub TheUnitLaborOfANewTemplateHasATimeUnitAndLocks()
+        Dim labor As UnitLabor = New ComponentTemplate().UnitLabor
+        Assert.False(labor.IsValid)
+        Assert.True(labor.Lock("k"))
+    End Sub
+
 End Class

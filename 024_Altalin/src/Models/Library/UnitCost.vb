@@ -802,7 +802,7 @@ Namespace Models.Library
         End Sub
 
         Friend Sub New(ByRef ParentItem As ModelItemBase)
-            MyBase.New()
+            MyClass.New()
             Me.ParentItem = ParentItem
         End Sub
 #End Region
