@@ -39,8 +39,8 @@ Public Class JydacomFileBuilder
     End Function
 
     ''' <summary>
-    ''' Only the first 3 characters of the project number are kept, inside a 15-wide field. The
-    ''' address is appended unpadded, and the final pad to 299 fixes the row length.
+    ''' The project number is cut to 14 characters in a 15-wide field, leaving its separator space.
+    ''' The address is appended unpadded, and the final pad to 299 fixes the row length.
     ''' </summary>
     Private Function WriteProjectRow(projectNumber As String, name As String, address As String) As String
 
@@ -50,7 +50,7 @@ Public Class JydacomFileBuilder
         row &= YLETaytaMerkillaOikealta("299", " ", 4)
 
         'Project.ProjectNumber()
-        row &= YLETaytaMerkillaOikealta(Left(projectNumber, 3), " ", 15)
+        row &= YLETaytaMerkillaOikealta(Left(projectNumber, 14), " ", 15)
 
         'Project.Name()
         row &= YLETaytaMerkillaOikealta(Left(name, 30), " ", 31)

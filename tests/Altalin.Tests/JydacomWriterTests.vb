@@ -59,7 +59,7 @@ Public Class JydacomWriterTests
         ' Finnish letters are written as their DOS codes: ä 132, Ä 142.
         Assert.Contains(CByte(132), bytes)
         Assert.Contains(CByte(142), bytes)
-        Assert.StartsWith("T00 299 P-1            Koulu " & Chr(142) & "ht" & Chr(132) & "ri", lines(2))
+        Assert.StartsWith("T00 299 P-1001         Koulu " & Chr(142) & "ht" & Chr(132) & "ri", lines(2))
         Assert.Equal("TY2 EUR", lines(1))
         ' Employer expense of the first cost group with Time, with "." as the decimal separator.
         Assert.Equal("T02 029            60.00", lines(3).TrimEnd())
