@@ -102,9 +102,8 @@ Public Class JydacomFileBuilder
 
             'BudgetTask.Code
             Dim budgetTaskCode As String = Left(budgetTask.Code, 10)
-            ' This field takes up to 11 characters of the code. The T40 rows use budgetTaskCode,
-            ' which is cut to 10.
-            row &= YLETaytaMerkillaOikealta(budgetTask.Code, " ", 11)
+            ' The code is cut to 10 in its 11-wide field, the same cut the T40 rows use.
+            row &= YLETaytaMerkillaOikealta(budgetTaskCode, " ", 11)
             'BudgetTask.Name
             row &= YLETaytaMerkillaOikealta(Left(budgetTask.Name, 50), " ", 51)
             'BudgetTask.Unit

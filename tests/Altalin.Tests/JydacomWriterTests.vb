@@ -85,6 +85,20 @@ Public Class JydacomWriterTests
     End Sub
 
     <Fact>
+    Public Sub ABudgetTaskCodeOfElevenCharactersIsCutAlikeInItsT21AndT40Rows()
+        Dim model As ProjectModel = BudgetModel()
+        model.BudgetTaskDictionary.Values.Cast(Of BudgetTask)().Single(Function(t) t.Code = "1100").Code = "1100-WALL-A"
+        Dim writer As New JydacomWriter.JydacomWriter
+        Dim fileName As String = WriterRun.WriteToFile(writer, model, writer.FileDefaultExtension)
+
+        Dim lines As String() = IO.File.ReadAllLines(fileName, Cp1252)
+        ' The code field follows 4 + 4 characters in the T21 row and 4 + 4 + 11 + 11 in a T40 row.
+        Assert.Equal("1100-WALL- ", lines.Single(Function(l) l.StartsWith("T21 330 1100")).Substring(8, 11))
+        Assert.All(lines.Where(Function(l) l.StartsWith("T40")), Sub(l) Assert.Equal("1100-WALL- ", l.Substring(30, 11)))
+        IO.File.Delete(fileName)
+    End Sub
+
+    <Fact>
     Public Sub ConnectRefusesAConnectionThatIsNoFile()
         Dim writer As New JydacomWriter.JydacomWriter
         Dim connection As Altalin.Models.Connection.ConnectionBase = New Altalin.Models.Connection.ServerConnection
