@@ -422,9 +422,8 @@ Public Class JydacomFileBuilder
     Public Function WriteJydacomFile(projectModel As ProjectModel, fileName As String, licenseHolder As String) As Result
         Dim result As New Result
 
-        ' The True argument appends, so an existing file keeps its old content and the new rows
-        ' follow it.
-        Dim fileWriter As New StreamWriter(fileName, True, System.Text.Encoding.GetEncoding(1252))
+        ' The False argument overwrites, so an existing file holds only the new rows.
+        Dim fileWriter As New StreamWriter(fileName, False, System.Text.Encoding.GetEncoding(1252))
 
         Dim companyRow As String = WriteCompanyRow(licenseHolder)
         WriteLine(fileWriter, companyRow)

@@ -99,6 +99,18 @@ Public Class JydacomWriterTests
     End Sub
 
     <Fact>
+    Public Sub WritingAgainToTheSameFileReplacesItsRows()
+        Dim writer As New JydacomWriter.JydacomWriter
+        Dim fileName As String = WriterRun.WriteToFile(writer, BudgetModel(), writer.FileDefaultExtension)
+        Dim firstLength As Long = New IO.FileInfo(fileName).Length
+
+        writer.Connect(New Altalin.Models.Connection.FileConnection With {.FileName = fileName, .FileType = writer.FileDefaultExtension})
+        writer.Write()
+        Assert.Equal(firstLength, New IO.FileInfo(fileName).Length)
+        IO.File.Delete(fileName)
+    End Sub
+
+    <Fact>
     Public Sub ConnectRefusesAConnectionThatIsNoFile()
         Dim writer As New JydacomWriter.JydacomWriter
         Dim connection As Altalin.Models.Connection.ConnectionBase = New Altalin.Models.Connection.ServerConnection
