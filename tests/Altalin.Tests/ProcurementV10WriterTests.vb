@@ -75,24 +75,13 @@ Public Class ProcurementV10WriterTests
     End Sub
 
     <Fact>
-    Public Sub NamesTheSheetWithoutTheQuestionMarkOfTheProjectName()
+    Public Sub NamesTheSheetWithoutTheQuestionMarkAndTheEndingApostropheOfTheProjectName()
         Dim model As ProjectModel = WriterRun.NewProjectModel()
-        model.ServerConnection.Project.Name = "Koulu? Ähtäri"
+        model.ServerConnection.Project.Name = "Koulu? Talo 'B'"
         Dim writer As New ProcurementV10Writer.ProcurementV10Writer
         Dim fileName As String = WriterRun.WriteToFile(writer, model, writer.FileDefaultExtension)
 
-        Assert.Equal("P-1001_Koulu_ Ähtäri", ReadSheet(fileName).SheetName)
-        IO.File.Delete(fileName)
-    End Sub
-
-    <Fact>
-    Public Sub NamesTheSheetWithoutTheEndingApostropheOfTheProjectName()
-        Dim model As ProjectModel = WriterRun.NewProjectModel()
-        model.ServerConnection.Project.Name = "Talo 'B'"
-        Dim writer As New ProcurementV10Writer.ProcurementV10Writer
-        Dim fileName As String = WriterRun.WriteToFile(writer, model, writer.FileDefaultExtension)
-
-        Assert.Equal("P-1001_Talo 'B", ReadSheet(fileName).SheetName)
+        Assert.Equal("P-1001_Koulu_ Talo 'B", ReadSheet(fileName).SheetName)
         IO.File.Delete(fileName)
     End Sub
 
