@@ -87,12 +87,13 @@ Public Class ExcelUtils
     ''' </summary>
     Public Shared Function AddWorksheet(Workbook As Workbook, Name As String) As Worksheet
         Dim oWorksheet As Worksheet = Nothing
-        If Not WorksheetExists(Workbook, GetValidWorksheetName(Name)) Then
+        Dim ValidName As String = GetValidWorksheetName(Name)
+        If Not WorksheetExists(Workbook, ValidName) Then
             Dim NewSheetIndex As Integer = Workbook.Worksheets.Add()
             oWorksheet = Workbook.Worksheets.Item(NewSheetIndex)
-            oWorksheet.Name = GetValidWorksheetName(Name)
+            oWorksheet.Name = ValidName
         Else
-            oWorksheet = Workbook.Worksheets.Item(GetValidWorksheetName(Name))
+            oWorksheet = Workbook.Worksheets.Item(ValidName)
         End If
 
         Return oWorksheet
